@@ -21,7 +21,7 @@ Partial Public Class CEndSeason
         Dim lstPastStandingList As New List(Of Dictionary(Of String, Object))
 
         For XX = 1 To TeamList.Count
-            With Me.TeamList(XX)
+            With TeamList(XX)
                 'setup past standings
                 lstPastStandingParams = New List(Of insertParameterSQLite)
                 lstPastStandingParams.Add(New insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
@@ -402,7 +402,7 @@ Partial Public Class CEndSeason
                 .TournamentID = 0
             End With
 
-            With Me.TourneyStatsList.Item(XX)
+            With TourneyStatsList.Item(XX)
                 'non player stats
                 .APG = 0
                 .Assists = 0
@@ -457,10 +457,10 @@ Partial Public Class CEndSeason
             End With
 
             PlayerList(XX).clsGameStatsList = Nothing
-            Me.PlayerList(XX).MonthG = 0
-            Me.PlayerList(XX).MonthScore = 0
-            Me.PlayerList(XX).WeekG = 0
-            Me.PlayerList(XX).WeekScore = 0
+            PlayerList(XX).MonthG = 0
+            PlayerList(XX).MonthScore = 0
+            PlayerList(XX).WeekG = 0
+            PlayerList(XX).WeekScore = 0
         Next XX
 
         'reset html counters
@@ -588,7 +588,7 @@ Partial Public Class CEndSeason
                 RR.SetCredits(0, A)
                 RR.SetRank(0, A)
             Next A
-            Me.RecruitReportList.Add(RR)
+            RecruitReportList.Add(RR)
         Next XX
 
         TransferList = Nothing

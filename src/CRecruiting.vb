@@ -121,12 +121,12 @@ Partial Public Class CRecruiting
                         params.Add(New insertParameterSQLite With {.name = "@Subject", .value = "National Camps"})
                         params.Add(New insertParameterSQLite With {.name = "@Message", .value = sBody})
                         params.Add(New insertParameterSQLite With {.name = "@Day", .value = 65})
-                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = .CoachID})
+                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(i).CoachID})
                         params.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Player", .value = 0})
-                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = .TeamID})
+                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(i).TeamID})
                         params.Add(New insertParameterSQLite With {.name = "@Type", .value = "camprun"})
                         ' From is an SQL keyword, so the brackets let SQLite read it as a column
                         ' name.
@@ -182,12 +182,12 @@ Partial Public Class CRecruiting
                         params.Add(New insertParameterSQLite With {.name = "@Subject", .value = "Houston Classic"})
                         params.Add(New insertParameterSQLite With {.name = "@Message", .value = sBody})
                         params.Add(New insertParameterSQLite With {.name = "@Day", .value = 72})
-                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = .CoachID})
+                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(i).CoachID})
                         params.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Player", .value = 0})
-                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = .TeamID})
+                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(i).TeamID})
                         params.Add(New insertParameterSQLite With {.name = "@Type", .value = "camprun"})
                         sql = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
 
@@ -229,12 +229,12 @@ Partial Public Class CRecruiting
                         params.Add(New insertParameterSQLite With {.name = "@Subject", .value = "Memphis Hoop Summit"})
                         params.Add(New insertParameterSQLite With {.name = "@Message", .value = sBody})
                         params.Add(New insertParameterSQLite With {.name = "@Day", .value = 86})
-                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = .CoachID})
+                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(i).CoachID})
                         params.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Player", .value = 0})
-                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = .TeamID})
+                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(i).TeamID})
                         params.Add(New insertParameterSQLite With {.name = "@Type", .value = "camprun"})
                         sql = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
 
@@ -333,12 +333,12 @@ Partial Public Class CRecruiting
                         params.Add(New insertParameterSQLite With {.name = "@Subject", .value = "Norton Candidates Announced"})
                         params.Add(New insertParameterSQLite With {.name = "@Message", .value = sBody})
                         params.Add(New insertParameterSQLite With {.name = "@Day", .value = 99})
-                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = .CoachID})
+                        params.Add(New insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(i).CoachID})
                         params.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
                         params.Add(New insertParameterSQLite With {.name = "@Player", .value = 0})
-                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = .TeamID})
+                        params.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(i).TeamID})
                         params.Add(New insertParameterSQLite With {.name = "@Type", .value = "norton"})
                         sql = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
 

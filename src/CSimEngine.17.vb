@@ -162,20 +162,20 @@ Partial Public Class CSimEngine
                 ' offensive plus defensive.
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        If mStats(i, j).Points > PlayerList(value:=mPlayers(i, j).PlayerID).HighPoints Then
-                            PlayerList(value:=mPlayers(i, j).PlayerID).HighPoints = mStats(i, j).Points
+                        If mStats(i, j).Points > PlayerList(mPlayers(i, j).PlayerID).HighPoints Then
+                            PlayerList(mPlayers(i, j).PlayerID).HighPoints = mStats(i, j).Points
                         End If
-                        If mStats(i, j).ORebs + mStats(i, j).DRebs > PlayerList(value:=mPlayers(i, j).PlayerID).HighRebounds Then
-                            PlayerList(value:=mPlayers(i, j).PlayerID).HighRebounds = mStats(i, j).ORebs + mStats(i, j).DRebs
+                        If mStats(i, j).ORebs + mStats(i, j).DRebs > PlayerList(mPlayers(i, j).PlayerID).HighRebounds Then
+                            PlayerList(mPlayers(i, j).PlayerID).HighRebounds = mStats(i, j).ORebs + mStats(i, j).DRebs
                         End If
-                        If mStats(i, j).Assists > PlayerList(value:=mPlayers(i, j).PlayerID).HighAssists Then
-                            PlayerList(value:=mPlayers(i, j).PlayerID).HighAssists = mStats(i, j).Assists
+                        If mStats(i, j).Assists > PlayerList(mPlayers(i, j).PlayerID).HighAssists Then
+                            PlayerList(mPlayers(i, j).PlayerID).HighAssists = mStats(i, j).Assists
                         End If
-                        If mStats(i, j).Steals > PlayerList(value:=mPlayers(i, j).PlayerID).HighSteals Then
-                            PlayerList(value:=mPlayers(i, j).PlayerID).HighSteals = mStats(i, j).Steals
+                        If mStats(i, j).Steals > PlayerList(mPlayers(i, j).PlayerID).HighSteals Then
+                            PlayerList(mPlayers(i, j).PlayerID).HighSteals = mStats(i, j).Steals
                         End If
-                        If mStats(i, j).Blocks > PlayerList(value:=mPlayers(i, j).PlayerID).HighBlocks Then
-                            PlayerList(value:=mPlayers(i, j).PlayerID).HighBlocks = mStats(i, j).Blocks
+                        If mStats(i, j).Blocks > PlayerList(mPlayers(i, j).PlayerID).HighBlocks Then
+                            PlayerList(mPlayers(i, j).PlayerID).HighBlocks = mStats(i, j).Blocks
                         End If
                     Next j
                 Next i
@@ -488,7 +488,7 @@ Partial Public Class CSimEngine
                         ' One record is appended per player per call, with no check for an
                         ' existing entry for this game. The EndGameCalled guard is what keeps a
                         ' game from being logged twice.
-                        PlayerList(value:=mPlayers(i, j).PlayerID).clsGameStatsList.Add(value:=gRec)
+                        PlayerList(mPlayers(i, j).PlayerID).clsGameStatsList.Add(gRec)
 
                     Next j
                 Next i
@@ -502,7 +502,7 @@ Partial Public Class CSimEngine
                             'roll injury
                             AssignInjury(i, j)
                         Else
-                            If PlayerList(value:=mPlayers(i, j).PlayerID).TimeInjured = 0 Then  '//WORKAROUND: Prevents the player for getting injured two times.
+                            If PlayerList(mPlayers(i, j).PlayerID).TimeInjured = 0 Then  '//WORKAROUND: Prevents the player for getting injured two times.
                                 If PostGameInjury(i, j) Then    '//Roll for a post-game injury.
                                     AssignPostGameInjury(i, j)
                                 End If
@@ -519,11 +519,11 @@ Partial Public Class CSimEngine
                     ' Coach wins and losses are counted for every GameType above 0, tournament
                     ' types included, using the first coach slot from GetCoachID(1). A tie credits
                     ' the visitor's coach.
-                    CoachList(value:=TeamList(value:=mTeam(0).TeamID).GetCoachID(1)).CoachWins = CoachList(value:=TeamList(value:=mTeam(0).TeamID).GetCoachID(1)).CoachWins + 1
-                    CoachList(value:=TeamList(value:=mTeam(1).TeamID).GetCoachID(1)).CoachLosses = CoachList(value:=TeamList(value:=mTeam(1).TeamID).GetCoachID(1)).CoachLosses + 1
+                    CoachList(TeamList(mTeam(0).TeamID).GetCoachID(1)).CoachWins = CoachList(TeamList(mTeam(0).TeamID).GetCoachID(1)).CoachWins + 1
+                    CoachList(TeamList(mTeam(1).TeamID).GetCoachID(1)).CoachLosses = CoachList(TeamList(mTeam(1).TeamID).GetCoachID(1)).CoachLosses + 1
                 Else
-                    CoachList(value:=TeamList(value:=mTeam(1).TeamID).GetCoachID(1)).CoachWins = CoachList(value:=TeamList(value:=mTeam(1).TeamID).GetCoachID(1)).CoachWins + 1
-                    CoachList(value:=TeamList(value:=mTeam(0).TeamID).GetCoachID(1)).CoachLosses = CoachList(value:=TeamList(value:=mTeam(0).TeamID).GetCoachID(1)).CoachLosses + 1
+                    CoachList(TeamList(mTeam(1).TeamID).GetCoachID(1)).CoachWins = CoachList(TeamList(mTeam(1).TeamID).GetCoachID(1)).CoachWins + 1
+                    CoachList(TeamList(mTeam(0).TeamID).GetCoachID(1)).CoachLosses = CoachList(TeamList(mTeam(0).TeamID).GetCoachID(1)).CoachLosses + 1
                 End If
 
                 UpdateTeamStats()
@@ -533,12 +533,12 @@ Partial Public Class CSimEngine
 
                 ' Regular season, GameType 1 or 4. The player-of-the-game count goes to the
                 ' winning side's best-rated player.
-                PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
+                PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
                 Dim myear As Integer = ModGlobals.League.SeasonID
                 UpdatePlayerIntangibles()
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        With CurrentStatsList(value:=mPlayers(i, j).PlayerID)
+                        With CurrentStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             Ft = 0
                             ' GamesPlayedIn is set to 1 only for players with seconds on court,
@@ -551,8 +551,8 @@ Partial Public Class CSimEngine
                                 Else
                                     .Minutes = .Minutes + 1
                                 End If
-                                PlayerList(value:=mPlayers(i, j).PlayerID).WeekG = PlayerList(value:=mPlayers(i, j).PlayerID).WeekG + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).MonthG = PlayerList(value:=mPlayers(i, j).PlayerID).MonthG + 1
+                                PlayerList(mPlayers(i, j).PlayerID).WeekG = PlayerList(mPlayers(i, j).PlayerID).WeekG + 1
+                                PlayerList(mPlayers(i, j).PlayerID).MonthG = PlayerList(mPlayers(i, j).PlayerID).MonthG + 1
                             End If
                             .G = .G + mStats(i, j).GamesPlayedIn
                             .GS = .GS + mStats(i, j).GamesStarted
@@ -619,12 +619,12 @@ Partial Public Class CSimEngine
                             ' Example: 12 points, 11 rebounds and 4 assists give Ft = 2.
                             If Ft = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
                             ElseIf Ft >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(mPlayers(i, j).PlayerID).TripleDoubles + 1
                             End If
 
                             'SHOT LOCATION
@@ -649,8 +649,8 @@ Partial Public Class CSimEngine
                             ' Weekly and monthly scores use the same weights as the
                             ' player-of-the-game rating, and are kept only for regular season
                             ' games.
-                            PlayerList(value:=mPlayers(i, j).PlayerID).WeekScore = PlayerList(value:=mPlayers(i, j).PlayerID).WeekScore + (mStats(i, j).Points * 2) + (mStats(i, j).Assists) + (mStats(i, j).ORebs) + (mStats(i, j).DRebs) + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
-                            PlayerList(value:=mPlayers(i, j).PlayerID).MonthScore = PlayerList(value:=mPlayers(i, j).PlayerID).MonthScore + (mStats(i, j).Points * 2) + (mStats(i, j).Assists) + (mStats(i, j).ORebs) + (mStats(i, j).DRebs) + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
+                            PlayerList(mPlayers(i, j).PlayerID).WeekScore = PlayerList(mPlayers(i, j).PlayerID).WeekScore + (mStats(i, j).Points * 2) + (mStats(i, j).Assists) + (mStats(i, j).ORebs) + (mStats(i, j).DRebs) + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
+                            PlayerList(mPlayers(i, j).PlayerID).MonthScore = PlayerList(mPlayers(i, j).PlayerID).MonthScore + (mStats(i, j).Points * 2) + (mStats(i, j).Assists) + (mStats(i, j).ORebs) + (mStats(i, j).DRebs) + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
                         End With
                     Next j
                 Next i
@@ -659,37 +659,37 @@ Partial Public Class CSimEngine
                 ' update only overall wins, losses and head-to-head. A tie counts as a visitor
                 ' win.
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    TeamList(value:=mTeam(0).TeamID).Wins = TeamList(value:=mTeam(0).TeamID).Wins + 1
-                    TeamList(value:=mTeam(1).TeamID).Losses = TeamList(value:=mTeam(1).TeamID).Losses + 1
-                    TeamList(value:=mTeam(0).TeamID).HomeWins = TeamList(value:=mTeam(0).TeamID).HomeWins + 1
-                    TeamList(value:=mTeam(1).TeamID).AwayLosses = TeamList(value:=mTeam(1).TeamID).AwayLosses + 1
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamW(TeamList(value:=mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamL(TeamList(value:=mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).Wins = TeamList(mTeam(0).TeamID).Wins + 1
+                    TeamList(mTeam(1).TeamID).Losses = TeamList(mTeam(1).TeamID).Losses + 1
+                    TeamList(mTeam(0).TeamID).HomeWins = TeamList(mTeam(0).TeamID).HomeWins + 1
+                    TeamList(mTeam(1).TeamID).AwayLosses = TeamList(mTeam(1).TeamID).AwayLosses + 1
+                    TeamList(mTeam(0).TeamID).SetvsTeamW(TeamList(mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).SetvsTeamL(TeamList(mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
 
                 Else
-                    TeamList(value:=mTeam(1).TeamID).Wins = TeamList(value:=mTeam(1).TeamID).Wins + 1
-                    TeamList(value:=mTeam(0).TeamID).Losses = TeamList(value:=mTeam(0).TeamID).Losses + 1
-                    TeamList(value:=mTeam(1).TeamID).AwayWins = TeamList(value:=mTeam(1).TeamID).AwayWins + 1
-                    TeamList(value:=mTeam(0).TeamID).HomeLosses = TeamList(value:=mTeam(0).TeamID).HomeLosses + 1
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamW(TeamList(value:=mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamL(TeamList(value:=mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).Wins = TeamList(mTeam(1).TeamID).Wins + 1
+                    TeamList(mTeam(0).TeamID).Losses = TeamList(mTeam(0).TeamID).Losses + 1
+                    TeamList(mTeam(1).TeamID).AwayWins = TeamList(mTeam(1).TeamID).AwayWins + 1
+                    TeamList(mTeam(0).TeamID).HomeLosses = TeamList(mTeam(0).TeamID).HomeLosses + 1
+                    TeamList(mTeam(1).TeamID).SetvsTeamW(TeamList(mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).SetvsTeamL(TeamList(mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
                 End If
                 ' WinPct is wins per thousand games, rounded: 7-3 gives 700 and 2-1 gives 667.
                 ' Wins plus losses is at least 1 here, since one was just added. Math.Round
                 ' without a mode rounds exact midpoints to the even value.
-                TeamList(value:=mTeam(0).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(0).TeamID).Wins / (TeamList(value:=mTeam(0).TeamID).Wins + TeamList(value:=mTeam(0).TeamID).Losses)) * 1000)
-                TeamList(value:=mTeam(1).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(1).TeamID).Wins / (TeamList(value:=mTeam(1).TeamID).Wins + TeamList(value:=mTeam(1).TeamID).Losses)) * 1000)
+                TeamList(mTeam(0).TeamID).WinPct = Math.Round((TeamList(mTeam(0).TeamID).Wins / (TeamList(mTeam(0).TeamID).Wins + TeamList(mTeam(0).TeamID).Losses)) * 1000)
+                TeamList(mTeam(1).TeamID).WinPct = Math.Round((TeamList(mTeam(1).TeamID).Wins / (TeamList(mTeam(1).TeamID).Wins + TeamList(mTeam(1).TeamID).Losses)) * 1000)
 
                 'CONFERENCE RECORD
-                If TeamList(value:=mTeam(0).TeamID).ConferenceID = TeamList(value:=mTeam(1).TeamID).ConferenceID And ((ModGlobals.League.GameDate > 239) And (ModGlobals.League.GameDate < 309) And Not ConferenceList(value:=TeamList(value:=mTeam(0).TeamID).ConferenceID).GetConfAbbrev = "Ind") Then
+                If TeamList(mTeam(0).TeamID).ConferenceID = TeamList(mTeam(1).TeamID).ConferenceID And ((ModGlobals.League.GameDate > 239) And (ModGlobals.League.GameDate < 309) And Not ConferenceList(TeamList(mTeam(0).TeamID).ConferenceID).GetConfAbbrev = "Ind") Then
                     ' Reached only for two teams of the same conference, on game dates 240 through
                     ' 308, when that conference's abbreviation is not Ind.
                     If mWorking.ScoreHome > mWorking.ScoreAway Then
-                        TeamList(value:=mTeam(0).TeamID).ConfWins = TeamList(value:=mTeam(0).TeamID).ConfWins + 1
-                        TeamList(value:=mTeam(1).TeamID).ConfLosses = TeamList(value:=mTeam(1).TeamID).ConfLosses + 1
+                        TeamList(mTeam(0).TeamID).ConfWins = TeamList(mTeam(0).TeamID).ConfWins + 1
+                        TeamList(mTeam(1).TeamID).ConfLosses = TeamList(mTeam(1).TeamID).ConfLosses + 1
                     Else
-                        TeamList(value:=mTeam(1).TeamID).ConfWins = TeamList(value:=mTeam(1).TeamID).ConfWins + 1
-                        TeamList(value:=mTeam(0).TeamID).ConfLosses = TeamList(value:=mTeam(0).TeamID).ConfLosses + 1
+                        TeamList(mTeam(1).TeamID).ConfWins = TeamList(mTeam(1).TeamID).ConfWins + 1
+                        TeamList(mTeam(0).TeamID).ConfLosses = TeamList(mTeam(0).TeamID).ConfLosses + 1
                     End If
                 End If
 
@@ -749,11 +749,11 @@ Partial Public Class CSimEngine
                 ' shared by all the tournament branches. Its TournamentID is overwritten with this
                 ' branch's number on every game. No weekly, monthly or intangible updates run
                 ' here.
-                PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
+                PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
                 Dim myear As Integer = ModGlobals.League.SeasonID
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        With TourneyStatsList(value:=mPlayers(i, j).PlayerID)
+                        With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 1
                             Ft = 0
@@ -817,12 +817,12 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
                             If Ft = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
                             ElseIf Ft >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(mPlayers(i, j).PlayerID).TripleDoubles + 1
                             End If
 
                             'SHOT LOCATION
@@ -846,19 +846,19 @@ Partial Public Class CSimEngine
                 Next i
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    TeamList(value:=mTeam(0).TeamID).Wins = TeamList(value:=mTeam(0).TeamID).Wins + 1
-                    TeamList(value:=mTeam(1).TeamID).Losses = TeamList(value:=mTeam(1).TeamID).Losses + 1
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamW(TeamList(value:=mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamL(TeamList(value:=mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).Wins = TeamList(mTeam(0).TeamID).Wins + 1
+                    TeamList(mTeam(1).TeamID).Losses = TeamList(mTeam(1).TeamID).Losses + 1
+                    TeamList(mTeam(0).TeamID).SetvsTeamW(TeamList(mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).SetvsTeamL(TeamList(mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
 
                 Else
-                    TeamList(value:=mTeam(1).TeamID).Wins = TeamList(value:=mTeam(1).TeamID).Wins + 1
-                    TeamList(value:=mTeam(0).TeamID).Losses = TeamList(value:=mTeam(0).TeamID).Losses + 1
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamW(TeamList(value:=mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamL(TeamList(value:=mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).Wins = TeamList(mTeam(1).TeamID).Wins + 1
+                    TeamList(mTeam(0).TeamID).Losses = TeamList(mTeam(0).TeamID).Losses + 1
+                    TeamList(mTeam(1).TeamID).SetvsTeamW(TeamList(mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).SetvsTeamL(TeamList(mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
                 End If
-                TeamList(value:=mTeam(0).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(0).TeamID).Wins / (TeamList(value:=mTeam(0).TeamID).Wins + TeamList(value:=mTeam(0).TeamID).Losses)) * 1000)
-                TeamList(value:=mTeam(1).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(1).TeamID).Wins / (TeamList(value:=mTeam(1).TeamID).Wins + TeamList(value:=mTeam(1).TeamID).Losses)) * 1000)
+                TeamList(mTeam(0).TeamID).WinPct = Math.Round((TeamList(mTeam(0).TeamID).Wins / (TeamList(mTeam(0).TeamID).Wins + TeamList(mTeam(0).TeamID).Losses)) * 1000)
+                TeamList(mTeam(1).TeamID).WinPct = Math.Round((TeamList(mTeam(1).TeamID).Wins / (TeamList(mTeam(1).TeamID).Wins + TeamList(mTeam(1).TeamID).Losses)) * 1000)
 
                 ' Date 338 settles the main championship for GameType 2 and 5. The winning team
                 ' and its GetCoachID(1) coach each gain one title, and UpdateDB records code 90.
@@ -866,12 +866,12 @@ Partial Public Class CSimEngine
                 If ModGlobals.League.GameDate = 338 Then
                     'league championship
                     If mWorking.ScoreHome > mWorking.ScoreAway Then
-                        TeamList(value:=iTeam).TeamChampionships += 1
-                        CoachList(value:=TeamList(value:=iTeam).GetCoachID(1)).Championships += 1
+                        TeamList(iTeam).TeamChampionships += 1
+                        CoachList(TeamList(iTeam).GetCoachID(1)).Championships += 1
                         UpdateDB(iTeam, iVisitor, 90, mWorking.ScoreHome, mWorking.ScoreAway)
                     Else
                         TeamList(iVisitor).TeamChampionships = TeamList(iVisitor).TeamChampionships + 1
-                        CoachList(value:=TeamList(value:=iVisitor).GetCoachID(1)).Championships += 1
+                        CoachList(TeamList(iVisitor).GetCoachID(1)).Championships += 1
                         UpdateDB(iVisitor, iTeam, 90, mWorking.ScoreAway, mWorking.ScoreHome)
                     End If
                 End If
@@ -879,11 +879,11 @@ Partial Public Class CSimEngine
                 'JR NIT
             ElseIf GameType = 31 Or GameType = 61 Then
                 ' GameType 31 or 61. Same totals as the branch above, written with TournamentID 2.
-                PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
+                PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
                 Dim myear As Integer = ModGlobals.League.SeasonID
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        With TourneyStatsList(value:=mPlayers(i, j).PlayerID)
+                        With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 2 'MATCH With CONST STATS
                             Ft = 0
@@ -947,12 +947,12 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
                             If Ft = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
                             ElseIf Ft >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(mPlayers(i, j).PlayerID).TripleDoubles + 1
                             End If
 
                             'SHOT LOCATION
@@ -977,19 +977,19 @@ Partial Public Class CSimEngine
                 Next i
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    TeamList(value:=mTeam(0).TeamID).Wins = TeamList(value:=mTeam(0).TeamID).Wins + 1
-                    TeamList(value:=mTeam(1).TeamID).Losses = TeamList(value:=mTeam(1).TeamID).Losses + 1
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamW(TeamList(value:=mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamL(TeamList(value:=mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).Wins = TeamList(mTeam(0).TeamID).Wins + 1
+                    TeamList(mTeam(1).TeamID).Losses = TeamList(mTeam(1).TeamID).Losses + 1
+                    TeamList(mTeam(0).TeamID).SetvsTeamW(TeamList(mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).SetvsTeamL(TeamList(mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
 
                 Else
-                    TeamList(value:=mTeam(1).TeamID).Wins = TeamList(value:=mTeam(1).TeamID).Wins + 1
-                    TeamList(value:=mTeam(0).TeamID).Losses = TeamList(value:=mTeam(0).TeamID).Losses + 1
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamW(TeamList(value:=mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamL(TeamList(value:=mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).Wins = TeamList(mTeam(1).TeamID).Wins + 1
+                    TeamList(mTeam(0).TeamID).Losses = TeamList(mTeam(0).TeamID).Losses + 1
+                    TeamList(mTeam(1).TeamID).SetvsTeamW(TeamList(mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).SetvsTeamL(TeamList(mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
                 End If
-                TeamList(value:=mTeam(0).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(0).TeamID).Wins / (TeamList(value:=mTeam(0).TeamID).Wins + TeamList(value:=mTeam(0).TeamID).Losses)) * 1000)
-                TeamList(value:=mTeam(1).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(1).TeamID).Wins / (TeamList(value:=mTeam(1).TeamID).Wins + TeamList(value:=mTeam(1).TeamID).Losses)) * 1000)
+                TeamList(mTeam(0).TeamID).WinPct = Math.Round((TeamList(mTeam(0).TeamID).Wins / (TeamList(mTeam(0).TeamID).Wins + TeamList(mTeam(0).TeamID).Losses)) * 1000)
+                TeamList(mTeam(1).TeamID).WinPct = Math.Round((TeamList(mTeam(1).TeamID).Wins / (TeamList(mTeam(1).TeamID).Wins + TeamList(mTeam(1).TeamID).Losses)) * 1000)
 
                 ' Date 334 settles this event for GameType 31 and 61 and records code 91. The
                 ' GameType 33 and 63 branch also uses date 334, so the game type, not the date,
@@ -997,12 +997,12 @@ Partial Public Class CSimEngine
                 If ModGlobals.League.GameDate = 334 Then
                     'jr nit
                     If mWorking.ScoreHome > mWorking.ScoreAway Then
-                        TeamList(value:=iTeam).TeamSecondTournChamps += 1
-                        CoachList(value:=TeamList(value:=iTeam).GetCoachID(1)).SecondTournChamps += 1
+                        TeamList(iTeam).TeamSecondTournChamps += 1
+                        CoachList(TeamList(iTeam).GetCoachID(1)).SecondTournChamps += 1
                         UpdateDB(iTeam, iVisitor, 91, mWorking.ScoreHome, mWorking.ScoreAway)
                     Else
                         TeamList(iVisitor).TeamSecondTournChamps = TeamList(iVisitor).TeamSecondTournChamps + 1
-                        CoachList(value:=TeamList(value:=iVisitor).GetCoachID(1)).SecondTournChamps += 1
+                        CoachList(TeamList(iVisitor).GetCoachID(1)).SecondTournChamps += 1
                         UpdateDB(iVisitor, iTeam, 91, mWorking.ScoreAway, mWorking.ScoreHome)
                     End If
                 End If
@@ -1011,11 +1011,11 @@ Partial Public Class CSimEngine
                 'WNIT
             ElseIf GameType = 32 Or GameType = 62 Then
                 ' GameType 32 or 62. Same totals, written with TournamentID 3.
-                PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
+                PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
                 Dim myear As Integer = ModGlobals.League.SeasonID
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        With TourneyStatsList(value:=mPlayers(i, j).PlayerID)
+                        With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 3
                             Ft = 0
@@ -1079,12 +1079,12 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
                             If Ft = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
                             ElseIf Ft >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(mPlayers(i, j).PlayerID).TripleDoubles + 1
                             End If
 
                             'SHOT LOCATION
@@ -1108,41 +1108,41 @@ Partial Public Class CSimEngine
                 Next i
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    TeamList(value:=mTeam(0).TeamID).Wins = TeamList(value:=mTeam(0).TeamID).Wins + 1
-                    TeamList(value:=mTeam(1).TeamID).Losses = TeamList(value:=mTeam(1).TeamID).Losses + 1
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamW(TeamList(value:=mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamL(TeamList(value:=mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).Wins = TeamList(mTeam(0).TeamID).Wins + 1
+                    TeamList(mTeam(1).TeamID).Losses = TeamList(mTeam(1).TeamID).Losses + 1
+                    TeamList(mTeam(0).TeamID).SetvsTeamW(TeamList(mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).SetvsTeamL(TeamList(mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
 
                 Else
-                    TeamList(value:=mTeam(1).TeamID).Wins = TeamList(value:=mTeam(1).TeamID).Wins + 1
-                    TeamList(value:=mTeam(0).TeamID).Losses = TeamList(value:=mTeam(0).TeamID).Losses + 1
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamW(TeamList(value:=mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamL(TeamList(value:=mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).Wins = TeamList(mTeam(1).TeamID).Wins + 1
+                    TeamList(mTeam(0).TeamID).Losses = TeamList(mTeam(0).TeamID).Losses + 1
+                    TeamList(mTeam(1).TeamID).SetvsTeamW(TeamList(mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).SetvsTeamL(TeamList(mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
                 End If
-                TeamList(value:=mTeam(0).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(0).TeamID).Wins / (TeamList(value:=mTeam(0).TeamID).Wins + TeamList(value:=mTeam(0).TeamID).Losses)) * 1000)
-                TeamList(value:=mTeam(1).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(1).TeamID).Wins / (TeamList(value:=mTeam(1).TeamID).Wins + TeamList(value:=mTeam(1).TeamID).Losses)) * 1000)
+                TeamList(mTeam(0).TeamID).WinPct = Math.Round((TeamList(mTeam(0).TeamID).Wins / (TeamList(mTeam(0).TeamID).Wins + TeamList(mTeam(0).TeamID).Losses)) * 1000)
+                TeamList(mTeam(1).TeamID).WinPct = Math.Round((TeamList(mTeam(1).TeamID).Wins / (TeamList(mTeam(1).TeamID).Wins + TeamList(mTeam(1).TeamID).Losses)) * 1000)
 
                 ' Date 333 settles this event for GameType 32 and 62 and records code 92.
                 If ModGlobals.League.GameDate = 333 Then
                     'wnit
                     If mWorking.ScoreHome > mWorking.ScoreAway Then
-                        TeamList(value:=iTeam).TeamThirdTournChamps += 1
-                        CoachList(value:=TeamList(value:=iTeam).GetCoachID(1)).ThirdTournChamps += 1
+                        TeamList(iTeam).TeamThirdTournChamps += 1
+                        CoachList(TeamList(iTeam).GetCoachID(1)).ThirdTournChamps += 1
                         UpdateDB(iTeam, iVisitor, 92, mWorking.ScoreHome, mWorking.ScoreAway)
                     Else
                         TeamList(iVisitor).TeamThirdTournChamps = TeamList(iVisitor).TeamThirdTournChamps + 1
-                        CoachList(value:=TeamList(value:=iVisitor).GetCoachID(1)).ThirdTournChamps += 1
+                        CoachList(TeamList(iVisitor).GetCoachID(1)).ThirdTournChamps += 1
                         UpdateDB(iVisitor, iTeam, 92, mWorking.ScoreAway, mWorking.ScoreHome)
                     End If
                 End If
             ElseIf GameType = 33 Or GameType = 63 Then
                 'cit
-                PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(value:=mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
+                PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame = PlayerList(mPlayers(PlayerOfGameID(2), PlayerOfGameID(PlayerOfGameID(2))).PlayerID).PlayerOfGame + 1
                 Dim myear As Integer = ModGlobals.League.SeasonID
                 ' GameType 33 or 63. Same totals, written with TournamentID 4.
                 For i = 0 To 1
                     For j = 1 To mTeam(i).NumPlayers
-                        With TourneyStatsList(value:=mPlayers(i, j).PlayerID)
+                        With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 4
                             Ft = 0
@@ -1207,12 +1207,12 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
                             If Ft = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
                             ElseIf Ft >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                                PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(value:=mPlayers(i, j).PlayerID).TripleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
+                                PlayerList(mPlayers(i, j).PlayerID).TripleDoubles = PlayerList(mPlayers(i, j).PlayerID).TripleDoubles + 1
                             End If
 
                             'SHOT LOCATION
@@ -1236,30 +1236,30 @@ Partial Public Class CSimEngine
                 Next i
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    TeamList(value:=mTeam(0).TeamID).Wins = TeamList(value:=mTeam(0).TeamID).Wins + 1
-                    TeamList(value:=mTeam(1).TeamID).Losses = TeamList(value:=mTeam(1).TeamID).Losses + 1
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamW(TeamList(value:=mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamL(TeamList(value:=mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).Wins = TeamList(mTeam(0).TeamID).Wins + 1
+                    TeamList(mTeam(1).TeamID).Losses = TeamList(mTeam(1).TeamID).Losses + 1
+                    TeamList(mTeam(0).TeamID).SetvsTeamW(TeamList(mTeam(0).TeamID).GetvsTeamW(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).SetvsTeamL(TeamList(mTeam(1).TeamID).GetvsTeamL(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
 
                 Else
-                    TeamList(value:=mTeam(1).TeamID).Wins = TeamList(value:=mTeam(1).TeamID).Wins + 1
-                    TeamList(value:=mTeam(0).TeamID).Losses = TeamList(value:=mTeam(0).TeamID).Losses + 1
-                    TeamList(value:=mTeam(1).TeamID).SetvsTeamW(TeamList(value:=mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
-                    TeamList(value:=mTeam(0).TeamID).SetvsTeamL(TeamList(value:=mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
+                    TeamList(mTeam(1).TeamID).Wins = TeamList(mTeam(1).TeamID).Wins + 1
+                    TeamList(mTeam(0).TeamID).Losses = TeamList(mTeam(0).TeamID).Losses + 1
+                    TeamList(mTeam(1).TeamID).SetvsTeamW(TeamList(mTeam(1).TeamID).GetvsTeamW(mTeam(0).TeamID) + 1, mTeam(0).TeamID)
+                    TeamList(mTeam(0).TeamID).SetvsTeamL(TeamList(mTeam(0).TeamID).GetvsTeamL(mTeam(1).TeamID) + 1, mTeam(1).TeamID)
                 End If
-                TeamList(value:=mTeam(0).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(0).TeamID).Wins / (TeamList(value:=mTeam(0).TeamID).Wins + TeamList(value:=mTeam(0).TeamID).Losses)) * 1000)
-                TeamList(value:=mTeam(1).TeamID).WinPct = Math.Round((TeamList(value:=mTeam(1).TeamID).Wins / (TeamList(value:=mTeam(1).TeamID).Wins + TeamList(value:=mTeam(1).TeamID).Losses)) * 1000)
+                TeamList(mTeam(0).TeamID).WinPct = Math.Round((TeamList(mTeam(0).TeamID).Wins / (TeamList(mTeam(0).TeamID).Wins + TeamList(mTeam(0).TeamID).Losses)) * 1000)
+                TeamList(mTeam(1).TeamID).WinPct = Math.Round((TeamList(mTeam(1).TeamID).Wins / (TeamList(mTeam(1).TeamID).Wins + TeamList(mTeam(1).TeamID).Losses)) * 1000)
 
                 ' Date 334 settles this event for GameType 33 and 63 and records code 93.
                 If ModGlobals.League.GameDate = 334 Then
                     'cit
                     If mWorking.ScoreHome > mWorking.ScoreAway Then
-                        TeamList(value:=iTeam).TeamFourthTournChamps += 1
-                        CoachList(value:=TeamList(value:=iTeam).GetCoachID(1)).FourthTournChamps += 1
+                        TeamList(iTeam).TeamFourthTournChamps += 1
+                        CoachList(TeamList(iTeam).GetCoachID(1)).FourthTournChamps += 1
                         UpdateDB(iTeam, iVisitor, 93, mWorking.ScoreHome, mWorking.ScoreAway)
                     Else
                         TeamList(iVisitor).TeamFourthTournChamps = TeamList(iVisitor).TeamFourthTournChamps + 1
-                        CoachList(value:=TeamList(value:=iVisitor).GetCoachID(1)).FourthTournChamps += 1
+                        CoachList(TeamList(iVisitor).GetCoachID(1)).FourthTournChamps += 1
                         UpdateDB(iVisitor, iTeam, 93, mWorking.ScoreAway, mWorking.ScoreHome)
                     End If
                 End If

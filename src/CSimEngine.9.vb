@@ -26,7 +26,7 @@ Partial Public Class CSimEngine
 
         Dim blnDefCorrection As Boolean
 
-        lngExperience = mInGame(mWorking.Possession, mWorking.PlayerWithBall).Exper_Ball
+        lngExperience = mInGame(mWorking.Possession, mWorking.PlayerWithBall).Experience
         intRoll = RandomRange(1, 100)
 
         'Check for Steal

@@ -35,7 +35,7 @@ Partial Module ModGlobals
                 If TeamList.Item(iTeam).GetCoachID(1) > 0 Then
                     ' A row for the current head coach marks him for punishment. Any other coach
                     ' ID is kept in bribeCoachID, so when several differ, the last row read wins.
-                    If bribeDataRow("CoachID") = CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).UniqueCID() Then
+                    If bribeDataRow("CoachID") = CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).UniqueCID Then
                         investigate = True
                     Else
                         bribeCoachID = CInt(bribeDataRow("CoachID"))
@@ -133,14 +133,14 @@ Partial Module ModGlobals
             End If
 
             insertParams = New List(Of insertParameterSQLite)
-            insertParams.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate()})
+            insertParams.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate})
             ' Both stories use StoryType 6, StoryValue 1000 and PersonType T.
             insertParams.Add(New insertParameterSQLite With {.name = "@StoryType", .value = 6})      'this is a Coach crime story
             insertParams.Add(New insertParameterSQLite With {.name = "@Title", .value = TeamList.Item(iTeam).GetSchoolName})
             insertParams.Add(New insertParameterSQLite With {.name = "@Story", .value = bribes})
             insertParams.Add(New insertParameterSQLite With {.name = "@RefID", .value = 0})
             insertParams.Add(New insertParameterSQLite With {.name = "@MainTeam", .value = iTeam})
-            insertParams.Add(New insertParameterSQLite With {.name = "@Conf", .value = TeamList.Item(iTeam).ConferenceID()})
+            insertParams.Add(New insertParameterSQLite With {.name = "@Conf", .value = TeamList.Item(iTeam).ConferenceID})
             insertParams.Add(New insertParameterSQLite With {.name = "@Conf2", .value = 0})
             insertParams.Add(New insertParameterSQLite With {.name = "@StoryValue", .value = 1000})
             insertParams.Add(New insertParameterSQLite With {.name = "@PersonType", .value = "T"})
@@ -155,13 +155,13 @@ Partial Module ModGlobals
                 'give only a small chance of exposing a scandal anyway before the news gets out.
                 bribes = "The " & League.GetLeagueName() & " announced today that they would be opening up an investigation into the recruiting activities of the " & TeamList.Item(iTeam).GetSchoolName() & " men's basketball program. Allegations of illegal recruitment have surfaced in recent weeks although both the school's administration and coaching staff deny the claims as baseless."
                 insertParams = New List(Of insertParameterSQLite)
-                insertParams.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate()})
+                insertParams.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate})
                 insertParams.Add(New insertParameterSQLite With {.name = "@StoryType", .value = 6})      'this is a Coach crime story
                 insertParams.Add(New insertParameterSQLite With {.name = "@Title", .value = TeamList.Item(iTeam).GetSchoolName()})
                 insertParams.Add(New insertParameterSQLite With {.name = "@Story", .value = bribes})
                 insertParams.Add(New insertParameterSQLite With {.name = "@RefID", .value = 0})
                 insertParams.Add(New insertParameterSQLite With {.name = "@MainTeam", .value = iTeam})
-                insertParams.Add(New insertParameterSQLite With {.name = "@Conf", .value = TeamList.Item(iTeam).ConferenceID()})
+                insertParams.Add(New insertParameterSQLite With {.name = "@Conf", .value = TeamList.Item(iTeam).ConferenceID})
                 insertParams.Add(New insertParameterSQLite With {.name = "@Conf2", .value = 0})
                 insertParams.Add(New insertParameterSQLite With {.name = "@StoryValue", .value = 1000})
                 insertParams.Add(New insertParameterSQLite With {.name = "@PersonType", .value = "T"})
@@ -199,7 +199,7 @@ Partial Module ModGlobals
             ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 4 Then
                 scrap = SuggestionList.Item(iSuggest).OldRating2
                 scrap = Int(SuggestionList.Item(iSuggest).Length / 28 * scrap)
-                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating2() - scrap
+                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating2 - scrap
             Else
                 If Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 1 Then
                     scrap = tempplay.PrefPerim - SuggestionList.Item(iSuggest).OldRating
@@ -214,11 +214,11 @@ Partial Module ModGlobals
                 ' gives up no skill.
                 If scrap > 0 Then
                     If SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 1 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2() 'because skills can not cross the loneStar line because Jumpers naturally have better perimeter skills than bigs by a self-limiting factor.
+                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2 'because skills can not cross the loneStar line because Jumpers naturally have better perimeter skills than bigs by a self-limiting factor.
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 2 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2()
+                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 3 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2()
+                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2
                     End If
                 End If
                 If RandomRange(1, 100) <= tempplay.WorkEthic Then
@@ -232,11 +232,11 @@ Partial Module ModGlobals
                     ' This write comes after the raise, so if both digits name the same skill,
                     ' this value is the one that stays.
                     If SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 1 Then
-                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating2() - scrap
+                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating2 - scrap
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 2 Then
-                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating2() - scrap
+                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating2 - scrap
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 3 Then
-                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating2() - scrap
+                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating2 - scrap
                     End If
                 End If
             End If

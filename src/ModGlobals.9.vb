@@ -1,16 +1,6 @@
 Imports ElectricUI
 
 Module ModGlobals
-    ''' <summary>
-    ''' ClearCardOrder writes indices 1 to 1800, so this must be dimensioned to at least that before
-    ''' it is called.
-    ''' </summary>
-    Public CardOrder() As Integer
-    ''' <summary>
-    ''' Both visit-text functions read this for the signature link, so it must be assigned before
-    ''' either runs.
-    ''' </summary>
-    Public RecruitList As clsRecruitList
     '--------------------
     '| GUI Subroutines  |
     '--------------------

@@ -185,13 +185,15 @@ Public Class clsCoachList
     ''' An Integer index is a 1-based position, not a CoachID. Pass the ID as a String to look it up
     ''' by key. A missing key or an out-of-range position returns Nothing instead of throwing.
     ''' </summary>
-    Public Function Item(Index As Object) As clsCoach
+    Default Public ReadOnly Property Item(Index As Object) As clsCoach
+        Get
         On Error GoTo UhOh
         Item = mcolCoaches.Item(Index)
-        Exit Function
+        Exit Property
 UhOh:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oCoach As clsCoach)
         ' Collection keys are strings, so the ID is converted to text here.
         mcolCoaches.Add(oCoach, oCoach.CoachID)

@@ -70,13 +70,15 @@ End Class
 ''' </summary>
 Public Class clsConferenceList
     Private mcolConferences As New Collection
-    Public Function Item(Index As Object) As clsConference
+    Default Public ReadOnly Property Item(Index As Object) As clsConference
+        Get
         On Error GoTo UhOh
         Item = mcolConferences.Item(Index)
-        Exit Function
+        Exit Property
 UhOh:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oConference As clsConference)
         mcolConferences.Add(oConference, oConference.ConferenceID)
     End Sub

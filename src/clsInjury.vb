@@ -30,13 +30,15 @@ End Class
 ''' </summary>
 Public Class clsinjuryList
     Private mcolInjuries As New Collection
-    Public Function Item(Index As Object) As clsInjury
+    Default Public ReadOnly Property Item(Index As Object) As clsInjury
+        Get
         On Error GoTo UhOh
         Item = mcolInjuries.Item(Index)
-        Exit Function
+        Exit Property
 UhOh:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oInjury As clsInjury)
         mcolInjuries.Add(oInjury, oInjury.InjuryID)
     End Sub

@@ -4,12 +4,14 @@ Public Class clsPlayList
     ''' An Integer index is a 1-based position; pass CStr(PlayID) to look up by ID. A missing entry
     ''' returns Nothing.
     ''' </summary>
-    Public Function Item(ByVal Index As Object) As clsPlay
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsPlay
+        Get
         On Error GoTo wse
         Item = mcolPlays.Item(Index)
-        Exit Function
+        Exit Property
 wse:
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oPlay As clsPlay)
         ' A duplicate PlayID throws, since this Add has no error handler.
         mcolPlays.Add(oPlay, CStr(oPlay.PlayID))

@@ -3,12 +3,14 @@ Public Class clsPlayerGameStats
     ''' <summary>
     ''' A missing key or position raises an error that is swallowed, so the result is Nothing.
     ''' </summary>
-    Public Function Item(ByVal Index As Object) As clsGameStat
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsGameStat
+        Get
         On Error GoTo wse
         Item = mcolPGameStats.Item(Index)
-Exit Function
+Exit Property
 wse:
-End Function
+        End Get
+    End Property
     ''' <summary>
     ''' Keyed by game ID. A second stat for the same game raises a duplicate-key error that is
     ''' swallowed, so that stat is not stored.

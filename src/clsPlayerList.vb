@@ -4,12 +4,14 @@ Public Class clsPlayerList
     ''' An Integer index is a 1-based position, not a PlayerID; pass CStr(PlayerID) to look up by
     ''' ID. A missing entry returns Nothing.
     ''' </summary>
-    Public Function Item(ByVal Index As Object) As clsPlayer
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsPlayer
+        Get
         On Error GoTo wse
         Item = mcolPlayers.Item(Index)
-        Exit Function
+        Exit Property
 wse:
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oPlayer As clsPlayer)
         ' A second player with the same PlayerID throws here; nothing is caught.
         mcolPlayers.Add(oPlayer, CStr(oPlayer.PlayerID))

@@ -7,15 +7,17 @@ Public Class clsRecruitList
     ''' <summary>
     ''' An Integer argument is a 1-based position, not a RecruitID. Any failure returns Nothing.
     ''' </summary>
-    Public Function Item(Index) As clsRecruit
+    Default Public ReadOnly Property Item(Index) As clsRecruit
+        Get
         On Error GoTo Err_Renamed
         Item = mcolRecruits.Item(Index)
 Exit_Err:
-        Exit Function
+        Exit Property
 Err_Renamed:
         Item = Nothing
         GoTo Exit_Err
-    End Function
+        End Get
+    End Property
 
     Public Sub Add(oRecruit As clsRecruit)
         ' A duplicate RecruitID raises an error.

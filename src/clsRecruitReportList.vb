@@ -5,15 +5,17 @@
 Public Class clsRecruitReportList
     Private mcolRecruitReport As New Collection
 
-    Public Function Item(Index) As clsRecruitReport
+    Default Public ReadOnly Property Item(Index) As clsRecruitReport
+        Get
         On Error GoTo Err_Renamed
         Item = mcolRecruitReport.Item(Index)
 Exit_Err:
-        Exit Function
+        Exit Property
 Err_Renamed:
         Item = Nothing
         GoTo Exit_Err
-    End Function
+        End Get
+    End Property
 
     Public Sub Add(oRecruitReport As clsRecruitReport)
         ' A duplicate ReportID raises an error.

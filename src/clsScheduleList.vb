@@ -5,15 +5,17 @@
 Public Class clsScheduleList
     Private mcolSchedule As New Collection
 
-    Public Function Item(Index) As clsSchedule
+    Default Public ReadOnly Property Item(Index) As clsSchedule
+        Get
         On Error GoTo Err_Renamed
         Item = mcolSchedule.Item(Index)
 Exit_Err:
-        Exit Function
+        Exit Property
 Err_Renamed:
         Item = Nothing
         GoTo Exit_Err
-    End Function
+        End Get
+    End Property
 
     Public Sub Add(oSchedule As clsSchedule)
         ' A duplicate GameNo raises an error.

@@ -1,13 +1,15 @@
 Public Class clsStatsList
     Private mcolStats As New Collection
-    Public Function Item(ByVal Index As Object) As clsStat
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsStat
+        Get
         On Error GoTo ItemErr
         ' An Integer index is a 1-based position and a String is a key. A miss returns Nothing.
         Item = mcolStats.Item(Index)
-        Exit Function
+        Exit Property
 ItemErr:
         Item = Nothing
-    End Function
+        End Get
+    End Property
 	Public Sub Add(ByVal oStat As clsStat)
         ' A second stat with the same PlayerID makes Add throw.
         mcolStats.Add(oStat, CStr(oStat.PlayerID))

@@ -1,12 +1,14 @@
 Public Class clsSuggestionList
     Private mcolSuggestions As New Collection
-    Public Function Item(ByVal Index As Object) As clsSuggestion
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsSuggestion
+        Get
         On Error GoTo ItemErr
         Item = mcolSuggestions.Item(Index)
-        Exit Function
+        Exit Property
 ItemErr:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oSuggestion As clsSuggestion)
         ' The key is SuggestionList.Count + 1 as text, not this collection's count; for example, a
         ' count of 4 gives "5". A key already present makes Add throw.

@@ -1,12 +1,14 @@
 Public Class clsTeamList
     Private mcolTeams As New Collection
-    Public Function Item(ByVal Index As Object) As clsTeam
+    Default Public ReadOnly Property Item(ByVal Index As Object) As clsTeam
+        Get
         On Error GoTo ItemErr
         Item = mcolTeams.Item(Index)
-        Exit Function
+        Exit Property
 ItemErr:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(ByVal oTeam As clsTeam)
         ' Keyed by CStr(TeamID), so Item("12") finds team 12 while Item(12) is the twelfth entry.
         ' A duplicate TeamID makes Add throw.

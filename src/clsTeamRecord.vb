@@ -11,14 +11,14 @@ Public Class clsTeamRecord
     ''' throws NullReferenceException.
     ''' </summary>
     Private mvarRecords(31) As clsTeamRecordInd
-    Default Public Property Records(ByVal iIndex As Integer) As clsTeamRecordInd
+    Default Public Property Item(ByVal iIndex As Integer) As clsTeamRecordInd
         Get
             ' A slot is created on its first read, so a slot set to Nothing comes back as a new
             ' empty entry.
             If mvarRecords(iIndex) Is Nothing Then
                 mvarRecords(iIndex) = New clsTeamRecordInd
             End If
-            Records = mvarRecords(iIndex)
+            Item = mvarRecords(iIndex)
         End Get
         Set(value As clsTeamRecordInd)
             Me.mvarRecords(iIndex) = value

@@ -165,13 +165,15 @@ Public Class clsTeamRecordList
     ''' look up by team. A missing key or an out-of-range position returns Nothing instead of
     ''' raising.
     ''' </summary>
-    Public Function Item(Index As Object) As clsTeamRecord
+    Default Public ReadOnly Property Item(Index As Object) As clsTeamRecord
+        Get
         On Error GoTo L0
         Item = mcolTeams.Item(Index)
-        Exit Function
+        Exit Property
 L0:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(oTeams As clsTeamRecord)
         ' Adding a second record with the same TeamID raises an error because the key already
         ' exists.
@@ -258,13 +260,15 @@ Public Class clsTeamStatsList
     Public Sub New()
         mcolTeamStats = New Collection
     End Sub
-    Public Function Item(Index As Object) As clsTeamStat
+    Default Public ReadOnly Property Item(Index As Object) As clsTeamStat
+        Get
         On Error GoTo L0
         Item = mcolTeamStats.Item(Index)
-        Exit Function
+        Exit Property
 L0:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(oTeamStat As clsTeamStat)
         mcolTeamStats.Add(oTeamStat, CStr(oTeamStat.TeamID))
     End Sub

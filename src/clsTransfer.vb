@@ -41,13 +41,15 @@ Public Class clsTransferList
     ''' A String index is CStr(PlayerID) and an Integer is a one-based position. A missing player or
     ''' position returns Nothing.
     ''' </summary>
-    Public Function Item(Index As Object) As clsTransfer
+    Default Public ReadOnly Property Item(Index As Object) As clsTransfer
+        Get
         On Error GoTo L0
         Item = mcolTransfers.Item(Index)
-        Exit Function
+        Exit Property
 L0:
         Item = Nothing
-    End Function
+        End Get
+    End Property
     Public Sub Add(oTransfer As clsTransfer)
         ' Keyed by CStr(PlayerID), so a player can hold only one transfer entry, and a second Add
         ' raises an error.

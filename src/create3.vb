@@ -1,3 +1,4 @@
+Imports ElectricUI
 Imports System.Text
 Partial Public Class create3
     Inherits ElectricUI.BasePageHandler

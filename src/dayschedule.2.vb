@@ -67,23 +67,23 @@ Partial Public Class dayschedule
         'Initially see if there's a real game
         If intDay4Sim >= 1 And intDay4Sim <= 142 Then
 
-            For iGame = 1 To ScheduleList.Item(intDay4Sim).Count
+            For iGame = 1 To ScheduleList(intDay4Sim).Count
 
-                If ScheduleList.Item(intDay4Sim).Item(iGame).Home > 0 And ScheduleList.Item(intDay4Sim).Item(iGame).Visitor > 0 Then
+                If ScheduleList(intDay4Sim).Item(iGame).Home > 0 And ScheduleList(intDay4Sim).Item(iGame).Visitor > 0 Then
 
                     ' Conference values below 1000 filter to games where either team is in that
                     ' conference. Values of 1000 and up switch to the ranked-games view.
                     If ConferenceLoaded < 1000 Then
-                        If TeamList.Item(ScheduleList.Item(intDay4Sim).Item(iGame).Home).ConferenceID = ConferenceLoaded Or TeamList.Item(ScheduleList.Item(intDay4Sim).Item(iGame).Visitor).ConferenceID = ConferenceLoaded Then
+                        If TeamList.Item(ScheduleList(intDay4Sim).Item(iGame).Home).ConferenceID = ConferenceLoaded Or TeamList.Item(ScheduleList(intDay4Sim).Item(iGame).Visitor).ConferenceID = ConferenceLoaded Then
                             iCounter += 1
-                            iGames(iCounter) = ScheduleList.Item(intDay4Sim).Item(iGame).GameNo
+                            iGames(iCounter) = ScheduleList(intDay4Sim).Item(iGame).GameNo
                         End If
                     Else
                         ' The ranked view keeps at most 16 games with at least one ranked team.
                         ' The conference view has no cap here.
-                        If (iCounter < 16) And ((TeamList.Item(ScheduleList.Item(intDay4Sim).Item(iGame).Home).Rank > 0) Or (TeamList.Item(ScheduleList.Item(intDay4Sim).Item(iGame).Visitor).Rank > 0)) Then
+                        If (iCounter < 16) And ((TeamList.Item(ScheduleList(intDay4Sim).Item(iGame).Home).Rank > 0) Or (TeamList.Item(ScheduleList(intDay4Sim).Item(iGame).Visitor).Rank > 0)) Then
                             iCounter += 1
-                            iGames(iCounter) = ScheduleList.Item(intDay4Sim).Item(iGame).GameNo
+                            iGames(iCounter) = ScheduleList(intDay4Sim).Item(iGame).GameNo
                         End If
                     End If
 
@@ -107,9 +107,9 @@ Partial Public Class dayschedule
             jRow = 1
 
 
-            For iGame = 1 To ScheduleList.Item(intDay4Sim).Count
+            For iGame = 1 To ScheduleList(intDay4Sim).Count
 
-                With ScheduleList.Item(intDay4Sim).Item(iGame)
+                With ScheduleList(intDay4Sim).Item(iGame)
 
                     ' This check runs for every scheduled game of the day, displayed or not, so
                     ' end-of-day processing waits on all games. A game counts as unfinished while
@@ -481,9 +481,9 @@ Partial Public Class dayschedule
 
                 iGameCounter = 0
 
-                For iGame = 1 To ScheduleList.Item(iYesterdaysGames).Count
+                For iGame = 1 To ScheduleList(iYesterdaysGames).Count
 
-                    With ScheduleList.Item(iYesterdaysGames).Item(iGame)
+                    With ScheduleList(iYesterdaysGames).Item(iGame)
 
                         bDisplayScore = False
 

@@ -63,37 +63,37 @@ Partial Public Class dayschedule
                     ' entries, and games kept in any later list never appear. gx runs from 1 to
                     ' Count, so each list is read with 1-based indexing.
                     For gl = 1 To 142
-                        gn = ScheduleList.Item(gl).Count
+                        gn = ScheduleList(gl).Count
                         For gx = 1 To gn
                             ' Games in schedule list 122 are skipped here, in the branch for ishow
                             ' above 90, and in the 1/2/90 branch. They are not skipped in the
                             ' West-only or #TGame branches.
-                            If ScheduleList.Item(gl).Item(gx).TournamentNumber = ishow And ScheduleList.Item(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
+                            If ScheduleList(gl).Item(gx).TournamentNumber = ishow And ScheduleList(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
                                 ii += 1
                                 game = ""
                                 ' Home = 0 means no team is set. Both rows are then drawn empty
                                 ' even if Visitor is set, and TeamList is not read.
-                                If ScheduleList.Item(gl).Item(gx).Home > 0 Then
+                                If ScheduleList(gl).Item(gx).Home > 0 Then
                                     ' FromOle reads PrimeColor as an OLE colour with red in the
                                     ' low byte, and ToHtml turns it into a CSS value. For example,
                                     ' PrimeColor 255 (&HFF) gives "#FF0000".
-                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
+                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
                                     ' Only a score above 0 gets the box-score link carrying GameNo
                                     ' in boxscoreID. A score of 0 shows as a blank cell with no
                                     ' link, the same as a game with no result.
-                                    If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                                    If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                                     Else
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                     End If
                                     ' With a home team but Visitor = 0, only the bottom row is
                                     ' empty, so the home team still shows on top.
-                                    If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                        If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                                    If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                        If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                         Else
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                         End If
                                     Else
                                         ' Rows built empty here use empty spans rather than the
@@ -120,24 +120,24 @@ Partial Public Class dayschedule
                     Next
                 Else
                     For gl = 1 To 142
-                        gn = ScheduleList.Item(gl).Count
+                        gn = ScheduleList(gl).Count
                         For gx = 1 To gn
-                            If ScheduleList.Item(gl).Item(gx).TournamentNumber = ishow And ScheduleList.Item(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
+                            If ScheduleList(gl).Item(gx).TournamentNumber = ishow And ScheduleList(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
                                 ii += 1
                                 game = ""
-                                If ScheduleList.Item(gl).Item(gx).Home > 0 Then
-                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
-                                    If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                                If ScheduleList(gl).Item(gx).Home > 0 Then
+                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
+                                    If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                                     Else
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                     End If
-                                    If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                        If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                                    If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                        If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                         Else
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                         End If
                                     Else
                                         game = game & "<li class='team team-bottom'>" & "<span class='team2'></span><span class='score'>" & "" & "</span></li>"
@@ -166,24 +166,24 @@ Partial Public Class dayschedule
                 ' across East, West and Finals.
                 If ishow = 1 Or ishow = 2 Or ishow = 90 Then
                     For gl = 1 To 142
-                        gn = ScheduleList.Item(gl).Count
+                        gn = ScheduleList(gl).Count
                         For gx = 1 To gn
-                            If ScheduleList.Item(gl).Item(gx).TournamentNumber = ishow And ScheduleList.Item(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
+                            If ScheduleList(gl).Item(gx).TournamentNumber = ishow And ScheduleList(gl).Item(gx).Region = iRegionSelected And gl <> 122 Then
                                 ii += 1
                                 game = ""
-                                If ScheduleList.Item(gl).Item(gx).Home > 0 Then
+                                If ScheduleList(gl).Item(gx).Home > 0 Then
                                     ' Only the 11th and 12th matching games are drawn upside down.
                                     ' The visitor goes in the top row and the home team in the
                                     ' bottom row, so here topTeamColor and bottomTeamColor name
                                     ' the team, not the row. These two land in #EastR2_2 and
                                     ' #WestR2_2.
                                     If ii = 11 Or ii = 12 Then
-                                        If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                            bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                            If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                                game = "<li class='team team-top' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                                        If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                            bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                            If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                                game = "<li class='team team-top' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                             Else
-                                                game = "<li class='team team-top' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                                game = "<li class='team team-top' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                             End If
                                         Else
                                             ' If the visitor is 0, the top row stays empty and the
@@ -193,25 +193,25 @@ Partial Public Class dayschedule
                                         ' The home colour is read after the visitor row is built.
                                         ' Home > 0 was already checked above, so TeamList is only
                                         ' read for a real team.
-                                        topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
-                                        If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                            game = game & "<li class='team team-bottom' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                                        topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
+                                        If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                            game = game & "<li class='team team-bottom' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                                         Else
-                                            game = game & "<li class='team team-bottom' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                            game = game & "<li class='team team-bottom' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                         End If
                                     Else
-                                        topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
-                                        If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                            game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                                        topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
+                                        If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                            game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                                         Else
-                                            game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                            game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                         End If
-                                        If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                            bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                            If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                                game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                                        If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                            bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                            If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                                game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                             Else
-                                                game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                                game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                             End If
                                         Else
                                             game = game & "<li class='team team-bottom'>" & "<span class='team2'></span><span class='score'>" & "" & "</span></li>"
@@ -293,26 +293,26 @@ Partial Public Class dayschedule
                     ' This branch serves ishow 19 and below other than 1 and 2, including 0 and
                     ' negatives. It also serves ishow above 90 when the region is not 5.
                     For gl = 1 To 142
-                        gn = ScheduleList.Item(gl).Count
+                        gn = ScheduleList(gl).Count
                         For gx = 1 To gn
                             ' Unlike the other bracket branches, games in list 122 are not
                             ' excluded here.
-                            If ScheduleList.Item(gl).Item(gx).TournamentNumber = ishow And ScheduleList.Item(gl).Item(gx).Region = iRegionSelected Then
+                            If ScheduleList(gl).Item(gx).TournamentNumber = ishow And ScheduleList(gl).Item(gx).Region = iRegionSelected Then
                                 ii += 1
                                 game = ""
-                                If ScheduleList.Item(gl).Item(gx).Home > 0 Then
-                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
-                                    If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                                If ScheduleList(gl).Item(gx).Home > 0 Then
+                                    topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
+                                    If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                                     Else
-                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                        game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                     End If
-                                    If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                        If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                                    If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                        bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                        If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                         Else
-                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                            game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                         End If
                                     Else
                                         game = game & "<li class='team team-bottom'>" & "<span class='team2'></span><span class='score'>" & "" & "</span></li>"
@@ -359,26 +359,26 @@ Partial Public Class dayschedule
             End If
         Else
             For gl = 1 To 142
-                gn = ScheduleList.Item(gl).Count
+                gn = ScheduleList(gl).Count
                 For gx = 1 To gn
                     ' Region is not checked in this branch, so every game with this tournament
                     ' number is listed, from any region and from every list, including 122.
-                    If ScheduleList.Item(gl).Item(gx).TournamentNumber = ishow Then
+                    If ScheduleList(gl).Item(gx).TournamentNumber = ishow Then
                         ii += 1
                         game = ""
-                        If ScheduleList.Item(gl).Item(gx).Home > 0 Then
-                            topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).PrimeColor))
-                            If ScheduleList.Item(gl).Item(gx).HomeScore > 0 Then
-                                game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).HomeScore & "</a></span></li>"
+                        If ScheduleList(gl).Item(gx).Home > 0 Then
+                            topTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Home).PrimeColor))
+                            If ScheduleList(gl).Item(gx).HomeScore > 0 Then
+                                game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).HomeScore & "</a></span></li>"
                             Else
-                                game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                game = "<li class='team team-top' style='background-color:" & topTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).HomeSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Home).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                             End If
-                            If ScheduleList.Item(gl).Item(gx).Visitor > 0 Then
-                                bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).PrimeColor))
-                                If ScheduleList.Item(gl).Item(gx).VisitorScore > 0 Then
-                                    game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList.Item(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList.Item(gl).Item(gx).VisitorScore & "</a></span></li>"
+                            If ScheduleList(gl).Item(gx).Visitor > 0 Then
+                                bottomTeamColor = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(ScheduleList(gl).Item(gx).Visitor).PrimeColor))
+                                If ScheduleList(gl).Item(gx).VisitorScore > 0 Then
+                                    game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'><a boxscoreID = " & ScheduleList(gl).Item(gx).GameNo & " class='boxscore-link' style='color:white'>" & ScheduleList(gl).Item(gx).VisitorScore & "</a></span></li>"
                                 Else
-                                    game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList.Item(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList.Item(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
+                                    game = game & "<li class='team team-bottom' style='background-color:" & bottomTeamColor & "'><image src='disk://graphics/logos/" & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetLogoPath() & "' style='max-width:46px; max-height:46px; opacity: 0.3'></image><span class='team2'>(" & ScheduleList(gl).Item(gx).VisitorSeed & ") " & TeamList.Item(ScheduleList(gl).Item(gx).Visitor).GetSchoolName() & "</span><span class='score'>" & "" & "</span></li>"
                                 End If
                             Else
                                 game = game & "<li class='team team-bottom'>" & "<span class='team2'></span><span class='score'>" & "" & "</span></li>"

@@ -10,7 +10,7 @@ Partial Public Class gamescreen
     ''' panels, then the home panels, court, clock, welcome text and starting five, and finally
     ''' resets game state before calling InitializeGame.
     ''' </summary>
-    Public Overrides Sub OnLoadEnd(webui As WebUI, Optional queryStringParams As System.Collections.Specialized.NameValueCollection = Nothing)
+    Public Overrides Sub OnLoadEnd(webui As WebUI, queryStringParams As System.Collections.Specialized.NameValueCollection)
 
 
         Dim j As Integer

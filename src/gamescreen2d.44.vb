@@ -32,7 +32,7 @@ Partial Public Class gamescreen2d
     ''' <summary>
     ''' Only updates the globals; the settings reach the database when loadKillGame runs.
     ''' </summary>
-    Public Function loadUpdateOptions(webui As WebUI, jsonObj) As Object
+    Public Function loadUpdateOptions(webui As WebUI, jsonObj As Object) As Object
 
         AutoSub = getValueFromJSDataObject(jsonObj, "b1", Nothing)
         PauseAtStops = getValueFromJSDataObject(jsonObj, "b2", Nothing)
@@ -52,7 +52,7 @@ Partial Public Class gamescreen2d
         Return Nothing
     End Function
 
-    Public Function loadKillGame(webui As WebUI, jsonObj) As Object
+    Public Function loadKillGame(webui As WebUI, jsonObj As Object) As Object
 
         Dim sSql As String
         Dim sConString As String = "Data Source=" & My.Application.Info.DirectoryPath & "/app/data/gamesettings.db"

@@ -207,7 +207,7 @@ Partial Public Class gamescreen2d
                 For ti = 1 To 5
                     If intLineup(tj, ti) = 0 Then
                         For tk = 6 To mTeam(tj).NumPlayers
-                            If CanPlayPosition(tj, vPossible(tj, tk), ti) = True Then
+                            If CanPlayPosition(tj, vPossible(tj, tk), ti, False) = True Then
                                 If IsInGameAlready(tj, vPossible(tj, tk)) = False Then
                                     If IsInFoulTrouble(tj, vPossible(tj, tk)) = False Then
                                         If IsPlayerTired(tj, vPossible(tj, tk)) = False Then
@@ -238,7 +238,7 @@ Partial Public Class gamescreen2d
                 For ti = 1 To 5
                     If intLineup(tj, ti) = 0 Then
                         For tk = 1 To 5
-                            If CanPlayPosition(tj, vPossible(tj, tk), ti) = True Then
+                            If CanPlayPosition(tj, vPossible(tj, tk), ti, False) = True Then
                                 If IsInGameAlready(tj, vPossible(tj, tk)) = False Then
                                     If IsInFoulTrouble(tj, vPossible(tj, tk)) = False Then
                                         intLineup(tj, ti) = vPossible(tj, tk)

@@ -32,7 +32,7 @@ Public Class help
     Public Overrides Function GetBackgroundURL() As String Implements ICustomPageBackground.GetBackgroundURL
         Return "app://backgrounds/bg.png"
     End Function
-    Public Function loadHelp(webui As WebUI, jsonObj) As Object
+    Public Function loadHelp(webui As WebUI, jsonObj As Object) As Object
 
         ' Key "i" selects a link from 1 to 9; any other value opens nothing.
         Dim iWhatVar As Integer = getValueFromJSDataObject(jsonObj, "i", Nothing)

@@ -731,12 +731,12 @@ Public Class hirestaff
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Subject", .value = "Year End Tasks"})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Message", .value = sSubj})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Day", .value = 358})
-                        aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@CoachID", .value = .Item(i).GetCoachID(1)})
+                        aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@CoachID", .value = TeamList.Item(i).GetCoachID(1)})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Read", .value = 0})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Player", .value = 0})
-                        aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(.Item(i).GetCoachID(1)).TeamID})
+                        aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(TeamList.Item(i).GetCoachID(1)).TeamID})
                         aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Type", .value = "yearendtasks"})
 
                         insertSQL = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"

@@ -35,7 +35,7 @@ Public Class loadleague
         Return "app://backgrounds/bgplain.png"
     End Function
 
-    Function loadPageItems(webui As WebUI, jsonObj) As Object
+    Function loadPageItems(webui As WebUI, jsonObj As Object) As Object
         Dim objData As New Dictionary(Of String, Object)
         Dim sDB As String
         Dim i As Integer
@@ -189,7 +189,7 @@ Public Class loadleague
         Return html.ToString
     End Function
 
-    Function loadPassword(webui As WebUI, jsonObj) As Object
+    Function loadPassword(webui As WebUI, jsonObj As Object) As Object
         Dim LeagueList As New List(Of Dictionary(Of String, Object))
 
         UserLoaded = getValueFromJSDataObject(jsonObj, "user", Nothing)
@@ -209,7 +209,7 @@ Public Class loadleague
         Return Nothing
     End Function
 
-    Function loadContinue(webui As WebUI, jsonObj) As Object
+    Function loadContinue(webui As WebUI, jsonObj As Object) As Object
         EmptyBackStack = True
         sLastForm = ""
         sActiveForm = ""

@@ -50,7 +50,7 @@ Public Class magazinenxt
         Return "app://backgrounds/bg.png"
     End Function
 
-    Function loadShowNXT(webui As WebUI, jsonObj) As Object
+    Function loadShowNXT(webui As WebUI, jsonObj As Object) As Object
         Dim LeagueList As New List(Of Dictionary(Of String, Object))
         Dim r As Integer
         Dim strHTML As String

@@ -100,7 +100,7 @@ Public Class magazinepreview
         Return sb.ToString
     End Function
 
-    Public Function loadSwitchConf(webui As WebUI, jsonObj) As Object
+    Public Function loadSwitchConf(webui As WebUI, jsonObj As Object) As Object
         Dim sCommand As String
         Dim i, j As Integer
         Dim ds As New List(Of Dictionary(Of String, Object))
@@ -478,7 +478,7 @@ Public Class magazinepreview
     ''' Moving back from rank 1 wraps to the last rank in the view. The wrap relies on iConfCount
     ''' matching the number of SeasonPrev rows for that view.
     ''' </summary>
-    Public Function loadLastTeam(webui As WebUI, jsonObj) As Object
+    Public Function loadLastTeam(webui As WebUI, jsonObj As Object) As Object
         iCurrentTeam -= 1
         If iCurrentTeam = 0 Then
             iCurrentTeam = iConfCount(iCurrentConf)
@@ -489,7 +489,7 @@ Public Class magazinepreview
     ''' <summary>
     ''' Moving forward past the last rank wraps to rank 1.
     ''' </summary>
-    Public Function loadNextTeam(webui As WebUI, jsonObj) As Object
+    Public Function loadNextTeam(webui As WebUI, jsonObj As Object) As Object
         iCurrentTeam += 1
         If iCurrentTeam > iConfCount(iCurrentConf) Then
             iCurrentTeam = 1
@@ -500,7 +500,7 @@ Public Class magazinepreview
     ''' <summary>
     ''' A rank above the view's team count is ignored, and the current team stays on screen.
     ''' </summary>
-    Public Function loadShowMagTeam(webui As WebUI, jsonObj) As Object
+    Public Function loadShowMagTeam(webui As WebUI, jsonObj As Object) As Object
         Dim iTeamNum As Integer
         iTeamNum = getValueFromJSDataObject(jsonObj, "iTeam", Nothing)
         If iTeamNum <= iConfCount(iCurrentConf) Then

@@ -175,7 +175,7 @@ Public Class magazinetransfer
         Next row
     End Sub
 
-    Function loadMag(ByVal webui As WebUI, ByVal jsonObj) As Object
+    Function loadMag(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         ' Only slots 1 to i are rewritten, so a page with fewer rows leaves the later slots as
         ' they were.
         iCurrent = HelperLib.getValueFromJSDataObject(jsonObj, "iPage", Nothing)

@@ -836,7 +836,7 @@ Module modBinary23
             For i = 1 To 30
                 FileGet(1, Input)
                 .TeamID = Input.ID
-                With .clsTeamRecordInd(i)
+                With .Item(i)
                     For c = 1 To 17
                         .BinarySetFName(c, Input.FirstName(c))
                         .BinarySetLName(c, Input.LastName(c))
@@ -854,7 +854,7 @@ Module modBinary23
             For i = 1 To 30
                 FileGet(1, Input)
                 .TeamID = Input.ID
-                With .clsTeamRecordInd(i)
+                With .Item(i)
                     For c = 1 To 17
                         .BinarySetFName(c, Input.FirstName(c))
                         .BinarySetLName(c, Input.LastName(c))
@@ -873,7 +873,7 @@ Module modBinary23
             For i = 1 To 30
                 FileGet(1, Input)
                 .TeamID = Input.ID
-                With .clsTeamRecordInd(i)
+                With .Item(i)
                     For c = 1 To 17
                         .BinarySetFName(c, Input.FirstName(c))
                         .BinarySetLName(c, Input.LastName(c))

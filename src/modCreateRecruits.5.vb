@@ -3,11 +3,6 @@ Option Explicit On
 
 Module modCreateRecruits
 	
-	''' <summary>
-	''' Both are set outside this routine. Here they are only read.
-	''' </summary>
-	Dim sType As String
-	Dim dPointsAvail As Double
     '****************************************************************************************
     '*Functions Called
     '*GetOReb: clsPlayer.GetOReb

@@ -146,7 +146,7 @@ Partial Module modHTMLReports
             sHTML = sHTML & "<div class='column' style='width:32%'>"
             ' The href is unquoted, and the standings file name uses underscores, so spaces in the
             ' conference abbreviation are replaced to keep the link in one piece.
-            sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value'><a style='color:white'; href=" & Replace(ConferenceList.Item(.ConferenceID).GetConfAbbrev, " ", "_") & "_Standings.html>" & ConferenceList.Item(.ConferenceID).GetConfName & "</a></div><div class='label' style='color:white'></div></div></div>"
+            sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value'><a style='color:white'; href=" & Strings.Replace(ConferenceList.Item(.ConferenceID).GetConfAbbrev, " ", "_") & "_Standings.html>" & ConferenceList.Item(.ConferenceID).GetConfName & "</a></div><div class='label' style='color:white'></div></div></div>"
             sHTML = sHTML & "<div class='column' style='width:15%'>"
             sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & sRecord & "</div><div class='label' style='color:white'>Record</div></div></div>"
             sHTML = sHTML & "<div class='column' style='width:8%'>"

@@ -95,7 +95,7 @@ Partial Module modHTMLReports
                     'Header info Team
                     If iTeam > 0 Then
                         sLogoPath = sLogo & TeamList.Item(iTeam).GetLogoPath()
-                        sPants = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(iTeam).PrimeColor()))
+                        sPants = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList.Item(iTeam).PrimeColor))
                     Else
                         ' Players without a team get the default logo and a black header.
                         sLogoPath = sLogo & "DDSCB.png"

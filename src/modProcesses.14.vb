@@ -324,25 +324,25 @@ Partial Module modProcesses
                     ' Season stats are looked up by PlayerID, not by the loop index i.
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@MPG",
-                        .value = CurrentStatsList(.PlayerID).MPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).MPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@PPG",
-                        .value = CurrentStatsList(.PlayerID).PPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).PPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@APG",
-                        .value = CurrentStatsList(.PlayerID).APG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).APG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@RPG",
-                        .value = CurrentStatsList(.PlayerID).RPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).RPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@BPG",
-                        .value = CurrentStatsList(.PlayerID).BPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).BPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@SPG",
-                        .value = CurrentStatsList(.PlayerID).SPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).SPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@TOPG",
-                        .value = CurrentStatsList(.PlayerID).TOPG})
+                        .value = CurrentStatsList(PlayerList(i).PlayerID).TOPG})
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@PlayerID",
                         .value = PlayerList(i).PlayerID})

@@ -29,8 +29,8 @@ Partial Module modProcesses
         ' The end-of-day work below runs only when every game scheduled for intDay4Sim has a
         ' nonzero VisitorScore; a visitor score of 0 is read as a game not yet played. A day with
         ' no games leaves bNoGameDay True, so its processing still runs.
-        For j As Integer = 1 To ScheduleList.Item(intDay4Sim).Count
-            If ScheduleList.Item(intDay4Sim).Item(j).VisitorScore = 0 Then
+        For j As Integer = 1 To ScheduleList(intDay4Sim).Count
+            If ScheduleList(intDay4Sim).Item(j).VisitorScore = 0 Then
                 bNoGameDay = False
             End If
         Next
@@ -257,7 +257,7 @@ Partial Module modProcesses
             ' or builds the post-season schedules.
             If League.GameDate <> 316 Then
                 'Regular Season
-                AdvanceDate()
+                AdvanceDate(1)
             Else
                 If bSimAll = False Then 'Selection Sunday will auto start when sim all finishes - so don't do the code below lol
                     ' Guarantees the DaysToSim check further down ends the sim on this day.
@@ -547,15 +547,15 @@ Partial Module modProcesses
         Dim r As CRosterSetup = New CRosterSetup()
         Dim bIsThereAGameDayTodayOrTomorrowForThisTeam As Boolean = False
         If League.GameDate < 338 Then
-            For i As Integer = 1 To ScheduleList.Item(League.GameDate - 196).Count
-                If ScheduleList.Item(League.GameDate - 196).Item(i).Home = intTeam Or ScheduleList.Item(League.GameDate - 196).Item(i).Visitor = intTeam Then
+            For i As Integer = 1 To ScheduleList(League.GameDate - 196).Count
+                If ScheduleList(League.GameDate - 196).Item(i).Home = intTeam Or ScheduleList(League.GameDate - 196).Item(i).Visitor = intTeam Then
                     bIsThereAGameDayTodayOrTomorrowForThisTeam = True
                 End If
             Next
             ' Tomorrow's schedule day is GameDate + 1 - 196. The GameDate < 338 guard caps it at
             ' schedule day 142 (GameDate 337).
-            For i As Integer = 1 To ScheduleList.Item(League.GameDate + 1 - 196).Count
-                If ScheduleList.Item(League.GameDate + 1 - 196).Item(i).Home = intTeam Or ScheduleList.Item(League.GameDate + 1 - 196).Item(i).Visitor = intTeam Then
+            For i As Integer = 1 To ScheduleList(League.GameDate + 1 - 196).Count
+                If ScheduleList(League.GameDate + 1 - 196).Item(i).Home = intTeam Or ScheduleList(League.GameDate + 1 - 196).Item(i).Visitor = intTeam Then
                     bIsThereAGameDayTodayOrTomorrowForThisTeam = True
                 End If
             Next

@@ -1597,19 +1597,19 @@ Partial Module modRatePlayers
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Subject", .value = TeamList.Item(iTeamToRate).GetSchoolName & " Scouting Report"})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Message", .value = inserts})
             ' @Day is today's game date, not the game date of the matchup.
-            tempDBValues.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate()})
+            tempDBValues.Add(New insertParameterSQLite With {.name = "@Day", .value = League.GameDate})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@CoachID", .value = coachNum})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Player", .value = sport})
-            tempDBValues.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(coachNum).TeamID()})
+            tempDBValues.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(coachNum).TeamID})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Type", .value = "scoutreport"})
             inserts = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
             g_ownerDB(CShort(CoachList.Item(coachNum).CoachID)).preparedInsert(inserts, tempDBValues, Nothing)
 
             ' The sound plays only when the receiving coach is the one currently loaded.
-            If CoachList.Item(coachNum).CoachID() = League.CoachLoaded Then
+            If CoachList.Item(coachNum).CoachID = League.CoachLoaded Then
                 PlayNonLoopSound("app\sound\email.wav")
             End If
 

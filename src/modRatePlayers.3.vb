@@ -14,7 +14,6 @@ Partial Module modRatePlayers
         Dim iRandom As Integer
         Dim iRandom2 As Integer
         Dim iInflation As Integer
-        Dim lMiniGame As Database.insertContainer
         Dim cParams As List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
         Dim sQuery As String
         Dim lstDummy As List(Of Dictionary(Of String, Object))

@@ -21,7 +21,6 @@ Partial Public Class playercard
         Dim sClassSelect As String
         Dim CurrentStats As clsStat
         Dim iPlayer As Integer
-        Dim uStats As udtBoxScore
 
         ' The stored history tables are queried by UniquePID, while the live stat lists are keyed
         ' by PlayerID.

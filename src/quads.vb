@@ -473,14 +473,14 @@ Inherits BasePageHandler
                 Next
 
                 'get all teams in conference
-                For j = 1 To ConferenceList.Item(i).NumTeams()
+                For j = 1 To ConferenceList.Item(i).NumTeams
                     iTeams(j) = ConferenceList.Item(i).GetTeams(j)
                     iRecord(j) = TeamList.Item(iTeams(j)).ConfWins
                 Next
 
                 'sort the conference teams by record
-                For k = 1 To ConferenceList.Item(i).NumTeams()
-                    For j = 1 To ConferenceList.Item(i).NumTeams() - 1
+                For k = 1 To ConferenceList.Item(i).NumTeams
+                    For j = 1 To ConferenceList.Item(i).NumTeams - 1
                         If iRecord(j) < iRecord(j + 1) Then
                             t1 = iRecord(j)
                             iRecord(j) = iRecord(j + 1)
@@ -493,12 +493,12 @@ Inherits BasePageHandler
                 Next
 
                 'break ties 
-                For j = 1 To ConferenceList.Item(i).NumTeams() - 1
+                For j = 1 To ConferenceList.Item(i).NumTeams - 1
                     ' iSort counts every team from j onward with the same conference wins. Because
                     ' of the sort, they form one contiguous block.
                     If iRecord(j) = iRecord(j + 1) Then
                         iSort = 1
-                        For k = j + 1 To ConferenceList.Item(i).NumTeams()
+                        For k = j + 1 To ConferenceList.Item(i).NumTeams
                             If iRecord(j) = iRecord(k) Then iSort += 1
                         Next
 

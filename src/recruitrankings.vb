@@ -103,7 +103,7 @@ Public Class recruitrankings
 
     End Function
 
-    Public Function loadPageItems(ByVal webui As ElectricUI.WebUI, ByVal jsonObj) As Object
+    Public Function loadPageItems(ByVal webui As ElectricUI.WebUI, ByVal jsonObj As Object) As Object
         Dim result As New Dictionary(Of String, Object)
 
         ' Sent back so the page can preselect the conference chosen in OnLoadEnd.
@@ -112,7 +112,7 @@ Public Class recruitrankings
         Return result
     End Function
 
-    Public Function loadRankings(ByVal webui As ElectricUI.WebUI, ByVal jsonObj) As Object
+    Public Function loadRankings(ByVal webui As ElectricUI.WebUI, ByVal jsonObj As Object) As Object
         Dim result As System.Text.StringBuilder
         result = New System.Text.StringBuilder
 
@@ -244,7 +244,7 @@ Public Class recruitrankings
 
     End Function
 
-    Public Function loadShowTeamRecruits(ByVal webui As ElectricUI.WebUI, ByVal jsonObj) As Object
+    Public Function loadShowTeamRecruits(ByVal webui As ElectricUI.WebUI, ByVal jsonObj As Object) As Object
         Dim result As System.Text.StringBuilder
         result = New System.Text.StringBuilder
 

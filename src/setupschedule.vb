@@ -67,7 +67,7 @@ Public Class setupschedule
         Return "app://backgrounds/" & getBackgroundAssetOverride("bg.png")
     End Function
 
-    Public Function returnItems(webui As WebUI, jsonObj) As Object
+    Public Function returnItems(webui As WebUI, jsonObj As Object) As Object
         Dim objvalues As New Dictionary(Of String, Object)
 
         'figure out which team set this stuff up... 
@@ -103,7 +103,7 @@ Public Class setupschedule
         Return objvalues
     End Function
 
-    Public Function loadShowSchedule(webui As WebUI, jsonObj) As Object
+    Public Function loadShowSchedule(webui As WebUI, jsonObj As Object) As Object
         Dim a As Integer
         Dim b As Integer
         Dim szOpp As String
@@ -188,7 +188,7 @@ Public Class setupschedule
         Return sb.ToString
     End Function
 
-    Public Function loadShowOpponents(webui As WebUI, jsonObj) As Object
+    Public Function loadShowOpponents(webui As WebUI, jsonObj As Object) As Object
         Dim sb As New StringBuilder
         Dim iGameDate As Integer
         Dim iPrestigeTot As Integer
@@ -280,7 +280,7 @@ Public Class setupschedule
         Return sb.ToString
     End Function
 
-    Public Function loadUpdateNext(webui As WebUI, jsonObj) As Object
+    Public Function loadUpdateNext(webui As WebUI, jsonObj As Object) As Object
         Dim iCurrOpp As Integer
         Dim szOppColor As String
         Dim szOppColor2 As String
@@ -302,7 +302,7 @@ Public Class setupschedule
 
     End Function
 
-    Public Function loadChangeGame(webui As WebUI, jsonObj) As Object
+    Public Function loadChangeGame(webui As WebUI, jsonObj As Object) As Object
         Dim iGameDate As Integer
         Dim iOldOpp As Integer
         Dim iNewOpp As Integer
@@ -357,7 +357,7 @@ Public Class setupschedule
         Return Nothing
     End Function
 
-    Public Function loadAdvance(webui As WebUI, jsonObj) As Object 'advance to recruiting
+    Public Function loadAdvance(webui As WebUI, jsonObj As Object) As Object 'advance to recruiting
         Dim newRecruit As New CRecruiting
 
         EmptyBackStack = True

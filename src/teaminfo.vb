@@ -986,7 +986,7 @@ Public Class teaminfo
                 'all rounds
                 teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID >= " & CStr(iTournID) & " ORDER BY SeasonID Desc")
             End If
-            For Each data In teamDataList
+            For Each data As Dictionary(Of String, Object) In teamDataList
                 count = count + 1
                 sHTML.Append("<tr><td>" & data("ChampSchool") & " (" & data("SeasonID") & ")</td></tr>")
             Next
@@ -1062,7 +1062,7 @@ Public Class teaminfo
             ' tournament name included, not the dropdown text from getAwards. Single quotes are
             ' doubled so a name containing one stays a valid SQL string literal.
             teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Awards Where AwardName = '" & Replace(s, "'", "''") & "' AND TeamID = " & CStr(League.TeamLoaded) & " ORDER BY Season Desc")
-            For Each data In teamDataList
+            For Each data As Dictionary(Of String, Object) In teamDataList
                 count = count + 1
                 sHTML.Append("<tr><td>" & data("PlayerName") & " (" & data("Season") & ")</td></tr>")
             Next

@@ -21,7 +21,7 @@ Partial Public Class yearawards
         Dim z As Integer, sumrec As Integer, Supported As Boolean
         Dim TitleTeam%, ConfLeaders%(18), PreviousPrestige%(363), ConfP%(33), confOP%, HoldSteam%, rec%(18), hn%
         Dim detString As String, newgoal As Boolean, adTeam As clsTeam, postT%
-        Dim query$, EmailParameters As New List(Of insertParameterSQLite)
+        Dim query As String, EmailParameters As New List(Of insertParameterSQLite)
 
         For i = 1 To TeamList.Count
             ' Taken before any rescaling in this routine. Goals 16 and 17 compare this entry value

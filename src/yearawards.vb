@@ -88,7 +88,7 @@ Partial Public Class yearawards
         Return sb.ToString()
     End Function
 
-    Function loadChangeConf(ByVal webui As WebUI, ByVal jsonObj) As Object
+    Function loadChangeConf(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         ' Changing the conference rebuilds the award menu, because the league and conference menus
         ' use different trophy images and titles.
         iCurrentConf = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "conf")
@@ -116,7 +116,7 @@ Partial Public Class yearawards
         Return sb.ToString()
     End Function
 
-    Public Function loadShowAward(ByVal webui As WebUI, ByVal jsonObj) As Object
+    Public Function loadShowAward(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         Dim sBlock As String
         Dim iSpot As Integer
         Dim i As Integer
@@ -463,7 +463,7 @@ Partial Public Class yearawards
         sReturn = sDisp
         Return sReturn
     End Function
-    Public Function loadEndAwards(ByVal webui As WebUI, ByVal jsonObj) As Object
+    Public Function loadEndAwards(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         Dim x As New CRecruiting
         Dim sSQL As String
         Dim DataList As New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)

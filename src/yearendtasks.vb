@@ -602,7 +602,6 @@ Public Class yearendtasks
         Dim selectnum As Integer
         Dim selectnum2 As Integer
         Dim tempplayer As clsPlayer
-        Dim varStats As ERWS_Prediction
         Dim prospectiveval As Long
         Dim staticz As Integer
         Dim tempTeam As clsTeam

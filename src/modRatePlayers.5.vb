@@ -1,0 +1,181 @@
+Partial Module modRatePlayers
+    ''' <summary>
+    ''' Rates one recruit (a RecruitList index) as seen by team iTeam's staff. The perceived
+    ''' potential goes to ScoutedCredits(iTeam), on the CreditsPot scale. For a human coach, this
+    ''' look's current skill readings are added to the RecruitSkills totals and TimesScouted goes
+    ''' up by 1, so the card shows the average over all looks. bCamp is True at a summer camp,
+    ''' where the head coach looks as well as the recruiting coach. Tapes, live scouting and the
+    ''' summer setup use the recruiting coach alone.
+    ''' </summary>
+    Public Sub RateRecruit(ByVal iTeam As Integer, ByVal iRecruit As Integer, ByVal bCamp As Boolean)
+        Dim iLook As Integer
+        Dim iRatingCoach As Integer
+        Dim iRandom As Integer
+        Dim iRandom2 As Integer
+        Dim iLow As Integer
+        Dim iHigh As Integer
+        Dim dblWeight As Double
+        Dim iInflation As Integer
+        Dim dblcredits As Double
+        Dim iInShooting As Integer
+        Dim iUserCoachID As Integer = 0
+        Dim bFound As Boolean
+        Dim cParams As List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
+        Dim sQuery As String
+        Dim objRecruit As clsRecruit
+
+        ' Camp slots past the attendee count hold 0 (CSummerCamp.RunCamp) and are still passed in.
+        If iRecruit = 0 Then Exit Sub
+
+        ' The recruiting coach (assigned slot 1) always looks. At a camp the head coach looks too
+        ' and each read weighs half; otherwise the recruiting coach's read counts in full.
+        iInflation = 0
+        For iLook = 1 To 2
+            If iLook = 1 Then
+                iRatingCoach = TeamList.Item(iTeam).GetCoachID(TeamList.Item(iTeam).GetAssignedCoach(1))
+            ElseIf bCamp = True Then
+                iRatingCoach = TeamList.Item(iTeam).GetCoachID(1)
+            Else
+                Exit For
+            End If
+            If bCamp = True Then
+                dblWeight = 0.5
+            Else
+                dblWeight = 1
+            End If
+
+            ' Recruits are read with the widest bands RateIndivPlayer uses (its rookies): a roll
+            ' at or below iLow errs by -iRandom, one above iHigh by 100 - iRandom, and the middle
+            ' is exact.
+            If CoachList.Item(iRatingCoach).GetScouting(1) >= 80 Then
+                iLow = 10
+                iHigh = 90
+            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 60 Then
+                iLow = 12
+                iHigh = 87
+            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 40 Then
+                iLow = 17
+                iHigh = 82
+            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 20 Then
+                iLow = 20
+                iHigh = 80
+            Else
+                iLow = 25
+                iHigh = 75
+            End If
+            iRandom = Int(Rnd() * 100) + 1
+            If iRandom > iLow And iRandom <= iHigh Then
+                iRandom2 = 0
+            ElseIf iRandom <= iLow Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+            iInflation = iInflation + Int(iRandom2 * dblWeight)
+        Next
+
+        objRecruit = RecruitList.Item(iRecruit)
+        With objRecruit
+            ' Same credit formula as CreditsPot (modCreateRecruits) on the slot 2 ratings plus the
+            ' error, so AI boards and the card's Overall grade compare like with like.
+            dblcredits = 0
+            If (.GetScoring(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
+            ElseIf (.GetScoring(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetPassing(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetPassing(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetOReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
+            ElseIf (.GetOReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetDReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetDReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetBlock(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
+            ElseIf (.GetBlock(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetSteal(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
+            ElseIf (.GetSteal(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
+            End If
+
+            dblcredits = dblcredits * 82
+
+            If (.GetDefender(2) + iInflation) >= 85 Then
+                dblcredits = dblcredits + 200
+            End If
+
+            .SetScoutedCredits(Int(dblcredits - 390), iTeam)
+
+            ' The skill readings go to the coach whose database GetFeedback (CRecruiting.6.vb)
+            ' uses: the head coach when human, otherwise the recruiting coach when human.
+            If CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).IsHuman = True Then
+                iUserCoachID = CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).CoachID
+            ElseIf CoachList.Item(TeamList.Item(iTeam).GetCoachID(TeamList.Item(iTeam).GetAssignedCoach(1))).IsHuman = True Then
+                iUserCoachID = CoachList.Item(TeamList.Item(iTeam).GetCoachID(TeamList.Item(iTeam).GetAssignedCoach(1))).CoachID
+            End If
+
+            If iUserCoachID > 0 Then
+                bFound = False
+                For Each row As Dictionary(Of String, Object) In g_ownerDB(iUserCoachID).loadDataListSQL("SELECT RecruitID FROM RecruitSkills")
+                    If row.Item("RecruitID") = iRecruit Then
+                        bFound = True
+                    End If
+                Next
+                If bFound = False Then
+                    cParams = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
+                    cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@RecruitID", .value = iRecruit})
+                    cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@PARInfoUnlocked", .value = False})
+                    sQuery = "INSERT INTO RecruitSkills (RecruitID, PARInfoUnlocked) VALUES (@RecruitID, @PARInfoUnlocked)"
+                    g_ownerDB(iUserCoachID).preparedInsert(sQuery, cParams, Nothing)
+                End If
+
+                ' Inside shooting is the value RateIndivPlayer derives from shot preferences,
+                ' scoring and FGI, on the current (slot 1) ratings.
+                If .GetScoring(1) >= 30 Then
+                    iInShooting = Int((.PrefDunk + .PrefPost + (.PrefDrive / 2)) * .GetScoring(1) / 100 + (.PrefPost * (.GetFGI(1) - 45) / 100) + (.GetScoring(1) / 10))
+                Else
+                    iInShooting = Int(((.PrefDunk + .PrefPost + (.PrefDrive / 2)) * (30) / 100) + (.PrefPost * (.GetFGI(1) - 45) / 100) + 3)
+                End If
+
+                ' The card divides each total by TimesScouted. Ratings take the error as points
+                ' and the shooting values as a percentage, as in RateIndivPlayer.
+                cParams = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Scoring", .value = objRecruit.GetScoring(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Passing", .value = objRecruit.GetPassing(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Handling", .value = objRecruit.GetHandling(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Rebounding", .value = Int((objRecruit.GetOReb(1) + objRecruit.GetDReb(1)) / 2) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Defense", .value = objRecruit.GetDefender(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Blocking", .value = objRecruit.GetBlock(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Stealing", .value = objRecruit.GetSteal(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@InShooting", .value = Int(iInShooting * ((100 + iInflation) / 100))})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@OutShooting", .value = Int(objRecruit.GetFG3(1) * ((100 + iInflation) / 100))})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@FTShooting", .value = Int(objRecruit.GetFT(1) * ((100 + iInflation) / 100))})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Athletic", .value = objRecruit.GetAthletic(1) + iInflation})
+                cParams.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@RecruitID", .value = iRecruit})
+                sQuery = "UPDATE RecruitSkills SET TimesScouted = TimesScouted + 1, Scoring = Scoring + @Scoring, Passing = Passing + @Passing, " &
+                    "Handling = Handling + @Handling, Rebounding = Rebounding + @Rebounding, Defense = Defense + @Defense, " &
+                    "Blocking = Blocking + @Blocking, Stealing = Stealing + @Stealing, InShooting = InShooting + @InShooting, " &
+                    "OutShooting = OutShooting + @OutShooting, FTShooting = FTShooting + @FTShooting, Athletic = Athletic + @Athletic " &
+                    "WHERE RecruitID = @RecruitID"
+                g_ownerDB(iUserCoachID).preparedInsert(sQuery, cParams, Nothing)
+            End If
+        End With
+    End Sub
+End Module

@@ -1,0 +1,13 @@
+Imports ElectricUI
+
+''' <summary>
+''' The start: creates the host, hands it to the program as g_webUI and opens the main menu, whose
+''' load runs the licence check.
+''' </summary>
+Module modfrmMain
+    Public Sub Main()
+        g_webUI = New WebUI(GetType(modfrmMain).Assembly)
+        g_webUI.GoToPage("html/mainmenu.html")
+        g_webUI.Run(Console.In)
+    End Sub
+End Module
