@@ -676,8 +676,9 @@ Partial Module modCreateRecruits
             .SetLastName(tempplayer.GetLastName)
             .Country = tempplayer.Country
             .SetPhoto(imgNum)
-            ' Dropping the four-character ".png" turns "1005.png" into model 1005.
-            .ModelNumber = CInt(imgNum.Substring(0, imgNum.Length - 4))
+            ' Val reads the number before ".png": "1005.png" is model 1005, and "default.png" is
+            ' model 0, as create3.5 sets when there is no photo.
+            .ModelNumber = Val(imgNum)
         End With
     End Sub
 End Module

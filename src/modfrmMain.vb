@@ -1,11 +1,12 @@
 Imports ElectricUI
 
 ''' <summary>
-''' The start: creates the host, hands it to the program as g_webUI and opens the main menu, whose
-''' load runs the licence check.
+''' The start: counts the photo files (LoadLimits), creates the host, hands it to the program as
+''' g_webUI and opens the main menu, whose load runs the licence check.
 ''' </summary>
 Module modfrmMain
     Public Sub Main()
+        LoadLimits()
         g_webUI = New WebUI(GetType(modfrmMain).Assembly)
         g_webUI.GoToPage("html/mainmenu.html")
         g_webUI.Run(Console.In)

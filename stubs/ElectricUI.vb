@@ -39,7 +39,7 @@
 '   return: <json>                 the value a call returned (null for Nothing or a Sub)
 '   error: <type>: <message>       an exception from a handler, include, modal or command
 '   error inner: <type>: <message> its innermost exception, when there is one
-'   error at: <where> | <first stack frame>
+'   error at: <where> | <first stack frame with a source line, else the first>
 '   exit: Application.Exit         Run ended because the program called Application.Exit
 '
 ' Application.Exit: when WinForms can start (a display, e.g. xvfb-run -a), Run reads the commands inside a
@@ -560,10 +560,10 @@ Namespace ElectricUI
                 inner = inner.InnerException
             End While
             If inner IsNot ex Then Out("error inner: " & inner.GetType().FullName & ": " & inner.Message)
-            Dim trace As String = If(inner.StackTrace, ex.StackTrace)
-            Dim frame As String = ""
-            If trace IsNot Nothing Then frame = trace.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)(0).Trim()
-            Out("error at: " & where & " | " & frame)
+            ' The first frame with a source line (the game's code under mono --debug), else the first one.
+            Dim frames = If(ex.StackTrace, "").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim frame = If(frames.FirstOrDefault(Function(f) f.Contains(".vb:")), frames.FirstOrDefault())
+            Out("error at: " & where & " | " & Trim(frame))
         End Sub
 
         ' ---- JSON ----

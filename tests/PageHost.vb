@@ -1,10 +1,12 @@
 Imports System.IO
 Imports ElectricUI
+Imports ElectricUI.Au.DataAccess
+Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Opens a page through the same host the start uses, behind the licence check (the main menu, which
-''' runs the check, is never opened here), runs the commands a user would type and returns what the host
-''' printed.
+''' Opens a page through the same host the start uses, behind the licence check: the start's and the
+''' main menu's steps before the check run as they do there, but the main menu itself is never opened.
+''' Then runs the commands a user would type and returns what the host printed.
 ''' </summary>
 Public Module PageHost
     Public Function Open(page As String, ParamArray commands() As String) As String
@@ -12,10 +14,14 @@ Public Module PageHost
         Dim previous = Console.Out
         Console.SetOut(output)
         Try
-            EVVITO.ModGlobals.g_webUI = New WebUI(GetType(EVVITO.modfrmMain).Assembly)
-            EVVITO.ModGlobals.g_webUI.GoToPage("html/" & page)
+            LoadLimits()
+            g_webUI = New WebUI(GetType(EVVITO.modfrmMain).Assembly)
+            g_defaultDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/default.db", True, False)
+            g_playercreationDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/playercreation.db", True, False)
+            GetUSDatabaseInfo()
+            g_webUI.GoToPage("html/" & page)
             For Each line In commands
-                EVVITO.ModGlobals.g_webUI.Execute(line)
+                g_webUI.Execute(line)
             Next
         Finally
             Console.SetOut(previous)
