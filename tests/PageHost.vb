@@ -6,10 +6,11 @@ Imports EVVITO.ModGlobals
 ''' <summary>
 ''' Opens a page through the same host the start uses, behind the licence check: the start's and the
 ''' main menu's steps before the check run as they do there, but the main menu itself is never opened.
-''' Then runs the commands a user would type and returns what the host printed.
+''' Then runs the commands a user would type (or a step a test takes itself, as an Action) and returns
+''' what the host printed.
 ''' </summary>
 Public Module PageHost
-    Public Function Open(page As String, ParamArray commands() As String) As String
+    Public Function Open(page As String, ParamArray commands() As Object) As String
         Dim output As New StringWriter
         Dim previous = Console.Out
         Console.SetOut(output)
@@ -21,7 +22,7 @@ Public Module PageHost
             GetUSDatabaseInfo()
             g_webUI.GoToPage("html/" & page)
             For Each line In commands
-                g_webUI.Execute(line)
+                If TypeOf line Is Action Then CType(line, Action)() Else g_webUI.Execute(line)
             Next
         Finally
             Console.SetOut(previous)
