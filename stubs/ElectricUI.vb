@@ -178,6 +178,10 @@ Namespace ElectricUI
                            "tournamentmakersetup", "tournamentmaker", "editdatabase", "credits"}
                 Includes(p) = New String() {}
             Next
+            For Each p In {"dashboard", "staff", "teamroster", "teamstats", "incomingrecruits", "depth", "strategy",
+                           "insights", "teamschedule", "teaminfo", "teamhistory"}
+                Includes(p) = New String() {"sidemenu", "teamtopmenu"}
+            Next
             If pages Is Nothing Then Return
             Dim types As Type()
             Try
