@@ -228,8 +228,7 @@ Public Class editdatabase
 
         webui.html("#teaminfo", s & "", False)
 
-        ' The logo name is stored and shown without the existence check used for the court and
-        ' jerseys.
+        ' The logo is shown without the existence check used for the court and jerseys.
         sLogo = teams(0)("LogoPath")
 
 
@@ -237,18 +236,18 @@ Public Class editdatabase
         webui.html("#imgteamlogo", "<img src=" & sPath & " style='width:100px; height:100px'>", False)
 
 
+        sCourt = teams(0)("CourtPath")
         If fileExists(My.Application.Info.DirectoryPath & "/app/" & "disk/graphics/courts/" & teams(0)("CourtPath")) Then
-            sCourt = teams(0)("CourtPath")
             sPath = "disk://graphics/courts/" & teams(0)("CourtPath")
         Else
-            ' The default court is only displayed. It is not copied into sCourt.
+            ' The default court is only displayed; sCourt keeps the stored name.
             sPath = "disk://graphics/courts/court-default2.jpg"
         End If
 
         webui.html("#imgteamcourt", "<img src=" & sPath & " style='width:160px; height:100px'>", False)
 
+        sHJersey = teams(0)("HomeJersey")
         If fileExists(My.Application.Info.DirectoryPath & "/app/" & "disk/graphics/jerseys/" & teams(0)("HomeJersey")) Then
-            sHJersey = teams(0)("HomeJersey")
             sPath = "disk://graphics/jerseys/" & teams(0)("HomeJersey")
             webui.html("#imghomej", "<img src=" & sPath & " style='width:50px; height:50px'>", False)
         Else
@@ -263,8 +262,8 @@ Public Class editdatabase
         sHJerseyColor = teams(0)("NumColorHome")
         webui.html("#homenumber", "<div class='ui massive circular label' style='background-color:" & sColor & "'></div>", False)
 
+        sAJersey = teams(0)("AwayJersey")
         If fileExists(My.Application.Info.DirectoryPath & "/app/" & "disk/graphics/jerseys/" & teams(0)("AwayJersey")) Then
-            sAJersey = teams(0)("AwayJersey")
             sPath = "disk://graphics/jerseys/" & teams(0)("AwayJersey")
             webui.html("#imgawayj", "<img src=" & sPath & " style='width:50px; height:50px'>", False)
         Else
@@ -275,8 +274,8 @@ Public Class editdatabase
         sAJerseyColor = teams(0)("NumColorAway")
         webui.html("#awaynumber", "<div class='ui massive circular label' style='background-color:" & sColor & "'></div>", False)
 
+        sAltJersey = teams(0)("AltJersey")
         If fileExists(My.Application.Info.DirectoryPath & "/app/" & "disk/graphics/jerseys/" & teams(0)("AltJersey")) Then
-            sAltJersey = teams(0)("AltJersey")
             sPath = "disk://graphics/jerseys/" & teams(0)("AltJersey")
             webui.html("#imgaltj", "<img src=" & sPath & " style='width:50px; height:50px'>", False)
         Else
