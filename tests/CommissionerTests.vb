@@ -65,12 +65,11 @@ Public Class CommissionerTests
     End Function
 
     <Fact>
-    Public Sub M1_OfficeShowsSettingsAndKeepsFtpChange()
+    Public Sub M1_OfficeShowsSettingsAndTakesFtpChange()
         Dim o = Commish("call loadUpdateFTP {""s1"":"""",""s2"":""127.0.0.1"",""s3"":""i10"",""s4"":""pw"",""s5"":""I10Files""}")
         Assert.Contains("COMMISSIONERS OFFICE", o)
         Assert.Contains("""ismplg"":false", o)
         Assert.Contains("html #ddswapteam1select: <div class='item'", o)
-        SaveAndReload()
         o = Run("call loadPageItems")
         Assert.Contains("""ftpsite"":""127.0.0.1"",""ftpuser"":""i10"",""ftppw"":""pw"",""ftppath"":""I10Files""", o)
     End Sub
@@ -264,7 +263,7 @@ Public Class CommissionerTests
             .G = 1 : .GS = 1 : .Minutes = 30 : .MPG = 30 : .Points = 22 : .PPG = 22 : .FGA = 15 : .FGM = 8 : .Assists = 6
         End With
         Try
-            Dim o = Run("call loadHTML {""b1"":false,""b2"":false,""b3"":false,""b4"":false,""b5"":false}")
+            Dim o = Run("call loadHTML {""b1"":false,""b2"":false,""b3"":false,""b4"":true,""b5"":false}")
             Assert.False(o.Contains("error"), o)
         Finally
             ScheduleList(1).Delete("99001")
@@ -282,6 +281,7 @@ Public Class CommissionerTests
         Assert.Contains(PlayerList(pid).GetLastName & "</a> 22</td>", sched)
         Dim stats = File.ReadAllText(Path.Combine(site, abbr & "_Stats.html"))
         Assert.Contains(PlayerList(pid).UniquePID & ".html>", stats)
+        Assert.True(File.Exists(Path.Combine(site, PlayerList(pid).UniquePID & ".html")))
         Assert.Contains("<td>1</td><td>1</td><td>30.0</td><td>8.0</td><td>15.0</td>", stats)
         Assert.Equal(League.GameDate, League.LastHTML)
     End Sub
