@@ -1,0 +1,295 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Data.SQLite
+Imports ElectricUI
+Imports EVVITO
+Imports EVVITO.ModGlobals
+Imports Xunit
+
+''' <summary>
+''' Jobs A2, A4-A6, B1-B5 and C1-C8: league creation, saves, loading and login, through the pages on the
+''' host. One quick-start league (I4A) is built for the class and reused; the menu page itself is never
+''' opened (its load runs the licence check): its functions are called on an instance, and calls that go
+''' back to it use a host without page classes.
+''' </summary>
+Public Class LeagueTests
+    Shared ReadOnly Bin As String = Path.GetDirectoryName(GetType(modfrmMain).Assembly.Location)
+    Shared ReadOnly Saves As String = Path.Combine(Bin, "app", "disk", "saves")
+    Shared ReadOnly Built As New Lazy(Of String)(Function() Leagues.NewLeague("I4A"))
+
+    ''' <summary>Runs host commands (or an action) and returns what the host printed.</summary>
+    Shared Function Run(ParamArray lines() As String) As String
+        Return Capture(Sub()
+                           For Each l In lines
+                               g_webUI.Execute(l)
+                           Next
+                       End Sub)
+    End Function
+    Shared Function Capture(a As Action) As String
+        Dim o As New StringWriter, prev = Console.Out
+        Console.SetOut(o)
+        Try
+            a()
+        Finally
+            Console.SetOut(prev)
+        End Try
+        Return o.ToString()
+    End Function
+
+    ''' <summary>League I4A loaded and coach 1 logged in on the dashboard.</summary>
+    Shared Sub InLeague()
+        Dim unused = Built.Value
+        If League Is Nothing OrElse League.GetSaveName() <> "I4A" Then
+            CleanStructure()
+            LoadGameBinary(Path.Combine(Saves, "I4A.cbb"))
+            Run("go loadleague.html", "call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+        End If
+        Run("go dashboard.html")
+    End Sub
+
+    ''' <summary>Runs a (with its output captured) while answering the file dialog it opens with path
+    ''' and closing any message box, as a user would.</summary>
+    Shared Function WithDialog(path As String, a As Action) As String
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       f.Close()
+                                   ElseIf f.GetType().Name = "DialogForm" Then
+                                       f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                       f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            Return Capture(a)
+        Finally
+            t.Stop()
+        End Try
+    End Function
+
+    Shared Function Scalar(db As String, sql As String) As Object
+        Using con As New SQLiteConnection("Data Source=" & db)
+            con.Open()
+            Using cmd As New SQLiteCommand(sql, con)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+    Shared Function LastSave() As String
+        Return CStr(Scalar(Path.Combine(Bin, "app", "data", "gamesettings.db"), "SELECT LastSave FROM Settings"))
+    End Function
+    Shared Sub SetLastSave(v As String)
+        Using con As New SQLiteConnection("Data Source=" & Path.Combine(Bin, "app", "data", "gamesettings.db"))
+            con.Open()
+            Using cmd As New SQLiteCommand("UPDATE Settings SET LastSave = @s", con)
+                cmd.Parameters.AddWithValue("@s", v)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+    Shared Sub DropSave(name As String)
+        For Each d In {Path.Combine(Saves, name), Path.Combine(Saves, "backups", name)}
+            If Directory.Exists(d) Then Directory.Delete(d, True)
+        Next
+        File.Delete(Path.Combine(Saves, name & ".cbb"))
+    End Sub
+
+    <Fact>
+    Public Sub B2_B4_B5_C5_QuickStartBuildsLeagueFilesAndLogsCoachIn()
+        Dim t = Built.Value
+        Assert.Contains("page: create3", t)
+        Assert.Contains(" - Head Coach</td>", t)
+        Assert.Contains("js: updateProgress(100, 'Done')", t)
+        Assert.Contains("return: {""MP"":false,""Deny"":false,""user"":1}", t)
+        Assert.Contains("goto: html/dashboard.html", t)
+        Assert.DoesNotContain("error", t)
+        Assert.True(File.Exists(Path.Combine(Saves, "I4A.cbb")))
+        Assert.True(File.Exists(Path.Combine(Saves, "I4A", "career.cbb")))
+        Assert.True(File.Exists(Path.Combine(Saves, "I4A", "commish.coa")))
+        Assert.Equal(3L, Scalar(Path.Combine(Saves, "I4A", "Ann Lee.coa"), "SELECT COUNT(*) FROM Emails WHERE Type IN ('welcome','budget','schedule reminder')"))
+        Assert.True(CLng(Scalar(Path.Combine(Saves, "I4A", "career.cbb"), "SELECT COUNT(*) FROM TeamPrestige WHERE Season = 2023")) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub B2_B3_ExistingSaveNameIsRefused()
+        Dim unused = Built.Value
+        Dim t = PageHost.Open("create.html", "call loadQuickStart {""s1"":""I4A""}", "go create2.html", "call loadContinue {""st1"":""I4A""}")
+        Assert.Equal(2, t.Split({"You already have a saved game with that abbreviation"}, StringSplitOptions.None).Length - 1)
+        Assert.DoesNotContain("goto: create3.html", t)
+        Assert.DoesNotContain("goto: html/create3.html", t)
+    End Sub
+
+    <Fact>
+    Public Sub B1_ModesOpenLeagueSettingsAndCancelGoesToMenu()
+        Dim ui As New WebUI()   ' no page classes: the main menu is not loaded
+        Dim c As New create
+        Dim t = Capture(Sub()
+                            c.loadSandbox(ui, Nothing) : Assert.Equal(1, CV_Mode)
+                            c.loadUniverse(ui, Nothing) : Assert.Equal(3, CV_Mode)
+                            c.loadChallenge(ui, Nothing) : Assert.Equal(0, CV_Mode)
+                            Call New create2().loadCancel(ui, Nothing)
+                        End Sub)
+        Assert.Equal(3, t.Split({"goto: create2.html"}, StringSplitOptions.None).Length - 1)
+        Assert.Contains("goto: html/mainmenu.html", t)
+    End Sub
+
+    <Fact>
+    Public Sub B1_B3_B5_C5_MultiplayerCustomLeagueKeepsCommissionerPassword()
+        DropSave("I4M")
+        Dim settings = "{""st1"":""I4M"",""b0"":true,""b1"":false,""b2"":false,""b4"":false,""b7"":false,""b8"":true,""i1"":2030,""i2"":100,""i3"":1,""i4"":1,""i5"":1,""i6"":2," &
+            """st2"":""Test League"",""st3"":""CBA"",""st4"":""AIT"",""st5"":""CHI"",""st6"":""WOL"",""st7"":""R16"",""st8"":""R8"",""st9"":""R4""}"
+        Dim t = PageHost.Open("create.html", "call loadMP {""s1"":""pw9""}", "call create2.loadContinue " & settings, "call loadPageItems",
+            "call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}", "call loadShowJobs {""hconly"":true}", "call loadSavePlayer " & Leagues.CoachJson,
+            "call loadBuildLeague", "call loadLeague", "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue")
+        Assert.Contains("page: create2", t)
+        Assert.Contains("return: {""MP"":true}", t)
+        Assert.Contains("Commissioner's Office", t)
+        Assert.Contains("html #userPW: <input type='hidden' name='userPassword' value ='pw9'>", t)
+        Assert.Contains("goto: html/commishoffice.html", t)
+        Assert.Equal("pw9", Scalar(Path.Combine(Saves, "I4M", "commish.coa"), "SELECT Password FROM Commish"))
+        Assert.Equal(2030, League.SeasonID)
+        Assert.Equal("Test League", League.GetLeagueName())
+        DropSave("I4M")
+    End Sub
+
+    <Fact>
+    Public Sub C5_CommissionerLoginInSoloLeagueNeedsNoPassword()
+        InLeague()
+        Dim t = Run("go loadleague.html", "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue")
+        Assert.Contains("html #userPW: <input type='hidden' name='userPassword' value =''>", t)
+        Assert.Contains("goto: html/commishoffice.html", t)
+        Assert.Equal(0, League.TeamLoaded)
+        Run("go loadleague.html", "call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+    End Sub
+
+    <Fact>
+    Public Sub C6_SaveBacksUpThenWritesLeague()
+        InLeague()
+        Dim bk = Path.Combine(Saves, "backups", "I4A")
+        If Directory.Exists(bk) Then Directory.Delete(bk, True)
+        Dim t = Run("call hamburger_helper.loadSaveGame")
+        Assert.Contains("return: """ & Bin, t)
+        For Each f In {"I4A.cbb", "career.cbb", "Ann Lee.coa", "commish.coa"}
+            Assert.True(File.Exists(Path.Combine(bk, f)), f)
+        Next
+        Assert.True(IsSaved)
+    End Sub
+
+    <Fact>
+    Public Sub C7_SaveAsCopiesLeagueUnderNewNameAndChecksTheName()
+        InLeague()
+        DropSave("I4B")
+        Dim t = Run("call inc_saveas.validate [""""]", "call inc_saveas.validate [""a/b""]", "call inc_saveas.validate [""I4B""]", "call inc_saveas.doSave [""I4B""]")
+        Assert.Contains("""msg"":""Please enter a file name.""", t)
+        Assert.Contains("""msg"":""Please enter a valid file name.""", t)
+        Assert.Contains("return: {""ok"":true,""retry"":false,""msg"":""""}", t)
+        For Each f In {"I4B.cbb", "I4B/career.cbb", "I4B/Ann Lee.coa", "backups/I4B/I4B.cbb"}
+            Assert.True(File.Exists(Path.Combine(Saves, f)), f)
+        Next
+        Assert.Equal("I4B", League.GetSaveName())
+        Assert.EndsWith("I4B.cbb", LastSave())
+        ' An existing name asks before overwriting; closing the question means "no".
+        t = WithDialog("", Sub() g_webUI.Execute("call inc_saveas.validate [""I4B""]"))
+        Assert.Contains("""retry"":true,""msg"":""Please try another name.""", t)
+        DropSave("I4B")
+        League.SetSaveName("I4A")
+        SetLastSave(Path.Combine(Saves, "I4A.cbb"))
+    End Sub
+
+    <Fact>
+    Public Sub C1_LoadPicksASaveAndOpensLogin()
+        InLeague()
+        SetLastSave("")
+        League = Nothing
+        Dim t = WithDialog(Path.Combine(Saves, "I4A.cbb"), Sub() Call New EVVITO.mainmenu().loadLoadGame(g_webUI, Nothing))
+        Assert.Contains("goto: html/loadleague.html", t)
+        Assert.Equal("I4A", League.GetSaveName())
+        Assert.EndsWith("I4A.cbb", LastSave())
+        t = Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+        Assert.Contains("goto: html/dashboard.html", t)
+    End Sub
+
+    <Fact>
+    Public Sub C2_ContinueLoadsLastSaveOrStaysOnMenu()
+        InLeague()
+        SetLastSave(Path.Combine(Saves, "I4A.cbb"))
+        League = Nothing
+        Dim t = Capture(Sub() Call New EVVITO.mainmenu().loadContinueGame(g_webUI, Nothing))
+        Assert.Contains("goto: html/loadleague.html", t)
+        Assert.Equal("I4A", League.GetSaveName())
+        Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+        SetLastSave(Path.Combine(Saves, "gone.cbb"))
+        t = Capture(Sub() Call New EVVITO.mainmenu().loadContinueGame(New WebUI(), Nothing))
+        Assert.Contains("goto: html/mainmenu.html", t)
+        SetLastSave(Path.Combine(Saves, "I4A.cbb"))
+    End Sub
+
+    <Fact>
+    Public Sub C4_RestoreCopiesTheBackupBack()
+        InLeague()
+        Run("call hamburger_helper.loadSaveGame")
+        Dim career = Path.Combine(Saves, "I4A", "career.cbb")
+        Using con As New SQLiteConnection("Data Source=" & career)
+            con.Open()
+            Call New SQLiteCommand("DELETE FROM TeamPrestige", con).ExecuteNonQuery()
+        End Using
+        Dim bk = Path.Combine(Saves, "backups", "I4A")
+        Dim t = WithDialog(Path.Combine(bk, "career.cbb"), Sub() Call New EVVITO.mainmenu().loadRestore(g_webUI, Nothing))
+        Assert.Contains("Do not select the career.cbb file", t)
+        t = WithDialog(Path.Combine(bk, "I4A.cbb"), Sub() Call New EVVITO.mainmenu().loadRestore(g_webUI, Nothing))
+        Assert.Contains("js: _e.include.msgbox2Toast('Backup Restored')", t)
+        Assert.True(CLng(Scalar(career, "SELECT COUNT(*) FROM TeamPrestige")) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub C8_LeaveLeagueFreesItAndGoesToMenu()
+        InLeague()
+        Dim t = Capture(Sub() Call New hamburger_helper().loadExitLeague(New WebUI(), Nothing))
+        Assert.Contains("goto: html/mainmenu.html", t)
+        Assert.Null(League)
+        Assert.Null(g_gameDB)
+        Assert.Equal(0, UserLoaded)
+    End Sub
+
+    <Fact>
+    Public Sub A4_ExitGameCancelKeepsLeagueConfirmFreesIt()
+        InLeague()
+        Run("call inc_common.loadNoExitGame")
+        Assert.False(ExitState)
+        Assert.NotNull(League)
+        Dim t = Run("call inc_common.loadExitGame")
+        Assert.Contains("return: null", t)
+        Assert.True(ExitState)
+        Assert.Null(League)
+        ExitState = False : FormsAreClosing = False
+    End Sub
+
+    <Fact>
+    Public Sub A5_SoundSwitchIsStoredInSettings()
+        InLeague()
+        Dim gs = Path.Combine(Bin, "app", "data", "gamesettings.db")
+        Run("call hamburger_helper.loadSoundOff")
+        Assert.False(CBool(Scalar(gs, "SELECT AppSounds FROM Settings")))
+        Assert.Equal(0, g_iSound)
+        Run("call hamburger_helper.loadSoundOn")
+        Assert.True(CBool(Scalar(gs, "SELECT AppSounds FROM Settings")))
+        Assert.Equal(1, g_iSound)
+    End Sub
+
+    <Fact>
+    Public Sub A6_HelpAndCreditsPagesOpen()
+        InLeague()
+        Dim t = Run("go help.html", "call loadHelp {""i"":0}", "go credits.html")
+        Assert.Contains("center: Draft Day Sports: College Basketball 2024", t)
+        Assert.Contains("background: app://backgrounds/credits.png", t)
+        Assert.DoesNotContain("error", t)
+    End Sub
+
+    <Fact>
+    Public Sub A2_LicenceKeyManagementStartsTheWizard()
+        Dim t = Capture(Sub() Call New EVVITO.mainmenu().loadLicense(New WebUI(), Nothing))
+        Assert.Contains("QlmLicenseWizard.exe is not on this machine", t)
+    End Sub
+End Class
