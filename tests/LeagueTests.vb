@@ -243,6 +243,66 @@ Public Class LeagueTests
         Assert.True(CLng(Scalar(career, "SELECT COUNT(*) FROM TeamPrestige")) > 0)
     End Sub
 
+    ''' <summary>Writes a one-team 2023 league save (coach Bo Cole heads team 1) from the 2023 records, in the order
+    ''' the 2023 reader takes them, with its league folder (career.cbb and the coach's .coa).</summary>
+    Shared Function Write2023Save(dir As String) As String
+        Dim file = Path.Combine(dir, "I4OLD.cbb")
+        Directory.CreateDirectory(Path.Combine(dir, "I4OLD"))
+        IO.File.Copy(Path.Combine(Bin, "app", "data", "career.db"), Path.Combine(dir, "I4OLD", "career.cbb"), True)
+        IO.File.Copy(Path.Combine(Bin, "app", "data", "user.db"), Path.Combine(dir, "I4OLD", "Bo Cole.coa"), True)
+        Dim cfg As New modUserTypes23.Config23_Input With {.iCoaches = 1, .iTeams = 1, .iConferences = 1}
+        Dim co As New modUserTypes23.Coach23_Input
+        co.Initialize()
+        co.CoachID = 1 : co.UniqueCID = 1 : co.TeamID = 1 : co.Level = 1 : co.IsHuman = True : co.FirstName = "Bo" : co.LastName = "Cole"
+        co.CoachPassword = "" : co.CoachPhoto = "default.png" : co.CoachStyle = 1 : co.CoachAge = 45
+        Dim tm As New modUserTypes23.Team23_Input
+        tm.Initialize()
+        tm.TeamID = 1 : tm.SchoolName = "Oldtown" : tm.MascotName = "Owls" : tm.TeamAbbrev = "OLD" : tm.HumanOwned = True : tm.CoachID(1) = 1 : tm.RPI = 0.0
+        Dim cf As New modUserTypes23.Conference23_Input
+        cf.Initialize()
+        cf.ConferenceID = 1 : cf.NumTeams = 1 : cf.NumDiv = 1 : cf.ConfName = "Old Conference" : cf.ConfAbbrev = "OC" : cf.Teams(1) = 1
+        Dim ts As New modUserTypes23.TeamStat23_Input
+        ts.Initialize()
+        ts.TeamID = 1
+        Dim lg As New modUserTypes23.League23_Input
+        lg.Initialize()
+        lg.LeagueName = "Old League" : lg.SaveName = "I4OLD" : lg.SeasonID = 2023 : lg.GameDate = 1 : lg.NumTeams = 1 : lg.TotalCIDs = 1
+        Dim rec As New modUserTypes23.TeamRecord23_Input
+        rec.Initialize()
+        FileOpen(1, file, OpenMode.Binary, OpenAccess.Write)
+        FilePut(1, cfg) : FilePut(1, co) : FilePut(1, tm) : FilePut(1, cf) : FilePut(1, ts)
+        For i = 1 To 142
+            FilePut(1, 0)
+        Next
+        FilePut(1, lg)
+        For i = 1 To 270   ' team, conference and league records: 3 x 90
+            FilePut(1, rec)
+        Next
+        FileClose(1)
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub C3_ImportOf2023SaveMakesNewLeagueAndLogsIn()
+        DropSave("I4OLD")
+        Dim dir = Path.Combine(Path.GetTempPath(), "i4old-" & Guid.NewGuid().ToString("N"))
+        Dim old = Write2023Save(dir)
+        PageHost.Open("create.html")
+        Dim t = WithDialog(old, Sub() Call New EVVITO.mainmenu().loadImport(g_webUI, Nothing))
+        Assert.Contains("goto: loadleague.html", t)
+        Assert.True(JustImported)
+        For Each f In {"I4OLD.cbb", "I4OLD/career.cbb", "I4OLD/Bo Cole.coa"}
+            Assert.True(File.Exists(Path.Combine(Saves, f)), f)
+        Next
+        t = Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+        Assert.Contains("html #ddselectuser: <div Class='item' data-value= 1>Bo Cole</div>", t)
+        Assert.Contains("goto: html/dashboard.html", t)
+        Assert.False(JustImported)
+        Assert.Equal("Old League", League.GetLeagueName())
+        Directory.Delete(dir, True)
+        DropSave("I4OLD")
+    End Sub
+
     <Fact>
     Public Sub C8_LeaveLeagueFreesItAndGoesToMenu()
         InLeague()
