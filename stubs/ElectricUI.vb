@@ -180,7 +180,7 @@ Namespace ElectricUI
             Next
             For Each p In {"dashboard", "staff", "teamroster", "teamstats", "incomingrecruits", "depth", "strategy",
                            "insights", "teamschedule", "teaminfo", "teamhistory"}
-                Includes(p) = New String() {"sidemenu", "teamtopmenu"}
+                Includes(p) = DefaultIncludes.Concat({"teamtopmenu"}).ToArray()
             Next
             If pages Is Nothing Then Return
             Dim types As Type()

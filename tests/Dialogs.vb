@@ -1,21 +1,34 @@
 ''' <summary>
-''' Answers the next file dialog as a user would: types the path into its file name box and presses
-''' Open (or Save) once the dialog shows.
+''' Answers, while an action runs, the file dialog it opens as a user would: types the path into the
+''' file name box and presses Open (or Save); if the dialog refuses the path and stays open, presses
+''' Cancel. Any message box is closed.
 ''' </summary>
 Public Module Dialogs
-    Public Sub ChooseFile(path As String)
+    Public Sub Answer(path As String, action As Action)
+        Dim typed As Boolean = False
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                                   Dim name = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                                   Dim ok = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Open" OrElse b.Text = "Save")
-                                   If name IsNot Nothing AndAlso ok IsNot Nothing Then
-                                       t.Stop()
-                                       name.Text = path
-                                       ok.PerformClick()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       f.Close()
+                                   ElseIf f.GetType().Name = "DialogForm" Then
+                                       Dim buttons = f.Controls.OfType(Of Button)()
+                                       Dim press = buttons.First(Function(b) b.Text = "Cancel")
+                                       If Not typed Then
+                                           typed = True
+                                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                           press = buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+                                       End If
+                                       ' Pressed after this tick, so the timer goes on ticking through any message box it opens.
+                                       f.BeginInvoke(New Action(AddressOf press.PerformClick))
                                    End If
                                Next
                            End Sub
         t.Start()
+        Try
+            action()
+        Finally
+            t.Stop()
+        End Try
     End Sub
 End Module

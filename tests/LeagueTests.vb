@@ -47,26 +47,9 @@ Public Class LeagueTests
         Run("go dashboard.html")
     End Sub
 
-    ''' <summary>Runs a (with its output captured) while answering the file dialog it opens with path
-    ''' and closing any message box, as a user would.</summary>
+    ''' <summary>Runs a (with its output captured) while answering the file dialog it opens with path.</summary>
     Shared Function WithDialog(path As String, a As Action) As String
-        Dim t As New Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                   If f.GetType().Name = "MessageBoxForm" Then
-                                       f.Close()
-                                   ElseIf f.GetType().Name = "DialogForm" Then
-                                       f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                                       f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            Return Capture(a)
-        Finally
-            t.Stop()
-        End Try
+        Return Capture(Sub() Dialogs.Answer(path, a))
     End Function
 
     Shared Function Scalar(db As String, sql As String) As Object

@@ -12,6 +12,9 @@ Public Class StandaloneTests
     Public Class League
         Public ReadOnly Save As String
         Public Sub New()
+            For Each old In Directory.GetFiles(Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "tournaments"), "O*.trn")
+                File.Delete(old)
+            Next
             Leagues.NewLeague("O12")
             Save = Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "O12.cbb")
         End Sub
@@ -26,16 +29,18 @@ Public Class StandaloneTests
 
     ''' <summary>The main menu's pick of a save for the exhibition, answered in its file dialog.</summary>
     Private Function Exhibition() As Action
-        Return Sub()
-                   Dialogs.ChooseFile(save)
-                   Call New EVVITO.mainmenu().loadExhibition(g_webUI, Nothing)
-               End Sub
+        Return Sub() Dialogs.Answer(save, Sub() Call New EVVITO.mainmenu().loadExhibition(g_webUI, Nothing))
+    End Function
+
+    ''' <summary>A command whose file dialog is answered with path.</summary>
+    Private Function Picked(path As String, command As String) As Action
+        Return Sub() Dialogs.Answer(path, Sub() g_webUI.Execute(command))
     End Function
 
     ''' <summary>The tournament maker with the league picked and a 16-team tournament NAME begun.</summary>
     Private Function MakerSteps(name As String, ParamArray more() As Object) As Object()
         Dim steps As New List(Of Object) From {
-            CType(Sub() Dialogs.ChooseFile(save), Action), "call loadPickLg", "call loadCreateTM {""s1"":""" & name & """,""i1"":16}"}
+            Picked(save, "call loadPickLg"), "call loadCreateTM {""s1"":""" & name & """,""i1"":16}"}
         steps.AddRange(more)
         Return steps.ToArray()
     End Function
@@ -85,8 +90,8 @@ Public Class StandaloneTests
     <Fact>
     Public Sub O3_OpenASavedTournament()
         PageHost.Open("tournamentmakersetup.html", MakerSteps("O3", "call loadAutoFill {""region"":1}", "call loadMakeTM"))
-        Dim o = PageHost.Open("tournamentmakersetup.html", CType(Sub() Dialogs.ChooseFile(Path.Combine(tournaments, "O3.trn")), Action),
-                              "call loadLoadTM", "call loadNextGame")
+        Dim o = PageHost.Open("tournamentmakersetup.html", Picked(Path.Combine(tournaments, "O3.trn"), "call loadLoadTM"),
+                              "call loadNextGame")
         Assert.Contains("page: tournamentmaker", o)
         Assert.Contains("return: {""region"":1,""ok"":true}", o)
     End Sub
@@ -109,8 +114,7 @@ Public Class StandaloneTests
     <Fact>
     Public Sub O5_ALinkedLeagueExportsItsPoolAndDataOnSaveAndItsRookies()
         Dim folder = Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "O12")
-        PageHost.Open("tournamentmakersetup.html", CType(Sub() Dialogs.ChooseFile(save), Action),
-                      CType(Sub() Call New EVVITO.mainmenu().loadLoadGame(g_webUI, Nothing), Action),
+        PageHost.Open("tournamentmakersetup.html", CType(Sub() Dialogs.Answer(save, Sub() Call New EVVITO.mainmenu().loadLoadGame(g_webUI, Nothing)), Action),
                       "call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue",
                       "go options.html", "call loadUpdateLinked {""bVal"":true}",
                       CType(Sub()
