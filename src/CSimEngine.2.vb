@@ -281,7 +281,7 @@ Partial Public Class CSimEngine
             ' Each of six rolls succeeds with chance Int(scouting * 0.9) percent; scouting 80
             ' gives 72. Each success adds 1 to the tally and each failure subtracts 1, so six
             ' rolls move it by -6 to +6 in steps of 2.
-            If RandomRange(1, 100) <= Int(CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2)).GetScouting(1) * 0.9) Then
+            If RandomRange(1, 100) <= Int(CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetCoachID(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2))).GetScouting(1) * 0.9) Then
                 ' The tally adds to whatever HomeBonus already held. This method does not set it
                 ' to zero first.
                 HomeBonus += 1
@@ -291,7 +291,7 @@ Partial Public Class CSimEngine
         Next a
 
         For a = 1 To 6
-            If RandomRange(1, 100) <= Int(CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2)).GetScouting(1) * 0.9) Then
+            If RandomRange(1, 100) <= Int(CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetCoachID(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2))).GetScouting(1) * 0.9) Then
                 AwayBonus += 1
             Else
                 AwayBonus -= 1
@@ -305,10 +305,10 @@ Partial Public Class CSimEngine
 
         ' Scouting points are awarded only for a tally above 1. A tally of 4 earns 3 points.
         If HomeBonus > 1 Then
-            CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2)).ScoutPoints += (HomeBonus - 1)
+            CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetCoachID(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2))).ScoutPoints += (HomeBonus - 1)
         End If
         If AwayBonus > 1 Then
-            CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2)).ScoutPoints += (AwayBonus - 1)
+            CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetCoachID(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2))).ScoutPoints += (AwayBonus - 1)
         End If
 
         '   Initialize Players & Stats

@@ -8,7 +8,8 @@ Partial Public Class dayschedule
     Implements ElectricUI.ICustomPageBackground
 
     ''' <summary>
-    ''' Finds the first watched, unscored game on day intDay4Sim. With valid rosters it stages the
+    ''' Sims the chosen span day by day, then finds the first watched, unscored game on day
+    ''' intDay4Sim. With valid rosters it stages the
     ''' game in the globals, draws the matchup and calls vbPrepGame. With invalid rosters it shows a
     ''' toast, raises bKillSim and resets the day.
     ''' </summary>
@@ -17,6 +18,13 @@ Partial Public Class dayschedule
         ' callback.
         ModGlobals.g_webUI.runOnUIThread(
             Sub()
+                ' The sim loop: one day per pass until the span ends, a user game stops it or the
+                ' sim is cancelled (cancelProcess); every stop raises bKillSim.
+                ModGlobals.bKillSim = False
+                Do While ModGlobals.DaysToSim > 0 And Not ModGlobals.bKillSim
+                    RunHumanCheck()
+                    RunSim(webui)
+                Loop
 
                 Dim sMatchup As String
                 ' Schedule items for the day are read from 1 to Count.

@@ -157,7 +157,7 @@ Partial Public Class gamescreen : Inherits ElectricUI.BasePageHandler : Implemen
             ' The clip name is the lowercased first and last name joined by an underscore, so
             ' First Last needs first_last.wav. Nothing plays when the file is missing. This reads
             ' PlayerWithBall, so it must run while that still points at the scorer.
-            If fileExists(My.Application.Info.DirectoryPath & "/app/sound/audio/ingame/" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav") Then
+            If fileExists(My.Application.Info.DirectoryPath & "/app/sound/ingame/" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav") Then
                 g_webUI.Audio.play("ingame\" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav", False)
 
             End If

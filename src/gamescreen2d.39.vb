@@ -140,7 +140,7 @@ Partial Public Class gamescreen2d
                 Dim sDir As String
 
                 'See if the file exists for that players
-                sDir = My.Application.Info.DirectoryPath & "/app/sound/audio/ingame/" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav"
+                sDir = My.Application.Info.DirectoryPath & "/app/sound/ingame/" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav"
 
                 If fileExists(sDir) = True Then
                     g_webUI.Audio.play("ingame\" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName) & "_" & LCase(mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName) & ".wav", False)

@@ -304,10 +304,10 @@ Partial Public Class gamescreen2d
         ' Any bonus above 1 also credits the assigned coach with bonus - 1 scout points. A
         ' bonus of 13 adds 12 points.
         If HomeBonus > 1 Then
-            CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2)).ScoutPoints = CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2)).ScoutPoints + (HomeBonus - 1)
+            CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetCoachID(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2))).ScoutPoints = CoachList.Item(TeamList.Item(mTeam(0).TeamID).GetCoachID(TeamList.Item(mTeam(0).TeamID).GetAssignedCoach(2))).ScoutPoints + (HomeBonus - 1)
         End If
         If AwayBonus > 1 Then
-            CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2)).ScoutPoints = CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2)).ScoutPoints + (AwayBonus - 1)
+            CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetCoachID(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2))).ScoutPoints = CoachList.Item(TeamList.Item(mTeam(1).TeamID).GetCoachID(TeamList.Item(mTeam(1).TeamID).GetAssignedCoach(2))).ScoutPoints + (AwayBonus - 1)
         End If
 
         '======================================================================================================

@@ -16,6 +16,9 @@
 '   modal name [json]              open a modal (OnShow with the parsed json as params, or Nothing).
 '   close                          close the open modal (OnClose).
 '   file /path                     the answer to the next OS.promptForFile ("" when not set).
+'   reply text [target.]function   page JavaScript that calls back: after each executeJavaScript whose
+'                                  script contains text, the next messagePumpAll calls the function
+'                                  (as "call" does, no arguments). "reply" alone drops every rule.
 '   quit                           stop Run. Empty lines and lines starting with # are ignored.
 '
 ' Output lines (text after the colon is printed as is; newlines in it are printed as \n):
@@ -41,6 +44,7 @@
 '   error inner: <type>: <message> its innermost exception, when there is one
 '   error at: <where> | <first stack frame with a source line, else the first>
 '   exit: Application.Exit         Run ended because the program called Application.Exit
+'   reply: <function>              a reply rule's call runs (then its return: or error: lines)
 '
 ' Application.Exit: when WinForms can start (a display, e.g. xvfb-run -a), Run reads the commands inside a
 ' WinForms message loop, one command per timer tick, so Application.Exit ends Run after the current command,
@@ -211,7 +215,14 @@ Namespace ElectricUI
         End Function
         Public Sub executeJavaScript(script As String)
             Out("js: " & script)
+            SyncLock replyQueue
+                For Each r In replies
+                    If script.Contains(r.Key) Then replyQueue.Enqueue(r.Value)
+                Next
+            End SyncLock
         End Sub
+        Private ReadOnly replies As New Dictionary(Of String, String)
+        Private ReadOnly replyQueue As New Queue(Of String)
         Public Sub setCenterWindowRegion(html As String)
             Out("center: " & html)
         End Sub
@@ -246,6 +257,14 @@ Namespace ElectricUI
         End Sub
         Private Shared noDisplay As Boolean
         Public Sub messagePumpAll(ms As Integer)
+            Dim spec As String = Nothing
+            SyncLock replyQueue
+                If replyQueue.Count > 0 Then spec = replyQueue.Dequeue()
+            End SyncLock
+            If spec IsNot Nothing Then
+                Out("reply: " & spec)
+                DoCall(spec)
+            End If
             If noDisplay Then Return
             Try
                 System.Windows.Forms.Application.DoEvents()
@@ -451,6 +470,11 @@ Namespace ElectricUI
                         If msp < 0 Then showPageModal(rest) Else showPageModal(rest.Substring(0, msp), ParseJson(rest.Substring(msp + 1)))
                     Case "close" : CloseModal()
                     Case "file" : _os.nextFile = rest
+                    Case "reply"
+                        Dim rsp As Integer = rest.LastIndexOf(" "c)
+                        SyncLock replyQueue
+                            If rsp < 0 Then replies.Clear() : replyQueue.Clear() Else replies(rest.Substring(0, rsp)) = rest.Substring(rsp + 1)
+                        End SyncLock
                     Case "quit"
                     Case Else : Out("error: unknown command: " & cmd)
                 End Select
