@@ -38,6 +38,14 @@ Public Class GameTests
         Return output.ToString()
     End Function
 
+    Private Shared Function Games(d As Integer) As List(Of clsSchedule)
+        Dim l As New List(Of clsSchedule)
+        For g = 1 To ScheduleList(d).Count
+            l.Add(ScheduleList(d).Item(g))
+        Next
+        Return l
+    End Function
+
     Private Shared Function HasMe(d As Integer) As Boolean
         For g = 1 To ScheduleList(d).Count
             If ScheduleList(d).Item(g).Home = Me5 Or ScheduleList(d).Item(g).Visitor = Me5 Then Return True
@@ -45,27 +53,34 @@ Public Class GameTests
         Return False
     End Function
 
-    ''' <summary>The unplayed schedule day (1-112) with the fewest games but at least one, without
-    ''' team 5.</summary>
+    ''' <summary>The unplayed schedule day (1-112) with the fewest games but at least one, all with
+    ''' both teams known, without team 5.</summary>
     Private Shared Function QuietDay() As Integer
         Dim best As Integer = 0
         For d = 1 To 112
-            If ScheduleList(d).Count > 0 AndAlso Not HasMe(d) AndAlso ScheduleList(d).Item(1).VisitorScore = 0 AndAlso (best = 0 OrElse ScheduleList(d).Count < ScheduleList(best).Count) Then best = d
+            If ScheduleList(d).Count > 0 AndAlso Not HasMe(d) AndAlso Games(d).All(Function(s) s.Home > 0 And s.Visitor > 0 And s.VisitorScore = 0) AndAlso (best = 0 OrElse ScheduleList(d).Count < ScheduleList(best).Count) Then best = d
         Next
         Return best
     End Function
 
-    ''' <summary>Opens the day schedule on schedule day d (GameDate d + 196).</summary>
+    ''' <summary>Opens the day schedule on schedule day d (GameDate d + 196), after the computer
+    ''' teams' roster moves the close of the day before makes (CheckEndSimDay.ComputerMoves).</summary>
     Private Shared Function OpenDay(d As Integer) As String
         League.GameDate = d + 196
-        Return Run("go dayschedule.html", "call loadSetupDay", "call loadDisplayDay {""iConf"":1000,""iDate"":" & d & "}")
+        For Each s In Games(d)
+            For Each t In {s.Home, s.Visitor}
+                If t > 0 AndAlso Not TeamList.Item(t).HumanOwned Then Call New CRosterSetup().Initialize(t, False)
+            Next
+        Next
+        Dim conf = TeamList.Item(If(HasMe(d), Me5, ScheduleList(d).Item(1).Home)).ConferenceID
+        Return Run("go dayschedule.html", "call loadSetupDay", "call loadDisplayDay {""iConf"":" & conf & ",""iDate"":" & d & "}")
     End Function
 
     ''' <summary>Goes to the next day with an unplayed team 5 game and plays it on from the day
     ''' schedule to the tip-off (team 5 human, the other AI); returns the host output.</summary>
     Private Shared Function StartUserGame(ByRef d As Integer) As String
         d = 1
-        While Not HasMe(d) OrElse ScheduleList(d).Cast(Of clsSchedule)().Any(Function(s) (s.Home = Me5 Or s.Visitor = Me5) And s.VisitorScore > 0)
+        While Not HasMe(d) OrElse Games(d).Any(Function(s) (s.Home = Me5 Or s.Visitor = Me5) And s.VisitorScore > 0)
             d += 1
         End While
         Dim text = OpenDay(d) & Run("call loadPlaySim {""b1"":false,""b2"":false}")
@@ -73,7 +88,7 @@ Public Class GameTests
     End Function
 
     Private Shared Function MyGame(d As Integer) As clsSchedule
-        Return ScheduleList(d).Cast(Of clsSchedule)().First(Function(s) s.Home = Me5 Or s.Visitor = Me5)
+        Return Games(d).First(Function(s) s.Home = Me5 Or s.Visitor = Me5)
     End Function
 
     <Fact>
@@ -94,7 +109,7 @@ Public Class GameTests
         Dim text = Run("call loadChooseSimTime {""iDaysToSim"":1}", "call loadPlaySim {""b1"":false,""b2"":false}")
         Assert.Contains("html #simarea: ", text)
         Assert.Equal(d + 197, League.GameDate)
-        Assert.All(ScheduleList(d).Cast(Of clsSchedule)(), Sub(s) Assert.True(s.HomeScore + s.VisitorScore > 0))
+        Assert.All(Games(d), Sub(s) Assert.True(s.HomeScore + s.VisitorScore > 0))
         Assert.True(bKillSim)
     End Sub
 
@@ -109,7 +124,7 @@ Public Class GameTests
         Assert.Contains("js: vbPrepGame(", text)
         Assert.Equal(d + 196, League.GameDate)
         Assert.Equal(0, MyGame(d).VisitorScore)
-        Assert.All(ScheduleList(d).Cast(Of clsSchedule)().Where(Function(s) Not s.PlayWatch), Sub(s) Assert.True(s.VisitorScore > 0))
+        Assert.All(Games(d).Where(Function(s) Not s.PlayWatch), Sub(s) Assert.True(s.VisitorScore > 0))
     End Sub
 
     <Fact>
@@ -210,9 +225,13 @@ Public Class GameTests
         OpenDay(d)
         Run("call loadChooseSimTime {""iDaysToSim"":1}", "call loadPlaySim {""b1"":false,""b2"":false}")
         Dim g = ScheduleList(d).Item(1)
+        ' What the page's boxscore-link sets before it opens the page.
         g_SelectedBox = CStr(g.GameNo)
+        gameLoc1 = d
+        gameLoc2 = 1
         Dim text = Run("go boxscore.html", "call returnCharts")
-        Assert.Contains("page: boxscore", text)
+        Assert.DoesNotContain("error", text)
+        Assert.Contains("html #awaysboxgrid: ", text)
         Assert.Contains(TeamList.Item(g.Home).GetSchoolName, text)
         Assert.NotEmpty(Directory.GetFiles(Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "I8A", "gamelogs"), "*.html"))
     End Sub
