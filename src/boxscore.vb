@@ -24,6 +24,7 @@ Public Class boxscore
         ' BoxCameFrom must be read before sActiveForm is overwritten, or it would hold "BoxScore".
         ' The back button label and loadGoBack both branch on it.
         BoxCameFrom = sActiveForm
+        g_SelectedBox = If(queryStringParams("boxscoreID"), g_SelectedBox) ' boxscore-link: boxscore.html?boxscoreID=n
         sActiveForm = "BoxScore"
         UseCardOrder = False 'This is for the Player Card
     End Sub

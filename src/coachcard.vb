@@ -14,9 +14,10 @@ Public Class coachcard
     ''' </summary>
     Dim sColor As String
     ''' <summary>
-    ''' Left empty. In this class, rendering happens only in OnShow.
+    ''' Takes the coach from a coach-link's coachID. Rendering happens only in OnShow.
     ''' </summary>
     Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements ElectricUI.IPageModal.OnShowFromLink
+        ModGlobals.g_SelectedCID = CInt(quueryStringParams("coachID"))
     End Sub
 
     Public Sub OnHostPageLoad(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler) Implements ElectricUI.IPageModal.OnHostPageLoad

@@ -13,7 +13,7 @@ Public Class magazinenxt
 
     Public Overrides Sub OnLoadStart(webui As WebUI, queryStringParams As System.Collections.Specialized.NameValueCollection)
         sLastForm = sActiveForm
-        sActiveForm = "Magazine_NXTHoops"
+        sActiveForm = "NXTHoops"
     End Sub
 
     Public Overrides Sub JavaScriptContextCreated(webui As WebUI)

@@ -18,7 +18,8 @@ Partial Public Class playercard
     Dim sType As String
 
     Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-
+        g_SelectedPID = CInt(quueryStringParams("playerID"))
+        CardLocation = Array.IndexOf(CardOrder, g_SelectedPID) ' previous/next step from this card's slot
     End Sub
 
     Public Sub OnHostPageLoad(webui As WebUI, activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad

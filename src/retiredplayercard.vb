@@ -10,7 +10,7 @@ Public Class retiredplayercard
     Private sColor As String
 
     Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        'currently not entered from a link
+        g_SelectedRPID = CInt(quueryStringParams("retiredplayerID"))
     End Sub
 
     Public Sub OnHostPageLoad(webui As WebUI, activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad

@@ -14,6 +14,8 @@
 '   go page.html                   follow a link (same as GoToPage). Folders are ignored: html/x.html = x.html.
 '   reload                         reload the current page.
 '   modal name [json]              open a modal (OnShow with the parsed json as params, or Nothing).
+'   modal name?key=value&...       open a modal from a link (e.g. modal playercard?playerID=12): OnShowFromLink
+'                                  gets the link's parameters (string values), then OnShow runs as above.
 '   close                          close the open modal (OnClose).
 '   file /path                     the answer to the next OS.promptForFile ("" when not set).
 '   quit                           stop Run. Empty lines and lines starting with # are ignored.
@@ -374,10 +376,20 @@ Namespace ElectricUI
         Public Sub showPageModal(name As String, Optional params As Object = Nothing, Optional flag As Boolean = False)
             If modalName IsNot Nothing Then CloseModal()
             Out("modal: " & name & If(params Is Nothing, "", " " & ToJson(params, 0)))
+            Dim link As Dictionary(Of String, Object) = Nothing
+            If name.Contains("?") Then
+                link = New Dictionary(Of String, Object)
+                Dim qs As NameValueCollection = QueryOf(name)
+                For Each k As String In qs.AllKeys
+                    link(k) = qs(k)
+                Next
+                name = PageName(name)
+            End If
             modalName = name
             modalObj = TryCast(GetHandler(name, GetType(IPageModal)), IPageModal)
             If curName IsNot Nothing AndAlso Not ModalsOf(curName).Contains(name, StringComparer.OrdinalIgnoreCase) Then ModalsOf(curName).Add(name)
             Dim mo As IPageModal = modalObj
+            If mo IsNot Nothing AndAlso link IsNot Nothing Then Guard(name & ".OnShowFromLink", Sub() mo.OnShowFromLink(Me, curPage, link))
             If mo IsNot Nothing Then Guard(name & ".OnShow", Sub() mo.OnShow(Me, curPage, params))
         End Sub
 
