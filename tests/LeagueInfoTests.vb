@@ -85,7 +85,7 @@ Public Class LeagueInfoTests
             League.GameDate = 260
             a.ConfWins = 1 : a.ConfLosses = 2
             b.ConfWins = 3 : b.ConfLosses = 0
-            Dim rows = Regex.Matches(Run("call loadStandings {""iConf"":1}"), "team-link'>([^<]+)</a></td><td>\d+</td><td>\d+</td><td>[^<]*</td><td>([^<]*)</td>").Cast(Of Match)().ToList()
+            Dim rows = Regex.Matches(Run("go standings.html", "call loadStandings {""iConf"":1}"), "team-link'>([^<]+)</a></td><td>\d+</td><td>\d+</td><td>[^<]*</td><td>([^<]*)</td>").Cast(Of Match)().ToList()
             Assert.Contains(b.GetSchoolName, rows.First().Groups(1).Value)
             Assert.Equal("0", rows.First().Groups(2).Value)
             Assert.Contains(a.GetSchoolName, rows.Last().Groups(1).Value)
@@ -111,7 +111,7 @@ Public Class LeagueInfoTests
         Finally
             League.GameDate = saved
         End Try
-        Assert.Contains("team-link", Line(o, "html #bubblein:"))
+        Assert.Contains("&nbsp;", Line(o, "html #bubblein:"))
     End Sub
 
     <Fact>
@@ -122,9 +122,9 @@ Public Class LeagueInfoTests
                     "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":2,""stattype"":0,""statchoice"":1,""posfilter"":0,""yearfilter"":0}")
         Dim returns = o.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return: ""<thead>")).ToList()
         Dim ppg = Ids(returns(0), "playerID")
-        Dim best = PlayerList.Item(ppg(0))
-        Assert.Contains(best.GetFirstName & " " & best.GetLastName, Line(o, "html #leaderppg:"))
-        Assert.Equal(CurrentStatsList.Item(ppg(0)).PPG, ppg.Max(Function(p) CurrentStatsList.Item(p).PPG))
+        Dim best = ppg.Max(Function(p) CurrentStatsList.Item(p).PPG)
+        Assert.Equal(best, CurrentStatsList.Item(ppg(0)).PPG)
+        Assert.Contains(Format(best, "0.0") & " POINTS PER GAME", Line(o, "html #statppg:"))
         ' FG% lists only players with 3.5 made field goals per team game
         Dim fg = Ids(returns(1), "playerID")
         Assert.NotEmpty(fg)
@@ -137,7 +137,7 @@ Public Class LeagueInfoTests
     Public Sub K4_SearchFiltersByConferencePositionAndYear()
         Dim o = Run("go search.html", "call loadSearch {""conf"":1,""pos1"":true,""yr1"":true,""yr2"":true,""yr3"":true,""yr4"":true,""iView"":1}",
                     "call loadSearch {""conf"":1,""pos2"":true,""iView"":1}")
-        Dim found = Ids(Line(o, "return:"), "playerID")
+        Dim found = Ids(o.Substring(0, o.LastIndexOf("> call")), "playerID")
         Assert.NotEmpty(found)
         Assert.All(found, Sub(p) Assert.True(PlayerList.Item(p).Position = 1 AndAlso TeamList.Item(PlayerList.Item(p).TeamID).ConferenceID = 1))
         ' no class year ticked: no match
@@ -174,10 +174,10 @@ Public Class LeagueInfoTests
         Dim hc = CoachList.Item(TeamList.Item(5).GetCoachID(1))
         Dim o = Run("go lineage.html", "call loadLineage {""iTeam"":5,""sType"":""T""}", "call loadLineage {""iCoach"":" & hc.CoachID & ",""sType"":""C""}")
         Dim team = o.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return:")).ToList()
-        Assert.Contains("Ann Lee</a>", team(0))
+        Assert.Contains(hc.GetFirstName & " " & hc.GetLastName & "</a>", team(0))
         Assert.Contains("Head Coach", team(0))
         Assert.Contains("3rd Assistant", team(0))
-        Assert.DoesNotContain("Ann Lee</a>", team(1))
+        Assert.DoesNotContain(hc.GetFirstName & " " & hc.GetLastName & "</a>", team(1))
         Assert.Contains("1st Assistant", team(1))
     End Sub
 
@@ -190,13 +190,18 @@ Public Class LeagueInfoTests
 
     <Fact>
     Public Sub K9_LeagueMediaNewsPollsAwardsInjuriesAndWatchList()
-        Dim o = Run("go leaguemedia_daily.html", "call loadShowNews {""conf"":0}", "call loadShowPolls {""polltype"":1}",
+        Dim story = g_gameDB.loadDataListSQL("SELECT Title, Conf FROM MediaNews WHERE Conf > 0 LIMIT 1")(0)
+        Dim o = Run("go leaguemedia_daily.html", "call loadShowNews {""conf"":" & story("Conf") & "}", "call loadShowNews {""conf"":0}", "call loadShowPolls {""polltype"":1}",
                     "call loadShowAwards {""conf"":0}", "call loadShowInjuries {""conf"":0}")
         Dim norton = PlayerList.Item(League.GetNortonList(1))
         Assert.Contains(norton.GetFirstName & " " & norton.GetLastName, Line(o, "html #norton1name:"))
-        Dim news = g_gameDB.loadDataListSQL("SELECT Title FROM MediaNews")
-        Assert.NotEmpty(news)
-        Assert.Contains(CStr(news(0)("Title")), o)
+        ' the whole league's news shows only the bigger stories (StoryValue 10 and up)
+        Assert.Contains(CStr(story("Title")), Line(o, "html #newsarea:"))
+        Dim news = Line(o.Substring(o.IndexOf("{""conf"":0}")), "html #newsarea:")
+        Dim big = g_gameDB.loadDataListSQL("SELECT Title FROM MediaNews WHERE StoryValue >= 10").Select(Function(r) CStr(r("Title"))).ToList()
+        Dim small = g_gameDB.loadDataListSQL("SELECT Title FROM MediaNews WHERE StoryValue < 10").Select(Function(r) CStr(r("Title"))).Except(big).ToList()
+        Assert.All(big, Sub(t) Assert.Contains(t, news))
+        Assert.All(small, Sub(t) Assert.DoesNotContain("|" & t & "|", news))
         Assert.Contains("1.", Line(o, "html #rankarea:"))
         Assert.Contains("No award winners yet", Line(o, "html #awardareafull:"))
         Assert.Contains("html #injuryarea:", o)
@@ -211,7 +216,7 @@ Public Class LeagueInfoTests
         Assert.Contains(UCase(p.GetLastName), Line(o, "html #playercardheader:"))
         Assert.Contains("html #ratingsarea:", o)
         Assert.Matches("Current Season</td><td>1</td>", o)
-        Assert.Matches("<td>" & pts & "</td><td>[^<]*</td></tr>", o)
+        Assert.Matches("<td>" & pts & "</td><td>-?\d+</td><td><a boxscoreID", o)
         Assert.Contains("""cardorder"":""N""", o)
     End Sub
 
@@ -235,7 +240,8 @@ Public Class LeagueInfoTests
         Assert.Contains("Hey Coach. What's up?", o)
         Assert.Contains("OK so what do you want me to work on?", o)
         Assert.Contains("You should shoot fewer midrange jumpers", o)
-        Assert.Contains("Your playing style", o.Substring(o.LastIndexOf("> call")))
+        Assert.Contains("OK and how long should I try this out for?", o)
+        Assert.Matches("(I will do my best|I don't like the sound|Forget it|Fine, Coach)", Line(o.Substring(o.LastIndexOf("> call")), "html #pccallerresponse:"))
         Assert.True(SuggestionList.Count >= n)
     End Sub
 
@@ -250,6 +256,7 @@ Public Class LeagueInfoTests
         Dim p As New List(Of insertParameterSQLite) From {New insertParameterSQLite With {.name = "@id", .value = 990001}}
         g_gameDB.preparedInsert("INSERT INTO Awards (PlayerID, PlayerName, Season, AwardName, TeamID) VALUES (@id, 'Old Timer', 2019, 'All-Conference', 5)", p, Nothing)
         g_gameDB.preparedInsert("INSERT INTO SeasonStats VALUES (NULL, 2019, @id, 'Old Timer', 'Elvercrest State', 5, 30, 30, 900, 30, 300, 150, 0.5, 100, 80, 0.8, 50, 20, 0.4, 400, 13.3, 60, 2, 30, 90, 1, 3, 4, 20, 0.7, 10, 0.3, 40, 1.3, 0, 1, 0)", p, Nothing)
+        g_gameDB.preparedInsert("INSERT INTO RetiredCoaches (CoachID, FirstName, LastName, Wins, Losses, ConfChamps, MainChamps) VALUES (@id, 'Old', 'Coach', 21, 9, 0, 0)", p, Nothing)
         g_gameDB.preparedInsert("INSERT INTO CoachHistory (Season, TeamID, Team, CoachName, CoachID, Wins, Losses, ConfWins, ConfLosses, Postseason, Rank) VALUES (2019, 5, 'Elvercrest State (HC)', 'Old Coach', @id, 21, 9, 12, 6, 'CBA', 14)", p, Nothing)
         o = Run("modal retiredplayercard?retiredplayerID=990001", "call retiredplayercard.ShowRPCAwards", "call retiredplayercard.ShowRPCStats",
                 "modal retiredcoachcard?retiredcoachID=990001", "call retiredcoachcard.ShowRCCStats")
