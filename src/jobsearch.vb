@@ -20,7 +20,7 @@ Public Class jobsearch
     Private bKeepStrat As Boolean
 
     ''' <summary>
-    ''' Layout of one head coach application as read by FileGetObject from a
+    ''' Layout of one head coach application as read by FileGet from a
     ''' HeadCoach&lt;coachid&gt;.hco file. Keep field order and types so existing files read back
     ''' correctly.
     ''' </summary>
@@ -903,7 +903,7 @@ Public Class jobsearch
             iTotalHC = 0
             For i = 1 To CoachList.Count
                 iCoachID = CoachList.Item(i).CoachID
-                sFilter = My.Application.Info.DirectoryPath & "\Multiplayer\" & League.GetSaveName & "\HeadCoach" & iCoachID & ".hco"
+                sFilter = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\HeadCoach" & iCoachID & ".hco"
                 If Dir(sFilter, FileAttribute.Normal) <> "" Then
                     ' HeadCoach holds up to 363 applications from index 1, so the number of files
                     ' found must stay within that.
@@ -912,7 +912,7 @@ Public Class jobsearch
                     ' next. Kill deletes the application after reading, so it is processed in this
                     ' run only, whatever its outcome.
                     FileOpen(1, sFilter, OpenMode.Binary, OpenAccess.Read)
-                    FileGetObject(1, HeadCoach(iTotalHC))
+                    FileGet(1, HeadCoach(iTotalHC))
                     FileClose(1)
                     Kill(sFilter)
                 End If

@@ -988,6 +988,8 @@ Module modMultiplayer
         clsConnect.UserName = sUser
         clsConnect.Password = sPass
         clsConnect.Connect()
+        If Dir(My.Application.Info.DirectoryPath & "\app\disk\Multiplayer", Microsoft.VisualBasic.FileAttribute.Directory) = "" Then MkDir(My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\")
+        If Dir(My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName, Microsoft.VisualBasic.FileAttribute.Directory) = "" Then MkDir(My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\")
 
         For x = 1 To League.NumTeams
             If TeamList.Item(x).HumanOwned Then
@@ -1012,8 +1014,8 @@ Module modMultiplayer
                     clsConnect.DeleteFile(destination_file)
                 Catch ex As Exception
                 End Try
-                source_file = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\HeadCoach" & x & ".hco"
-                destination_file = sRoot & "/" & League.GetSaveName & "/HeadCoach" & x & ".hco"
+                source_file = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\HeadCoach" & TeamList.Item(x).GetCoachID(1) & ".hco"
+                destination_file = sRoot & "/" & League.GetSaveName & "/HeadCoach" & TeamList.Item(x).GetCoachID(1) & ".hco"
                 Try
                     clsConnect.DownloadFile(source_file, destination_file)
                     clsConnect.DeleteFile(destination_file)
