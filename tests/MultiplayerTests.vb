@@ -251,7 +251,6 @@ Public Class MultiplayerTests
     <Fact>
     Public Sub N3_CommissionerDownloadsOwnersFiles()
         Dim out = lg.Imported.Value
-        File.WriteAllText("/tmp/i11/imported.txt", out)
         Assert.Contains("return: {""ok"":true}", out)
         Assert.Contains("-- downloaded: Budget5.bdg,Team5.tem" & vbLf, out)
         Assert.DoesNotContain("Budget5.bdg", out.Substring(out.IndexOf("-- on ftp:")))
@@ -269,7 +268,6 @@ Public Class MultiplayerTests
     Public Sub WrongFtpPasswordUploadsNothing()
         Dim u = lg.Uploaded.Value
         Dim out = Run(lg.FtpDetails("newpw", "wrong"), "call loadUpload", lg.FtpDetails("newpw", MpLeague.Pass))
-        File.WriteAllText("/tmp/i11/wrong.txt", out)
         Assert.Contains("error: System.Net.WebException", out)
     End Sub
 
@@ -280,7 +278,6 @@ Public Class MultiplayerTests
                       "call sidemenu.loadLogin {""i1"":1}", "go budgeting.html", "call loadUpdateTrain {""i1"":777}", "call loadAdvance",
                       "go office.html", "call loadUploadMP", "call sidemenu.loadLogin {""i1"":0}", "call loadDownload", "call loadImportFiles",
                       lg.FtpDetails("newpw", MpLeague.Pass))
-        File.WriteAllText("/tmp/i11/offline.txt", out)
         Assert.Contains("Your team multiplayer file has been saved here: ", out)
         Assert.Contains("be sure to send the commissioner the .coa file", out)
         Assert.Contains("return: {""ok"":false}", out)
