@@ -283,4 +283,14 @@ Public Class MultiplayerTests
         Assert.Contains("return: {""ok"":false}", out)
         Assert.Equal(777, TeamList.Item(5).FacTrainSpend)
     End Sub
+
+    <Fact>
+    Public Sub N5_LeagueNotMultiplayerIsRefused()
+        Dim s = lg.Submitted.Value
+        lg.Owner.Run("go create.html", "call loadQuickStart {""s1"":""I11B""}", "call loadPageItems", "call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}",
+                     "call loadShowJobs {""hconly"":true}", "call loadSavePlayer " & Leagues.CoachJson, "call loadBuildLeague")
+        Dim out = lg.Owner.FetchLatest(Path.Combine(lg.OwnerDir, "app", "disk", "saves", "I11B.cbb"))
+        Assert.Contains("msgboxToast('This is not a multiplayer league')", out)
+        Assert.DoesNotContain("loadleague", out)
+    End Sub
 End Class
