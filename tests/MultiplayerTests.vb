@@ -82,14 +82,24 @@ Public Class MpLeague
         Dim f = Fetched.Value
         Return Owner.Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue",
                          "go budgeting.html", "call loadUpdateTrain {""i1"":12340}", "call loadAdvance",
-                         "go office.html", "call loadUploadMP") & "-- on ftp: " & Listing(Path.Combine(FtpRoot, "LeagueFiles", "I11A"))
+                         "go office.html", "call loadUploadMP",
+                         "go jobsearch.html", "call loadApply {""iTeamChosen"":" & Top() & ",""iLevelChosen"":1,""keepstrat"":false}") & "-- on ftp: " & Listing(Path.Combine(FtpRoot, "LeagueFiles", "I11A"))
+    End Function
+
+    ''' <summary>The team of highest prestige, whose job the owner applies for.</summary>
+    Private Function Top() As Integer
+        Dim t = 1
+        For i = 1 To TeamList.Count
+            If TeamList.Item(i).CurrentPrestige + TeamList.Item(i).HistoricalPrestige > TeamList.Item(t).CurrentPrestige + TeamList.Item(t).HistoricalPrestige Then t = i
+        Next
+        Return t
     End Function
 
     Private Function CommishImports() As String
         Dim s = Submitted.Value
         Dim mp = Path.Combine(Bin, "app", "disk", "Multiplayer", "I11A")
         Dim out = MultiplayerTests.Run("call loadDownload") & "-- downloaded: " & Listing(mp) & vbLf & "-- on ftp: " & Listing(Path.Combine(FtpRoot, "LeagueFiles", "I11A")) & vbLf
-        Return out & MultiplayerTests.Run("call loadImportFiles") & "-- left: " & Listing(mp)
+        Return out & MultiplayerTests.Run("call loadImportFiles") & "-- train: " & TeamList.Item(5).FacTrainSpend & vbLf & "-- left: " & Listing(mp)
     End Function
 
     ''' <summary>The files in dir and its subfolders, relative, sorted, comma separated.</summary>
@@ -246,13 +256,14 @@ Public Class MultiplayerTests
         Dim listed = out.Substring(out.IndexOf("-- on ftp:"))
         Assert.Contains("Team5.tem", listed)
         Assert.Contains("Owner/Ann Lee.coa", listed)
+        Assert.Contains("HeadCoach1.hco", listed)
     End Sub
 
     <Fact>
     Public Sub N3_CommissionerDownloadsOwnersFiles()
         Dim out = lg.Imported.Value
         Assert.Contains("return: {""ok"":true}", out)
-        Assert.Contains("-- downloaded: Budget5.bdg,Team5.tem" & vbLf, out)
+        Assert.Contains("-- downloaded: Budget5.bdg,HeadCoach1.hco,Team5.tem" & vbLf, out)
         Assert.DoesNotContain("Budget5.bdg", out.Substring(out.IndexOf("-- on ftp:")))
     End Sub
 
@@ -260,8 +271,8 @@ Public Class MultiplayerTests
     Public Sub N4_CommissionerImportsOwnersFiles()
         Dim out = lg.Imported.Value
         Assert.DoesNotContain("invalid", out)
-        Assert.EndsWith("-- left: ", out)
-        Assert.Equal(12340, TeamList.Item(5).FacTrainSpend)
+        Assert.EndsWith("-- left: HeadCoach1.hco", out) ' read by the hiring run, not here
+        Assert.Contains("-- train: 12340" & vbLf, out)
     End Sub
 
     <Fact>
@@ -292,5 +303,14 @@ Public Class MultiplayerTests
         Dim out = lg.Owner.FetchLatest(Path.Combine(lg.OwnerDir, "app", "disk", "saves", "I11B.cbb"))
         Assert.Contains("msgboxToast('This is not a multiplayer league')", out)
         Assert.DoesNotContain("loadleague", out)
+    End Sub
+
+    <Fact>
+    Public Sub HeadCoachApplicationIsReadByCommissioner()
+        Dim s = lg.Imported.Value
+        Dim out = Run("go jobsearch.html", "call loadApply {""iTeamChosen"":0,""iLevelChosen"":0,""keepstrat"":false}", "go commishoffice.html")
+        Assert.DoesNotContain("error", out)
+        Assert.False(File.Exists(Path.Combine(lg.Bin, "app", "disk", "Multiplayer", "I11A", "HeadCoach1.hco")))
+        Assert.NotEmpty(g_ownerDB(1).loadDataListSQL("SELECT Subject FROM Emails WHERE Type IN ('jobrejection', 'jobaccept')"))
     End Sub
 End Class
