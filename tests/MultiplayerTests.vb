@@ -55,10 +55,19 @@ Public Class MpLeague
             "call loadSavePlayer " & Leagues.CoachJson, "call loadBuildLeague", "call loadLeague",
             "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue")
         ' The owner's copy of the program folder holds no league yet.
-        My.Computer.FileSystem.CopyDirectory(Bin, OwnerDir)
-        Directory.Delete(Path.Combine(OwnerDir, "app", "disk", "saves", "I11A"), True)
-        File.Delete(Path.Combine(OwnerDir, "app", "disk", "saves", "I11A.cbb"))
+        CopyBin(Bin, OwnerDir)
         Owner = New OwnerSide(OwnerDir)
+    End Sub
+
+    ''' <summary>Copies the program folder without its saved leagues.</summary>
+    Private Sub CopyBin(from As String, target As String)
+        Directory.CreateDirectory(target)
+        For Each f In Directory.GetFiles(from)
+            File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
+        Next
+        For Each d In Directory.GetDirectories(from)
+            If d = Path.Combine(Bin, "app", "disk", "saves") Then Directory.CreateDirectory(Path.Combine(target, "saves")) Else CopyBin(d, Path.Combine(target, Path.GetFileName(d)))
+        Next
     End Sub
 
     Public Function FtpDetails(commishPw As String, ftpPw As String) As String
