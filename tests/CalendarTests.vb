@@ -8,7 +8,7 @@ Imports EVVITO.ModGlobals
 ''' league (coach 1 Ann Lee at team 5) shared by the class. Each test sets League.GameDate and the
 ''' smallest state its stage needs, then presses Advance / opens the stage page through the host.
 ''' </summary>
-<TestCaseOrderer("Tests.CalendarOrder", "Tests")>
+<TestCaseOrderer("Tests.ByNameOrderer", "Tests")>
 Public Class CalendarTests
     Private Shared ReadOnly Built As New Lazy(Of String)(Function() Leagues.NewLeague("I6A"))
 
@@ -340,12 +340,4 @@ Public Class CalendarTests
         Assert.Equal(season + 1, League.SeasonID)
         Assert.Contains("BUDGETING</b>", o)
     End Sub
-End Class
-
-''' <summary>Runs the calendar tests in calendar order, as a league lives through its year.</summary>
-Public Class CalendarOrder
-    Implements Xunit.Sdk.ITestCaseOrderer
-    Public Function OrderTestCases(Of TTestCase As Xunit.Abstractions.ITestCase)(testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
-        Return testCases.OrderBy(Function(t) t.TestMethod.Method.Name, StringComparer.Ordinal)
-    End Function
 End Class

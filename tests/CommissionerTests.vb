@@ -52,18 +52,6 @@ Public Class CommissionerTests
         Return o
     End Function
 
-    ''' <summary>Closes every WinForms dialog that opens (Cancel), as a user would.</summary>
-    Private Shared Function CancelDialogs() As System.Windows.Forms.Timer
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
-                                   f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     <Fact>
     Public Sub M1_OfficeShowsSettingsAndTakesFtpChange()
         Dim o = Commish("call loadUpdateFTP {""s1"":"""",""s2"":""127.0.0.1"",""s3"":""i10"",""s4"":""pw"",""s5"":""I10Files""}")
@@ -99,11 +87,9 @@ Public Class CommissionerTests
         Commish("go options.html")
         Dim logo = League.GetTournLogo(2)
         Dim o As String
-        Using t = CancelDialogs()
-            o = Run("call loadCheckTournament {""tourney"":2}", "call loadChangeLogo",
+        Dialogs.Answer(Nothing, Sub() o = Run("call loadCheckTournament {""tourney"":2}", "call loadChangeLogo",
                     "call loadAcceptEditTournament {""tourney"":2,""s1"":""I10 Cup""}",
-                    "call loadAcceptEditStages {""s1"":""Sweet 16"",""s2"":""Elite 8"",""s3"":""Final 4""}")
-        End Using
+                    "call loadAcceptEditStages {""s1"":""Sweet 16"",""s2"":""Elite 8"",""s3"":""Final 4""}"))
         Assert.Contains("""locked"":false", o)
         Assert.Contains("<div Class='item' data-value='2'>I10 Cup</div>", o)
         SaveAndReload()
@@ -295,11 +281,9 @@ Public Class CommissionerTests
         Try
             ' The main menu's Edit Database button, on an instance behind the licence check.
             Dim o = Capture(Sub() Call New EVVITO.mainmenu().loadEditDB(g_webUI, Nothing))
-            Using t = CancelDialogs()
-                o &= Run("call loadSetupPage", "call loadEditTeam {""iTeam"":5}", "call loadEditPrimeColor",
+            Dialogs.Answer(Nothing, Sub() o &= Run("call loadSetupPage", "call loadEditTeam {""iTeam"":5}", "call loadEditPrimeColor",
                         "call loadSaveTeamEdit {""iTeam"":5,""sCity"":""Elm City"",""sTeam"":""Owls"",""sAbbrev"":""ELMC""}",
-                        "call loadEditConf {""iConf"":1}", "call loadSaveConfEdit {""iConf"":1,""sConf"":""Crest League"",""sConfAbbrev"":""Crest""}")
-            End Using
+                        "call loadEditConf {""iConf"":1}", "call loadSaveConfEdit {""iConf"":1,""sConf"":""Crest League"",""sConfAbbrev"":""Crest""}"))
             Assert.Contains("page: editdatabase", o)
             Assert.Contains("Elm City Owls </div>", o)
             Assert.Contains("Crest League </div>", o)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Answers, while an action runs, the file dialog it opens as a user would: types the path into the
 ''' file name box and presses Open (or Save); if the dialog refuses the path and stays open, presses
-''' Cancel. Any message box is closed.
+''' Cancel. Any message box is closed; with no path, every dialog is closed (cancelled).
 ''' </summary>
 Public Module Dialogs
     Public Sub Answer(path As String, action As Action)
@@ -9,7 +9,7 @@ Public Module Dialogs
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                   If f.GetType().Name = "MessageBoxForm" Then
+                                   If path Is Nothing OrElse f.GetType().Name = "MessageBoxForm" Then
                                        f.Close()
                                    ElseIf f.GetType().Name = "DialogForm" Then
                                        Dim buttons = f.Controls.OfType(Of Button)()

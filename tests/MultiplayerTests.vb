@@ -127,8 +127,6 @@ End Class
 ''' <summary>The owner's run of the program: the EVVITO.exe of the owner's copy of the program folder, loaded
 ''' beside this one (its own globals, its own DirectoryPath) with its own host, driven in turn with the commissioner's.</summary>
 Public Class OwnerSide
-    Private WithEvents answer As System.Windows.Forms.Timer
-    Private answerPath As String
     Private ReadOnly asm As Reflection.Assembly
     Public ReadOnly Ui As ElectricUI.WebUI
 
@@ -161,38 +159,15 @@ Public Class OwnerSide
     Public Function FetchLatest(cbb As String) As String
         Dim output As New StringWriter, previous = Console.Out
         Console.SetOut(output)
-        answerPath = cbb
-        answer = New System.Windows.Forms.Timer With {.Interval = 300, .Enabled = True}
         Try
             Dim m As Object = Activator.CreateInstance(asm.GetType("EVVITO.mainmenu"))
-            m.loadUpdateMP(Ui, Nothing)
+            Dialogs.Answer(cbb, Sub() m.loadUpdateMP(Ui, Nothing))
         Finally
-            answer.Dispose()
             Console.SetOut(previous)
         End Try
         Return output.ToString()
     End Function
 
-    Private Sub Answer_Tick(sender As Object, e As EventArgs) Handles answer.Tick
-        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
-            Dim all = Controls(f)
-            Dim name = all.OfType(Of System.Windows.Forms.ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown)
-            Dim open = all.OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
-            If name IsNot Nothing AndAlso open IsNot Nothing Then
-                answer.Enabled = False
-                name.Text = answerPath
-                open.PerformClick()
-            End If
-        Next
-    End Sub
-
-    Private Shared Function Controls(c As System.Windows.Forms.Control) As List(Of System.Windows.Forms.Control)
-        Dim l As New List(Of System.Windows.Forms.Control) From {c}
-        For Each k As System.Windows.Forms.Control In c.Controls
-            l.AddRange(Controls(k))
-        Next
-        Return l
-    End Function
 End Class
 
 Public Class MultiplayerTests
