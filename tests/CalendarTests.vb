@@ -160,6 +160,10 @@ Public Class CalendarTests
         Assert.Equal(22, League.GameDate)
         Assert.True(TransferList.Count > 0)
         TeamList(5).ScholarshipsAvail = 2
+        ' An offer needs room on the roster (fewer than 15): the coach cuts players as a user would.
+        For n = 1 To TeamList(5).NumPlayers - 14
+            At(22, "go teamroster.html", "call loadShowRatings", $"call loadSetButtons {{""iPlayer"":{TeamList(5).GetCurrentPlayers(TeamList(5).NumPlayers)}}}", "call loadCutPlayer", "call loadAcceptCutPlayer")
+        Next
         Dim pid = TransferList(1).PlayerID, before = TransferList.Count
         Dim o = At(22, "call sidemenu.loadAdvance", "call sidemenu.loadNextPage {""nextpage"":""recruittransfers.html""}",
                    $"call loadShowPlayer {{""iTransfer"":{pid}}}", $"call loadScout {{""iTransfer"":{pid}}}", $"call loadContact {{""iTransfer"":{pid}}}",
