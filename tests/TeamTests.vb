@@ -3,7 +3,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs D1-D5, E1, F1-F12 and G1-G3 on one quick-start league (coach Ann Lee, team 5), logged in on
+''' Jobs D1-D5, E1, F1-F13, G1-G3 and the ticker on one quick-start league (coach Ann Lee, team 5), logged in on
 ''' the dashboard; each test runs host commands on it and reads what the host printed.
 ''' </summary>
 Public Class TeamTests
@@ -159,5 +159,78 @@ Public Class TeamTests
         Dim o = Run("go staff.html", "call loadViewCoaches", "call loadShowCoaches {""b2"":true,""b3"":true,""b4"":true}")
         Assert.Contains("page: coachfa", o)
         Assert.Contains("class='coach-link'", o)
+    End Sub
+
+    <Fact>
+    Public Sub G3_HireFreeAgentIntoEmptySlotAndNotWithoutBudget()
+        Run()
+        Dim team = TeamList.Item(5)
+        Run("go staff.html", "call loadFireCoach {""i1"":4}", "call loadAcceptFireCoach")
+        Assert.Equal(0, team.GetCoachID(4))
+        Dim fa = 0
+        For i = 1 To CoachList.Count
+            Dim c = CoachList.Item(i)
+            If c Is Nothing Then Continue For
+            With c
+                If fa = 0 AndAlso .TeamID = 0 AndAlso Not .IsHuman AndAlso .GetOffSkill(1) + .GetDefSkill(1) + .GetDevPlayer(1) + .GetRecruiting(1) + .GetScouting(1) <= 200 Then fa = i
+            End With
+        Next
+        Dim budget = team.CurrentBudget
+        team.CurrentBudget = 0
+        Dim o = Run("go coachfa.html", "call returnItems", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":4}", "call loadHire {""cID"":" & fa & ",""level"":4}")
+        Assert.Contains("You do not have enough left in your budget", o)
+        Assert.Equal(0, team.GetCoachID(4))
+        team.CurrentBudget = budget
+        o = Run("go coachfa.html", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":4}", "call loadHire {""cID"":" & fa & ",""level"":4}")
+        Assert.Contains("Asking : $", o)
+        Assert.Contains("goto: staff.html", o)
+        Assert.Equal(fa, team.GetCoachID(4))
+        Assert.Equal(5, CoachList.Item(fa).TeamID)
+        Assert.True(team.CurrentBudget < budget)
+    End Sub
+
+    <Fact>
+    Public Sub TickerRunsOnInLeaguePagesAndKeepsItsPlace()
+        Dim o = Run("call ticker.loadTickerPos {""currentActive"":3}", "go office.html")
+        Assert.Contains("html #tickerarea: <a href='#' class='news-single active'>", o)
+        Assert.Contains("js: vbUpdateTicker(3)", o)
+    End Sub
+
+    <Fact>
+    Public Sub F8_TeamIdentityEdits()
+        Run()
+        Dim team = TeamList.Item(5), color = team.PrimeColor
+        File.WriteAllText("/tmp/i5logo.png", "")
+        Dim o = ""
+        Dialogs.Answer("/tmp/i5logo.png", Sub() o = Run("go teaminfo.html", "call loadEditTeam", "call loadChangeLogo"))
+        Assert.Contains("html #editactions: <div class='ui left labeled input'>", o)
+        Assert.Equal("i5logo.png", team.GetLogoPath())
+        Dialogs.Answer(Nothing, Sub() o = Run("go teaminfo.html", "call loadEditPrimeColor"))
+        Assert.Equal(color, team.PrimeColor)
+        o = Run("go teaminfo.html", "call loadEditRival {""rival"":9}", "call loadAcceptEditTeam {""s1"":""Elm"",""s2"":""Owls"",""s3"":""ELM"",""s4"":""Elmtown"",""s5"":""The Nest"",""s6"":""OH"",""i1"":9000}")
+        Assert.Equal(9, team.NCRival)
+        Assert.Equal(5, TeamList.Item(9).NCRival)
+        Assert.Equal("Elm", team.GetSchoolName)
+        Assert.Equal(9000, team.Capacity)
+        Assert.DoesNotContain("error:", o)
+    End Sub
+
+    <Fact>
+    Public Sub F13_ScoutReportOnTheNextOpponent()
+        Run()
+        Dim day = League.GameDate
+        League.GameDate = 198
+        ScheduleList(3).Add(New EVVITO.clsSchedule With {.GameNo = 99501, .GameDate = 199, .Home = 5, .Visitor = 6})
+        Try
+            EVVITO.modRatePlayers.RatePlayers(5, 6)
+            Dim o = Run("go staff.html", "call returnItems", "go scoutreport.html", "call returnItems", "call loadComparison", "call loadSRTeamStats", "call loadSRLeaders", "call loadOppDashboard")
+            Assert.Contains("href='scoutreport.html'", o)
+            Assert.Contains("page: scoutreport", o)
+            Assert.Contains("""opp"":6", o)
+            Assert.DoesNotContain("error:", o)
+        Finally
+            ScheduleList(3).Delete(ScheduleList(3).Count)
+            League.GameDate = day
+        End Try
     End Sub
 End Class
