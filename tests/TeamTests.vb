@@ -177,13 +177,13 @@ Public Class TeamTests
         Next
         Dim budget = team.CurrentBudget
         team.CurrentBudget = 0
-        Dim o = Run("go coachfa.html", "call returnItems", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":4}", "call loadHire {""cID"":" & fa & ",""level"":4}")
-        Assert.Contains("You do not have enough left in your budget", o)
+        Dim o = Run("go coachfa.html", "call returnItems", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":""4""}", "call loadHire {""cID"":" & fa & ",""level"":""4""}")
+        Assert.True(o.Contains("You do not have enough left in your budget"), o)
         Assert.Equal(0, team.GetCoachID(4))
         team.CurrentBudget = budget
-        o = Run("go coachfa.html", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":4}", "call loadHire {""cID"":" & fa & ",""level"":4}")
+        o = Run("go coachfa.html", "call loadShowCoachToHire {""cID"":" & fa & ",""level"":""4""}", "call loadHire {""cID"":" & fa & ",""level"":""4""}")
         Assert.Contains("Asking : $", o)
-        Assert.Contains("goto: staff.html", o)
+        Assert.Contains("goto: html/staff.html", o)
         Assert.Equal(fa, team.GetCoachID(4))
         Assert.Equal(5, CoachList.Item(fa).TeamID)
         Assert.True(team.CurrentBudget < budget)
