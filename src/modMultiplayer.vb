@@ -1042,6 +1042,13 @@ Module modMultiplayer
                     clsConnect.DeleteFile(destination_file)
                 Catch ex As Exception
                 End Try
+                source_file = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\Tasks" & x & ".tsk"
+                destination_file = sRoot & "/" & League.GetSaveName & "/Tasks" & x & ".tsk"
+                Try
+                    clsConnect.DownloadFile(source_file, destination_file)
+                    clsConnect.DeleteFile(destination_file)
+                Catch ex As Exception
+                End Try
                 source_file = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\Team" & x & ".sug"
                 destination_file = sRoot & "/" & League.GetSaveName & "/Team" & x & ".sug"
                 Try

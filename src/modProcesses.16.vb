@@ -126,7 +126,7 @@ Partial Module modProcesses
     ''' Board(TeamID).brq request, written by CreateBoardBinary, and then decides every team's board
     ''' request the way BoardActions does in single player. A human team that sent no file gets the
     ''' default request 2 (budget), as yearendtasks and AdvanceClick use. The email names each team's
-    ''' own request. Recruiting is then run, which moves the date on to 365.
+    ''' own request. Each owner's Tasks(TeamID).tsk pitches are settled too. Recruiting is then run, which moves the date on to 365.
     ''' </summary>
     Sub MPBoardRun()
         Dim X As Integer, iRequest As Integer, iChance As Integer, iNum As Integer
@@ -135,6 +135,7 @@ Partial Module modProcesses
         Dim sFile As String, sRequest As String, sReason As String
         Dim emailMsg As String, sSQLEmail As String
         Dim oBoard As Board_Type
+        Dim oPitch As Pitch_Type
         Dim insertParams As List(Of insertParameterSQLite)
         Dim CR As New CRecruiting
 
@@ -159,6 +160,23 @@ Partial Module modProcesses
                     If TeamList.Item(X).TeamID = oBoard.TeamID Then iRequest = oBoard.Request
                     FileClose(7)
                     Kill(sFile)
+                End If
+                ' The owner's Tasks(TeamID).tsk, written by CreateEndTasksBinary, is settled as yearendtasks
+                ' settles the pitches in single player, for the team's coach.
+                sFile = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\Tasks" & TeamList.Item(X).TeamID & ".tsk"
+                If Dir(sFile, Microsoft.VisualBasic.FileAttribute.Normal) <> "" Then
+                    oPitch.Initialize()
+                    FileOpen(7, sFile, OpenMode.Binary, OpenAccess.Read)
+                    FileGet(7, oPitch)
+                    FileClose(7)
+                    Kill(sFile)
+                    For iNum = 1 To 15
+                        TaskPlayer(iNum) = oPitch.MPTaskPlayer(iNum)
+                        TaskID(iNum) = oPitch.MPTaskID(iNum)
+                    Next iNum
+                    UserLoaded = TeamList.Item(X).GetCoachID(1)
+                    Call New yearendtasks().EvaluatePitches()
+                    UserLoaded = 0
                 End If
             End If
             If iRequest = 1 Then

@@ -150,7 +150,7 @@ Public Class yearendtasks
         rptList = New CRecruitReports
 
         ' With no board pick, BoardChoice 2 (Increase Budget) is used. Multiplayer writes the
-        ' end-tasks file before the board action and settles no pitches here. Single player
+        ' end-tasks file before the board action; the commissioner's MPBoardRun settles them. Single player
         ' settles pitches first, then runs the board action.
         If League.IsMPLeague = True Then
             If BoardChoice = 0 Then BoardChoice = 2
@@ -172,7 +172,7 @@ Public Class yearendtasks
     ''' <summary>
     ''' Settles each slot's pitch for the user's coach and sends one email per settled slot.
     ''' </summary>
-    Private Sub EvaluatePitches()
+    Friend Sub EvaluatePitches()
         Dim x As Integer
         Dim x2 As Integer
         Dim TeamID As Integer

@@ -280,6 +280,26 @@ Public Class MultiplayerTests
     End Sub
 
     <Fact>
+    Public Sub YearEndTasksAndBoardRequestAreSettledByCommissioner()
+        Dim u = lg.Uploaded.Value
+        Dim mp = Path.Combine(lg.Bin, "app", "disk", "Multiplayer", "I11A")
+        Dim out = Run(lg.FtpDetails("newpw", MpLeague.Pass).Replace("127.0.0.1:" & lg.Port, "none"),
+                      "call sidemenu.loadLogin {""i1"":1}", "go yearendtasks.html", "call returnItems", "call loadUpdatePitch {""iSpot"":1,""iVal"":2}",
+                      "call loadBoard1", "call loadAdvance", "call sidemenu.loadLogin {""i1"":0}")
+        Dim sent = MpLeague.Listing(mp)
+        Dim d = League.GameDate
+        League.GameDate = 358
+        out &= Run("call sidemenu.loadAdvance", lg.FtpDetails("newpw", MpLeague.Pass))
+        League.GameDate = d
+        Assert.DoesNotContain("error", out)
+        Assert.Contains("Board5.brq", sent)
+        Assert.Contains("Tasks5.tsk", sent)
+        Assert.False(File.Exists(Path.Combine(mp, "Tasks5.tsk")) Or File.Exists(Path.Combine(mp, "Board5.brq")))
+        Assert.NotEmpty(g_ownerDB(1).loadDataListSQL("SELECT Subject FROM Emails WHERE Type = 'endpitchresult'"))
+        Assert.NotEmpty(g_ownerDB(1).loadDataListSQL("SELECT Subject FROM Emails WHERE Message LIKE '%request for facility upgrades%'"))
+    End Sub
+
+    <Fact>
     Public Sub N5_LeagueNotMultiplayerIsRefused()
         Dim s = lg.Submitted.Value
         lg.Owner.Run("go create.html", "call loadQuickStart {""s1"":""I11B""}", "call loadPageItems", "call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}",
