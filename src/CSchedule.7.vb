@@ -23,7 +23,7 @@ Partial Class CSchedule
 		params.Add(New insertParameterSQLite() With {.name = "@LoserScore", .value = intLoseScore})
 		params.Add(New insertParameterSQLite() With {.name = "@TournID", .value = intType})
 
-		theCmd = "INSERT INTO Champions (SeasonID, ChampID, ChampSchool, ChampMascot, Loser, ChampScore, LoserScore, TournID) VALUES (@SeasonID, @ChampID, @ChampSchool, @ChampMascot, @Loser, @Champscore, @LoserScore, @TournID)"
+		theCmd = "INSERT INTO Champions (SeasonID, ChampID, ChampSchool, ChampMascot, Loser, ChampScore, LoserScore, TournID) VALUES (@SeasonID, @ChampID, @ChampSchool, @ChampMascot, @Loser, @ChampScore, @LoserScore, @TournID)"
 
 
 		g_gameDB.preparedInsert(theCmd, params, Nothing)

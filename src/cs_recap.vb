@@ -43,7 +43,7 @@ Public Class cs_recap : Inherits BasePageHandler
         ' 0 or less passes the <7 test but matches no label, so stattext2 is left out.
         Dim intMyItem As Integer = HelperLib.getValueFromJSDataObject(jsonObj, "spot", Nothing)
         If intMyItem < 7 Then
-            With PlayerList(iRecapStats(intMyItem))
+            With PlayerList(iRecapPlayers(intMyItem))
                 playeritem.Add("playerimage", "disk://graphics/logos/" & TeamList(.TeamID).GetLogoPath())
                 playeritem.Add("stattext", ConvertPosition(.Position) & " " & .GetFirstName() & " " & .GetLastName())
                 If intMyItem = 1 Then

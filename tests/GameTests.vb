@@ -236,4 +236,95 @@ Public Class GameTests
         Assert.NotEmpty(Directory.GetFiles(Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "I8A", "gamelogs"), "*.html"))
     End Sub
 
+    <Fact>
+    Public Sub J2_SimStopsForAnInjuryOrAnActionEmail()
+        Dim team = TeamList.Item(Me5)
+        Dim p = PlayerList.Item(team.GetCurrentPlayers(1))
+        Dim d = QuietDay()
+        OpenDay(d)
+        p.DayInjured = League.GameDate : p.TimeInjured = 10
+        Dim text = Run("call loadChooseSimTime {""iDaysToSim"":7}", "call loadPlaySim {""b1"":true,""b2"":false}")
+        p.DayInjured = 0 : p.TimeInjured = 0
+        Assert.Contains("js: injuryToast('" & p.GetFirstName, text)
+        Assert.Equal(d + 197, League.GameDate)
+        d = QuietDay()
+        OpenDay(d)
+        Dim ps As New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite) From {New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@Day", .value = League.GameDate}, New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = Me5}}
+        g_ownerDB(team.GetCoachID(1)).preparedInsert(query:="INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES ('AD', 'S', 'M', @Day, 1, 1, 0, 0, 0, @TeamID, 0)", parameters:=ps)
+        Run("call loadChooseSimTime {""iDaysToSim"":7}", "call loadPlaySim {""b1"":false,""b2"":true}")
+        Assert.Equal(d + 197, League.GameDate)
+    End Sub
+
+    <Fact>
+    Public Sub J4_ConferenceTournamentBracket()
+        Dim x = Season.Value
+        Dim tn = Enumerable.Range(1, 142).SelectMany(Function(d) Games(d)).First(Function(s) s.TournamentNumber > 19 And s.TournamentNumber < 90).TournamentNumber
+        Dim text = Run("go dayschedule.html", "call loadDesignBracket {""iView"":" & tn & "}", "call loadShowBracket {""iView"":" & tn & ",""region"":0}")
+        Assert.Contains(ConferenceList.Item(tn - 19).GetConfName & " Tournament</h2>", text)
+        Assert.Contains("return: {""region"":0}", text)
+        Assert.Matches("html #TGame1: .*team-top", text)
+    End Sub
+
+    ''' <summary>Sims as the AI from day 112 (GameDate 308): the conference tournaments are set up
+    ''' and played, and the sim stops for the selection show.</summary>
+    Private Shared ReadOnly Season As New Lazy(Of String)(Function() SimAsAI(112, 9))
+
+    Private Shared Function SimAsAI(d As Integer, days As Integer) As String
+        ' The award watch list InitializeRecruiting builds on a day these tests jump over.
+        If League.GetNortonList(1) = 0 Then
+            For i = 1 To 50
+                League.SetNortonList(PlayerList.Item(i).PlayerID, i)
+            Next
+        End If
+        TeamList.Item(Me5).HumanOwned = False
+        Try
+            Return OpenDay(d) & Run("call loadChooseSimTime {""iDaysToSim"":" & days & "}", "call loadPlaySim {""b1"":false,""b2"":false}")
+        Finally
+            TeamList.Item(Me5).HumanOwned = True
+        End Try
+    End Function
+
+    ''' <summary>The selection show (day 316) as its page runs it, once for the class.</summary>
+    Private Shared ReadOnly Show As New Lazy(Of String)(Function()
+                                                            Dim x = Season.Value
+                                                            Return Run("go selectionshow.html", "call loadSetupBrackets", "call loadStartShow1", "call loadStartShow2",
+                                                                       "call loadShowGame", "call loadShowGame", "call loadShowGame", "call loadShowGame", "call loadShowGame", "call loadSecondComment", "call loadEndShow")
+                                                        End Function)
+
+    <Fact>
+    Public Sub J12_SelectionShowRevealsTheFieldOf68()
+        Dim text = Show.Value
+        Assert.Contains("js: vbStartSelectionShow()", text)
+        Assert.Contains("js: showSSToast1('", text)
+        Assert.Contains("html #regionlocation: ", text)
+        Assert.Contains("page: dashboard", text)
+        Assert.DoesNotContain("error", text)
+        Assert.Equal(32, Games(124).Concat(Games(125)).Count(Function(s) s.TournamentNumber = 90))
+    End Sub
+
+    <Fact>
+    Public Sub J4_PostseasonBracket()
+        Dim x = Show.Value
+        Dim g = Games(124).First(Function(s) s.TournamentNumber = 90 And s.Region = 1 And s.Visitor > 0)
+        Dim text = Run("go dayschedule.html", "call loadDesignBracket {""iView"":90}", "call loadShowBracket {""iView"":90,""region"":1}")
+        Assert.Contains("id='btnRegion1'", text)
+        ' From GameDate 336 (the final days) the Finals button is selected.
+        Assert.Contains("return: {""region"":" & If(League.GameDate >= 336, 5, 1) & "}", text)
+        Assert.Matches("html #(East|West)R1_\d: .*" & TeamList.Item(g.Home).GetSchoolName, text)
+    End Sub
+
+    <Fact>
+    Public Sub J5_RecapOfThePlayedTournament()
+        Dim x = Show.Value
+        SimAsAI(121, 2000)
+        Dim final = ScheduleList(142).Item(1)
+        Assert.True(final.HomeScore > 0 And final.VisitorScore > 0)
+        Dim text = Run("call loadShowRecap", "call loadGetItems", "call loadGetGame", "call loadGetRecapPlayer {""spot"":1}", "call loadGetRecapPlayer {""spot"":7}", "call loadGetChamp")
+        Assert.Contains("page: cs_recap", text)
+        Assert.DoesNotContain("error", text)
+        Dim top = PlayerList.Item(iRecapPlayers(1))
+        Assert.Contains(top.GetLastName & """,""stattext2"":""" & iRecapStats(1) & " Points Per Game", text)
+        Assert.Contains("Most Outstanding Player", text)
+    End Sub
+
 End Class
