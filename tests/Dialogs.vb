@@ -6,12 +6,16 @@
 Public Module Dialogs
     Public Sub Answer(path As String, action As Action)
         Dim typed As Boolean = False
+        Dim seen As Integer = 0
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                    If path Is Nothing OrElse f.GetType().Name = "MessageBoxForm" Then
                                        f.Close()
                                    ElseIf f.GetType().Name = "DialogForm" Then
+                                       ' The dialog lists its folder on a thread of its own; it is answered once that is done.
+                                       seen += 1
+                                       If seen < 5 Then Continue For
                                        Dim buttons = f.Controls.OfType(Of Button)()
                                        Dim press = buttons.First(Function(b) b.Text = "Cancel")
                                        If Not typed Then
