@@ -153,7 +153,7 @@ Namespace ElectricUI
 
         ''' <summary>Includes per page name (ignoring case). Pages not listed get DefaultIncludes.</summary>
         Public ReadOnly Includes As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
-        Public DefaultIncludes As String() = {"sidemenu", "hamburger_helper", "inc_common", "inc_saveas"}
+        Public DefaultIncludes As String() = {"sidemenu", "hamburger_helper", "inc_common", "inc_saveas", "ticker"}
 
         Private ReadOnly handlerTypes As New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly instances As New Dictionary(Of Type, Object)

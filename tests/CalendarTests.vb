@@ -77,15 +77,6 @@ Public Class CalendarTests
         For t = 1 To TeamList.Count : TeamList(t).Wins = t Mod 25 : Next
     End Sub
 
-    ''' <summary>What the awards stage writes for the season's end: each team's head coach in CoachHistory.</summary>
-    Private Shared Sub CoachHistory()
-        For t = 1 To TeamList.Count
-            If TeamList(t).GetCoachID(1) > 0 Then g_gameDB.preparedInsert("INSERT INTO CoachHistory (CoachID, TeamID, Season) VALUES (@c, @t, @s)", New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite) From {
-                New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@c", .value = CoachList(TeamList(t).GetCoachID(1)).UniqueCID},
-                New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@t", .value = t}, New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@s", .value = League.SeasonID}})
-        Next
-    End Sub
-
     <Fact>
     Public Sub H01_AdvanceOpensTheStagePageOnUserDays()
         Dim o = At(344, "call sidemenu.loadMessage", "call sidemenu.loadAdvance")
@@ -280,7 +271,7 @@ Public Class CalendarTests
 
     <Fact>
     Public Sub H09b_JobSearchFillsEveryHeadCoachJob()
-        CoachHistory()
+        Leagues.CoachHistory()
         ' Team 6's coach leaves.
         Dim hc = TeamList(6).GetCoachID(1)
         TeamList(6).SetCoachID(0, 1) : CoachList(hc).TeamID = 0
@@ -329,7 +320,7 @@ Public Class CalendarTests
     <Fact>
     Public Sub H11_EndOfSeasonStartsTheNextSeason()
         PlayedSeason()
-        CoachHistory()
+        Leagues.CoachHistory()
         ' No more recruits signed than players leave: each signed recruit takes a leaving player's record.
         Dim places = Enumerable.Range(1, PlayerList.Count).Count(Function(k) PlayerList(k).Declaring)
         For r = 1 To RecruitList.Count

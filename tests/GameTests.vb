@@ -15,6 +15,9 @@ Public Class GameTests
         Public Sub New()
             Leagues.NewLeague("I8A")
             Call New CSchedule().InitializeSchedule()
+            ' The tests pick their days out of order, so the day before is often unplayed; the ticker,
+            ' which shows the day before's played games, stays off here.
+            g_webUI.DefaultIncludes = g_webUI.DefaultIncludes.Where(Function(n) n <> "ticker").ToArray()
         End Sub
     End Class
 

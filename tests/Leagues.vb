@@ -1,4 +1,5 @@
 Imports System.IO
+Imports EVVITO.ModGlobals
 
 ''' <summary>
 ''' A league for the jobs that need one: made through the creation pages as a user makes it (quick
@@ -19,4 +20,13 @@ Public Module Leagues
         steps.AddRange(commands)
         Return PageHost.Open("create.html", steps.ToArray())
     End Function
+
+    ''' <summary>What the awards stage writes for the season's end: each team's head coach in CoachHistory.</summary>
+    Public Sub CoachHistory()
+        For t = 1 To TeamList.Count
+            If TeamList(t).GetCoachID(1) > 0 Then g_gameDB.preparedInsert("INSERT INTO CoachHistory (CoachID, TeamID, Season) VALUES (@c, @t, @s)", New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite) From {
+                New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@c", .value = CoachList(TeamList(t).GetCoachID(1)).UniqueCID},
+                New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@t", .value = t}, New ElectricUI.Au.DataAccess.insertParameterSQLite With {.name = "@s", .value = League.SeasonID}})
+        Next
+    End Sub
 End Module

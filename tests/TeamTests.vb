@@ -190,6 +190,13 @@ Public Class TeamTests
     End Sub
 
     <Fact>
+    Public Sub D4_TickerRunsOnInLeaguePagesAndKeepsItsPlace()
+        Dim o = Run("call ticker.loadTickerPos {""currentActive"":3}", "go office.html")
+        Assert.Contains("html #tickerarea: <a href='#' class='news-single active'>", o)
+        Assert.Contains("js: vbUpdateTicker(3)", o)
+    End Sub
+
+    <Fact>
     Public Sub F8_TeamIdentityEdits()
         Run()
         Dim team = TeamList.Item(5), color = team.PrimeColor
