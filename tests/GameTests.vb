@@ -260,7 +260,7 @@ Public Class GameTests
 
     <Fact>
     Public Sub J4_ConferenceTournamentBracket()
-        Dim x = Season.Value
+        Dim x = Show.Value
         Dim tn = Enumerable.Range(1, 142).SelectMany(Function(d) Games(d)).First(Function(s) s.TournamentNumber > 19 And s.TournamentNumber < 90).TournamentNumber
         Dim text = Run("go dayschedule.html", "call loadDesignBracket {""iView"":" & tn & "}", "call loadShowBracket {""iView"":" & tn & ",""region"":0}")
         Assert.Contains(ConferenceList.Item(tn - 19).GetConfName & " Tournament</h2>", text)
@@ -287,7 +287,8 @@ Public Class GameTests
         End Try
     End Function
 
-    ''' <summary>The selection show (day 316) as its page runs it, once for the class.</summary>
+    ''' <summary>The selection show (day 316) as its page runs it, once for the class, right after the
+    ''' season's sim (the other tests move the date).</summary>
     Private Shared ReadOnly Show As New Lazy(Of String)(Function()
                                                             Dim x = Season.Value
                                                             Return Run("go selectionshow.html", "call loadSetupBrackets", "call loadStartShow1", "call loadStartShow2",
