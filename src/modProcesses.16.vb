@@ -1,5 +1,3 @@
-Imports ElectricUI.Au.DataAccess
-
 Partial Module modProcesses
     ''' <summary>
     ''' Builds every conference tournament on GameDate 309, the day after conference play ends. The
@@ -123,41 +121,27 @@ Partial Module modProcesses
 
     ''' <summary>
     ''' The commissioner's board run for a multiplayer league (day 358). It reads each owner's
-    ''' Board(TeamID).brq request, written by CreateBoardBinary, and then decides every team's board
-    ''' request the way BoardActions does in single player. A human team that sent no file gets the
-    ''' default request 2 (budget), as yearendtasks and AdvanceClick use. The email names each team's
-    ''' own request. Each owner's Tasks(TeamID).tsk pitches are settled too. Recruiting is then run, which moves the date on to 365.
+    ''' Board(TeamID).brq request, written by CreateBoardBinary; a human team that sent no file gets the
+    ''' default request 2 (budget), as yearendtasks and AdvanceClick use. Each owner's Tasks(TeamID).tsk
+    ''' pitches are settled too, all before any board decision. BoardActions then decides every team's
+    ''' board request with those requests, mails each human coach the answer naming that team's own
+    ''' request, and runs recruiting, which moves the date on to 365.
     ''' </summary>
     Sub MPBoardRun()
-        Dim X As Integer, iRequest As Integer, iChance As Integer, iNum As Integer
-        Dim iHistoPres As Integer, iBudget As Integer, iTBudget As Integer
-        Dim SuccessCheck As Boolean, BudgetCheck As Boolean
-        Dim sFile As String, sRequest As String, sReason As String
-        Dim emailMsg As String, sSQLEmail As String
+        Dim X As Integer, iNum As Integer
+        Dim sFile As String
         Dim oBoard As Board_Type
         Dim oPitch As Pitch_Type
-        Dim insertParams As List(Of insertParameterSQLite)
-        Dim CR As New CRecruiting
+        Dim iTeamRequest(TeamList.Count) As Integer
 
-        sReason = ""
         For X = 1 To TeamList.Count
-            SuccessCheck = False
-            If Not TeamList.Item(X).HumanOwned Or Not CoachList.Item(TeamList.Item(X).GetCoachID(1)).IsHuman Then
-                iChance = RandomRange(1, 10)
-                If iChance <= 5 Then
-                    iRequest = 1
-                ElseIf iChance <= 9 Then
-                    iRequest = 2
-                Else
-                    iRequest = 3
-                End If
-            Else
-                iRequest = 2
+            If TeamList.Item(X).HumanOwned And CoachList.Item(TeamList.Item(X).GetCoachID(1)).IsHuman Then
+                iTeamRequest(X) = 2
                 sFile = My.Application.Info.DirectoryPath & "\app\disk\Multiplayer\" & League.GetSaveName & "\Board" & TeamList.Item(X).TeamID & ".brq"
                 If Dir(sFile, Microsoft.VisualBasic.FileAttribute.Normal) <> "" Then
                     FileOpen(7, sFile, OpenMode.Binary, OpenAccess.Read)
                     FileGet(7, oBoard)
-                    If TeamList.Item(X).TeamID = oBoard.TeamID Then iRequest = oBoard.Request
+                    If TeamList.Item(X).TeamID = oBoard.TeamID Then iTeamRequest(X) = oBoard.Request
                     FileClose(7)
                     Kill(sFile)
                 End If
@@ -179,161 +163,8 @@ Partial Module modProcesses
                     UserLoaded = 0
                 End If
             End If
-            If iRequest = 1 Then
-                sRequest = "facility upgrades"
-            ElseIf iRequest = 2 Then
-                sRequest = "a budget increase"
-            Else
-                sRequest = "a little more time to meet the team's goals"
-            End If
-            '
-            'Board facility reduction
-            iChance = RandomRange(1, 100)
-            If TeamList.Item(X).Facilities >= 12 Then
-                If iChance <= 10 Then
-                    TeamList.Item(X).Facilities = TeamList.Item(X).Facilities - 1
-                End If
-            Else
-                If iChance <= 20 And TeamList.Item(X).Facilities > 1 Then
-                    TeamList.Item(X).Facilities = TeamList.Item(X).Facilities - 1
-                End If
-            End If
-
-            If iRequest = 1 Then
-                'facility upgrade request
-                If TeamList.Item(X).WinPct >= 500 And TeamList.Item(X).Facilities < 12 Then
-                    If TeamList.Item(X).Facilities <= 3 Then
-                        iChance = Int(30 + TeamList.Item(X).CurrentPrestige + TeamList.Item(X).HistoricalPrestige)
-                        iNum = RandomRange(1, 100)
-                        If iNum <= iChance Then
-                            TeamList.Item(X).Facilities = TeamList.Item(X).Facilities + 3
-                            SuccessCheck = True
-                        End If
-                    ElseIf TeamList.Item(X).Facilities <= 6 Then
-                        iChance = Int((20 + TeamList.Item(X).CurrentPrestige + TeamList.Item(X).HistoricalPrestige) / 2)
-                        iNum = RandomRange(1, 100)
-                        If iNum <= iChance Then
-                            TeamList.Item(X).Facilities = TeamList.Item(X).Facilities + 3
-                            SuccessCheck = True
-                        End If
-                    ElseIf TeamList.Item(X).Facilities <= 9 Then
-                        iChance = Int((10 + TeamList.Item(X).CurrentPrestige + TeamList.Item(X).HistoricalPrestige) / 4)
-                        iNum = RandomRange(1, 100)
-                        If iNum <= iChance Then
-                            TeamList.Item(X).Facilities = TeamList.Item(X).Facilities + 2
-                            SuccessCheck = True
-                        End If
-                    Else
-                        iChance = Int((TeamList.Item(X).CurrentPrestige + TeamList.Item(X).HistoricalPrestige) / 4)
-                        iNum = RandomRange(1, 100)
-                        If iNum <= iChance Then
-                            TeamList.Item(X).Facilities = TeamList.Item(X).Facilities + 1
-                            SuccessCheck = True
-                        End If
-                    End If
-                    If Not SuccessCheck Then
-                        sReason = "We think the facilities are appropriate for this program. If you grow the prestige of the program we may reconsider."
-                    End If
-                Else
-                    If TeamList.Item(X).WinPct < 500 Then
-                        sReason = "We are not putting that kind of money into a losing program."
-                    Else
-                        sReason = "We think the facilities are in great shape already and don't see the reason to upgrade them further."
-                    End If
-                End If
-            ElseIf iRequest = 2 Then
-                'budget increase request
-                BudgetCheck = False
-                If TeamList.Item(X).CurrentPrestige + TeamList.Item(X).HistoricalPrestige >= 40 Then
-                    If TeamList.Item(X).WinPct >= 500 Then
-                        BudgetCheck = True
-                    End If
-                Else
-                    If TeamList.Item(X).WinPct >= 400 Then
-                        BudgetCheck = True
-                    End If
-                End If
-                iTBudget = TeamList.Item(X).OrigBudget
-
-                If (TeamList.Item(X).CurrentBudget / TeamList.Item(X).OrigBudget < 0.1) And BudgetCheck Then
-                    iChance = RandomRange(1, 100)
-                    If iChance <= 35 Then
-                        iHistoPres = TeamList.Item(X).HistoricalPrestige
-                        If iHistoPres < 15 And iHistoPres >= 0 Then
-                            iBudget = CInt(iHistoPres * 2000 + 125000)
-                        ElseIf iHistoPres < 0 Then
-                            iBudget = CInt((11 - ((iHistoPres) * -1)) * 7500 + 50000)
-                        ElseIf iHistoPres < 50 Then
-                            iBudget = CInt(((iHistoPres - 15) * 2250) + 155000)
-                        ElseIf iHistoPres < 70 Then
-                            iBudget = CInt(((iHistoPres - 50) * 5000) + 231000)
-                        Else
-                            iBudget = CInt(((iHistoPres - 70) * 10000) + 400000)
-                        End If
-                        If iBudget > TeamList.Item(X).OrigBudget Then
-                            TeamList.Item(X).OrigBudget = iBudget
-                            SuccessCheck = True
-                        Else
-                            TeamList.Item(X).OrigBudget = Int(TeamList.Item(X).OrigBudget * 1.05)
-                            SuccessCheck = True
-                        End If
-                    Else
-                        sReason = "We think you're doing just fine with the budget you already have."
-                    End If
-                Else
-                    If Not BudgetCheck Then
-                        sReason = "We see no reason to increase the budget with the kind of results you are getting."
-                    Else
-                        sReason = "We don't see the need to increase the budget when you didn't even use most of what you already have."
-                    End If
-                End If
-            ElseIf iRequest = 3 Then
-                'extra time
-                If CoachList.Item(TeamList.Item(X).GetCoachID(1)).FireRating <= 6 Then
-                    iChance = Int(TeamList.Item(X).WinPct / 100)
-                    iNum = RandomRange(1, 10)
-                    If iNum <= iChance Then
-                        CoachList.Item(TeamList.Item(X).GetCoachID(1)).FireRating = CoachList.Item(TeamList.Item(X).GetCoachID(1)).FireRating + 1
-                        SuccessCheck = True
-                    Else
-                        sReason = "We don't see the reason to give you any extra considerations. We will judge you based on what was expected of you."
-                    End If
-                Else
-                    sReason = "We already have all the confidence in the world in you. Keep up the good work."
-                End If
-            End If
-            '
-            'email coach with the board's answer
-            If CoachList.Item(TeamList.Item(X).GetCoachID(1)).IsHuman Then
-                insertParams = New List(Of insertParameterSQLite)()
-                insertParams.Add(New insertParameterSQLite With {.name = "@From", .value = "Athletic Director"})
-                If SuccessCheck Then
-                    insertParams.Add(New insertParameterSQLite With {.name = "@Subject", .value = "Request Approved"})
-                    If iRequest = 2 Then
-                        emailMsg = "Coach - the school's board of directors has approved your request for " & sRequest & ". The budget will increase from $" & Format(iTBudget, "0,000") & " to $" & (Format(TeamList.Item(X).OrigBudget, "0,000") & ". Congratulations and good luck next season!<br><br><br>Athletic Director<br>" & TeamList.Item(X).GetSchoolName)
-                    Else
-                        emailMsg = "Coach - the school's board of directors has approved your request for " & sRequest & ". Congratulations and good luck next season!<br><br><br>Athletic Director<br>" & TeamList.Item(X).GetSchoolName
-                    End If
-                    insertParams.Add(New insertParameterSQLite With {.name = "@Type", .value = ("requestapproved")})
-                Else
-                    insertParams.Add(New insertParameterSQLite With {.name = "@Subject", .value = "Request Denied"})
-                    emailMsg = "Coach - the school's board of directors has denied your request for " & sRequest & ". The following is the reason they gave for denying the request.<br><br>" & sReason & "<br><br><br>Athletic Director<br>" & TeamList.Item(X).GetSchoolName
-                    insertParams.Add(New insertParameterSQLite With {.name = "@Type", .value = ("requestdenied")})
-                End If
-                insertParams.Add(New insertParameterSQLite With {.name = "@Message", .value = (emailMsg)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@Day", .value = (364)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@CoachID", .value = (CoachList.Item(TeamList.Item(X).GetCoachID(1)).CoachID)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = (0)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = (0)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@Read", .value = (0)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@Player", .value = (0)})
-                insertParams.Add(New insertParameterSQLite With {.name = "@TeamID", .value = (CoachList.Item(TeamList.Item(X).GetCoachID(1)).TeamID)})
-
-                sSQLEmail = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
-                g_ownerDB(CoachList.Item(TeamList.Item(X).GetCoachID(1)).CoachID).preparedInsert(sSQLEmail, insertParams, Nothing)
-            End If
         Next X
         '
-        CR.InitializeRecruiting(True)
+        BoardActions(2, iTeamRequest)
     End Sub
 End Module

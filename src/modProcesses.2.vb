@@ -164,9 +164,12 @@ Partial Module modProcesses
     End Sub
     ''' <summary>
     ''' Every team gets a board decision each time this runs. iRequest is the human's choice: 1 is
-    ''' facilities, 2 is budget and 3 is more time.
+    ''' facilities, 2 is budget and 3 is more time. iTeamRequest, indexed like TeamList, is given by
+    ''' the commissioner's multiplayer run (MPBoardRun): it supplies each human team's own request in
+    ''' place of iRequest, and the decisions are then made here instead of sending the request to
+    ''' the server.
     ''' </summary>
-    Sub BoardActions(iRequest As Integer)
+    Sub BoardActions(iRequest As Integer, Optional iTeamRequest As Integer() = Nothing)
         Dim iTeamID As Integer, iNum As Integer, iChance As Integer, iRatio As Integer, X As Integer
         Dim CR As New CRecruiting
         Dim sRequest As String, sReason As String, sEmail As String
@@ -186,7 +189,7 @@ Partial Module modProcesses
         sReason = ""
         '
         'If multiplayer, johnny five is out and server will make the decision
-        If League.IsMPLeague Then
+        If League.IsMPLeague And iTeamRequest Is Nothing Then
             'send request to server
             CreateBoardBinary(iRequest)
             '
@@ -210,14 +213,8 @@ Partial Module modProcesses
         '
         iRequest2 = iRequest
         ' sRequest is taken from the human's request only and is used in every email. iRequest is
-        ' overwritten for each team, so iRequest2 keeps the original choice.
-        If iRequest = 1 Then
-            sRequest = "facility upgrades"
-        ElseIf iRequest = 2 Then
-            sRequest = "a budget increase"
-        Else
-            sRequest = "a little more time to meet the team's goals"
-        End If
+        ' overwritten for each team, so iRequest2 keeps the original choice. Given iTeamRequest,
+        ' iRequest2 follows each team's request, so sRequest names that team's own request.
         For X = 1 To TeamList.Count
             SuccessCheck = False
             ' Teams not owned by a human, or whose first coach is not human, get a random request:
@@ -231,8 +228,18 @@ Partial Module modProcesses
                 Else
                     iRequest = 3
                 End If
-            Else
+            ElseIf iTeamRequest Is Nothing Then
                 iRequest = iRequest2
+            Else
+                iRequest = iTeamRequest(X)
+            End If
+            If iTeamRequest IsNot Nothing Then iRequest2 = iRequest
+            If iRequest2 = 1 Then
+                sRequest = "facility upgrades"
+            ElseIf iRequest2 = 2 Then
+                sRequest = "a budget increase"
+            Else
+                sRequest = "a little more time to meet the team's goals"
             End If
             '
             'Board facility reduction
@@ -411,8 +418,8 @@ Partial Module modProcesses
         Next X
         '
         CR.InitializeRecruiting(True)
-        ' Reached only in single player, after recruiting has been reinitialized following all
-        ' board results.
+        ' Reached only in single player or with iTeamRequest, after recruiting has been reinitialized
+        ' following all board results.
         If UserLoaded > 0 Then
             If modGlobals.CoachList.Item(UserLoaded).TeamID > 0 Then
                 g_webUI.GoToPage("html/dashboard.html", True)
