@@ -3,12 +3,12 @@ Public Class CPractice
     ''' <summary>
     ''' Runs one week of practice for every team. Each team's practice plan gives minutes (out of 100)
     ''' to sets: PracticeSet 1 to 10 are the offensive sets and 11 to 20 the defensive sets, the same
-    ''' mapping create3.SetupTeams uses (defensive set n is practice slot n + 10). Every rostered
-    ''' player gains awareness in each practiced set: a roll from 0 to (minutes × head coach
-    ''' skill / 100 + IQ modifier) / 5, using the head coach's offensive or defensive skill and the
-    ''' same +2 to -5 basketball IQ ladder as create3.SetupTeams. A set with no minutes gains nothing,
-    ''' and awareness is capped at 100 after the write. Preseason practice weeks (days up to 190,
-    ''' from AdvanceClick) then run the week's recruiting, which also moves the date 7 days. In season
+    ''' mapping create3.SetupTeams uses (defensive set n is practice slot n + 10). Every rostered player
+    ''' gains awareness in each practiced set: a roll from 0 to (minutes × head coach skill / 100 + IQ
+    ''' modifier) / 5, using the head coach's offensive or defensive skill and the +2 to -5 basketball
+    ''' IQ modifier from create3.GetPlayIQ, as in SetupTeams. A set with no minutes gains nothing, and
+    ''' awareness is capped at 100 after the write. Preseason practice weeks (days up to 190, from
+    ''' AdvanceClick) then run the week's recruiting, which also moves the date 7 days. In season
     ''' WeeklyActivity runs recruiting itself, so nothing else happens here.
     ''' </summary>
     Public Sub InitializePractice()
@@ -22,21 +22,7 @@ Public Class CPractice
         For j = 1 To TeamList.Count
             For i = 1 To TeamList.Item(j).NumPlayers
                 objplayer = PlayerList.Item(TeamList.Item(j).GetCurrentPlayers(i))
-                If objplayer.GetBballIQ(1) >= 90 Then
-                    intPlayIQ = 2
-                ElseIf objplayer.GetBballIQ(1) >= 80 Then
-                    intPlayIQ = 1
-                ElseIf objplayer.GetBballIQ(1) >= 70 Then
-                    intPlayIQ = 0
-                ElseIf objplayer.GetBballIQ(1) >= 60 Then
-                    intPlayIQ = -1
-                ElseIf objplayer.GetBballIQ(1) >= 50 Then
-                    intPlayIQ = -2
-                ElseIf objplayer.GetBballIQ(1) >= 40 Then
-                    intPlayIQ = -3
-                Else
-                    intPlayIQ = -5
-                End If
+                intPlayIQ = create3.GetPlayIQ(objplayer)
 
                 ' RandomRange collapses a negative upper bound to 0, so practice never lowers
                 ' awareness.

@@ -128,23 +128,7 @@ Partial Class create3
                 objplayer.SetDefenseAware(10, 1)
                 objplayer.SetDefenseAware(10, RandomRange(2, 5))
                 objplayer.SetDefenseAware(10, 6)
-                ' This IQ modifier ranges from +2 down to -5. The same ladder is used again for
-                ' offense.
-                If objplayer.GetBballIQ(1) >= 90 Then
-                    intPlayIQ = 2
-                ElseIf objplayer.GetBballIQ(1) >= 80 Then
-                    intPlayIQ = 1
-                ElseIf objplayer.GetBballIQ(1) >= 70 Then
-                    intPlayIQ = 0
-                ElseIf objplayer.GetBballIQ(1) >= 60 Then
-                    intPlayIQ = -1
-                ElseIf objplayer.GetBballIQ(1) >= 50 Then
-                    intPlayIQ = -2
-                ElseIf objplayer.GetBballIQ(1) >= 40 Then
-                    intPlayIQ = -3
-                Else
-                    intPlayIQ = -5
-                End If
+                intPlayIQ = GetPlayIQ(objplayer)
 
                 ' First-year players keep only the base awareness. Each year after the first adds
                 ' (intAmp + intPlayIQ). For example, a set at 10 with intAmp 30 and IQ -1 at
@@ -317,21 +301,7 @@ Partial Class create3
                 objplayer.SetOffenseAware(10, 1)
                 ' The offense base is 10 in plan 1 and in one random plan from 2-7.
                 objplayer.SetOffenseAware(10, RandomRange(2, 7))
-                If objplayer.GetBballIQ(1) >= 90 Then
-                    intPlayIQ = 2
-                ElseIf objplayer.GetBballIQ(1) >= 80 Then
-                    intPlayIQ = 1
-                ElseIf objplayer.GetBballIQ(1) >= 70 Then
-                    intPlayIQ = 0
-                ElseIf objplayer.GetBballIQ(1) >= 60 Then
-                    intPlayIQ = -1
-                ElseIf objplayer.GetBballIQ(1) >= 50 Then
-                    intPlayIQ = -2
-                ElseIf objplayer.GetBballIQ(1) >= 40 Then
-                    intPlayIQ = -3
-                Else
-                    intPlayIQ = -5
-                End If
+                intPlayIQ = GetPlayIQ(objplayer)
 
                 ' Awareness for sets 8-10 grows with experience. IQ 0 at Experience 1 gives 10. At
                 ' Experience 3 it gives 30 plus 2*(10..19), so 50-68. Each set draws its own
@@ -457,6 +427,29 @@ Partial Class create3
             Next j
         End If
     End Sub
+    ''' <summary>
+    ''' This returns a player's basketball IQ modifier, from +2 at IQ 90 or more down to -5 below 40.
+    ''' SetupTeams adds it to defense and offense awareness, and CPractice to practice gains.
+    ''' </summary>
+    Friend Shared Function GetPlayIQ(ByVal objplayer As clsPlayer) As Integer
+        Dim intPlayIQ As Integer
+        If objplayer.GetBballIQ(1) >= 90 Then
+            intPlayIQ = 2
+        ElseIf objplayer.GetBballIQ(1) >= 80 Then
+            intPlayIQ = 1
+        ElseIf objplayer.GetBballIQ(1) >= 70 Then
+            intPlayIQ = 0
+        ElseIf objplayer.GetBballIQ(1) >= 60 Then
+            intPlayIQ = -1
+        ElseIf objplayer.GetBballIQ(1) >= 50 Then
+            intPlayIQ = -2
+        ElseIf objplayer.GetBballIQ(1) >= 40 Then
+            intPlayIQ = -3
+        Else
+            intPlayIQ = -5
+        End If
+        Return intPlayIQ
+    End Function
     ''' <summary>
     ''' This returns random points by prestige tier and level. Level 1 is the highest range, and any
     ''' level other than 1-3 takes the last range. For example, prestige 65 at level 2 gives

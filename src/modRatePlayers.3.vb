@@ -351,48 +351,7 @@ Partial Module modRatePlayers
                 End If
 
                 'CALC POTENTIAL
-                dblcredits = 0
-                If (.GetScoring(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
-                ElseIf (.GetScoring(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetPassing(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
-                ElseIf (.GetPassing(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetOReb(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
-                ElseIf (.GetOReb(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetDReb(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
-                ElseIf (.GetDReb(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetBlock(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
-                ElseIf (.GetBlock(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetSteal(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
-                ElseIf (.GetSteal(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
-                End If
-
-                dblcredits = dblcredits * 82
-
-                If (.GetDefender(2) + iInflation) >= 85 Then
-                    dblcredits = dblcredits + 200
-                End If
+                dblcredits = PotentialCredits(PlayerList.Item(iPlayer), iInflation)
 
                 ' Potential is offset by 390 and is not clamped, so a weak prospect can store a
                 ' negative value.
@@ -779,4 +738,60 @@ Partial Module modRatePlayers
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints + 1
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints + 2
     End Sub
+
+    ''' <summary>
+    ''' Returns the potential credits of objRated (a clsPlayer or a clsRecruit) as one reading sees
+    ''' them: its slot 2 ratings, each raised by iInflation, go through the per-skill credit formulas
+    ''' below, the sum is scaled by 82, and 200 is added when the inflated defender rating is 85 or
+    ''' more. The callers take 390 off the result.
+    ''' </summary>
+    Private Function PotentialCredits(ByVal objRated As Object, ByVal iInflation As Integer) As Double
+        Dim dblcredits As Double
+
+        With objRated
+            dblcredits = 0
+            If (.GetScoring(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
+            ElseIf (.GetScoring(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetPassing(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetPassing(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetOReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
+            ElseIf (.GetOReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetDReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetDReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetBlock(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
+            ElseIf (.GetBlock(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetSteal(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
+            ElseIf (.GetSteal(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
+            End If
+
+            dblcredits = dblcredits * 82
+
+            If (.GetDefender(2) + iInflation) >= 85 Then
+                dblcredits = dblcredits + 200
+            End If
+        End With
+        PotentialCredits = dblcredits
+    End Function
 End Module

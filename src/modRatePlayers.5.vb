@@ -76,50 +76,10 @@ Partial Module modRatePlayers
 
         objRecruit = RecruitList.Item(iRecruit)
         With objRecruit
-            ' Same credit formula as CreditsPot (modCreateRecruits) on the slot 2 ratings plus the
-            ' error, so AI boards and the card's Overall grade compare like with like.
-            dblcredits = 0
-            If (.GetScoring(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
-            ElseIf (.GetScoring(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetPassing(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
-            ElseIf (.GetPassing(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetOReb(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
-            ElseIf (.GetOReb(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetDReb(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
-            ElseIf (.GetDReb(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetBlock(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
-            ElseIf (.GetBlock(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetSteal(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
-            ElseIf (.GetSteal(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
-            End If
-
-            dblcredits = dblcredits * 82
-
-            If (.GetDefender(2) + iInflation) >= 85 Then
-                dblcredits = dblcredits + 200
-            End If
+            ' RateIndivPlayer's potential formula, the same as CreditsPot (modCreateRecruits), on the
+            ' slot 2 ratings plus the error, so AI boards and the card's Overall grade compare like
+            ' with like.
+            dblcredits = PotentialCredits(objRecruit, iInflation)
 
             .SetScoutedCredits(Int(dblcredits - 390), iTeam)
 
