@@ -55,51 +55,7 @@ Partial Module modRatePlayers
                         If (iRatingCoach = 1 Or assignedCoachID) Then
                             ' Rnd is in [0, 1), so iRandom runs from 1 to 100.
                             iRandom = Int(Rnd() * 100) + 1
-                            ' Each band splits the 1-100 roll into a low tail giving -iRandom, a
-                            ' zero middle and a high tail giving 100 - iRandom. The error is
-                            ' largest beside the zero zone: at scouting 80+ a roll of 10 gives -10
-                            ' and 91 gives +9, while 1 gives -1 and 100 gives 0.
-                            If CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 80 Then
-                                If iRandom > 10 And iRandom <= 90 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 10 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 60 Then
-                                If iRandom > 12 And iRandom <= 87 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 12 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 40 Then
-                                If iRandom > 17 And iRandom <= 82 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 17 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 20 Then
-                                If iRandom > 20 And iRandom <= 80 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 20 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 0 Then
-                                If iRandom > 25 And iRandom <= 75 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 25 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            End If
+                            RookieError(CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1), iRandom, iRandom2)
                             ' With a scouted scoring value already present, the two coaches weigh
                             ' 0.5 each; otherwise 0.25 head and 0.75 assigned. Either way the
                             ' weights total 1, so two errors of -25 give -26 after Int rounding,
@@ -737,6 +693,58 @@ Partial Module modRatePlayers
         ' head coach and 2 to the coach in the assigned slot.
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints + 1
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints + 2
+    End Sub
+
+    ''' <summary>
+    ''' Sets iRandom2 to the error in one coach's reading of a rookie, from the coach's scouting
+    ''' iScouting and a roll iRandom of 1 to 100. RateIndivPlayer uses it for its rookies and
+    ''' RateRecruit for recruits. Below a scouting of 0 no band applies and iRandom2 is left as it was.
+    ''' </summary>
+    Private Sub RookieError(ByVal iScouting As Integer, ByVal iRandom As Integer, ByRef iRandom2 As Integer)
+        ' Each band splits the 1-100 roll into a low tail giving -iRandom, a zero middle and a high
+        ' tail giving 100 - iRandom. The error is largest beside the zero zone: at scouting 80+ a
+        ' roll of 10 gives -10 and 91 gives +9, while 1 gives -1 and 100 gives 0.
+        If iScouting >= 80 Then
+            If iRandom > 10 And iRandom <= 90 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 10 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 60 Then
+            If iRandom > 12 And iRandom <= 87 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 12 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 40 Then
+            If iRandom > 17 And iRandom <= 82 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 17 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 20 Then
+            If iRandom > 20 And iRandom <= 80 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 20 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 0 Then
+            If iRandom > 25 And iRandom <= 75 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 25 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        End If
     End Sub
 
     ''' <summary>

@@ -12,8 +12,6 @@ Partial Module modRatePlayers
         Dim iRatingCoach As Integer
         Dim iRandom As Integer
         Dim iRandom2 As Integer
-        Dim iLow As Integer
-        Dim iHigh As Integer
         Dim dblWeight As Double
         Dim iInflation As Integer
         Dim dblcredits As Double
@@ -44,33 +42,9 @@ Partial Module modRatePlayers
                 dblWeight = 1
             End If
 
-            ' Recruits are read with the widest bands RateIndivPlayer uses (its rookies): a roll
-            ' at or below iLow errs by -iRandom, one above iHigh by 100 - iRandom, and the middle
-            ' is exact.
-            If CoachList.Item(iRatingCoach).GetScouting(1) >= 80 Then
-                iLow = 10
-                iHigh = 90
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 60 Then
-                iLow = 12
-                iHigh = 87
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 40 Then
-                iLow = 17
-                iHigh = 82
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 20 Then
-                iLow = 20
-                iHigh = 80
-            Else
-                iLow = 25
-                iHigh = 75
-            End If
+            ' Recruits are read with the widest bands RateIndivPlayer uses (its rookies).
             iRandom = Int(Rnd() * 100) + 1
-            If iRandom > iLow And iRandom <= iHigh Then
-                iRandom2 = 0
-            ElseIf iRandom <= iLow Then
-                iRandom2 = -iRandom
-            Else
-                iRandom2 = 100 - iRandom
-            End If
+            RookieError(CoachList.Item(iRatingCoach).GetScouting(1), iRandom, iRandom2)
             iInflation = iInflation + Int(iRandom2 * dblWeight)
         Next
 
