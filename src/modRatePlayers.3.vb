@@ -55,51 +55,7 @@ Partial Module modRatePlayers
                         If (iRatingCoach = 1 Or assignedCoachID) Then
                             ' Rnd is in [0, 1), so iRandom runs from 1 to 100.
                             iRandom = Int(Rnd() * 100) + 1
-                            ' Each band splits the 1-100 roll into a low tail giving -iRandom, a
-                            ' zero middle and a high tail giving 100 - iRandom. The error is
-                            ' largest beside the zero zone: at scouting 80+ a roll of 10 gives -10
-                            ' and 91 gives +9, while 1 gives -1 and 100 gives 0.
-                            If CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 80 Then
-                                If iRandom > 10 And iRandom <= 90 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 10 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 60 Then
-                                If iRandom > 12 And iRandom <= 87 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 12 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 40 Then
-                                If iRandom > 17 And iRandom <= 82 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 17 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 20 Then
-                                If iRandom > 20 And iRandom <= 80 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 20 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            ElseIf CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1) >= 0 Then
-                                If iRandom > 25 And iRandom <= 75 Then
-                                    iRandom2 = 0
-                                ElseIf iRandom <= 25 Then
-                                    iRandom2 = -iRandom
-                                Else
-                                    iRandom2 = 100 - iRandom
-                                End If
-                            End If
+                            RookieError(CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(iRatingCoach)).GetScouting(1), iRandom, iRandom2)
                             ' With a scouted scoring value already present, the two coaches weigh
                             ' 0.5 each; otherwise 0.25 head and 0.75 assigned. Either way the
                             ' weights total 1, so two errors of -25 give -26 after Int rounding,
@@ -351,48 +307,7 @@ Partial Module modRatePlayers
                 End If
 
                 'CALC POTENTIAL
-                dblcredits = 0
-                If (.GetScoring(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
-                ElseIf (.GetScoring(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetPassing(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
-                ElseIf (.GetPassing(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetOReb(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
-                ElseIf (.GetOReb(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetDReb(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
-                ElseIf (.GetDReb(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetBlock(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
-                ElseIf (.GetBlock(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
-                End If
-
-                If (.GetSteal(2) + iInflation) >= 30 Then
-                    dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
-                ElseIf (.GetSteal(2) + iInflation) >= 10 Then
-                    dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
-                End If
-
-                dblcredits = dblcredits * 82
-
-                If (.GetDefender(2) + iInflation) >= 85 Then
-                    dblcredits = dblcredits + 200
-                End If
+                dblcredits = PotentialCredits(PlayerList.Item(iPlayer), iInflation)
 
                 ' Potential is offset by 390 and is not clamped, so a weak prospect can store a
                 ' negative value.
@@ -779,4 +694,112 @@ Partial Module modRatePlayers
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(1)).ScoutPoints + 1
         CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints = CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(TeamList.Item(iRatingTeam).GetAssignedCoach(2))).ScoutPoints + 2
     End Sub
+
+    ''' <summary>
+    ''' Sets iRandom2 to the error in one coach's reading of a rookie, from the coach's scouting
+    ''' iScouting and a roll iRandom of 1 to 100. RateIndivPlayer uses it for its rookies and
+    ''' RateRecruit for recruits. Below a scouting of 0 no band applies and iRandom2 is left as it was.
+    ''' </summary>
+    Private Sub RookieError(ByVal iScouting As Integer, ByVal iRandom As Integer, ByRef iRandom2 As Integer)
+        ' Each band splits the 1-100 roll into a low tail giving -iRandom, a zero middle and a high
+        ' tail giving 100 - iRandom. The error is largest beside the zero zone: at scouting 80+ a
+        ' roll of 10 gives -10 and 91 gives +9, while 1 gives -1 and 100 gives 0.
+        If iScouting >= 80 Then
+            If iRandom > 10 And iRandom <= 90 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 10 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 60 Then
+            If iRandom > 12 And iRandom <= 87 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 12 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 40 Then
+            If iRandom > 17 And iRandom <= 82 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 17 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 20 Then
+            If iRandom > 20 And iRandom <= 80 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 20 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        ElseIf iScouting >= 0 Then
+            If iRandom > 25 And iRandom <= 75 Then
+                iRandom2 = 0
+            ElseIf iRandom <= 25 Then
+                iRandom2 = -iRandom
+            Else
+                iRandom2 = 100 - iRandom
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Returns the potential credits of objRated (a clsPlayer or a clsRecruit) as one reading sees
+    ''' them: its slot 2 ratings, each raised by iInflation, go through the per-skill credit formulas
+    ''' below, the sum is scaled by 82, and 200 is added when the inflated defender rating is 85 or
+    ''' more. The callers take 390 off the result.
+    ''' </summary>
+    Private Function PotentialCredits(ByVal objRated As Object, ByVal iInflation As Integer) As Double
+        Dim dblcredits As Double
+
+        With objRated
+            dblcredits = 0
+            If (.GetScoring(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
+            ElseIf (.GetScoring(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetPassing(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetPassing(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetOReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
+            ElseIf (.GetOReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetDReb(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
+            ElseIf (.GetDReb(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetBlock(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
+            ElseIf (.GetBlock(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
+            End If
+
+            If (.GetSteal(2) + iInflation) >= 30 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
+            ElseIf (.GetSteal(2) + iInflation) >= 10 Then
+                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
+            End If
+
+            dblcredits = dblcredits * 82
+
+            If (.GetDefender(2) + iInflation) >= 85 Then
+                dblcredits = dblcredits + 200
+            End If
+        End With
+        PotentialCredits = dblcredits
+    End Function
 End Module

@@ -12,8 +12,6 @@ Partial Module modRatePlayers
         Dim iRatingCoach As Integer
         Dim iRandom As Integer
         Dim iRandom2 As Integer
-        Dim iLow As Integer
-        Dim iHigh As Integer
         Dim dblWeight As Double
         Dim iInflation As Integer
         Dim dblcredits As Double
@@ -44,82 +42,18 @@ Partial Module modRatePlayers
                 dblWeight = 1
             End If
 
-            ' Recruits are read with the widest bands RateIndivPlayer uses (its rookies): a roll
-            ' at or below iLow errs by -iRandom, one above iHigh by 100 - iRandom, and the middle
-            ' is exact.
-            If CoachList.Item(iRatingCoach).GetScouting(1) >= 80 Then
-                iLow = 10
-                iHigh = 90
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 60 Then
-                iLow = 12
-                iHigh = 87
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 40 Then
-                iLow = 17
-                iHigh = 82
-            ElseIf CoachList.Item(iRatingCoach).GetScouting(1) >= 20 Then
-                iLow = 20
-                iHigh = 80
-            Else
-                iLow = 25
-                iHigh = 75
-            End If
+            ' Recruits are read with the widest bands RateIndivPlayer uses (its rookies).
             iRandom = Int(Rnd() * 100) + 1
-            If iRandom > iLow And iRandom <= iHigh Then
-                iRandom2 = 0
-            ElseIf iRandom <= iLow Then
-                iRandom2 = -iRandom
-            Else
-                iRandom2 = 100 - iRandom
-            End If
+            RookieError(CoachList.Item(iRatingCoach).GetScouting(1), iRandom, iRandom2)
             iInflation = iInflation + Int(iRandom2 * dblWeight)
         Next
 
         objRecruit = RecruitList.Item(iRecruit)
         With objRecruit
-            ' Same credit formula as CreditsPot (modCreateRecruits) on the slot 2 ratings plus the
-            ' error, so AI boards and the card's Overall grade compare like with like.
-            dblcredits = 0
-            If (.GetScoring(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 29) * 0.4143) + 0.5857
-            ElseIf (.GetScoring(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetScoring(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetPassing(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 29) * 0.1429) + 0.8571
-            ElseIf (.GetPassing(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetPassing(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetOReb(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 29) * 0.05) + 0.95
-            ElseIf (.GetOReb(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetOReb(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetDReb(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 29) * 0.1429) + 0.8571
-            ElseIf (.GetDReb(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetDReb(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetBlock(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 29) * 0.0357) + 0.9643
-            ElseIf (.GetBlock(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetBlock(2) + iInflation - 10) * 0.053)
-            End If
-
-            If (.GetSteal(2) + iInflation) >= 30 Then
-                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 29) * 0.0214) + 0.9786
-            ElseIf (.GetSteal(2) + iInflation) >= 10 Then
-                dblcredits = dblcredits + ((.GetSteal(2) + iInflation - 10) * 0.053)
-            End If
-
-            dblcredits = dblcredits * 82
-
-            If (.GetDefender(2) + iInflation) >= 85 Then
-                dblcredits = dblcredits + 200
-            End If
+            ' RateIndivPlayer's potential formula, the same as CreditsPot (modCreateRecruits), on the
+            ' slot 2 ratings plus the error, so AI boards and the card's Overall grade compare like
+            ' with like.
+            dblcredits = PotentialCredits(objRecruit, iInflation)
 
             .SetScoutedCredits(Int(dblcredits - 390), iTeam)
 
