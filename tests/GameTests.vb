@@ -56,12 +56,18 @@ Public Class GameTests
         Return False
     End Function
 
+    ''' <summary>Whether both teams of every game on day d are known: a tournament round the tests
+    ''' jump to may still wait for the day before's winners.</summary>
+    Private Shared Function Known(d As Integer) As Boolean
+        Return Games(d).All(Function(s) s.Home > 0 And s.Visitor > 0)
+    End Function
+
     ''' <summary>The unplayed schedule day (1-112) with the fewest games but at least one, all with
     ''' both teams known, without team 5.</summary>
     Private Shared Function QuietDay() As Integer
         Dim best As Integer = 0
         For d = 1 To 112
-            If ScheduleList(d).Count > 0 AndAlso Not HasMe(d) AndAlso Games(d).All(Function(s) s.Home > 0 And s.Visitor > 0 And s.VisitorScore = 0) AndAlso (best = 0 OrElse ScheduleList(d).Count < ScheduleList(best).Count) Then best = d
+            If ScheduleList(d).Count > 0 AndAlso Not HasMe(d) AndAlso Known(d) AndAlso Games(d).All(Function(s) s.VisitorScore = 0) AndAlso (best = 0 OrElse ScheduleList(d).Count < ScheduleList(best).Count) Then best = d
         Next
         Return best
     End Function
@@ -83,7 +89,7 @@ Public Class GameTests
     ''' schedule to the tip-off (team 5 human, the other AI); returns the host output.</summary>
     Private Shared Function StartUserGame(ByRef d As Integer) As String
         d = 1
-        While Not HasMe(d) OrElse Games(d).Any(Function(s) (s.Home = Me5 Or s.Visitor = Me5) And s.VisitorScore > 0)
+        While Not HasMe(d) OrElse Not Known(d) OrElse Games(d).Any(Function(s) (s.Home = Me5 Or s.Visitor = Me5) And s.VisitorScore > 0)
             d += 1
         End While
         Dim text = OpenDay(d) & Run("call loadPlaySim {""b1"":false,""b2"":false}")
@@ -119,7 +125,7 @@ Public Class GameTests
     <Fact>
     Public Sub J2_SimStopsAtTheUserGameAndStagesIt()
         Dim d = 1
-        While Not HasMe(d) OrElse ScheduleList(d).Count > 45 OrElse MyGame(d).VisitorScore > 0
+        While Not HasMe(d) OrElse Not Known(d) OrElse ScheduleList(d).Count > 45 OrElse MyGame(d).VisitorScore > 0
             d += 1
         End While
         OpenDay(d)
@@ -280,6 +286,11 @@ Public Class GameTests
             Next
         End If
         TeamList.Item(Me5).HumanOwned = False
+        ' The roster moves the closes of the days these tests jump over make, for every team (the
+        ' tournament rounds are set up after the close that would see them).
+        For t = 1 To TeamList.Count
+            Call New CRosterSetup().Initialize(t, False)
+        Next
         Try
             Return OpenDay(d) & Run("call loadChooseSimTime {""iDaysToSim"":" & days & "}", "call loadPlaySim {""b1"":false,""b2"":false}")
         Finally
