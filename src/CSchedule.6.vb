@@ -98,26 +98,7 @@ Partial Public Class CSchedule
                 ' Conferences without a tournament, other than "Ind", send their regular-season
                 ' leader. Members are sorted by ConfWins, highest first, and vHolder holds up to
                 ' 18 teams.
-                For j = 1 To 18
-                    vHolder(j) = 0
-                    vHold2(j) = 0
-                Next j
-                For j = 1 To ConferenceList.Item(i).NumTeams
-                    vHolder(j) = ConferenceList.Item(i).GetTeams(j)
-                    vHold2(j) = TeamList.Item(vHolder(j)).ConfWins
-                Next j
-                For X = 1 To ConferenceList.Item(i).NumTeams
-                    For j = 1 To ConferenceList.Item(i).NumTeams - 1
-                        If vHold2(j) < vHold2(j + 1) Then
-                            RankHolder = vHold2(j)
-                            vHold2(j) = vHold2(j + 1)
-                            vHold2(j + 1) = RankHolder
-                            vHold4 = vHolder(j)
-                            vHolder(j) = vHolder(j + 1)
-                            vHolder(j + 1) = vHold4
-                        End If
-                    Next j
-                Next X
+                SortConferenceByConfWins(i, vHolder, vHold2)
                 ' For a run of A teams level on ConfWins, each team's points scored against the
                 ' other teams of the run on days 43-112 are summed into vHold3, and the run is
                 ' reordered by that total. For example, of two tied teams, the one that scored
@@ -347,26 +328,7 @@ Partial Public Class CSchedule
             If ConferenceList.Item(i).ConfTourn = True Then
 
 
-                For j = 1 To 18
-                    vHolder(j) = 0
-                    vHold2(j) = 0
-                Next j
-                For j = 1 To ConferenceList.Item(i).NumTeams
-                    vHolder(j) = ConferenceList.Item(i).GetTeams(j)
-                    vHold2(j) = TeamList.Item(vHolder(j)).ConfWins
-                Next j
-                For X = 1 To ConferenceList.Item(i).NumTeams
-                    For j = 1 To ConferenceList.Item(i).NumTeams - 1
-                        If vHold2(j) < vHold2(j + 1) Then
-                            RankHolder = vHold2(j)
-                            vHold2(j) = vHold2(j + 1)
-                            vHold2(j + 1) = RankHolder
-                            vHold4 = vHolder(j)
-                            vHolder(j) = vHolder(j + 1)
-                            vHolder(j + 1) = vHold4
-                        End If
-                    Next j
-                Next X
+                SortConferenceByConfWins(i, vHolder, vHold2)
                 For X = 1 To ConferenceList.Item(i).NumTeams - 1
                     If vHold2(X) = vHold2(X + 1) Then
                         'check to be sure that teams that are
@@ -561,13 +523,7 @@ Partial Public Class CSchedule
         Next i
         ' vGameNo becomes the highest GameNo on days 1-142, so each game added below gets a number
         ' one above the previous one.
-        For i = 1 To 142
-            For j = 1 To ScheduleList(i).Count()
-                If ScheduleList(i).Item(j).GameNo > vGameNo Then
-                    vGameNo = ScheduleList(i).Item(j).GameNo
-                End If
-            Next j
-        Next i
+        vGameNo = HighestGameNo()
         'continue filling the post-season tournament schedules
         'first set up the national tournament schedule
         Q2 = New clsSchedule
@@ -1024,5 +980,56 @@ Partial Public Class CSchedule
             End If
         Next i
     End Sub
+
+    ''' <summary>
+    ''' Puts the teams of ConferenceList item iConf in vHolder(1 to NumTeams) and their ConfWins in
+    ''' vHold2, most wins first, and clears the slots after them up to 18 to 0. The bubble sort
+    ''' swaps only on fewer wins, so teams level on ConfWins keep their conference order.
+    ''' </summary>
+    Shared Sub SortConferenceByConfWins(ByRef iConf As Integer, ByRef vHolder() As Integer, ByRef vHold2() As Integer)
+        Dim j As Integer
+        Dim X As Integer
+        Dim RankHolder As Integer
+        Dim vHold4 As Integer
+
+        For j = 1 To 18
+            vHolder(j) = 0
+            vHold2(j) = 0
+        Next j
+        For j = 1 To ConferenceList.Item(iConf).NumTeams
+            vHolder(j) = ConferenceList.Item(iConf).GetTeams(j)
+            vHold2(j) = TeamList.Item(vHolder(j)).ConfWins
+        Next j
+        For X = 1 To ConferenceList.Item(iConf).NumTeams
+            For j = 1 To ConferenceList.Item(iConf).NumTeams - 1
+                If vHold2(j) < vHold2(j + 1) Then
+                    RankHolder = vHold2(j)
+                    vHold2(j) = vHold2(j + 1)
+                    vHold2(j + 1) = RankHolder
+                    vHold4 = vHolder(j)
+                    vHolder(j) = vHolder(j + 1)
+                    vHolder(j + 1) = vHold4
+                End If
+            Next j
+        Next X
+    End Sub
+
+    ''' <summary>
+    ''' Returns the highest GameNo on ScheduleList days 1 to 142, or 0 when none is above 0.
+    ''' </summary>
+    Shared Function HighestGameNo() As Integer
+        Dim i As Integer
+        Dim j As Integer
+        Dim vGameNo As Integer
+
+        For i = 1 To 142
+            For j = 1 To ScheduleList(i).Count()
+                If ScheduleList(i).Item(j).GameNo > vGameNo Then
+                    vGameNo = ScheduleList(i).Item(j).GameNo
+                End If
+            Next j
+        Next i
+        HighestGameNo = vGameNo
+    End Function
 
 End Class

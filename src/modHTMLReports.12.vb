@@ -83,35 +83,7 @@ Partial Module modHTMLReports
         For i = 1 To j
             If CurrentPlayers(i) > 0 Then
                 With PlayerList(CurrentPlayers(i))
-                    sLabel = .GetFirstName & " " & .GetLastName
-
-                    ' A player with Redshirt set gets the red shirt icon. One who used a redshirt
-                    ' but is not currently redshirting gets "(R)" after the year instead.
-                    If .RedshirtUsed = True Then
-                        If .Redshirt = True Then
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
-                        Else
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
-                        End If
-                    Else
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
-                    End If
-
-                    If .Scholarship = False Then
-                        sLabel = sLabel & "<i class='walking icon'></i>"
-                    End If
-
-                    If .InjuryID > 0 Then
-                        If .InjuryID < 55 Then
-                            ' The tooltip percent is half of each effect, each truncated. For
-                            ' example, EffEndurance 25 and EffScoring 15 give Int(12.5) + Int(7.5)
-                            ' = 12 + 7 = 19%. Injury IDs below 55 get the injured icon and 55 and
-                            ' above get the slash icon.
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
-                        Else
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
-                        End If
-                    End If
+                    sLabel = GetPlayerLabel(CurrentPlayers(i))
 
                     ' For Country 1 the row shows the high school, with hometown and state in one
                     ' column. For any other country the high school cell is empty and only
@@ -280,29 +252,7 @@ Partial Module modHTMLReports
         For i = 1 To NumPlayers
             If CurrentPlayers(i) > 0 Then
                 With PlayerList(CurrentPlayers(i))
-                    sLabel = .GetFirstName & " " & .GetLastName
-
-                    If .RedshirtUsed = True Then
-                        If .Redshirt = True Then
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
-                        Else
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
-                        End If
-                    Else
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
-                    End If
-
-                    If .Scholarship = False Then
-                        sLabel = sLabel & "<i class='walking icon'></i>"
-                    End If
-
-                    If .InjuryID > 0 Then
-                        If .InjuryID < 55 Then
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
-                        Else
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
-                        End If
-                    End If
+                    sLabel = GetPlayerLabel(CurrentPlayers(i))
 
                     ' A player whose scoring rating at index 3 is 0 or less gets zeros in every
                     ' skill column and empty star cells.
@@ -354,29 +304,7 @@ Partial Module modHTMLReports
             ' lists must share player indexing.
             If TeamList(iTeam).GetDepthChart(i) > 0 Then
                 With PlayerList(TeamList(iTeam).GetDepthChart(i))
-                    sLabel = .GetFirstName & " " & .GetLastName
-
-                    If .RedshirtUsed = True Then
-                        If .Redshirt = True Then
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
-                        Else
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
-                        End If
-                    Else
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
-                    End If
-
-                    If .Scholarship = False Then
-                        sLabel = sLabel & "<i class='walking icon'></i>"
-                    End If
-
-                    If .InjuryID > 0 Then
-                        If .InjuryID < 55 Then
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
-                        Else
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
-                        End If
-                    End If
+                    sLabel = GetPlayerLabel(TeamList(iTeam).GetDepthChart(i))
 
                     ' Position and ID are copied out before the With block switches to the stats
                     ' record, which has no player fields.
@@ -404,29 +332,7 @@ Partial Module modHTMLReports
         For i = 6 To 15
             If TeamList(iTeam).GetDepthChart(i) > 0 Then
                 With PlayerList(TeamList(iTeam).GetDepthChart(i))
-                    sLabel = .GetFirstName & " " & .GetLastName
-
-                    If .RedshirtUsed = True Then
-                        If .Redshirt = True Then
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
-                        Else
-                            sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
-                        End If
-                    Else
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
-                    End If
-
-                    If .Scholarship = False Then
-                        sLabel = sLabel & "<i class='walking icon'></i>"
-                    End If
-
-                    If .InjuryID > 0 Then
-                        If .InjuryID < 55 Then
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
-                        Else
-                            sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
-                        End If
-                    End If
+                    sLabel = GetPlayerLabel(TeamList(iTeam).GetDepthChart(i))
 
                     CurrentPos = .Position
                     CurrentID = CStr(.PlayerID)
@@ -442,5 +348,49 @@ Partial Module modHTMLReports
         PrintLine(4, "</table>")
 
     End Sub
+
+    ''' <summary>
+    ''' Returns the player cell text of the team report tables (roster, ratings, depth chart and
+    ''' player stats): the name, the class year with the redshirt mark, the walk-on icon and, for an
+    ''' injured player, the injury tooltip and icon.
+    ''' </summary>
+    Private Function GetPlayerLabel(ByRef iPlayer As Integer) As String
+        Dim sLabel As String
+
+        With PlayerList(iPlayer)
+            sLabel = .GetFirstName & " " & .GetLastName
+
+            ' A player with Redshirt set gets the red shirt icon. One who used a redshirt
+            ' but is not currently redshirting gets "(R)" after the year instead.
+            If .RedshirtUsed = True Then
+                If .Redshirt = True Then
+                    sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
+                Else
+                    sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
+                End If
+            Else
+                sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
+            End If
+
+            If .Scholarship = False Then
+                sLabel = sLabel & "<i class='walking icon'></i>"
+            End If
+
+            If .InjuryID > 0 Then
+                If .InjuryID < 55 Then
+                    ' The tooltip percent is half of each effect, each truncated. For
+                    ' example, EffEndurance 25 and EffScoring 15 give Int(12.5) + Int(7.5)
+                    ' = 12 + 7 = 19%. Injury IDs below 55 get the injured icon and 55 and
+                    ' above get the slash icon.
+                    sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
+                Else
+                    sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
+                End If
+            End If
+        End With
+
+        GetPlayerLabel = sLabel
+
+    End Function
 
 End Module

@@ -14,53 +14,32 @@ Partial Module modHTMLReports
     Public Sub OutputSchedule(ByRef iTeam As Integer)
         Dim s As Integer
         Dim i As Integer
-        Dim k As Integer
         Dim iOpp As Integer
         Dim iFor As Integer
         Dim iAgainst As Integer
         Dim iRank As Integer
         Dim iWins As Integer
         Dim iLosses As Integer
-        Dim iLeader(3) As Integer
-        Dim iLeaderVal(3) As Integer
-        Dim sLeader(3) As String
         Dim sOpponent As String
         Dim sResult As String
         Dim sRecord As String
+        Dim sLeaders As String
         Dim CurrentOutput As New StringBuilder
 
-        PrintLine(4, "<h5 class='ui header'><i class='calendar icon'></i><div class='content'>Schedule</div></h5>")
-        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
-        CurrentOutput.Append("<thead><tr><th>DATE</th><th>OPPONENT</th><th>RESULT</th><th>W-L</th><th>HIGH PTS</th><th>HIGH AST</th><th>HIGH REB</th></tr></thead>")
-
-        CurrentOutput.Append("<tbody>")
         For s = 1 To 142
             For i = 1 To ScheduleList(s).Count
                 With ScheduleList(s).Item(i)
                     If .Home = iTeam Or .Visitor = iTeam Then
-                        ' The leaders always come from the team's own side of the game.
                         If .Home = iTeam Then
                             iOpp = .Visitor
                             iFor = .HomeScore
                             iAgainst = .VisitorScore
                             iRank = .VisitorRank
-                            iLeader(1) = .HomeHighPointsPlayer
-                            iLeaderVal(1) = .HomeHighPoints
-                            iLeader(2) = .HomeHighAssistsPlayer
-                            iLeaderVal(2) = .HomeHighAssists
-                            iLeader(3) = .HomeHighReboundsPlayer
-                            iLeaderVal(3) = .HomeHighRebounds
                         Else
                             iOpp = .Home
                             iFor = .VisitorScore
                             iAgainst = .HomeScore
                             iRank = .HomeRank
-                            iLeader(1) = .VisitorHighPointsPlayer
-                            iLeaderVal(1) = .VisitorHighPoints
-                            iLeader(2) = .VisitorHighAssistsPlayer
-                            iLeaderVal(2) = .VisitorHighAssists
-                            iLeader(3) = .VisitorHighReboundsPlayer
-                            iLeaderVal(3) = .VisitorHighRebounds
                         End If
 
                         ' An opponent of 0 is not set yet and shows TBD. Played games show the rank
@@ -95,27 +74,37 @@ Partial Module modHTMLReports
                             If .HomeOT > 0 Or .VisitorOT > 0 Then sResult = sResult & " (OT)"
                             sResult = "<a href=Game" & CStr(.GameNo) & ".html>" & sResult & "</div></a>"
                             sRecord = iWins & "-" & iLosses
-                            For k = 1 To 3
-                                sLeader(k) = "<a href=" & PlayerList(iLeader(k)).UniquePID & ".html>" & Trim(Mid(PlayerList(iLeader(k)).GetFirstName, 1, 1)) & ". " & PlayerList(iLeader(k)).GetLastName & "</a> " & iLeaderVal(k)
-                            Next k
+                            ' The leaders always come from the team's own side of the game.
+                            If .Home = iTeam Then
+                                sLeaders = LeaderCell(.HomeHighPointsPlayer, .HomeHighPoints) & LeaderCell(.HomeHighAssistsPlayer, .HomeHighAssists) & LeaderCell(.HomeHighReboundsPlayer, .HomeHighRebounds)
+                            Else
+                                sLeaders = LeaderCell(.VisitorHighPointsPlayer, .VisitorHighPoints) & LeaderCell(.VisitorHighAssistsPlayer, .VisitorHighAssists) & LeaderCell(.VisitorHighReboundsPlayer, .VisitorHighRebounds)
+                            End If
                         Else
                             sResult = "-"
                             sRecord = ""
-                            For k = 1 To 3
-                                sLeader(k) = "-"
-                            Next k
+                            sLeaders = "<td>-</td><td>-</td><td>-</td>"
                         End If
 
-                        CurrentOutput.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td>" & sOpponent & "</td><td>" & sResult & "</td><td>" & sRecord & "</td><td>" & sLeader(1) & "</td><td>" & sLeader(2) & "</td><td>" & sLeader(3) & "</td></tr>")
+                        CurrentOutput.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td>" & sOpponent & "</td><td>" & sResult & "</td><td>" & sRecord & "</td>" & sLeaders & "</tr>")
                     End If
                 End With
             Next i
         Next s
-        CurrentOutput.Append("</tbody>")
-        PrintLine(4, CurrentOutput.ToString)
-        PrintLine(4, "</table>")
+
+        PrintReportTable("calendar", "Schedule", "DATE,OPPONENT,RESULT,W-L,HIGH PTS,HIGH AST,HIGH REB", CurrentOutput)
 
     End Sub
+
+    ''' <summary>
+    ''' Returns one leader cell of the schedule table: the player's initial and last name, linked
+    ''' to his page, then the value.
+    ''' </summary>
+    Private Function LeaderCell(ByRef iPlayer As Integer, ByRef iValue As Integer) As String
+        With PlayerList(iPlayer)
+            LeaderCell = "<td><a href=" & .UniquePID & ".html>" & Trim(Mid(.GetFirstName, 1, 1)) & ". " & .GetLastName & "</a> " & iValue & "</td>"
+        End With
+    End Function
 
     ''' <summary>
     ''' Writes the team's regular-season player stats from CurrentStatsList to file number 4, per
@@ -125,11 +114,14 @@ Partial Module modHTMLReports
     Public Sub OutputPlayerStats(ByRef iTeam As Integer)
         Dim i As Integer
         Dim k As Integer
-        Dim NumPlayers As Integer
-        Dim CurrentPlayers(15) As Integer
-        Dim sRowStart(15) As String
-        Dim sLabel As String
-        Dim CurrentOutput As New StringBuilder
+        Dim iPlayer As Integer
+        Dim sRowStart As String
+        Dim BasicOutput As New StringBuilder
+        Dim ShootingOutput As New StringBuilder
+        Dim AdvancedOutput As New StringBuilder
+        Dim MiscOutput As New StringBuilder
+        Dim iAttempts(5) As Integer
+        Dim iMade(5) As Integer
         Dim dShare(6) As Double
         Dim dPct(6) As Double
         Dim dPoss As Double
@@ -153,115 +145,9 @@ Partial Module modHTMLReports
         Dim sTOT As String
         Dim sAST As String
 
-        ' The position and player cells are the same in all four tables, so they are built once.
-        NumPlayers = TeamList(iTeam).NumPlayers
-        For i = 1 To NumPlayers
-            CurrentPlayers(i) = TeamList(iTeam).GetCurrentPlayers(i)
-            With PlayerList(CurrentPlayers(i))
-                sLabel = .GetFirstName & " " & .GetLastName
-
-                If .RedshirtUsed = True Then
-                    If .Redshirt = True Then
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "] <i class='tshirt red icon'></i>"
-                    Else
-                        sLabel = sLabel & " [" & ConvertToYear(.Experience) & "  - (R)]"
-                    End If
-                Else
-                    sLabel = sLabel & " [" & ConvertToYear(.Experience) & "]"
-                End If
-
-                If .Scholarship = False Then
-                    sLabel = sLabel & "<i class='walking icon'></i>"
-                End If
-
-                If .InjuryID > 0 Then
-                    If .InjuryID < 55 Then
-                        sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user injured red icon'></i></div>"
-                    Else
-                        sLabel = "<div data-tooltip='" & InjuryList(.InjuryID).GetInjuryName & " (" & CStr(Int((100 * (InjuryList(.InjuryID).EffEndurance / 100)) / 2) + Int(InjuryList(.InjuryID).EffScoring / 2)) & "% - " & .TimeInjured & " days)' data-position='top left'>" & sLabel & " <i class='user alternate slash red icon'></i></div>"
-                    End If
-                End If
-
-                sRowStart(i) = "<tr><td>" & ConvertPosition(.Position) & "</td><td><a href=" & .UniquePID & ".html>" & sLabel & "</a></td>"
-            End With
-        Next i
-
-        ' Basic stats, per game.
-        PrintLine(4, "<h5 class='ui header'><i class='chart bar icon'></i><div class='content'>Basic Stats</div></h5>")
-        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
-        CurrentOutput.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
-        CurrentOutput.Append("<tbody>")
-        For i = 1 To NumPlayers
-            With CurrentStatsList(CurrentPlayers(i))
-                If .G > 0 Then
-                    CurrentOutput.Append(sRowStart(i) & "<td>" & Format(.G, "0") & "</td><td>" & Format(.GS, "0") & "</td><td>" & Format(.MPG, "0.0") & "</td><td>" & Format(.FGM / .G, "0.0") & "</td><td>" & Format(.FGA / .G, "0.0") & "</td><td>" & Format(.FGPct, ".000") & "</td><td>" & Format(.FG3PM / .G, "0.0") & "</td><td>" & Format(.FG3PA / .G, "0.0") & "</td><td>" & Format(.FG3PPct, ".000") & "</td><td>" & Format(.FTM / .G, "0.0") & "</td><td>" & Format(.FTA / .G, "0.0") & "</td><td>" & Format(.FTPct, ".000") & "</td><td>" & Format(.ORPG, "0.0") & "</td><td>" & Format(.dRPG, "0.0") & "</td><td>" & Format(.RPG, "0.0") & "</td><td>" & Format(.APG, "0.0") & "</td><td>" & Format(.SPG, "0.0") & "</td><td>" & Format(.BPG, "0.0") & "</td><td>" & Format(.TOPG, "0.0") & "</td><td>" & Format(.Fouls / .G, "0.0") & "</td><td>" & Format(.PPG, "0.0") & "</td></tr>")
-                Else
-                    CurrentOutput.Append(sRowStart(i) & "<td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
-                End If
-            End With
-        Next i
-        CurrentOutput.Append("</tbody>")
-        PrintLine(4, CurrentOutput.ToString)
-        PrintLine(4, "</table>")
-
-        ' Shooting stats: shares of the player's attempts by range, then the percentage made from
-        ' each range. Shot location 16 is 0-3 feet, 12, 13 and 15 are 3-10 feet, 8 to 11 are 10-16
-        ' feet and 6 and 7 are 16 feet to the 3 point line.
-        CurrentOutput = New StringBuilder
-        PrintLine(4, "<h5 class='ui header'><i class='chart bar icon'></i><div class='content'>Shooting Stats</div></h5>")
-        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
-        CurrentOutput.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
-        CurrentOutput.Append("<tbody>")
-        For i = 1 To NumPlayers
-            With CurrentStatsList(CurrentPlayers(i))
-                If .FGA > 0 Then
-                    dShare(6) = .FG3PA / .FGA
-                    dShare(1) = 1 - dShare(6)
-                    dShare(2) = .GetFGLocA(16) / .FGA
-                    dShare(3) = (.GetFGLocA(12) + .GetFGLocA(13) + .GetFGLocA(15)) / .FGA
-                    dShare(4) = (.GetFGLocA(8) + .GetFGLocA(9) + .GetFGLocA(10) + .GetFGLocA(11)) / .FGA
-                    dShare(5) = dShare(1) - dShare(2) - dShare(3) - dShare(4)
-
-                    If (.FGA - .FG3PA) > 0 Then dPct(1) = (.FGM - .FG3PM) / (.FGA - .FG3PA) Else dPct(1) = 0
-                    If .GetFGLocA(16) > 0 Then dPct(2) = .GetFGLocM(16) / .GetFGLocA(16) Else dPct(2) = 0
-                    If (.GetFGLocA(12) + .GetFGLocA(13) + .GetFGLocA(15)) > 0 Then
-                        dPct(3) = (.GetFGLocM(12) + .GetFGLocM(13) + .GetFGLocM(15)) / (.GetFGLocA(12) + .GetFGLocA(13) + .GetFGLocA(15))
-                    Else
-                        dPct(3) = 0
-                    End If
-                    If (.GetFGLocA(8) + .GetFGLocA(9) + .GetFGLocA(10) + .GetFGLocA(11)) > 0 Then
-                        dPct(4) = (.GetFGLocM(8) + .GetFGLocM(9) + .GetFGLocM(10) + .GetFGLocM(11)) / (.GetFGLocA(8) + .GetFGLocA(9) + .GetFGLocA(10) + .GetFGLocA(11))
-                    Else
-                        dPct(4) = 0
-                    End If
-                    If (.GetFGLocA(6) + .GetFGLocA(7)) > 0 Then
-                        dPct(5) = (.GetFGLocM(6) + .GetFGLocM(7)) / (.GetFGLocA(6) + .GetFGLocA(7))
-                    Else
-                        dPct(5) = 0
-                    End If
-                    dPct(6) = .FG3PPct
-
-                    CurrentOutput.Append(sRowStart(i))
-                    For k = 1 To 6
-                        CurrentOutput.Append("<td>" & Format(dShare(k), ".000") & "</td>")
-                    Next k
-                    For k = 1 To 6
-                        CurrentOutput.Append("<td>" & Format(dPct(k), ".000") & "</td>")
-                    Next k
-                    CurrentOutput.Append("</tr>")
-                Else
-                    CurrentOutput.Append(sRowStart(i) & "<td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
-                End If
-            End With
-        Next i
-        CurrentOutput.Append("</tbody>")
-        PrintLine(4, CurrentOutput.ToString)
-        PrintLine(4, "</table>")
-
-        ' Advanced stats. The rate columns scale the player's share by the team totals while he
-        ' was on the floor: teamMinutes / 5 is the team's game minutes, and dPoss is the team's
-        ' possession estimate, averaged over both sides.
-        CurrentOutput = New StringBuilder
+        ' The advanced rate columns scale the player's share by the team totals while he was on
+        ' the floor: teamMinutes / 5 is the team's game minutes, and dPoss is the team's possession
+        ' estimate, averaged over both sides.
         With TeamStatsList(iTeam)
             teamMinutes = .TeamG * 240
             dPoss = 0
@@ -269,12 +155,63 @@ Partial Module modHTMLReports
                 dPoss = 0.5 * ((.OpponentFGA + 0.4 * .OpponentFTA - 1.07 * (.OpponentOffRebounds / (.OpponentOffRebounds + .TeamDefRebounds)) * (.OpponentFGA - .OpponentFGM) + .OpponentTurnovers) + (.TeamFGA + 0.4 * .TeamFTA - 1.07 * (.TeamOffRebounds / (.TeamOffRebounds + .TeamDefRebounds)) * (.TeamFGA - .TeamFGM) + .TeamTurnovers))
             End If
         End With
-        PrintLine(4, "<h5 class='ui header'><i class='chart bar icon'></i><div class='content'>Advanced Stats</div></h5>")
-        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
-        CurrentOutput.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
-        CurrentOutput.Append("<tbody>")
-        For i = 1 To NumPlayers
-            With CurrentStatsList(CurrentPlayers(i))
+
+        ' Each player gets a row in each of the four tables, and the position and player cells are
+        ' the same in all of them.
+        For i = 1 To TeamList(iTeam).NumPlayers
+            iPlayer = TeamList(iTeam).GetCurrentPlayers(i)
+            sRowStart = "<tr><td>" & ConvertPosition(PlayerList(iPlayer).Position) & "</td><td><a href=" & PlayerList(iPlayer).UniquePID & ".html>" & GetPlayerLabel(iPlayer) & "</a></td>"
+
+            With CurrentStatsList(iPlayer)
+                ' Basic stats, per game.
+                If .G > 0 Then
+                    BasicOutput.Append(sRowStart & "<td>" & Format(.G, "0") & "</td><td>" & Format(.GS, "0") & "</td><td>" & Format(.MPG, "0.0") & "</td><td>" & Format(.FGM / .G, "0.0") & "</td><td>" & Format(.FGA / .G, "0.0") & "</td><td>" & Format(.FGPct, ".000") & "</td><td>" & Format(.FG3PM / .G, "0.0") & "</td><td>" & Format(.FG3PA / .G, "0.0") & "</td><td>" & Format(.FG3PPct, ".000") & "</td><td>" & Format(.FTM / .G, "0.0") & "</td><td>" & Format(.FTA / .G, "0.0") & "</td><td>" & Format(.FTPct, ".000") & "</td><td>" & Format(.ORPG, "0.0") & "</td><td>" & Format(.dRPG, "0.0") & "</td><td>" & Format(.RPG, "0.0") & "</td><td>" & Format(.APG, "0.0") & "</td><td>" & Format(.SPG, "0.0") & "</td><td>" & Format(.BPG, "0.0") & "</td><td>" & Format(.TOPG, "0.0") & "</td><td>" & Format(.Fouls / .G, "0.0") & "</td><td>" & Format(.PPG, "0.0") & "</td></tr>")
+                Else
+                    BasicOutput.Append(sRowStart & "<td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                End If
+
+                ' Shooting stats: shares of the player's attempts by range, then the percentage
+                ' made from each range. Range 1 is every 2 point shot, 2 is shot location 16 (0-3
+                ' feet), 3 is locations 12, 13 and 15 (3-10 feet), 4 is 8 to 11 (10-16 feet) and
+                ' 5 is 6 and 7 (16 feet to the 3 point line).
+                If .FGA > 0 Then
+                    iAttempts(1) = .FGA - .FG3PA
+                    iMade(1) = .FGM - .FG3PM
+                    iAttempts(2) = .GetFGLocA(16)
+                    iMade(2) = .GetFGLocM(16)
+                    iAttempts(3) = .GetFGLocA(12) + .GetFGLocA(13) + .GetFGLocA(15)
+                    iMade(3) = .GetFGLocM(12) + .GetFGLocM(13) + .GetFGLocM(15)
+                    iAttempts(4) = .GetFGLocA(8) + .GetFGLocA(9) + .GetFGLocA(10) + .GetFGLocA(11)
+                    iMade(4) = .GetFGLocM(8) + .GetFGLocM(9) + .GetFGLocM(10) + .GetFGLocM(11)
+                    iAttempts(5) = .GetFGLocA(6) + .GetFGLocA(7)
+                    iMade(5) = .GetFGLocM(6) + .GetFGLocM(7)
+
+                    ' The share of range 5 is what the 2 point share leaves after ranges 2 to 4.
+                    dShare(6) = .FG3PA / .FGA
+                    dShare(1) = 1 - dShare(6)
+                    For k = 2 To 4
+                        dShare(k) = iAttempts(k) / .FGA
+                    Next k
+                    dShare(5) = dShare(1) - dShare(2) - dShare(3) - dShare(4)
+
+                    For k = 1 To 5
+                        If iAttempts(k) > 0 Then dPct(k) = iMade(k) / iAttempts(k) Else dPct(k) = 0
+                    Next k
+                    dPct(6) = .FG3PPct
+
+                    ShootingOutput.Append(sRowStart)
+                    For k = 1 To 6
+                        ShootingOutput.Append("<td>" & Format(dShare(k), ".000") & "</td>")
+                    Next k
+                    For k = 1 To 6
+                        ShootingOutput.Append("<td>" & Format(dPct(k), ".000") & "</td>")
+                    Next k
+                    ShootingOutput.Append("</tr>")
+                Else
+                    ShootingOutput.Append(sRowStart & "<td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
+                End If
+
+                ' Advanced stats.
                 If .G > 0 Then
                     If .FGA > 0 Or .FTA > 0 Then
                         sTS = Format(.Points / (2 * (.FGA + (.FTA * 0.44))), ".000")
@@ -320,24 +257,12 @@ Partial Module modHTMLReports
                     ' ON and OFF are the +/- per 40 minutes with the player on and off the court.
                     dOn = .OnFloor / .G / (.Minutes / .G) * 40
                     dOff = .OffFloor / .G / (40 - .Minutes / .G) * 40
-                    CurrentOutput.Append(sRowStart(i) & "<td>" & Format(dOn, "0.0") & "</td><td>" & Format(dOff, "0.0") & "</td><td>" & Format(dOn - dOff, "0.0") & "</td><td>" & sPER & "</td><td>" & sTS & "</td><td>" & sEFG & "</td><td>" & sORP & "</td><td>" & sDRP & "</td><td>" & sTRP & "</td><td>" & sASP & "</td><td>" & sSTP & "</td><td>" & sBLP & "</td><td>" & sTOV & "</td><td>" & sATO & "</td><td>" & sUSG & "</td></tr>")
+                    AdvancedOutput.Append(sRowStart & "<td>" & Format(dOn, "0.0") & "</td><td>" & Format(dOff, "0.0") & "</td><td>" & Format(dOn - dOff, "0.0") & "</td><td>" & sPER & "</td><td>" & sTS & "</td><td>" & sEFG & "</td><td>" & sORP & "</td><td>" & sDRP & "</td><td>" & sTRP & "</td><td>" & sASP & "</td><td>" & sSTP & "</td><td>" & sBLP & "</td><td>" & sTOV & "</td><td>" & sATO & "</td><td>" & sUSG & "</td></tr>")
                 Else
-                    CurrentOutput.Append(sRowStart(i) & "<td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                    AdvancedOutput.Append(sRowStart & "<td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                 End If
-            End With
-        Next i
-        CurrentOutput.Append("</tbody>")
-        PrintLine(4, CurrentOutput.ToString)
-        PrintLine(4, "</table>")
 
-        ' Miscellaneous stats, per game, with the drive, shot and touch rates.
-        CurrentOutput = New StringBuilder
-        PrintLine(4, "<h5 class='ui header'><i class='chart bar icon'></i><div class='content'>Miscellaneous Stats</div></h5>")
-        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
-        CurrentOutput.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
-        CurrentOutput.Append("<tbody>")
-        For i = 1 To NumPlayers
-            With CurrentStatsList(CurrentPlayers(i))
+                ' Miscellaneous stats, per game, with the drive, shot and touch rates.
                 If .Minutes > 0 Then
                     If .DrivesFaced > 0 Then sDrive = Format(.DrivesStopped / .DrivesFaced, ".000") Else sDrive = ".000"
                     If .ShotsFaced > 0 Then sPASF = Format(.PointsAllowed / .ShotsFaced, "0.00") Else sPASF = "0.00"
@@ -348,16 +273,30 @@ Partial Module modHTMLReports
                         sTOT = "0.0"
                         sAST = "0.0"
                     End If
-                    CurrentOutput.Append(sRowStart(i) & "<td>" & Format(.DrivesStopped / .G, "0.0") & "</td><td>" & Format(.DrivesFaced / .G, "0.0") & "</td><td>" & sDrive & "</td><td>" & Format(.TOForced / .G, "0.0") & "</td><td>" & Format(.PointsAllowed / .G, "0.0") & "</td><td>" & Format(.ShotsFaced / .G, "0.0") & "</td><td>" & sPASF & "</td><td>" & Format(.Touches / .G, "0.0") & "</td><td>" & sTOT & "</td><td>" & sAST & "</td><td>" & Format(.Charges / .G, "0.0") & "</td><td>" & Format(.Techs / .G, "0.0") & "</td></tr>")
+                    MiscOutput.Append(sRowStart & "<td>" & Format(.DrivesStopped / .G, "0.0") & "</td><td>" & Format(.DrivesFaced / .G, "0.0") & "</td><td>" & sDrive & "</td><td>" & Format(.TOForced / .G, "0.0") & "</td><td>" & Format(.PointsAllowed / .G, "0.0") & "</td><td>" & Format(.ShotsFaced / .G, "0.0") & "</td><td>" & sPASF & "</td><td>" & Format(.Touches / .G, "0.0") & "</td><td>" & sTOT & "</td><td>" & sAST & "</td><td>" & Format(.Charges / .G, "0.0") & "</td><td>" & Format(.Techs / .G, "0.0") & "</td></tr>")
                 Else
-                    CurrentOutput.Append(sRowStart(i) & "<td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                    MiscOutput.Append(sRowStart & "<td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                 End If
             End With
         Next i
-        CurrentOutput.Append("</tbody>")
-        PrintLine(4, CurrentOutput.ToString)
-        PrintLine(4, "</table>")
 
+        PrintReportTable("chart bar", "Basic Stats", "POS,PLAYER,GP,GS,MIN,FGM,FGA,FG%,3PM,3PA,3P%,FTM,FTA,FT%,ORB,DRB,TRB,AST,STL,BLK,TOV,PF,PTS", BasicOutput)
+        PrintReportTable("chart bar", "Shooting Stats", "POS,PLAYER,2PA,0-3A,3-10A,10-16A,16-3PA,3PA,2P%,0-3%,3-10%,10-16%,16-3P%,3P%", ShootingOutput)
+        PrintReportTable("chart bar", "Advanced Stats", "POS,PLAYER,ON,OFF,NET,PER,TS%,EFG%,ORB%,DRB%,TRB%,AST%,STL%,BLK%,TO%,A/TO,USG%", AdvancedOutput)
+        PrintReportTable("chart bar", "Miscellaneous Stats", "POS,PLAYER,DRVS,DRVF,STP%,TOFC,PTAL,SHTF,PA/SF,TCHS,TO/TCH,A/TCH,CHRG,TECH", MiscOutput)
+
+    End Sub
+
+    ''' <summary>
+    ''' Writes one report table to file number 4: the header with its icon and title, the table
+    ''' tag, then on one line a heading cell for each comma-separated name in sColumns and the rows
+    ''' built in CurrentOutput, and the closing tag.
+    ''' </summary>
+    Private Sub PrintReportTable(ByRef sIcon As String, ByRef sTitle As String, ByRef sColumns As String, ByRef CurrentOutput As StringBuilder)
+        PrintLine(4, "<h5 class='ui header'><i class='" & sIcon & " icon'></i><div class='content'>" & sTitle & "</div></h5>")
+        PrintLine(4, "<table class='ui selectable basic table' style='width:100%;'>")
+        PrintLine(4, "<thead><tr><th>" & Join(Split(sColumns, ","), "</th><th>") & "</th></tr></thead><tbody>" & CurrentOutput.ToString & "</tbody>")
+        PrintLine(4, "</table>")
     End Sub
 
 End Module

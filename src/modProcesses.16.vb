@@ -5,20 +5,19 @@ Partial Module modProcesses
     ''' Builds every conference tournament on GameDate 309, the day after conference play ends. The
     ''' first round is today's list (GameDate - 196, list 113) and each later round is the next day,
     ''' because UpdateConferenceTournaments fills a round from the day before. Teams are seeded by
-    ''' ConfWins, sorted the way InitializePostSeasonSchedules ranks conferences without a
-    ''' tournament. Games carry TournamentNumber = ConferenceID + 19. A game keyed by its home seed
-    ''' ("3-0") has its home team set and its visitor left for the updater; "0-0" is a placeholder
-    ''' the updater fills whole. Within a day the games go in the order the bracket pages number them.
+    ''' ConfWins with CSchedule.SortConferenceByConfWins, the sort InitializePostSeasonSchedules
+    ''' ranks conferences with. Games carry TournamentNumber = ConferenceID + 19. A game keyed by
+    ''' its home seed ("3-0") has its home team set and its visitor left for the updater; "0-0" is a
+    ''' placeholder the updater fills whole. Within a day the games go in the order the bracket pages
+    ''' number them.
     ''' </summary>
     Sub SetupConferenceTournaments()
         Dim i As Integer
         Dim j As Integer
-        Dim X As Integer
         Dim d As Integer
         Dim g As Integer
-        Dim RankHolder As Integer
         Dim vGameNo As Integer
-        Dim vHolder(0 To 18) As Integer, vHold2(0 To 18) As Integer, vHold4 As Integer
+        Dim vHolder(0 To 18) As Integer, vHold2(0 To 18) As Integer
         Dim sBracket As String
         Dim sDays() As String
         Dim sGames() As String
@@ -26,36 +25,11 @@ Partial Module modProcesses
         Dim Q2 As clsSchedule
 
         ' New games are numbered on from the highest GameNo, as in InitializePostSeasonSchedules.
-        For i = 1 To 142
-            For j = 1 To ScheduleList(i).Count()
-                If ScheduleList(i).Item(j).GameNo > vGameNo Then
-                    vGameNo = ScheduleList(i).Item(j).GameNo
-                End If
-            Next j
-        Next i
+        vGameNo = CSchedule.HighestGameNo()
 
         For i = 1 To ConferenceList.Count
             If ConferenceList.Item(i).ConfTourn = True Then
-                For j = 1 To 18
-                    vHolder(j) = 0
-                    vHold2(j) = 0
-                Next j
-                For j = 1 To ConferenceList.Item(i).NumTeams
-                    vHolder(j) = ConferenceList.Item(i).GetTeams(j)
-                    vHold2(j) = TeamList.Item(vHolder(j)).ConfWins
-                Next j
-                For X = 1 To ConferenceList.Item(i).NumTeams
-                    For j = 1 To ConferenceList.Item(i).NumTeams - 1
-                        If vHold2(j) < vHold2(j + 1) Then
-                            RankHolder = vHold2(j)
-                            vHold2(j) = vHold2(j + 1)
-                            vHold2(j + 1) = RankHolder
-                            vHold4 = vHolder(j)
-                            vHolder(j) = vHolder(j + 1)
-                            vHolder(j + 1) = vHold4
-                        End If
-                    Next j
-                Next X
+                CSchedule.SortConferenceByConfWins(i, vHolder, vHold2)
 
                 ' Days are split by "|", games by "," and home-visitor seeds by "-".
                 Select Case ConferenceList.Item(i).GetTournType
