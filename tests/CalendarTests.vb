@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports EVVITO
 Imports EVVITO.ModGlobals
@@ -21,18 +20,7 @@ Public Class CalendarTests
         League.GameDate = day
         UserLoaded = 1
         League.AutoOffseason = False
-        Dim output As New StringWriter
-        Dim previous = Console.Out
-        Console.SetOut(output)
-        Try
-            g_webUI.Execute("go dashboard.html")
-            For Each line In commands
-                g_webUI.Execute(line)
-            Next
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
+        Return PageHost.Run({"go dashboard.html"}.Concat(commands).ToArray())
     End Function
 
     Private Shared Function Rows(db As ElectricUI.Au.DataAccess.SQLite, sql As String) As Integer
@@ -94,16 +82,12 @@ Public Class CalendarTests
     End Sub
 
     Private Shared Function At141Commish() As String
-        Dim output As New StringWriter, previous = Console.Out
-        Console.SetOut(output)
+        UserLoaded = 0
         Try
-            UserLoaded = 0
-            g_webUI.Execute("call sidemenu.loadAdvance")
+            Return PageHost.Run("call sidemenu.loadAdvance")
         Finally
-            Console.SetOut(previous)
             UserLoaded = 1
         End Try
-        Return output.ToString()
     End Function
 
     <Fact>
@@ -111,15 +95,13 @@ Public Class CalendarTests
         League.SeasonID = League.FirstYear
         At(1)
         League.AutoOffseason = True
-        Dim output As New StringWriter, previous = Console.Out
-        Console.SetOut(output)
+        Dim o As String
         Try
-            g_webUI.Execute("call sidemenu.loadAdvance")
+            o = PageHost.Run("call sidemenu.loadAdvance")
         Finally
-            Console.SetOut(previous)
             League.AutoOffseason = False
         End Try
-        Assert.Contains("return: {""action"":true,""reload"":true,""nextpage"":""""}", output.ToString())
+        Assert.Contains("return: {""action"":true,""reload"":true,""nextpage"":""""}", o)
         Assert.Equal(56, League.GameDate)
     End Sub
 

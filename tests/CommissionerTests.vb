@@ -12,27 +12,6 @@ Public Class CommissionerTests
     Private Shared ReadOnly Built As New Lazy(Of String)(Function() Leagues.NewLeague("I10A"))
     Private Shared ReadOnly Bin As String = My.Application.Info.DirectoryPath
 
-    ''' <summary>Runs the commands on the live host and returns what it printed.</summary>
-    Private Shared Function Run(ParamArray commands() As String) As String
-        Return Capture(Sub()
-                           For Each line In commands
-                               g_webUI.Execute(line)
-                           Next
-                       End Sub)
-    End Function
-
-    Private Shared Function Capture(act As Action) As String
-        Dim output As New StringWriter
-        Dim previous = Console.Out
-        Console.SetOut(output)
-        Try
-            act()
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
-    End Function
-
     ''' <summary>The league, with the commissioner logged in on commishoffice.html.</summary>
     Private Shared Function Commish(ParamArray commands() As String) As String
         Assert.Contains("page: dashboard", Built.Value)
@@ -280,7 +259,7 @@ Public Class CommissionerTests
         File.Copy(dbPath, keep, True)
         Try
             ' The main menu's Edit Database button, on an instance behind the licence check.
-            Dim o = Capture(Sub() Call New EVVITO.mainmenu().loadEditDB(g_webUI, Nothing))
+            Dim o = Run(Sub() Call New EVVITO.mainmenu().loadEditDB(g_webUI, Nothing))
             Dialogs.Answer(Nothing, Sub() o &= Run("call loadSetupPage", "call loadEditTeam {""iTeam"":5}", "call loadEditPrimeColor",
                         "call loadSaveTeamEdit {""iTeam"":5,""sCity"":""Elm City"",""sTeam"":""Owls"",""sAbbrev"":""ELMC""}",
                         "call loadEditConf {""iConf"":1}", "call loadSaveConfEdit {""iConf"":1,""sConf"":""Crest League"",""sConfAbbrev"":""Crest""}"))

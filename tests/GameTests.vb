@@ -26,21 +26,6 @@ Public Class GameTests
     Public Sub New(l As League8)
     End Sub
 
-    ''' <summary>Runs host commands and returns what the host printed.</summary>
-    Private Shared Function Run(ParamArray commands() As String) As String
-        Dim output As New StringWriter
-        Dim previous = Console.Out
-        Console.SetOut(output)
-        Try
-            For Each line In commands
-                g_webUI.Execute(line)
-            Next
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
-    End Function
-
     Private Shared Function Games(d As Integer) As List(Of clsSchedule)
         Dim l As New List(Of clsSchedule)
         For g = 1 To ScheduleList(d).Count

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports EVVITO.ModGlobals
 
@@ -7,19 +6,6 @@ Imports EVVITO.ModGlobals
 ''' summer mail reaches SkipSummer. Its own league, since the commissioner advances it to day 56.
 ''' </summary>
 Public Class InboxTests
-    Private Shared Function Run(ParamArray commands() As String) As String
-        Dim sw As New StringWriter, prev = Console.Out
-        Console.SetOut(sw)
-        Try
-            For Each c In commands
-                g_webUI.Execute(c)
-            Next
-        Finally
-            Console.SetOut(prev)
-        End Try
-        Return sw.ToString()
-    End Function
-
     <Fact>
     Public Sub D6_InboxListsOpensMarksReadAndSkipsSummer()
         Assert.Contains("page: dashboard", Leagues.NewLeague("I5B"))

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Text.RegularExpressions
 Imports ElectricUI.Au.DataAccess
 Imports EVVITO
@@ -13,23 +12,19 @@ Imports Xunit
 Public Class LeagueInfoFixture
     Public Sub New()
         Leagues.NewLeague("I9A")
-        Dim prev = Console.Out
-        Console.SetOut(New StringWriter)
-        Try
-            For Each d In {92, 134, 0, 0}   ' 92 -> 99 watch list; 134 -> 141 schedule, 148, 155 preview
-                If d > 0 Then League.GameDate = d
-                Call New CRecruiting().InitializeRecruiting(True)
-            Next
-            League.GameDate = 197
-            g_webUI.Execute("go dayschedule.html")
-            intDay4Sim = 1
-            For g = 1 To ScheduleList(1).Count
-                ScheduleList(1).Item(g).PlayWatch = False
-            Next
-            GetType(dayschedule).GetMethod("RunSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New dayschedule, {g_webUI})
-        Finally
-            Console.SetOut(prev)
-        End Try
+        PageHost.Run(Sub()
+                         For Each d In {92, 134, 0, 0}   ' 92 -> 99 watch list; 134 -> 141 schedule, 148, 155 preview
+                             If d > 0 Then League.GameDate = d
+                             Call New CRecruiting().InitializeRecruiting(True)
+                         Next
+                         League.GameDate = 197
+                         g_webUI.Execute("go dayschedule.html")
+                         intDay4Sim = 1
+                         For g = 1 To ScheduleList(1).Count
+                             ScheduleList(1).Item(g).PlayWatch = False
+                         Next
+                         GetType(dayschedule).GetMethod("RunSim", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New dayschedule, {g_webUI})
+                     End Sub)
     End Sub
 End Class
 
@@ -38,20 +33,6 @@ Public Class LeagueInfoTests
 
     Public Sub New(f As LeagueInfoFixture)
     End Sub
-
-    Private Shared Function Run(ParamArray commands() As String) As String
-        Dim output As New StringWriter
-        Dim prev = Console.Out
-        Console.SetOut(output)
-        Try
-            For Each c In commands
-                g_webUI.Execute(c)
-            Next
-        Finally
-            Console.SetOut(prev)
-        End Try
-        Return output.ToString()
-    End Function
 
     ''' <summary>The text of the first line starting with start (html #id:, return:), tags removed.</summary>
     Private Shared Function Line(output As String, start As String) As String

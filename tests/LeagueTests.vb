@@ -17,25 +17,6 @@ Public Class LeagueTests
     Shared ReadOnly Saves As String = Path.Combine(Bin, "app", "disk", "saves")
     Shared ReadOnly Built As New Lazy(Of String)(Function() Leagues.NewLeague("I4A"))
 
-    ''' <summary>Runs host commands (or an action) and returns what the host printed.</summary>
-    Shared Function Run(ParamArray lines() As String) As String
-        Return Capture(Sub()
-                           For Each l In lines
-                               g_webUI.Execute(l)
-                           Next
-                       End Sub)
-    End Function
-    Shared Function Capture(a As Action) As String
-        Dim o As New StringWriter, prev = Console.Out
-        Console.SetOut(o)
-        Try
-            a()
-        Finally
-            Console.SetOut(prev)
-        End Try
-        Return o.ToString()
-    End Function
-
     ''' <summary>League I4A loaded and coach 1 logged in on the dashboard.</summary>
     Shared Sub InLeague()
         Dim unused = Built.Value
@@ -49,7 +30,7 @@ Public Class LeagueTests
 
     ''' <summary>Runs a (with its output captured) while answering the file dialog it opens with path.</summary>
     Shared Function WithDialog(path As String, a As Action) As String
-        Return Capture(Sub() Dialogs.Answer(path, a))
+        Return Run(Sub() Dialogs.Answer(path, a))
     End Function
 
     Shared Function Scalar(db As String, sql As String) As Object
@@ -63,8 +44,9 @@ Public Class LeagueTests
     Shared Function LastSave() As String
         Return CStr(Scalar(Path.Combine(Bin, "app", "data", "gamesettings.db"), "SELECT LastSave FROM Settings"))
     End Function
-    Shared Sub SetLastSave(v As String)
-        Using con As New SQLiteConnection("Data Source=" & Path.Combine(Bin, "app", "data", "gamesettings.db"))
+    ''' <summary>Sets the main menu's last save in the settings of a program folder (this one's by default).</summary>
+    Shared Sub SetLastSave(v As String, Optional folder As String = Nothing)
+        Using con As New SQLiteConnection("Data Source=" & Path.Combine(If(folder, Bin), "app", "data", "gamesettings.db"))
             con.Open()
             Using cmd As New SQLiteCommand("UPDATE Settings SET LastSave = @s", con)
                 cmd.Parameters.AddWithValue("@s", v)
@@ -108,12 +90,12 @@ Public Class LeagueTests
     Public Sub B1_ModesOpenLeagueSettingsAndCancelGoesToMenu()
         Dim ui As New WebUI()   ' no page classes: the main menu is not loaded
         Dim c As New create
-        Dim t = Capture(Sub()
-                            c.loadSandbox(ui, Nothing) : Assert.Equal(1, CV_Mode)
-                            c.loadUniverse(ui, Nothing) : Assert.Equal(3, CV_Mode)
-                            c.loadChallenge(ui, Nothing) : Assert.Equal(0, CV_Mode)
-                            Call New create2().loadCancel(ui, Nothing)
-                        End Sub)
+        Dim t = Run(Sub()
+                        c.loadSandbox(ui, Nothing) : Assert.Equal(1, CV_Mode)
+                        c.loadUniverse(ui, Nothing) : Assert.Equal(3, CV_Mode)
+                        c.loadChallenge(ui, Nothing) : Assert.Equal(0, CV_Mode)
+                        Call New create2().loadCancel(ui, Nothing)
+                    End Sub)
         Assert.Equal(3, t.Split({"goto: create2.html"}, StringSplitOptions.None).Length - 1)
         Assert.Contains("goto: html/mainmenu.html", t)
     End Sub
@@ -199,12 +181,12 @@ Public Class LeagueTests
         InLeague()
         SetLastSave(Path.Combine(Saves, "I4A.cbb"))
         League = Nothing
-        Dim t = Capture(Sub() Call New EVVITO.mainmenu().loadContinueGame(g_webUI, Nothing))
+        Dim t = Run(Sub() Call New EVVITO.mainmenu().loadContinueGame(g_webUI, Nothing))
         Assert.Contains("goto: html/loadleague.html", t)
         Assert.Equal("I4A", League.GetSaveName())
         Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
         SetLastSave(Path.Combine(Saves, "gone.cbb"))
-        t = Capture(Sub() Call New EVVITO.mainmenu().loadContinueGame(New WebUI(), Nothing))
+        t = Run(Sub() Call New EVVITO.mainmenu().loadContinueGame(New WebUI(), Nothing))
         Assert.Contains("goto: html/mainmenu.html", t)
         SetLastSave(Path.Combine(Saves, "I4A.cbb"))
     End Sub
@@ -289,7 +271,7 @@ Public Class LeagueTests
     <Fact>
     Public Sub C8_LeaveLeagueFreesItAndGoesToMenu()
         InLeague()
-        Dim t = Capture(Sub() Call New hamburger_helper().loadExitLeague(New WebUI(), Nothing))
+        Dim t = Run(Sub() Call New hamburger_helper().loadExitLeague(New WebUI(), Nothing))
         Assert.Contains("goto: html/mainmenu.html", t)
         Assert.Null(League)
         Assert.Null(g_gameDB)
@@ -332,7 +314,7 @@ Public Class LeagueTests
 
     <Fact>
     Public Sub A2_LicenceKeyManagementStartsTheWizard()
-        Dim t = Capture(Sub() Call New EVVITO.mainmenu().loadLicense(New WebUI(), Nothing))
+        Dim t = Run(Sub() Call New EVVITO.mainmenu().loadLicense(New WebUI(), Nothing))
         Assert.Contains("QlmLicenseWizard.exe is not on this machine", t)
     End Sub
 End Class

@@ -75,9 +75,9 @@ Public Class MpLeague
     End Function
 
     Private Function CommishUploads() As String
-        Dim out = MultiplayerTests.Run(FtpDetails("newpw", Pass))
+        Dim out = PageHost.Run(FtpDetails("newpw", Pass))
         autoSave()
-        Return out & MultiplayerTests.Run("call loadUpload")
+        Return out & PageHost.Run("call loadUpload")
     End Function
 
     Private Function OwnerFetches() As String
@@ -107,8 +107,8 @@ Public Class MpLeague
     Private Function CommishImports() As String
         Dim s = Submitted.Value
         Dim mp = Path.Combine(Bin, "app", "disk", "Multiplayer", "I11A")
-        Dim out = MultiplayerTests.Run("call loadDownload") & "-- downloaded: " & Listing(mp) & vbLf & "-- on ftp: " & Listing(Path.Combine(FtpRoot, "LeagueFiles", "I11A")) & vbLf
-        Return out & MultiplayerTests.Run("call loadImportFiles") & "-- train: " & TeamList.Item(5).FacTrainSpend & vbLf & "-- left: " & Listing(mp)
+        Dim out = PageHost.Run("call loadDownload") & "-- downloaded: " & Listing(mp) & vbLf & "-- on ftp: " & Listing(Path.Combine(FtpRoot, "LeagueFiles", "I11A")) & vbLf
+        Return out & PageHost.Run("call loadImportFiles") & "-- train: " & TeamList.Item(5).FacTrainSpend & vbLf & "-- left: " & Listing(mp)
     End Function
 
     ''' <summary>The files in dir and its subfolders, relative, sorted, comma separated.</summary>
@@ -143,29 +143,15 @@ Public Class OwnerSide
     End Sub
 
     Public Function Run(ParamArray commands() As String) As String
-        Dim output As New StringWriter, previous = Console.Out
-        Console.SetOut(output)
-        Try
-            For Each line In commands
-                Ui.Execute(line)
-            Next
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
+        Return PageHost.Run(Sub() Array.ForEach(commands, AddressOf Ui.Execute))
     End Function
 
     ''' <summary>The main menu's "update multiplayer league": its file dialog is answered with cbb.</summary>
     Public Function FetchLatest(cbb As String) As String
-        Dim output As New StringWriter, previous = Console.Out
-        Console.SetOut(output)
-        Try
-            Dim m As Object = Activator.CreateInstance(asm.GetType("EVVITO.mainmenu"))
-            Dialogs.Answer(cbb, Sub() m.loadUpdateMP(Ui, Nothing))
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
+        Return PageHost.Run(Sub()
+                                Dim m As Object = Activator.CreateInstance(asm.GetType("EVVITO.mainmenu"))
+                                Dialogs.Answer(cbb, Sub() m.loadUpdateMP(Ui, Nothing))
+                            End Sub)
     End Function
 
 End Class
@@ -177,20 +163,6 @@ Public Class MultiplayerTests
     Public Sub New(f As MpLeague)
         lg = f
     End Sub
-
-    ''' <summary>Runs host commands on the current host, returning what it printed.</summary>
-    Public Shared Function Run(ParamArray commands() As String) As String
-        Dim output As New StringWriter, previous = Console.Out
-        Console.SetOut(output)
-        Try
-            For Each line In commands
-                g_webUI.Execute(line)
-            Next
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
-    End Function
 
     Private Function Remote(ParamArray parts() As String) As String
         Return Path.Combine({lg.FtpRoot, "LeagueFiles", "I11A"}.Concat(parts).ToArray())

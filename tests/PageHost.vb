@@ -11,16 +11,22 @@ Imports EVVITO.ModGlobals
 ''' </summary>
 Public Module PageHost
     Public Function Open(page As String, ParamArray commands() As Object) As String
+        Return Run(Sub()
+                       LoadLimits()
+                       g_webUI = New WebUI(GetType(EVVITO.modfrmMain).Assembly)
+                       g_defaultDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/default.db", True, False)
+                       g_playercreationDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/playercreation.db", True, False)
+                       GetUSDatabaseInfo()
+                       g_webUI.GoToPage("html/" & page)
+                   End Sub) & Run(commands)
+    End Function
+
+    ''' <summary>Runs the commands on the current host (a step a test takes itself as an Action) and returns what was printed.</summary>
+    Public Function Run(ParamArray commands() As Object) As String
         Dim output As New StringWriter
         Dim previous = Console.Out
         Console.SetOut(output)
         Try
-            LoadLimits()
-            g_webUI = New WebUI(GetType(EVVITO.modfrmMain).Assembly)
-            g_defaultDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/default.db", True, False)
-            g_playercreationDB = New SQLite(My.Application.Info.DirectoryPath & "/app/data/playercreation.db", True, False)
-            GetUSDatabaseInfo()
-            g_webUI.GoToPage("html/" & page)
             For Each line In commands
                 If TypeOf line Is Action Then CType(line, Action)() Else g_webUI.Execute(line)
             Next
@@ -28,5 +34,10 @@ Public Module PageHost
             Console.SetOut(previous)
         End Try
         Return output.ToString()
+    End Function
+
+    ''' <summary>Runs one step a test takes itself and returns what was printed.</summary>
+    Public Function Run(act As Action) As String
+        Return Run(New Object() {act})
     End Function
 End Module

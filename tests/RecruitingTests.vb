@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports Xunit.Abstractions
 Imports Xunit.Sdk
@@ -27,17 +26,7 @@ Public Class RecruitingTests
 
     Private Shared Function Run(ParamArray commands() As String) As String
         Dim s = Start.Value
-        Dim output As New StringWriter
-        Dim previous = Console.Out
-        Console.SetOut(output)
-        Try
-            For Each line In commands
-                g_webUI.Execute(line)
-            Next
-        Finally
-            Console.SetOut(previous)
-        End Try
-        Return output.ToString()
+        Return PageHost.Run(commands)
     End Function
 
     Private Shared Function Pick(test As Func(Of EVVITO.clsRecruit, Boolean), Optional skip As Integer = 0) As Integer

@@ -17,16 +17,7 @@ Public Class StaffTests
 
     Private Shared Function Run(ParamArray commands() As String) As String
         Assert.Contains("page: dashboard", Built.Value)
-        Dim sw As New StringWriter, prev = Console.Out
-        Console.SetOut(sw)
-        Try
-            For Each line In commands
-                g_webUI.Execute(line)
-            Next
-        Finally
-            Console.SetOut(prev)
-        End Try
-        Return sw.ToString()
+        Return PageHost.Run(commands)
     End Function
 
     Private Shared Function Mails(subject As String) As Integer

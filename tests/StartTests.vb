@@ -1,6 +1,5 @@
 Imports System.Diagnostics
 Imports System.IO
-Imports System.Data.SQLite
 Imports Xunit
 
 ''' <summary>
@@ -16,13 +15,7 @@ Public Class StartTests
         Dim save = Path.Combine(dir, "app", "disk", "saves", "myleague.cbb")
         Directory.CreateDirectory(Path.GetDirectoryName(save))
         File.WriteAllText(save, "")
-        Using con As New SQLiteConnection("Data Source=" & Path.Combine(dir, "app", "data", "gamesettings.db"))
-            con.Open()
-            Using cmd As New SQLiteCommand("UPDATE Settings SET LastSave = @s", con)
-                cmd.Parameters.AddWithValue("@s", save)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        LeagueTests.SetLastSave(save, dir)
 
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(dir, "EVVITO.exe") & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True, .WorkingDirectory = dir}

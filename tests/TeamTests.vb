@@ -12,17 +12,7 @@ Public Class TeamTests
     ''' <summary>Logs coach 1 in again (dashboard), then runs the commands; returns the host output.</summary>
     Friend Shared Function Run(ParamArray commands() As String) As String
         Assert.Contains("page: dashboard", built.Value)
-        Dim sw As New StringWriter, prev = Console.Out
-        Console.SetOut(sw)
-        Try
-            g_webUI.Execute("call sidemenu.loadLogin {""i1"":1}")
-            For Each c In commands
-                g_webUI.Execute(c)
-            Next
-        Finally
-            Console.SetOut(prev)
-        End Try
-        Return sw.ToString()
+        Return PageHost.Run({"call sidemenu.loadLogin {""i1"":1}"}.Concat(commands).ToArray())
     End Function
 
     <Fact>
