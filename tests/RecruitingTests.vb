@@ -106,7 +106,8 @@ Public Class RecruitingTests
     <Fact>
     Public Sub I04_FilmAndHostAndVisitAreBookedAndCharged()
         Dim st = TeamList(T).GetState
-        hosted = Pick(Function(x) x.GetWSSNRank(1) > 1000 And x.GetHomeState = st Or x.GetWSSNRank(1) > 300 And x.GetWSSNRank(1) <= 1000 And (x.GetHomeState = st Or GetCloseStates(st, x.GetHomeState)))
+        ' A home-state recruit ranked past 1000 still agrees in R3 after the weeks have moved the ranks.
+        hosted = Pick(Function(x) x.GetWSSNRank(1) > 1000 And x.GetHomeState = st)
         Dim film = Pick(Function(x) x.GetInterest(T) > 0, 1)
         Dim budget = TeamList(T).CurrentBudget
         Dim o = Run("call loadRecruitPlayer {""iRecruit"":" & film & "}", "call loadGameTape {""iRecruit"":" & film & "}")
