@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 ''' <summary>
 ''' Answers, while an action runs, the file dialog it opens as a user would: types the path into the
 ''' file name box and presses Open (or Save); if the dialog refuses the path and stays open, presses
@@ -6,16 +8,16 @@
 Public Module Dialogs
     Public Sub Answer(path As String, action As Action)
         Dim typed As Boolean = False
-        Dim seen As Integer = 0
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                   If path Is Nothing OrElse f.GetType().Name = "MessageBoxForm" Then
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       f.Close()
+                                   ElseIf Not Listed(f) Then
+                                       Continue For
+                                   ElseIf path Is Nothing Then
                                        f.Close()
                                    ElseIf f.GetType().Name = "DialogForm" Then
-                                       ' The dialog lists its folder on a thread of its own; it is answered once that is done.
-                                       seen += 1
-                                       If seen < 5 Then Continue For
                                        Dim buttons = f.Controls.OfType(Of Button)()
                                        Dim press = buttons.First(Function(b) b.Text = "Cancel")
                                        If Not typed Then
@@ -35,4 +37,26 @@ Public Module Dialogs
             t.Stop()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Whether a dialog may be closed. Mono's file dialog lists its folder on a thread of its own, which then hands
+    ''' the list to the dialog's file view, and that view draws the thumbnails of its pictures on another thread: a
+    ''' dialog closed before either has reported makes it report to a closed window, and its exception ends the whole
+    ''' process. So a file dialog is done once its latest listing thread has ended and the view has taken the list
+    ''' (the view starts the thumbnails then; until then its thumbnail creator is Nothing). The thumbnail thread
+    ''' reports only while it holds its creator's lock: that lock is taken here and kept, so it can never report to
+    ''' the closed dialog (the dialog's own clean-up takes the same lock on this same thread).
+    ''' </summary>
+    Private Function Listed(f As Form) As Boolean
+        Dim view = f.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.GetType().Name = "MWFFileView")
+        If view Is Nothing Then Return True
+        Dim worker = CType(Field(Field(view, "vfs"), "worker"), Threading.Thread)
+        Dim thumbnails = Field(view, "thumbCreator")
+        If worker Is Nothing OrElse worker.IsAlive OrElse thumbnails Is Nothing Then Return False
+        Return Threading.Monitor.TryEnter(Field(thumbnails, "lockobject"))
+    End Function
+
+    Private Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o)
+    End Function
 End Module
