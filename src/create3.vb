@@ -131,7 +131,15 @@ Partial Public Class create3
         Dim filename As String = ""
         webui.runOnUIThread(
         Sub()
-
+            Dim myDialog As New System.Windows.Forms.OpenFileDialog
+            myDialog.InitialDirectory = My.Application.Info.DirectoryPath & "\app\disk\graphics\coaches\fac\"
+            myDialog.Title = "Available Photos"
+            myDialog.Filter = "DDS:CB 2024 Photo Files|*.png; *.jpg; *.gif"
+            If myDialog.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
+                filename = myDialog.SafeFileName
+                UserImage = "fac/" & filename
+                webui.html("#imguser", "<img src=disk://graphics/coaches/fac/" & filename & ">")
+            End If
         End Sub)
         Return Nothing
     End Function

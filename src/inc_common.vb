@@ -18,8 +18,9 @@ Public Class inc_common
     End Sub
 
     ''' <summary>
-    ''' Marks the game as exiting and releases the league data. Unlike leaving a league, it
-    ''' keeps the database handles and UserLoaded and does not change the page.
+    ''' Marks the game as exiting, releases the league data and ends the program (ExitApp).
+    ''' Unlike leaving a league, it keeps the database handles and UserLoaded and does not
+    ''' change the page.
     ''' </summary>
     Public Function loadExitGame(webui As WebUI, jsonObj As Object)
         StopAllSounds()
@@ -55,6 +56,7 @@ Public Class inc_common
         RecruitReportList = Nothing
         TransferList = Nothing
         ExitLoop = 0
+        ExitApp()
         Return Nothing
     End Function
 

@@ -72,6 +72,7 @@ Public Class mainmenu
         If s_dr.HasRows Then
             Do While s_dr.Read()
                 strLastSave = s_dr(1)
+                If s_dr(7) = True Then g_iSound = 1 Else g_iSound = 0
                 If fileExists(strLastSave) = True Then
                     ' Only the file name after the last backslash is shown, upper-cased. Example:
                     ' "...\saves\myleague.cbb" is shown as "[MYLEAGUE.CBB]".
@@ -630,9 +631,7 @@ Public Class mainmenu
                                         FileCopy(My.Application.Info.DirectoryPath & "/app/disk/saves/backups/" & strName & "/career.cbb", My.Application.Info.DirectoryPath & "/app/disk/saves/" & strName & "/career.cbb")
 
                                         'copy back all the coach files
-                                        dirtext = "*.cbb"
-                                        ' This pattern matches every .cbb in the backup folder,
-                                        ' career.cbb included, so that file is copied again here.
+                                        dirtext = "*.coa"
                                         strPath1 = My.Application.Info.DirectoryPath & "/app/disk/saves/backups/" & strName & "/"
 
                                         entry = Dir(strPath1 & dirtext, FileAttribute.Normal)
@@ -666,8 +665,9 @@ Public Class mainmenu
     End Function
 
     Public Function loadExit(ByVal webui As WebUI, ByVal jsonObj As Object)
-        ' This only sets the flag; nothing in this method closes the window.
+        ' The flag is set, then the program's exit routine closes the window.
         ExitSkip = True
+        ExitApp()
         Return Nothing
 
     End Function

@@ -8,7 +8,6 @@ Module modfrmMain
     Public Sub Main()
         LoadLimits()
         g_webUI = New WebUI(GetType(modfrmMain).Assembly)
-        g_webUI.GoToPage("html/mainmenu.html")
-        g_webUI.Run(Console.In)
+        g_webUI.Run(Console.In, "html/mainmenu.html")
     End Sub
 End Module

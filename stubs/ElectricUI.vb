@@ -2,8 +2,8 @@
 ' name in the game assembly, their lifecycle is run as the real host did, and every page write is
 ' printed to Console.Out as one plain line.
 '
-' Start:  Dim ui As New WebUI(pagesAssembly) : g_webUI = ui : ui.GoToPage("html/mainmenu.html") : ui.Run(Console.In)
-' Run reads one command a line until "quit" or the end of input. Execute(line) runs one command.
+' Start:  Dim ui As New WebUI(pagesAssembly) : g_webUI = ui : ui.Run(Console.In, "html/mainmenu.html")
+' Run opens the page, then reads one command a line until "quit" or the end of input. Execute(line) runs one command.
 '
 ' Commands (in place of clicks and the page's JavaScript):
 '   call [target.]function [json]  call a handler function. target: the current page (default), one of its
@@ -22,6 +22,9 @@
 '                                  script contains text, the next messagePumpAll calls the function
 '                                  (as "call" does, no arguments). "reply" alone drops every rule.
 '   quit                           stop Run. Empty lines and lines starting with # are ignored.
+'   <button text>                  while a command or page waits on a dialog (a message box; page handlers
+'                                  hand out the program's hidden window as its owner): press that button.
+'                                  Run reads only these lines then, as the dialog blocks the page.
 '
 ' Output lines (text after the colon is printed as is; newlines in it are printed as \n):
 '   > <command>                    echo of each command
@@ -47,6 +50,7 @@
 '   error at: <where> | <first stack frame with a source line, else the first>
 '   exit: Application.Exit         Run ended because the program called Application.Exit
 '   reply: <function>              a reply rule's call runs (then its return: or error: lines)
+'   dialog: <title>                a dialog waits for a button (typed lines are echoed as "> OK")
 '
 ' Application.Exit: when WinForms can start (a display, e.g. xvfb-run -a), Run reads the commands inside a
 ' WinForms message loop, one command per timer tick, so Application.Exit ends Run after the current command,
@@ -88,9 +92,10 @@ Namespace ElectricUI
         Public Overridable Function GetBackgroundURL() As String Implements ICustomPageBackground.GetBackgroundURL
             Return ""
         End Function
+        ''' <summary>The host's window, as a page stands for the program's window (the owner of its dialogs).</summary>
         Public ReadOnly Property Handle As IntPtr Implements System.Windows.Forms.IWin32Window.Handle
             Get
-                Return IntPtr.Zero
+                Return WebUI.Window.Handle
             End Get
         End Property
     End Class
@@ -172,6 +177,16 @@ Namespace ElectricUI
         Private input As IO.TextReader
         Private stopped As Boolean
         Private WithEvents tmr As System.Windows.Forms.Timer
+        Private dialogShown As System.Windows.Forms.Form
+        Private Shared _window As System.Windows.Forms.Form
+
+        ''' <summary>The program's window: hidden, as no page is drawn (created on first use).</summary>
+        Friend Shared ReadOnly Property Window As System.Windows.Forms.Form
+            Get
+                If _window Is Nothing Then _window = New System.Windows.Forms.Form
+                Return _window
+            End Get
+        End Property
 
         Public Sub New()
             Me.New(Nothing)
@@ -428,20 +443,22 @@ Namespace ElectricUI
         End Sub
 
         ' ---- commands ----
-        ''' <summary>Reads commands from input until "quit" or its end (see the top of this file).</summary>
-        Public Sub Run(input As IO.TextReader)
+        ''' <summary>Opens page (if given), then reads commands from input until "quit" or its end (see the top of this file).</summary>
+        Public Sub Run(input As IO.TextReader, Optional page As String = Nothing)
             Me.input = input
             stopped = False
             messagePumpAll(0)
             If Not noDisplay Then
                 tmr = New System.Windows.Forms.Timer With {.Interval = 1}
                 tmr.Start()
+                If page IsNot Nothing Then GoToPage(page)
                 System.Windows.Forms.Application.Run(New System.Windows.Forms.ApplicationContext())
                 tmr.Stop()
                 tmr.Dispose()
                 tmr = Nothing
                 If Not stopped Then Out("exit: Application.Exit")
             Else
+                If page IsNot Nothing Then GoToPage(page)
                 While Not stopped
                     ReadOne()
                 End While
@@ -449,9 +466,24 @@ Namespace ElectricUI
         End Sub
 
         Private Sub tmr_Tick(sender As Object, e As EventArgs) Handles tmr.Tick
-            tmr.Stop()
-            ReadOne()
-            If stopped Then System.Windows.Forms.Application.ExitThread() Else tmr.Start()
+            If busy = 0 Then
+                ReadOne()
+                If stopped Then System.Windows.Forms.Application.ExitThread()
+                Return
+            End If
+            ' A command or page is running: while it waits on a dialog, each line presses one of its buttons.
+            Dim dialog = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().LastOrDefault(Function(f) f.Modal)
+            If dialog Is Nothing OrElse stopped Then Return
+            If dialog IsNot dialogShown Then Out("dialog: " & dialog.Text)
+            dialogShown = dialog
+            Dim line As String = input.ReadLine()
+            If line Is Nothing Then
+                stopped = True
+                Return
+            End If
+            Out("> " & line.Trim())
+            Dim button = dialog.Controls.OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(b) b.Text.Equals(line.Trim(), StringComparison.OrdinalIgnoreCase))
+            If button Is Nothing Then Out("error: " & dialog.Text & " has no button " & line.Trim()) Else button.PerformClick()
         End Sub
 
         Private Sub ReadOne()

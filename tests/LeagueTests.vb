@@ -78,6 +78,19 @@ Public Class LeagueTests
     End Sub
 
     <Fact>
+    Public Sub B4_ChosenPhotoIsTheNewCoachsPhoto()
+        Dim photo = Path.Combine(Bin, "app", "disk", "graphics", "coaches", "fac", "face17.jpg")
+        Directory.CreateDirectory(Path.GetDirectoryName(photo))
+        File.WriteAllText(photo, "")
+        PageHost.Open("create.html", "call loadQuickStart {""s1"":""I4P""}", "call loadPageItems")
+        Dim t = WithDialog(photo, Sub() g_webUI.Execute("call loadChangePhoto"))
+        Run("call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}", "call loadShowJobs {""hconly"":true}", "call loadSavePlayer " & Leagues.CoachJson)
+        Assert.Contains("html #imguser: <img src=disk://graphics/coaches/fac/face17.jpg>", t)
+        Assert.Equal("fac/face17.jpg", CoachList.Item(CoachList.Count).GetCoachPhoto())
+        File.Delete(photo)
+    End Sub
+
+    <Fact>
     Public Sub B2_B3_ExistingSaveNameIsRefused()
         Dim unused = Built.Value
         Dim t = PageHost.Open("create.html", "call loadQuickStart {""s1"":""I4A""}", "go create2.html", "call loadContinue {""st1"":""I4A""}")
@@ -194,7 +207,11 @@ Public Class LeagueTests
     <Fact>
     Public Sub C4_RestoreCopiesTheBackupBack()
         InLeague()
-        Run("call hamburger_helper.loadSaveGame")
+        ' Notes written after a save reach the files with the next save, which backs up the one before.
+        Run("call sidemenu.loadSaveNotes {""s1"":""after the backup""}", "call hamburger_helper.loadSaveGame")
+        Dim coa = Path.Combine(Saves, "I4A", "Ann Lee.coa")
+        Dim notes = "SELECT COUNT(*) FROM CoachNotes WHERE Notes = 'after the backup'"
+        Assert.Equal(1L, Scalar(coa, notes))
         Dim career = Path.Combine(Saves, "I4A", "career.cbb")
         Using con As New SQLiteConnection("Data Source=" & career)
             con.Open()
@@ -206,6 +223,7 @@ Public Class LeagueTests
         t = WithDialog(Path.Combine(bk, "I4A.cbb"), Sub() Call New EVVITO.mainmenu().loadRestore(g_webUI, Nothing))
         Assert.Contains("js: _e.include.msgbox2Toast('Backup Restored')", t)
         Assert.True(CLng(Scalar(career, "SELECT COUNT(*) FROM TeamPrestige")) > 0)
+        Assert.Equal(0L, Scalar(coa, notes))
     End Sub
 
     ''' <summary>Writes a one-team 2023 league save (coach Bo Cole heads team 1) from the 2023 records, in the order
@@ -279,16 +297,15 @@ Public Class LeagueTests
     End Sub
 
     <Fact>
-    Public Sub A4_ExitGameCancelKeepsLeagueConfirmFreesIt()
+    Public Sub A4_ExitGameCancelKeepsLeagueConfirmEndsProgram()
         InLeague()
         Run("call inc_common.loadNoExitGame")
-        Assert.False(ExitState)
         Assert.NotNull(League)
-        Dim t = Run("call inc_common.loadExitGame")
-        Assert.Contains("return: null", t)
-        Assert.True(ExitState)
+        ' Typed into the host's loop as the start reads them: the confirmed exit ends it (Application.Exit).
+        Dim t = Run(Sub() g_webUI.Run(New StringReader("call inc_common.loadExitGame" & vbLf & "go office.html")))
+        Assert.Contains("exit: Application.Exit", t)
+        Assert.DoesNotContain("> go office.html", t)
         Assert.Null(League)
-        ExitState = False : FormsAreClosing = False
     End Sub
 
     <Fact>

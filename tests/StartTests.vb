@@ -3,34 +3,54 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Job A1: the start opens the main menu, which shows the last save and then runs the licence check.
+''' Jobs A1 and A2: the start opens the main menu, which shows the last save and then runs the licence check.
 ''' The program runs as its own process, since the licence refusal ends it with Environment.Exit.
 ''' </summary>
 Public Class StartTests
-    <Fact>
-    Public Sub A1_StartShowsLastSaveThenLicenceRefusalEndsProgram()
+    ''' <summary>Runs the start in a copy of the program folder (setup gets the copy), types the lines and
+    ''' returns what it printed once it has ended by itself with code 0: standard input stays open.</summary>
+    Shared Function Start(setup As Action(Of String), ParamArray typed() As String) As String
         Dim bin = Path.GetDirectoryName(GetType(EVVITO.modfrmMain).Assembly.Location)
         Dim dir = Path.Combine(Path.GetTempPath(), "evvito-a1-" & Guid.NewGuid().ToString("N"))
         My.Computer.FileSystem.CopyDirectory(bin, dir)
-        Dim save = Path.Combine(dir, "app", "disk", "saves", "myleague.cbb")
-        Directory.CreateDirectory(Path.GetDirectoryName(save))
-        File.WriteAllText(save, "")
-        LeagueTests.SetLastSave(save, dir)
+        setup(dir)
 
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(dir, "EVVITO.exe") & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True, .WorkingDirectory = dir}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim text As String
         Using p = Process.Start(info)
-            ' Standard input stays open and silent: only the licence check can end this run.
             Dim output = p.StandardOutput.ReadToEndAsync()
+            For Each line In typed
+                p.StandardInput.WriteLine(line)
+            Next
+            p.StandardInput.Flush()
             Dim ended = p.WaitForExit(120000)
             If Not ended Then p.Kill()
-            Assert.True(ended, "the program kept running past the licence check: " & output.Result)
-            Dim text = output.Result
-            Assert.Contains("MYLEAGUE.CBB]", text)
-            Assert.Contains("LICENSE KEY MANAGEMENT", text)
+            text = output.Result
+            Assert.True(ended, "the program kept running past the licence check: " & text)
             Assert.Equal(0, p.ExitCode)
         End Using
         Directory.Delete(dir, True)
+        Return text
+    End Function
+
+    <Fact>
+    Public Sub A1_StartShowsLastSaveThenLicenceRefusalEndsProgram()
+        Dim text = Start(Sub(dir)
+                             Dim save = Path.Combine(dir, "app", "disk", "saves", "myleague.cbb")
+                             Directory.CreateDirectory(Path.GetDirectoryName(save))
+                             File.WriteAllText(save, "")
+                             LeagueTests.SetLastSave(save, dir)
+                         End Sub)
+        Assert.Contains("MYLEAGUE.CBB]", text)
+        Assert.Contains("LICENSE KEY MANAGEMENT", text)
+    End Sub
+
+    <Fact>
+    Public Sub A1_A2_DamagedLicenceSettingsShowTheQlmMessageThenEndProgram()
+        Dim text = Start(Sub(dir) File.WriteAllText(Directory.GetFiles(dir, "*.lw.xml").Single(), "garbage<"), "OK")
+        Assert.Contains("dialog: QLM" & Environment.NewLine & "> OK", text)
+        Assert.DoesNotContain("error", text)
     End Sub
 End Class
