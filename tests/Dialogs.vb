@@ -13,11 +13,11 @@ Public Module Dialogs
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                    If f.GetType().Name = "MessageBoxForm" Then
                                        f.Close()
-                                   ElseIf Not Listed(f) Then
+                                   ElseIf f.GetType().Name <> "DialogForm" OrElse Not Listed(f) Then
                                        Continue For
                                    ElseIf path Is Nothing Then
                                        f.Close()
-                                   ElseIf f.GetType().Name = "DialogForm" Then
+                                   Else
                                        Dim buttons = f.Controls.OfType(Of Button)()
                                        Dim press = buttons.First(Function(b) b.Text = "Cancel")
                                        If Not typed Then
