@@ -64,17 +64,6 @@ Partial Public Class CSimEngine
                 g_AwayScore = mWorking.ScoreAway
                 g_HomeScore = mWorking.ScoreHome
                 PSDoevents()
-            ElseIf GameType = 100 Then
-                'tournament
-                g_AwayScore = mWorking.ScoreAway
-                g_HomeScore = mWorking.ScoreHome
-                ' GameType 100 hands off to UpdateTournament and AddTMStats and returns at once.
-                ' It skips the roster merge, records, schedule, logs, injuries, the game story and
-                ' the EndGameCalled flag.
-                UpdateTournament()
-                AddTMStats()
-                g_iProgress = 1
-                Exit Sub
             End If
 
             mWorking.IsDeadball = True
@@ -106,6 +95,18 @@ Partial Public Class CSimEngine
                     End If
                 Next j
             Next i
+            If GameType = 100 Then
+                'tournament
+                g_AwayScore = mWorking.ScoreAway
+                g_HomeScore = mWorking.ScoreHome
+                ' GameType 100 hands off to UpdateTournament and AddTMStats once the players on the
+                ' floor are merged, and returns. It skips records, schedule, logs, injuries, the
+                ' game story and the EndGameCalled flag.
+                UpdateTournament()
+                AddTMStats()
+                g_iProgress = 1
+                Exit Sub
+            End If
             ' Player-of-the-game rating: points, steals and blocks count double, rebounds and
             ' assists count once. Example: 20 points, 8 rebounds, 3 assists, 1 steal and 0 blocks
             ' give 40 + 8 + 3 + 2 = 53. x restarts at 0 for each team, so a player needs a

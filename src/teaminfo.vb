@@ -983,8 +983,8 @@ Public Class teaminfo
                 'champ only
                 teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
             Else
-                'all rounds
-                teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID >= " & CStr(iTournID) & " ORDER BY SeasonID Desc")
+                'this conference's own tournament
+                teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
             End If
             For Each data As Dictionary(Of String, Object) In teamDataList
                 count = count + 1
@@ -1010,10 +1010,10 @@ Public Class teaminfo
         Else 'all other awards
 
             If i = 25 Then
-                s = "Norton Award Player"
+                s = "Norton Award"
                 sAwardFile = "disk://graphics/trophies/award_norton.png"
             ElseIf i = 26 Then
-                s = League.GetMainTourn & " Tournament MOP"
+                s = League.GetMainTourn & " Tournament Most Outstanding Player"
                 sAwardFile = "disk://graphics/trophies/award_mop.png"
             ElseIf i = 27 Then
                 s = "WS Player of the Year"
@@ -1025,7 +1025,7 @@ Public Class teaminfo
                 s = "WS Freshman of the Year"
                 sAwardFile = "disk://graphics/trophies/award_foy.png"
             ElseIf i = 30 Then
-                s = "WS Coach of the Year"
+                s = "WS Coach of the Year Award"
                 sAwardFile = "disk://graphics/trophies/award_coy.png"
             ElseIf i = 31 Then
                 s = "All-American 1st Team"

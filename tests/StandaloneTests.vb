@@ -98,16 +98,33 @@ Public Class StandaloneTests
 
     <Fact>
     Public Sub O4_SimulatedGamesFillScoresStatsAndTheNextRound()
-        Dim o = PageHost.Open("tournamentmakersetup.html", MakerSteps("O4", "call loadAutoFill {""region"":1}", "call loadMakeTM",
-                              "call loadNextGame", "call loadSimTM", "call loadNextGame", "call loadSimTM", "call loadTMStats"))
-        Assert.Contains("Simulate ", o)
+        ' Region 1 game by game: the first round (games 1-8), then games 9-15, where each team plays again.
+        PageHost.Open("tournamentmakersetup.html", MakerSteps("O4", "call loadAutoFill {""region"":1}", "call loadMakeTM"))
         Dim db As New ElectricUI.Au.DataAccess.SQLite(Path.Combine(tournaments, "O4.trn"))
+        For game = 1 To 15
+            Dim before = db.loadDataListSQL("SELECT * FROM Stats")
+            Assert.Contains("Simulate ", PageHost.Run("call loadNextGame", "call loadSimTM"))
+            ' A player who sits a game out keeps his totals; one who plays adds a game.
+            Dim after = db.loadDataListSQL("SELECT * FROM Stats")
+            For Each b In before
+                Dim a = after.First(Function(r) r("PlayerID") = b("PlayerID"))
+                If a("G") = b("G") Then Assert.Equal(b, a) Else Assert.Equal(b("G") + 1, a("G"))
+            Next
+        Next
         Dim played = db.loadDataListSQL("SELECT * FROM Scores WHERE Region = 1 AND HomeScore + AwayScore > 0 ORDER BY GameNumber")
-        Assert.Equal(2, played.Count)
-        Dim winner = If(played(0)("HomeScore") > played(0)("AwayScore"), played(0)("Home"), played(0)("Away"))
-        Assert.Equal(winner, db.loadDataListSQL("SELECT Home FROM Scores WHERE Region = 1 AND GameNumber = 9")(0)("Home"))
-        Assert.True(db.loadDataListSQL("SELECT COUNT(*) AS n FROM Stats")(0)("n") > 0)
+        Dim stats = db.loadDataListSQL("SELECT * FROM Stats")
         db.Dispose()
+        Assert.Equal(15, played.Count)
+        Assert.Equal(If(played(0)("HomeScore") > played(0)("AwayScore"), played(0)("Home"), played(0)("Away")), played(8)("Home"))
+        ' Each team's Stats points are the points it scored in its games.
+        For Each g In played
+            For Each side In {"Home", "Away"}
+                Dim team = TeamList(g(side)).GetSchoolName
+                Assert.Equal(played.Sum(Function(x) If(x("Home") = g(side), CLng(x("HomeScore")), If(x("Away") = g(side), CLng(x("AwayScore")), 0L))),
+                             stats.Where(Function(r) r("Team") = team).Sum(Function(r) CLng(r("Points"))))
+            Next
+        Next
+        Dim o = PageHost.Run("call loadTMStats")
         Assert.Contains("<th>Player</th>", o)
     End Sub
 
