@@ -892,7 +892,7 @@ Public Class almanac
                 html.Append("<tr><td><img src='disk://graphics/trophies/award_foy.png' style='width:23px; height:29px'> <b>WS Freshman of the Year</b></td><td><img src='disk://graphics/logos/" & TeamList.Item(colAwards.Item(0).Item("TeamID")).GetLogoPath & "' style='width:29px; height:29px'>" & colAwards.Item(0).Item("PlayerName") & " (" & TeamList.Item(colAwards.Item(0).Item("TeamID")).GetSchoolName & ")</td><td></td><td></td><td></td><td></td></tr>")
             End If
 
-            strTitle = "WS Coach of the Year"
+            strTitle = "WS Coach of the Year Award"
             colAwards = g_gameDB.loadDataListSQL("SELECT * FROM Awards Where Season = " & intSeason & " AND AwardName = '" & Replace(strTitle, "'", "''") & "'")
             If colAwards.Count > 0 Then
                 html.Append("<tr><td><img src='disk://graphics/trophies/award_coy.png' style='width:23px; height:29px'> <b>WS Coach of the Year</b></td><td><img src='disk://graphics/logos/" & TeamList.Item(colAwards.Item(0).Item("TeamID")).GetLogoPath & "' style='width:29px; height:29px'>" & colAwards.Item(0).Item("PlayerName") & " (" & TeamList.Item(colAwards.Item(0).Item("TeamID")).GetSchoolName & ")</td><td></td><td></td><td></td><td></td></tr>")

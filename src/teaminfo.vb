@@ -977,15 +977,10 @@ Public Class teaminfo
             'update award count - win count supercedes champ
             count = 0
 
-            ' League tournaments (1 to 19) and the named tournaments (90 to 93) match one TournID
-            ' exactly. Conference IDs, 20 and up, take the other branch.
-            If iTournID <= 19 Or iTournID >= 90 Then
-                'champ only
-                teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
-            Else
-                'this conference's own tournament
-                teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
-            End If
+            ' League tournaments (1 to 19), the named tournaments (90 to 93) and a conference's own
+            ' tournament (20 and up) each match one TournID exactly.
+            'champ only
+            teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
             For Each data As Dictionary(Of String, Object) In teamDataList
                 count = count + 1
                 sHTML.Append("<tr><td>" & data("ChampSchool") & " (" & data("SeasonID") & ")</td></tr>")

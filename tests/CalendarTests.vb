@@ -6,7 +6,7 @@ Imports EVVITO.ModGlobals
 ''' Jobs H1-H11: the side menu's Advance button and each calendar stage's page, on one quick-start
 ''' league (coach 1 Ann Lee at team 5) shared by the class. Each test sets League.GameDate and the
 ''' smallest state its stage needs, then presses Advance / opens the stage page through the host.
-''' H09a_F9 reads the awards H09a stored back on the team pages, so it runs after H09a.
+''' H09a_F9_K6 reads the awards H09a stored back on the team pages and in the almanac, so it runs after H09a.
 ''' </summary>
 <TestCaseOrderer("Tests.ByNameOrderer", "Tests")>
 Public Class CalendarTests
@@ -253,12 +253,15 @@ Public Class CalendarTests
     End Sub
 
     <Fact>
-    Public Sub H09a_F9_TeamInfoListsTheAwardsTheStageStored()
-        ' Awards H09a's stage chose, each under its option on the winner's team page.
-        For Each award In {(25, "Norton Award"), (26, League.GetMainTourn & " Tournament Most Outstanding Player"), (30, "WS Coach of the Year Award")}
+    Public Sub H09a_F9_K6_TeamPagesAndAlmanacListTheAwardsTheStageStored()
+        ' Awards H09a's stage chose, each under its option on the winner's team page and in the almanac's season.
+        Dim almanac = At(344, "go almanac.html", "call loadShowAwardWinners {""yearselect"":" & League.SeasonID & ",""conf"":0}")
+        Dim mop = League.GetMainTourn & " Tournament Most Outstanding Player"
+        For Each award In {(25, "Norton Award", "Norton Award"), (26, mop, mop), (30, "WS Coach of the Year Award", "WS Coach of the Year")}
             Dim row = g_gameDB.loadDataListSQL($"SELECT * FROM Awards WHERE Season = {League.SeasonID} AND AwardName = '{award.Item2}'")(0)
             Dim o = At(344, "call sidemenu.loadTeamMenu {""i1"":" & row("TeamID") & "}", "go teaminfo.html", "call loadShowAward {""option"":" & award.Item1 & "}")
             Assert.Contains($"<tr><td>{row("PlayerName")} ({League.SeasonID})</td></tr>", o)
+            Assert.Contains($"<b>{award.Item3}</b></td><td><img src='disk://graphics/logos/{TeamList.Item(row("TeamID")).GetLogoPath}' style='width:29px; height:29px'>{row("PlayerName")}", almanac)
         Next
     End Sub
 
