@@ -102,8 +102,9 @@ Public Class boxscore
         Dim sAway As String
 
 
-        ' Reads the game at gameLoc1/gameLoc2, which must already point at the selected game. Only
-        ' returnCharts looks it up when both are 0.
+        ' Reads the game at gameLoc1/gameLoc2: cleared here, so returnCharts looks up the linked
+        ' game (g_SelectedBox) again.
+        gameLoc1 = 0 : gameLoc2 = 0 : returnCharts(webui, Nothing)
         With ScheduleList(gameLoc1).Item(gameLoc2)
 
             ' The same gameLoc1 + 196 value is passed to ConvertLogDate for the log file name, so

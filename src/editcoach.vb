@@ -424,6 +424,7 @@ Public Class editcoach
             ' without clothing.
             test = (RandomRange(1, CoachEnd))
             .SetCoachPhoto(test & ".png")
+            sPhotoChosen = test & ".png"
             .CoachStyle = (RandomRange(1, ClothesEnd))
             ' Every skill starts at 20 before the rating is distributed.
             .SetDefSkill(20, 1)

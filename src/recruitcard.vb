@@ -61,6 +61,8 @@ Public Class recruitcard
 
     ' Pagemodal overridables
     Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        g_SelectedPID = CInt(quueryStringParams("recruitID"))
+        CardLocation = Array.IndexOf(CardOrder, g_SelectedPID) ' previous/next step from this card's slot
     End Sub
 
     ' Pagemodal overridables

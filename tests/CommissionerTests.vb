@@ -185,6 +185,25 @@ Public Class CommissionerTests
     End Sub
 
     <Fact>
+    Public Sub M8_NewCoachAfterAnEditKeepsHisOwnPhoto()
+        ' A photo in the coaches' folder, picked for coach 2 but not saved.
+        Dim pic = Path.Combine(Bin, "app/disk/graphics/coaches/fac/i18coach.png")
+        Directory.CreateDirectory(Path.GetDirectoryName(pic))
+        File.WriteAllText(pic, "")
+        Try
+            Dim o = ""
+            Dialogs.Answer(pic, Sub() o = Commish("call loadEditCoach", "call editcoach.loadEditCoach {""i1"":2}", "call loadChangePhoto"))
+            Assert.Contains("html #imgeditpic: <img src='disk://graphics/coaches/fac/i18coach.png'", o)
+            Run("call editcoach.loadNewCoach")
+            Dim photo = CoachList(CoachList.Count).GetCoachPhoto
+            Run("call loadSaveCoach {""s1"":""Bo"",""s2"":""Nye"",""i2"":50}")
+            Assert.Equal(photo, CoachList(CoachList.Count).GetCoachPhoto)
+        Finally
+            File.Delete(pic)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub M9_ExportEditImport()
         Commish()
         Dim db = Path.Combine(Bin, "app/disk/saves/I10A/DB/I10Aedit.db")

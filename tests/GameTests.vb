@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports EVVITO
 Imports EVVITO.ModGlobals
@@ -219,15 +218,13 @@ Public Class GameTests
         OpenDay(d)
         Run("call loadChooseSimTime {""iDaysToSim"":1}", "call loadPlaySim {""b1"":false,""b2"":false}")
         Dim g = ScheduleList(d).Item(1)
-        ' What the page's boxscore-link sets before it opens the page.
-        g_SelectedBox = CStr(g.GameNo)
-        gameLoc1 = d
-        gameLoc2 = 1
-        Dim text = Run("go boxscore.html", "call returnCharts")
+        Dim text = Run("go boxscore.html?boxscoreID=" & g.GameNo, "call returnCharts")
         Assert.DoesNotContain("error", text)
         Assert.Contains("html #awaysboxgrid: ", text)
         Assert.Contains(TeamList.Item(g.Home).GetSchoolName, text)
-        Assert.NotEmpty(Directory.GetFiles(Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "I8A", "gamelogs"), "*.html"))
+        Assert.Contains("F<br>" & g.VisitorScore & "<br>" & g.HomeScore & "</font>", text)
+        ' The banner links the log only when this game's log file exists.
+        Assert.Contains("<u>View Game Log</u>", text)
     End Sub
 
     <Fact>

@@ -249,10 +249,14 @@ Public Class LeagueInfoTests
 
     <Fact>
     Public Sub K12_BoxscoreLinkSelectsTheGame()
-        Dim game = ScheduleList(1).Item(1)
-        Dim o = Run("go boxscore.html?boxscoreID=" & game.GameNo, "call returnCharts")
-        Assert.Equal(CStr(game.GameNo), g_SelectedBox)
-        Assert.Contains("return: {", o)
+        ' Two links in a row: each box score shows its own game's teams and final score.
+        For Each game In {ScheduleList(1).Item(1), ScheduleList(1).Item(2)}
+            Dim o = Run("go boxscore.html?boxscoreID=" & game.GameNo, "call returnCharts")
+            Assert.DoesNotContain("error", o)
+            Assert.Contains(TeamList.Item(game.Visitor).GetSchoolName, Line(o, "html #awayteam:"))
+            Assert.Contains(TeamList.Item(game.Home).GetSchoolName, Line(o, "html #hometeam:"))
+            Assert.Contains("F|" & game.VisitorScore & "|" & game.HomeScore & "|", Line(o, "html #boxscorebanner:"))
+        Next
     End Sub
 
     <Fact>

@@ -75,8 +75,7 @@ Public Class RecruitingTests
         Assert.Contains(Name(a) & " has been added to both lists", o)
         Assert.Contains(Name(a) & " is already on the call list", o)
         Assert.Equal(1, Rows(o))
-        g_SelectedPID = b
-        o = Run("modal recruitcard", "call recruitcard.loadRCAddWatchList")
+        o = Run("modal recruitcard?recruitID=" & b, "call recruitcard.loadRCAddWatchList")
         Assert.Equal(b, TeamList(T).GetWatchList(2))
         o = Run("close", "call loadRemoveBoth {""iRecruit"":" & a & "}")
         Assert.Contains("html #labCalls: 0/50", o)
@@ -97,8 +96,7 @@ Public Class RecruitingTests
         Assert.Contains(Name(r) & " has had his scholarship offer revoked!", o)
         Assert.False(RecruitList(r).GetScholarshipOffer(T))
         Assert.Equal(interest - 40, RecruitList(r).GetInterest(T))
-        g_SelectedPID = r
-        Run("modal recruitcard", "call recruitcard.loadRCOfferScholarship", "close")
+        Run("modal recruitcard?recruitID=" & r, "call recruitcard.loadRCOfferScholarship", "close")
         Assert.True(RecruitList(r).GetScholarshipOffer(T))
         Assert.Equal(left - 1, TeamList(T).ScholarshipsAvail)
     End Sub
@@ -123,33 +121,33 @@ Public Class RecruitingTests
         Assert.Equal(hosted, TeamList(T).GetHosting(1))
         Assert.Equal(hosted, TeamList(T).GetVisiting(1))
         Assert.Equal(3, TeamList(T).GetVisitPitch(1))
-        g_SelectedPID = Pick(Function(x) x.GetInterest(T) > 0, 2)
+        Dim card = Pick(Function(x) x.GetInterest(T) > 0, 2)
         budget = TeamList(T).CurrentBudget
-        Run("modal recruitcard", "call recruitcard.ShowRecruitCardItems", "call recruitcard.loadRCFilm", "close")
-        Assert.Equal(g_SelectedPID, TeamList(T).GetGameTapes(2))
+        Run("modal recruitcard?recruitID=" & card, "call recruitcard.ShowRecruitCardItems", "call recruitcard.loadRCFilm", "close")
+        Assert.Equal(card, TeamList(T).GetGameTapes(2))
         Assert.Equal(budget - 20, TeamList(T).CurrentBudget)
     End Sub
 
     <Fact>
     Public Sub I05_RecruitCardAndDetailsAndNextCard()
         Dim r = Pick(Function(x) x.GetInterest(T) > 0, 3)
-        g_SelectedPID = r
-        Dim o = Run(Filter(108, 1, 8), "modal recruitcard", "call recruitcard.ShowRecruitCardItems", "call loadMoreData {""iRecruit"":" & r & "}")
+        Dim o = Run(Filter(108, 1, 8), "modal recruitcard?recruitID=" & r, "call recruitcard.ShowRecruitCardItems", "call loadMoreData {""iRecruit"":" & r & "}")
         Assert.Contains("html #recruitcardheader: ", o)
-        Assert.Contains(Name(r), o)
+        Assert.Contains(UCase(RecruitList(r).GetLastName) & "</b></p>", o)
         Assert.Contains("html #reccard_ratingsarea: <i>Ratings Not Scouted</i>", o)
         Assert.Contains("WSSN RANKINGS</h4><div class='ui list'><div class='item'><div class='ui horizontal  label' style='background-color:#e6b219; color:white'>National - Overall</div>#" & RecruitList(r).GetWSSNRank(1), o)
         Assert.Contains("html #moredata_name: " & Name(r) & " (", o)
+        ' Next steps from the linked recruit's place in the list's card order.
+        Dim nxt = CardOrder(Array.IndexOf(CardOrder, r) + 1)
         o = Run("call recruitcard.ShowNextRecruit", "close")
         Assert.Contains("js: vbDisplayNewRecruitCard()", o)
-        Assert.Equal(CardOrder(CardLocation), g_SelectedPID)
+        Assert.Contains(UCase(RecruitList(nxt).GetLastName) & "</b></p>", o)
     End Sub
 
     <Fact>
     Public Sub I06_TextingPitchRecordsRecruitPriority()
         Dim r = Pick(Function(x) x.GetInterest(T) > 0, 4)
-        g_SelectedPID = r
-        Dim o = Run("modal recruitcard", "call recruitcard.ShowRecruitCardItems", "call recruitcard.ShowText", "call recruitcard.loadRCResponse [2]")
+        Dim o = Run("modal recruitcard?recruitID=" & r, "call recruitcard.ShowRecruitCardItems", "call recruitcard.ShowText", "call recruitcard.loadRCResponse [2]")
         Assert.Contains("Hey Coach. What's up?", o)
         Assert.Contains("Pitch Coach Discipline <sup> No Info Yet</sup>", o)
         ' The recruit answers when a roll is within the coach's recruiting rating; otherwise he
@@ -206,8 +204,7 @@ Public Class RecruitingTests
         Assert.True(verbals.Count > 1)
         Assert.All(verbals, Sub(v) Assert.True(RecruitList(CInt(v("Recruit"))).Verbal And RecruitList(CInt(v("Recruit"))).CommittedTeam = CInt(v("Team"))))
         Assert.Equal(T, RecruitList(mine).CommittedTeam)
-        g_SelectedPID = filmed
-        o = Run("modal recruitcard", "call recruitcard.ShowRecruitCardItems", "close")
+        o = Run("modal recruitcard?recruitID=" & filmed, "call recruitcard.ShowRecruitCardItems", "close")
         Assert.Contains("<div class='label' style='display:flex; align-items:left; color:#F3F4F4'>Overall</div>", o)
         o = Run("go recruitrankings.html", "call loadRankings {""iConf"":0}", "call loadShowTeamRecruits {""iTeam"":" & T & "}")
         Assert.Contains("<a teamID = " & T & " class ='team-link'>", o)
@@ -238,8 +235,7 @@ Public Class RecruitingTests
             Dim n = Enumerable.Range(1, 5).Count(Function(k) RecruitList(i).GetPlayerTop(k) > 0)
             If RecruitList(i).Verbal And n < fewest Then best = i : fewest = n
         Next
-        g_SelectedPID = best
-        Dim o = Run("modal schoolreveal", "close")
+        Dim o = Run("modal recruitcard?recruitID=" & best, "modal schoolreveal", "close")
         Assert.Contains("html #spot1: ", o)
         Assert.Contains("html #spot3: ", o)
         Assert.Contains("html #spot4: " & TeamList(RecruitList(best).CommittedTeam).GetSchoolName, o)
@@ -264,8 +260,7 @@ Public Class RecruitingTests
             If Not RecruitList(k).GetScholarshipOffer(T) And k <> r Then Run("call loadOfferScholarship {""iRecruit"":" & k & "}")
             k += 1
         End While
-        g_SelectedPID = r
-        Dim o = Run("call loadRecruitPlayer {""iRecruit"":" & r & "}", "modal recruitcard", "call recruitcard.ShowRecruitCardItems", "close")
+        Dim o = Run("call loadRecruitPlayer {""iRecruit"":" & r & "}", "modal recruitcard?recruitID=" & r, "call recruitcard.ShowRecruitCardItems", "close")
         Assert.Contains("<i class='graduation cap icon'></i>No Scholarships Left</button>", o)
         Assert.Contains("html #rcscholarship_area: <button type='button' class='ui labeled icon fluid green disabled button' id='btnrc_offerscholarship'>", o)
     End Sub
@@ -292,8 +287,7 @@ Public Class RecruitingTests
     <Fact>
     Public Sub R4_TextsAndCallsStopWhenQuestionsRunOut()
         Dim r = Pick(Function(x) x.GetInterest(T) <= 0)
-        g_SelectedPID = r
-        Run("modal recruitcard", "call recruitcard.ShowRecruitCardItems")
+        Run("modal recruitcard?recruitID=" & r, "call recruitcard.ShowRecruitCardItems")
         While TeamList(T).QuestionsLeft > 0
             Assert.Contains("Sorry Coach but I'm busy.", Run("call recruitcard.ShowText", "call recruitcard.loadRCResponse [1]"))
         End While
