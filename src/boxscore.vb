@@ -102,9 +102,9 @@ Public Class boxscore
         Dim sAway As String
 
 
-        ' Reads the game at gameLoc1/gameLoc2: cleared here, so returnCharts looks up the linked
-        ' game (g_SelectedBox) again.
-        gameLoc1 = 0 : gameLoc2 = 0 : returnCharts(webui, Nothing)
+        ' Reads the game at gameLoc1/gameLoc2: cleared here, so the linked game (g_SelectedBox) is
+        ' looked up again.
+        gameLoc1 = 0 : gameLoc2 = 0 : FindGame()
         With ScheduleList(gameLoc1).Item(gameLoc2)
 
             ' The same gameLoc1 + 196 value is passed to ConvertLogDate for the log file name, so
@@ -800,21 +800,11 @@ Public Class boxscore
         Return "app://backgrounds/bg.png"
     End Function
 
-    ''' <summary>
-    ''' Builds the chart data as a dictionary. In every key, team1 is the visitor and team2 the home
-    ''' team.
-    ''' </summary>
-    Public Function returnCharts(webui As ElectricUI.WebUI, jsonObj As Object) As Object
-
+    ''' <summary>Finds the selected game (g_SelectedBox) in the schedule.</summary>
+    Private Sub FindGame()
         Dim i As Integer
         Dim j As Integer
-        Dim iMaxLength As Integer
-        Dim iPeriod(10) As String
-        Dim iNumber(2, 10) As Integer
-        Dim iRecords As Integer
         Dim z As Integer
-
-        Dim r As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
 
         ' Both globals at 0 means no game location is set. The search stores the match in gameLoc1
         ' and gameLoc2, so later calls skip it. If no GameNo matches, both stay 0.
@@ -833,6 +823,24 @@ Public Class boxscore
                 Next
             Next
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Builds the chart data as a dictionary. In every key, team1 is the visitor and team2 the home
+    ''' team.
+    ''' </summary>
+    Public Function returnCharts(webui As ElectricUI.WebUI, jsonObj As Object) As Object
+
+        Dim i As Integer
+        Dim j As Integer
+        Dim iMaxLength As Integer
+        Dim iPeriod(10) As String
+        Dim iNumber(2, 10) As Integer
+        Dim iRecords As Integer
+
+        Dim r As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
+
+        FindGame()
 
         With ScheduleList(gameLoc1).Item(gameLoc2)
 
