@@ -979,7 +979,6 @@ Public Class teaminfo
 
             ' League tournaments (1 to 19), the named tournaments (90 to 93) and a conference's own
             ' tournament (20 and up) each match one TournID exactly.
-            'champ only
             teamDataList = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where ChampID = " & CStr(League.TeamLoaded) & " AND TournID = " & CStr(iTournID) & " ORDER BY SeasonID Desc")
             For Each data As Dictionary(Of String, Object) In teamDataList
                 count = count + 1

@@ -481,9 +481,10 @@ Namespace ElectricUI
                 stopped = True
                 Return
             End If
-            Out("> " & line.Trim())
-            Dim button = dialog.Controls.OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(b) b.Text.Equals(line.Trim(), StringComparison.OrdinalIgnoreCase))
-            If button Is Nothing Then Out("error: " & dialog.Text & " has no button " & line.Trim()) Else button.PerformClick()
+            line = line.Trim()
+            Out("> " & line)
+            Dim button = dialog.Controls.OfType(Of System.Windows.Forms.Button)().FirstOrDefault(Function(b) b.Text.Equals(line, StringComparison.OrdinalIgnoreCase))
+            If button Is Nothing Then Out("error: " & dialog.Text & " has no button " & line) Else button.PerformClick()
         End Sub
 
         Private Sub ReadOne()
