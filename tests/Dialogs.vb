@@ -8,25 +8,35 @@ Imports System.Reflection
 Public Module Dialogs
     Public Sub Answer(path As String, action As Action)
         Dim typed As Boolean = False
+        Dim pressing As Boolean = False
+        ' A dialog still shown is acted on once it is done (Listed) and no press of ours is still running: a press may
+        ' open a message box (a refused path), through which the timer goes on ticking, and once that box
+        ' is closed the dialog lists its folder anew before the press returns.
+        Dim act = Sub(f As Form)
+                      If pressing OrElse Not f.Visible OrElse Not Listed(f) Then Return
+                      If path Is Nothing Then
+                          f.Close()
+                          Return
+                      End If
+                      Dim buttons = f.Controls.OfType(Of Button)()
+                      Dim press = buttons.First(Function(b) b.Text = "Cancel")
+                      If Not typed Then
+                          typed = True
+                          f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                          press = buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
+                      End If
+                      pressing = True
+                      press.PerformClick()
+                      pressing = False
+                  End Sub
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                    If f.GetType().Name = "MessageBoxForm" Then
                                        f.Close()
-                                   ElseIf f.GetType().Name <> "DialogForm" OrElse Not Listed(f) Then
-                                       Continue For
-                                   ElseIf path Is Nothing Then
-                                       f.Close()
-                                   Else
-                                       Dim buttons = f.Controls.OfType(Of Button)()
-                                       Dim press = buttons.First(Function(b) b.Text = "Cancel")
-                                       If Not typed Then
-                                           typed = True
-                                           f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                                           press = buttons.First(Function(b) b.Text = "Open" OrElse b.Text = "Save")
-                                       End If
-                                       ' Pressed after this tick, so the timer goes on ticking through any message box it opens.
-                                       f.BeginInvoke(New Action(AddressOf press.PerformClick))
+                                   ElseIf f.GetType().Name = "DialogForm" Then
+                                       ' Acted on after this tick, so the timer goes on ticking through any message box it opens.
+                                       f.BeginInvoke(New Action(Sub() act(f)))
                                    End If
                                Next
                            End Sub
