@@ -48,6 +48,7 @@ Partial Public Class gamescreen
             .BonusAway = False
             .IsStartOfGame = True
             .IsEndOfGame = False
+            .EndGameCalled = False
             .IsDeadball = True
             .IsTimeout = False
             .PossessionArrow = 0

@@ -47,6 +47,7 @@ Partial Public Class gamescreen2d
             .BonusAway = False
             .IsStartOfGame = True
             .IsEndOfGame = False
+            .EndGameCalled = False
             .IsDeadball = True
             .IsTimeout = False
             .PossessionArrow = 0

@@ -57,8 +57,11 @@ Public Class GameTests
     End Function
 
     ''' <summary>Opens the day schedule on schedule day d (GameDate d + 196), after the computer
-    ''' teams' roster moves the close of the day before makes (CheckEndSimDay.ComputerMoves).</summary>
+    ''' teams' roster moves the close of the day before makes (CheckEndSimDay.ComputerMoves). The user
+    ''' first takes the depth chart page's AI lineup: the day schedule refuses to stage his game with a
+    ''' starter that an earlier live game has injured.</summary>
     Private Shared Function OpenDay(d As Integer) As String
+        Run("go depth.html", "call loadFullAISuggest")
         League.GameDate = d + 196
         For Each s In Games(d)
             For Each t In {s.Home, s.Visitor}
@@ -77,6 +80,7 @@ Public Class GameTests
             d += 1
         End While
         Dim text = OpenDay(d) & Run("call loadPlaySim {""b1"":false,""b2"":false}")
+        Assert.True(text.Contains("js: vbPrepGame("), "the day schedule did not stage the user's game: " & text)
         Return text & Run("call loadPlay2D {""iActrl"":" & AwayControlTemp & ",""iHctrl"":" & HomeControlTemp & ",""iAjer"":1,""iHjer"":0}", "call loadTipOff")
     End Function
 
@@ -145,7 +149,6 @@ Public Class GameTests
     Public Sub J6_StartUserGameReachesTheGameScreen()
         Dim d As Integer
         Dim text = StartUserGame(d)
-        Assert.Contains("js: vbPrepGame(", text)
         Assert.Contains("page: startinglineups", text)
         Assert.Contains("html #visitorplayers: ", text)
         Assert.Contains("page: gamescreen2d", text)
@@ -177,20 +180,23 @@ Public Class GameTests
 
     <Fact>
     Public Sub J7_J9_J10_LiveGameRunsToTheFinalBuzzerAndIsSaved()
-        Dim d As Integer
-        StartUserGame(d)
-        Dim wins = TeamList.Item(Me5).Wins + TeamList.Item(Me5).Losses
-        ' The page's animations call loadEndAnimation when they finish.
-        Dim text = Run("call loadUpdateOptions {""b1"":true,""b2"":false,""b3"":false,""b4"":false,""b5"":true}",
-                       "reply Animate( loadEndAnimation", "call loadPlay {""bFF"":false}", "call loadPlay {""bFF"":false}", "reply")
-        Assert.Contains("html #gameclock: 0:00", text)
-        Assert.Contains("js: vbShowHalfPost('P')", text)
-        Dim g = MyGame(d)
-        Assert.True(g.HomeScore > 0 And g.VisitorScore > 0 And g.HomeScore <> g.VisitorScore)
-        Assert.Equal(wins + 1, TeamList.Item(Me5).Wins + TeamList.Item(Me5).Losses)
-        Dim post = Run("call loadHalfPost {""sType"":""P""}", "call loadKillGame")
-        Assert.Contains("Player of the Game", post)
-        Assert.Contains("page: dayschedule", post)
+        ' Two games in a row: the game screen keeps its page instance, and the second game is saved too.
+        For n = 1 To 2
+            Dim d As Integer
+            StartUserGame(d)
+            Dim wins = TeamList.Item(Me5).Wins + TeamList.Item(Me5).Losses
+            ' The page's animations call loadEndAnimation when they finish.
+            Dim text = Run("call loadUpdateOptions {""b1"":true,""b2"":false,""b3"":false,""b4"":false,""b5"":true}",
+                           "reply Animate( loadEndAnimation", "call loadPlay {""bFF"":false}", "call loadPlay {""bFF"":false}", "reply")
+            Assert.Contains("html #gameclock: 0:00", text)
+            Assert.Contains("js: vbShowHalfPost('P')", text)
+            Dim g = MyGame(d)
+            Assert.True(g.HomeScore > 0 And g.VisitorScore > 0 And g.HomeScore <> g.VisitorScore)
+            Assert.Equal(wins + 1, TeamList.Item(Me5).Wins + TeamList.Item(Me5).Losses)
+            Dim post = Run("call loadHalfPost {""sType"":""P""}", "call loadKillGame")
+            Assert.Contains("Player of the Game", post)
+            Assert.Contains("page: dayschedule", post)
+        Next
     End Sub
 
     <Fact>

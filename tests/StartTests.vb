@@ -7,32 +7,38 @@ Imports Xunit
 ''' The program runs as its own process, since the licence refusal ends it with Environment.Exit.
 ''' </summary>
 Public Class StartTests
-    ''' <summary>Runs the start in a copy of the program folder (setup gets the copy), types the lines and
-    ''' returns what it printed once it has ended by itself with code 0: standard input stays open.</summary>
+    ''' <summary>Runs the start in a copy of what it needs (setup gets the copy): the program's files, the
+    ''' licence settings file among them, and app/data; not the saves other tests leave in app/disk. Types the
+    ''' lines and returns what it printed once it has ended by itself with code 0: standard input stays open.</summary>
     Shared Function Start(setup As Action(Of String), ParamArray typed() As String) As String
         Dim bin = Path.GetDirectoryName(GetType(EVVITO.modfrmMain).Assembly.Location)
         Dim dir = Path.Combine(Path.GetTempPath(), "evvito-a1-" & Guid.NewGuid().ToString("N"))
-        My.Computer.FileSystem.CopyDirectory(bin, dir)
-        setup(dir)
-
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(dir, "EVVITO.exe") & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True, .WorkingDirectory = dir}
-        info.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim text As String
-        Using p = Process.Start(info)
-            Dim output = p.StandardOutput.ReadToEndAsync()
-            For Each line In typed
-                p.StandardInput.WriteLine(line)
+        Try
+            My.Computer.FileSystem.CopyDirectory(Path.Combine(bin, "app", "data"), Path.Combine(dir, "app", "data"))
+            For Each f In Directory.GetFiles(bin)
+                File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
             Next
-            p.StandardInput.Flush()
-            Dim ended = p.WaitForExit(120000)
-            If Not ended Then p.Kill()
-            text = output.Result
-            Assert.True(ended, "the program kept running past the licence check: " & text)
-            Assert.Equal(0, p.ExitCode)
-        End Using
-        Directory.Delete(dir, True)
-        Return text
+            setup(dir)
+
+            Dim info As New ProcessStartInfo("mono", """" & Path.Combine(dir, "EVVITO.exe") & """") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardInput = True, .WorkingDirectory = dir}
+            info.EnvironmentVariables("MONO_IOMAP") = "all"
+            Using p = Process.Start(info)
+                Dim output = p.StandardOutput.ReadToEndAsync()
+                For Each line In typed
+                    p.StandardInput.WriteLine(line)
+                Next
+                p.StandardInput.Flush()
+                Dim ended = p.WaitForExit(120000)
+                If Not ended Then p.Kill()
+                Dim text = output.Result
+                Assert.True(ended, "the program kept running past the licence check: " & text)
+                Assert.Equal(0, p.ExitCode)
+                Return text
+            End Using
+        Finally
+            Directory.Delete(dir, True)
+        End Try
     End Function
 
     <Fact>
