@@ -118,11 +118,13 @@ Public Class LeagueInfoTests
     Public Sub K4_SearchFiltersByConferencePositionAndYear()
         Dim o = Run("go search.html", "call loadSearch {""conf"":1,""pos1"":true,""yr1"":true,""yr2"":true,""yr3"":true,""yr4"":true,""iView"":1}",
                     "call loadSearch {""conf"":1,""pos2"":true,""iView"":1}")
-        Dim found = Ids(o.Substring(0, o.LastIndexOf("> call")), "playerID")
+        ' The search's own tables: the page's ticker may link a player in the day's news too.
+        Dim returns = o.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return: ""<thead>")).ToList()
+        Dim found = Ids(returns(0), "playerID")
         Assert.NotEmpty(found)
         Assert.All(found, Sub(p) Assert.True(PlayerList.Item(p).Position = 1 AndAlso TeamList.Item(PlayerList.Item(p).TeamID).ConferenceID = 1))
         ' no class year ticked: no match
-        Assert.EndsWith("<tbody></tbody>""", o.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Last().TrimEnd())
+        Assert.EndsWith("<tbody></tbody>""", returns(1).TrimEnd())
     End Sub
 
     <Fact>
