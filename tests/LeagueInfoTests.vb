@@ -41,6 +41,12 @@ Public Class LeagueInfoTests
         Return Regex.Replace(l, "<[^>]*>", "|")
     End Function
 
+    ''' <summary>The tables the page's calls returned, in order; not the rest of the page, whose ticker
+    ''' links the players, coaches and teams of the day's news.</summary>
+    Private Shared Function Tables(output As String) As List(Of String)
+        Return output.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return: ""<thead>")).ToList()
+    End Function
+
     Private Shared Function Ids(text As String, attr As String) As List(Of Integer)
         Return Regex.Matches(text, attr & " ?= ?(\d+)").Cast(Of Match)().Select(Function(m) CInt(m.Groups(1).Value)).ToList()
     End Function
@@ -101,7 +107,7 @@ Public Class LeagueInfoTests
                     "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":2,""stattype"":0,""statchoice"":0,""posfilter"":0,""yearfilter"":0}",
                     "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":9,""stattype"":0,""statchoice"":0,""posfilter"":0,""yearfilter"":0}",
                     "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":2,""stattype"":0,""statchoice"":1,""posfilter"":0,""yearfilter"":0}")
-        Dim returns = o.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return: ""<thead>")).ToList()
+        Dim returns = Tables(o)
         Dim ppg = Ids(returns(0), "playerID")
         Dim best = ppg.Max(Function(p) CurrentStatsList.Item(p).PPG)
         Assert.Equal(best, CurrentStatsList.Item(ppg(0)).PPG)
@@ -118,8 +124,7 @@ Public Class LeagueInfoTests
     Public Sub K4_SearchFiltersByConferencePositionAndYear()
         Dim o = Run("go search.html", "call loadSearch {""conf"":1,""pos1"":true,""yr1"":true,""yr2"":true,""yr3"":true,""yr4"":true,""iView"":1}",
                     "call loadSearch {""conf"":1,""pos2"":true,""iView"":1}")
-        ' The search's own tables: the page's ticker may link a player in the day's news too.
-        Dim returns = o.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("return: ""<thead>")).ToList()
+        Dim returns = Tables(o)
         Dim found = Ids(returns(0), "playerID")
         Assert.NotEmpty(found)
         Assert.All(found, Sub(p) Assert.True(PlayerList.Item(p).Position = 1 AndAlso TeamList.Item(PlayerList.Item(p).TeamID).ConferenceID = 1))
@@ -192,7 +197,7 @@ Public Class LeagueInfoTests
 
     <Fact>
     Public Sub K10_PlayerCardFromLinkShowsRatingsStatsAndGameLog()
-        Dim pid = Ids(Run("go leaders.html", "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":2,""stattype"":0,""statchoice"":0,""posfilter"":0,""yearfilter"":0}"), "playerID")(0)
+        Dim pid = Ids(Tables(Run("go leaders.html", "call loadLeaders {""conf"":0,""pagetype"":1,""categorychosen"":2,""stattype"":0,""statchoice"":0,""posfilter"":0,""yearfilter"":0}"))(0), "playerID")(0)
         Dim p = PlayerList.Item(pid), pts = CurrentStatsList.Item(pid).Points
         Dim o = Run("modal playercard?playerID=" & pid, "call playercard.ShowPlayerCardItems", "call playercard.ShowPCStats 0",
                     "call playercard.ShowPCGameLogs", "call playercard.ShowPCHistory", "call playercard.ShowPCAwards")
