@@ -63,7 +63,7 @@ Partial Public Class CEndSeason
                 For j = 6 To ConferenceList(i).NumTeams
                     Prestige = Prestige + Temp(j)
                 Next j
-                Prestige = CInt(Int((Prestige / (ConferenceList(i).NumTeams - 5)) / 100 * 20))
+                If ConferenceList(i).NumTeams > 5 Then Prestige = CInt(Int((Prestige / (ConferenceList(i).NumTeams - 5)) / 100 * 20))
                 ConferenceList(i).Prestige = ConferenceList(i).Prestige + Prestige
                 ConferenceList(i).Prestige = CInt(Int(ConferenceList(i).Prestige * 1.1))
             End If

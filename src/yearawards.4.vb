@@ -313,7 +313,7 @@ Partial Public Class yearawards
                     HoldSteam = HoldSteam + ConfLeaders(x)
                 Next x
                 ' Divides by NumTeams - 5. For example, a 12-team conference averages its last 7.
-                HoldSteam = Int(((HoldSteam / (ConferenceList.Item(i).NumTeams - 5)) / 100) * 20)
+                If ConferenceList.Item(i).NumTeams > 5 Then HoldSteam = Int(((HoldSteam / (ConferenceList.Item(i).NumTeams - 5)) / 100) * 20)
                 ConferenceList.Item(i).Prestige = ConferenceList.Item(i).Prestige + HoldSteam
 
                 ConferenceList.Item(i).Prestige = Int(ConferenceList.Item(i).Prestige * 1.1)
