@@ -37,7 +37,7 @@ Public Class CRecruitReports
             ' AutoOffseason, and for teams whose head coach is not human. In a multiplayer league,
             ' a human team's own choices are only deducted. A single-player human team is left
             ' untouched here.
-            If ModGlobals.TeamList(i).HumanOwned = False Or ModGlobals.League.AutoOffseason = True Or ModGlobals.CoachList(ModGlobals.TeamList(i).GetCoachID(1)).IsHuman = False Then
+            If ModGlobals.TeamList(i).HumanOwned = False Or ModGlobals.League.AutoOffseason = True Or ModGlobals.TeamList(i).GetCoachID(1) = 0 OrElse ModGlobals.CoachList(ModGlobals.TeamList(i).GetCoachID(1)).IsHuman = False Then
                 With ModGlobals.TeamList(i)
                     ' The budget rule leaves a reserve. If 100,000 or more would remain after
                     ' current facility spend, the team spends everything except 100,000. If 35,000
@@ -747,6 +747,7 @@ Public Class CRecruitReports
             j = 1
             Do Until j > intNumPatch2
                 TransRoll = False
+                strReason = ""
                 If ModGlobals.TeamList(i).GetCurrentPlayers(j) > 0 Then
                     With ModGlobals.PlayerList(ModGlobals.TeamList(i).GetCurrentPlayers(j))
                         ' Only scholarship players in experience years 2 to 4 who have not already
@@ -967,7 +968,7 @@ Public Class CRecruitReports
                 rosterSetup.Initialize(ModGlobals.TeamList(i).TeamID, True)
             End If
             ' A human head coach gets this email whether or not anyone left.
-            If ModGlobals.CoachList(ModGlobals.TeamList(i).GetCoachID(1)).IsHuman = True Then
+            If ModGlobals.TeamList(i).GetCoachID(1) > 0 AndAlso ModGlobals.CoachList(ModGlobals.TeamList(i).GetCoachID(1)).IsHuman = True Then
                 If q > 0 Then
                     strMsg = "Coach - I'm sorry to inform you that the following player(s) have decided" & " to transfer out of the school.<br><br>" & strMsg & "<br><br><br>Athletic Director" & "<br>" & ModGlobals.TeamList(i).GetSchoolName()
                 Else
