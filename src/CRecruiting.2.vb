@@ -186,7 +186,7 @@ Partial Public Class CRecruiting
                                             ' keep the lowest index, and if every want is 0 the
                                             ' pitch is 0. On a failed roll the pitch is random
                                             ' from 1 to 7.
-                                            If RandomRange(1, 100) <= CoachList.Item(TeamList.Item(i).GetCoachID(1)).GetRecruiting(Coach.Recruiting) Then
+                                            If TeamList.Item(i).GetCoachID(1) > 0 AndAlso RandomRange(1, 100) <= CoachList.Item(TeamList.Item(i).GetCoachID(1)).GetRecruiting(Coach.Recruiting) Then
                                                 tTemp2 = 0
                                                 tTemp3 = 0
                                                 For k = 1 To 7
@@ -225,7 +225,7 @@ Partial Public Class CRecruiting
                                                     tTemp1 = tTemp1 + 1
                                                     .CurrentBudget = .CurrentBudget - ActionCost(5)
                                                     .SetVisiting(.GetWatchList(j), tTemp1)
-                                                    If RandomRange(1, 100) <= CoachList.Item(TeamList.Item(i).GetCoachID(1)).GetRecruiting(Coach.Recruiting) Then
+                                                    If TeamList.Item(i).GetCoachID(1) > 0 AndAlso RandomRange(1, 100) <= CoachList.Item(TeamList.Item(i).GetCoachID(1)).GetRecruiting(Coach.Recruiting) Then
                                                         tTemp2 = 0
                                                         tTemp3 = 0
                                                         For k = 1 To 7

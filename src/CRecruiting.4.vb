@@ -171,7 +171,7 @@ Partial Public Class CRecruiting
                                     ' mailed through his own database in g_ownerDB, keyed by
                                     ' CoachID, not through g_gameDB. The toast and sound fire only
                                     ' when that coach is League.CoachLoaded.
-                                    If ModGlobals.CoachList.Item(ModGlobals.TeamList.Item(ModGlobals.RecruitList.Item(a).CommittedTeam).GetCoachID(1)).IsHuman = True Then
+                                    If ModGlobals.TeamList.Item(ModGlobals.RecruitList.Item(a).CommittedTeam).GetCoachID(1) > 0 AndAlso ModGlobals.CoachList.Item(ModGlobals.TeamList.Item(ModGlobals.RecruitList.Item(a).CommittedTeam).GetCoachID(1)).IsHuman = True Then
                                         s1 = "Coach - I just wanted to let you know that I've made my decision and I've chosen your school. I look forward to playing for you in the near future.<br><br><br>" & ModGlobals.RecruitList.Item(a).GetFirstName & " " & ModGlobals.RecruitList.Item(a).GetLastName
 
                                         ip = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
@@ -270,7 +270,7 @@ Partial Public Class CRecruiting
                                     ' "noverbal" email in that coach's own g_ownerDB database. The
                                     ' toast and sound fire only when that coach is the one
                                     ' currently loaded.
-                                    If ModGlobals.CoachList.Item(ModGlobals.TeamList.Item(d).GetCoachID(1)).IsHuman = True Then
+                                    If ModGlobals.TeamList.Item(d).GetCoachID(1) > 0 AndAlso ModGlobals.CoachList.Item(ModGlobals.TeamList.Item(d).GetCoachID(1)).IsHuman = True Then
                                         ' The wording depends on the committed team's spending
                                         ' level, not this team's. That level is still intact
                                         ' because the committed team was skipped above.

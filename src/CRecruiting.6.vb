@@ -32,11 +32,11 @@ Partial Public Class CRecruiting
         'Generates feedback on how a recruiting approach went
 
 
-        If CoachList(TeamList(iTeam).GetCoachID(1)).IsHuman = True Then
+        If TeamList(iTeam).GetCoachID(1) > 0 AndAlso CoachList(TeamList(iTeam).GetCoachID(1)).IsHuman = True Then
             ' The coach in slot 1 is checked first. If that coach is human, he is the one whose
             ' database receives the data, even if the assigned coach is also human.
             iUserCoachID = CoachList(TeamList(iTeam).GetCoachID(1)).CoachID
-        ElseIf CoachList(TeamList(iTeam).GetCoachID(TeamList(iTeam).GetAssignedCoach(1))).IsHuman = True Then
+        ElseIf TeamList(iTeam).GetCoachID(TeamList(iTeam).GetAssignedCoach(1)) > 0 AndAlso CoachList(TeamList(iTeam).GetCoachID(TeamList(iTeam).GetAssignedCoach(1))).IsHuman = True Then
             ' This is reached only when the slot 1 coach is not human. The coach at the position
             ' given by GetAssignedCoach(1) is then used instead.
             iUserCoachID = CoachList(TeamList(iTeam).GetCoachID(TeamList(iTeam).GetAssignedCoach(1))).CoachID
