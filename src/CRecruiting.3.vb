@@ -291,7 +291,7 @@ Partial Public Class CRecruiting
 
                         If .HumanOwned = True Then
                             'ok we need to let the user know what's happening
-                            If CoachList.Item(.GetCoachID(1)).IsHuman = True Then
+                            If .GetCoachID(1) > 0 AndAlso CoachList.Item(.GetCoachID(1)).IsHuman = True Then
                                 val = ""
 
                                 ' val is set to "" and then overwritten here, so the message
@@ -433,12 +433,12 @@ Partial Public Class CRecruiting
                                 iSpend += 3
                             End If
 
-                            If .GetAssignedCoach(1) > 0 Then
-                                If CoachList.Item(.GetAssignedCoach(1)).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 100 Then
+                            If .GetCoachID(.GetAssignedCoach(1)) > 0 Then
+                                If CoachList.Item(.GetCoachID(.GetAssignedCoach(1))).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 100 Then
                                     iSpend += 5
-                                ElseIf CoachList.Item(.GetAssignedCoach(1)).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 50 Then
+                                ElseIf CoachList.Item(.GetCoachID(.GetAssignedCoach(1))).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 50 Then
                                     iSpend += 3
-                                ElseIf CoachList.Item(.GetAssignedCoach(1)).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 10 Then
+                                ElseIf CoachList.Item(.GetCoachID(.GetAssignedCoach(1))).GetPipeline(GetStateNumber(RecruitList.Item(.GetVisiting(y)).GetHomeState)) >= 10 Then
                                     iSpend += 1
                                 End If
                             End If
