@@ -226,7 +226,7 @@ Partial Public Class CRecruiting
                                         ' to later jobs.
                                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@BribeID", .value = RecruitList.Item(i).GetBribes(z)})
                                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@SeasonID", .value = League.SeasonID})
-                                        parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@CoachID", .value = CoachList.Item(TeamList.Item(x).GetCoachID(1)).UniqueCID})
+                                        parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@CoachID", .value = If(TeamList.Item(x).GetCoachID(1) > 0, CoachList.Item(TeamList.Item(x).GetCoachID(1)).UniqueCID, 0)})
                                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@TeamID", .value = x})
                                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@Player", .value = RecruitList.Item(i).GetFirstName & " " & RecruitList.Item(i).GetLastName})
 
@@ -266,7 +266,7 @@ Partial Public Class CRecruiting
                                         ' head coach and assigned coach of the losing school.
                                         If TeamList.Item(z).HumanOwned = True Then
                                             'If person in charge at AD is you, send a message email to the person in charge
-                                            If CoachList.Item(TeamList.Item(z).GetCoachID(1)).IsHuman = True Then
+                                            If TeamList.Item(z).GetCoachID(1) > 0 AndAlso CoachList.Item(TeamList.Item(z).GetCoachID(1)).IsHuman = True Then
                                                 SignNewsStory = "Coach - it appears that " & .GetFirstName & " " & .GetLastName & " has signed a LOI with " & TeamList.Item(x).GetSchoolName &
                                                 ". His scholarship offer has been taken back for you to use elsewhere. Good luck." &
                                                 "<br><br><br>" & "Athletic Director<br>" & TeamList.Item(z).GetSchoolName
