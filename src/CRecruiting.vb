@@ -169,6 +169,9 @@ Partial Public Class CRecruiting
                 autoSave()
             End If
 
+            ' This branch has already moved the date past 64, so the day-64 reports are made here.
+            tRecruitReports.CreateRecruitReports()
+
             'new scout reports can be done
         ElseIf League.GameDate = 71 Then
             AdvanceDate(1)
@@ -356,7 +359,7 @@ Partial Public Class CRecruiting
             ' sounds.
             For i = 1 To 50
                 With CoachList.Item(TeamList.Item(PlayerList.Item(League.GetNortonList(i)).TeamID).GetCoachID(1))
-                    If .IsHuman Then
+                    If TeamList.Item(PlayerList.Item(League.GetNortonList(i)).TeamID).GetCoachID(1) > 0 AndAlso .IsHuman Then
                         sBody = "Congratulations to you and your school, Coach. " & PlayerList.Item(League.GetNortonList(i)).GetFirstName & " " & PlayerList.Item(League.GetNortonList(i)).GetLastName & " has been nominated for the prestigious Norton Award which is given out to the player who exemplifies hard work on the basketball court, in the classroom and in their community. Good luck to your player this season, Coach." & "<br><br><br>" & "Norton Award Committee Director"
                         params = New List(Of insertParameterSQLite)
                         params.Add(New insertParameterSQLite With {.name = "@From", .value = "Norton Award Committee"})
@@ -390,7 +393,7 @@ Partial Public Class CRecruiting
             For i = 1 To TeamList.Count
                 ' Only the head coach in slot 1 of each team is emailed here, so a human assistant
                 ' gets no scheduling email.
-                If CoachList.Item(TeamList.Item(i).GetCoachID(1)).IsHuman Then
+                If TeamList.Item(i).GetCoachID(1) > 0 AndAlso CoachList.Item(TeamList.Item(i).GetCoachID(1)).IsHuman Then
                     sBody = "Coach - the " & League.SeasonID & " schedules have been created. All of your conference games are locked and some of your non-conference games may be as well. Any games that are not locked you can schedule a different opponent from an available list. To finalize your schedule click the advance button in the left side menu." & "<br><br><br>Athletic Director<br>" & TeamList.Item(i).GetSchoolName
                     params = New List(Of insertParameterSQLite)
                     params.Add(New insertParameterSQLite With {.name = "@From", .value = "Athletic Director"})
