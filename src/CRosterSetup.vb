@@ -204,6 +204,7 @@ Public Class CRosterSetup
                                     mPlayers(lCount).Credits = lOverall
                                     ' Int truncates, so an InjuryLength of 15 gives lSeverity 7.
                                     lSeverity = Int(PlayerList.Item(mPlayers(lCount).PlayerID).InjuryLength / 2)
+                                    If lSeverity < 1 Then lSeverity = 1
                                     ' The rating scales from the full lOverall down toward
                                     ' EffEndurance percent. Example: EffEndurance 60, InjuryLength
                                     ' 20 (lSeverity 10), TimeInjured 4 gives (60 + 40 * 6 / 10) /
@@ -219,6 +220,7 @@ Public Class CRosterSetup
                                 Else 'Come back early
                                     mPlayers(lCount).Credits = lOverall
                                     lSeverity = Int(PlayerList.Item(mPlayers(lCount).PlayerID).InjuryLength / 2)
+                                    If lSeverity < 1 Then lSeverity = 1
                                     mPlayers(lCount).Credits = Int(mPlayers(lCount).Credits * (InjuryList.Item(mPlayers(lCount).InjuryID).EffEndurance + (100 - InjuryList.Item(mPlayers(lCount).InjuryID).EffEndurance) * (lSeverity - PlayerList.Item(mPlayers(lCount).PlayerID).TimeInjured) / lSeverity) / 100)
                                 End If
                             End If
