@@ -67,6 +67,8 @@ Partial Public Class CSchedule
                 iDay = (row("WeekNumber") - 1) * 7 + iD(1)
             ElseIf row("GameNumber") = 2 Then
                 iDay = (row("WeekNumber") - 1) * 7 + iD(2)
+            ElseIf row("GameNumber") = 3 Then
+                iDay = (row("WeekNumber") - 1) * 7 + iD(3)
             End If
 
             With game
