@@ -263,6 +263,7 @@ Partial Public Class CSchedule
                     ' A team already brought to zero or below as someone else's rival books
                     ' nothing in its own turn.
                     Do While iGamesNeeded(iCount) > 0
+                        If Not HasOpenRival(iCount) Then Exit Do
                         bFound = False
                         iWeek = 0
                         iTempHome = 0
@@ -501,7 +502,7 @@ Partial Public Class CSchedule
                             TeamList.Item(iCount).HistoricalPrestige > 25 Then
                                 iRand = RandomRange(1, 10)
                                 If iHomeGames <= 0 Then iRand = 10
-                                If iRand <= 7 Then
+                                If iRand <= 3 Then
                                     hScheduleItem.Home = iCount
                                     hScheduleItem.Visitor = iRival
                                     iHomeGames = iHomeGames - 1
@@ -533,6 +534,29 @@ Partial Public Class CSchedule
         Next k
 
     End Sub
+
+    ''' <summary>
+    ''' True when some team could still be drawn for iTeam under the loosest draw rules and
+    ''' shares an open week with it in any slot set.
+    ''' </summary>
+    Private Function HasOpenRival(ByVal iTeam As Integer) As Boolean
+        Dim iRival, i As Integer
+        Dim bTaken As Boolean
+        For iRival = 1 To TeamList.Count
+            bTaken = False
+            For i = 1 To 20
+                If iGamesScheduled(iTeam, i) = iRival Then bTaken = True
+            Next i
+            If Not bTaken AndAlso iRival <> iTeam AndAlso TeamList.Item(iTeam).ConferenceID <> _
+            TeamList.Item(iRival).ConferenceID AndAlso iGamesNeeded(iRival) > -2 AndAlso Not bInTourn(iRival) Then
+                For i = 1 To 8
+                    If (bAvail1(iTeam, i) And bAvail1(iRival, i)) Or (bAvail2(iTeam, i) And bAvail2(iRival, i)) _
+                    Or (bAvail3(iTeam, i) And bAvail3(iRival, i)) Then Return True
+                Next i
+            End If
+        Next iRival
+        Return False
+    End Function
     ''' <summary>
     ''' Zeroes every result and stat field on each booked game from day 1 to day 142, so no game
     ''' keeps a score, rank or leader from before.
