@@ -114,7 +114,7 @@ Partial Public Class CSchedule
                                 A = A + 1
                             End If
                         Next j
-                        For j = 1 To 16
+                        For j = 1 To 18
                             vHold3(j) = 0
                         Next j
                         For j = 1 To A
@@ -340,7 +340,7 @@ Partial Public Class CSchedule
                                 A = A + 1
                             End If
                         Next j
-                        For j = 1 To 16
+                        For j = 1 To 18
                             vHold3(j) = 0
                         Next j
                         For j = 1 To A
