@@ -263,7 +263,7 @@ Partial Public Class CSimEngine
 						If mWorking.OffenseLocation(iCnt2) = iCnt Then
 							If iCnt2 = 16 And mWorking.BallPosition = 16 Then							' The ball bounced off the hoop super high
 								iPlayersAwayLocation(iCnt) = Int(mInGame(mWorking.Possession, iCnt).Rating_OReb * 1)
-							ElseIf iCnt2 = 12 Or iCnt2 = 13 Or iCnt2 >= 14 Then							' The player rebounded is close to the basket
+							ElseIf iCnt2 = 12 Or iCnt2 = 13 Or iCnt2 > 14 Then							' The player rebounded is close to the basket
 								iPlayersAwayLocation(iCnt) = Int(mInGame(mWorking.Possession, iCnt).Rating_OReb / 1.5)
 							Else																			' The player reboudned is far to move from the basket
 								iPlayersAwayLocation(iCnt) = 0
