@@ -104,7 +104,7 @@ Partial Public Class CSimEngine
                 End If
                 UpdateExtraTeamStats(3)
                 'update our 3 point attempt stats if he misses a three
-            ElseIf (sShotResult = "Miss" Or sShotResult = "Block") And mWorking.BallPosition <= 5 Then
+            ElseIf (sShotResult = "Miss" Or sShotResult = "Block" Or sShotResult = "Block2") And mWorking.BallPosition <= 5 Then
                 If mWorking.FoulOnPlay = False Then
                     mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 = _
                         mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 + 1
