@@ -32,9 +32,9 @@ Partial Public Class CSimEngine
             Exit Sub
         End If
         intFGChance = RandomRange(1, 100)
-        ' A defender with 5 fouls in mStats is not whistled here, and the play goes on as an
+        ' A defender with 5 fouls in mInGameStats is not whistled here, and the play goes on as an
         ' unfouled shot.
-        If intFGChance <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mStats(mWorking.Defenders, intBack).Fouls < 5 Then
+        If intFGChance <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mInGameStats(mWorking.Defenders, intBack).Fouls < 5 Then
             mWorking.FoulOnPlay = True
             ResetShotClock(False)
             mWorking.IsDeadball = True
@@ -431,6 +431,8 @@ Partial Public Class CSimEngine
             intOnFloor = 3
         Else
             'missed shot
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 + 1
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(1) = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(1) + 1
             mWorking.BasketScored = False
             mWorking.IsInbounds = True
             pbpPlayType = "HeaveMiss"
