@@ -57,10 +57,10 @@ Private Sub SetHCPlaces()
         ' arrays is never used.
         For i = 1 To 16
             PrevDefense(i) = mWorking.DefenseLocation(i)
-            ' Sets above 10 at stage 2 leave all three location arrays exactly as they are. Cases
+            ' Sets 11 to 13 at stage 2 leave all three location arrays exactly as they are. Cases
             ' 11 to 13 write nothing at stage 2, so the layout placed at their first stage stays
             ' on the court for the second.
-            If mPossession.OffenseSet > 10 And mPossession.PlayStage = 2 Then
+            If mPossession.OffenseSet > 10 And mPossession.OffenseSet <= 13 And mPossession.PlayStage = 2 Then
 
                 mWorking.OffenseLocation(i) = mWorking.OffenseLocation(i)
                 mWorking.DefenseLocation(i) = mWorking.DefenseLocation(i)

@@ -51,11 +51,10 @@ Partial Public Class gamescreen2d
         ' zone falls back on it.
         For I = 1 To 16
             OrigDefense(I) = mWorking.DefenseLocation(I)
-            ' Sets above 10 at stage 2 keep the previous layout: these self-assignments leave all
+            ' Sets 11 to 13 at stage 2 keep the previous layout: these self-assignments leave all
             ' three arrays as they were. Cases 11 to 13 then place nobody at stage 2, so their
-            ' spots carry over unchanged. Custom plays write their stage 2 spots on top of the
-            ' kept layout.
-            If mPossession.OffenseSet > 10 And mPossession.PlayStage = 2 Then
+            ' spots carry over unchanged.
+            If mPossession.OffenseSet > 10 And mPossession.OffenseSet <= 13 And mPossession.PlayStage = 2 Then
                 mWorking.OffenseLocation(I) = mWorking.OffenseLocation(I)
                 mWorking.DefenseLocation(I) = mWorking.DefenseLocation(I)
                 mWorking.DefenseLocation2(I) = mWorking.DefenseLocation2(I)
