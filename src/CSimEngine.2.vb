@@ -192,8 +192,8 @@ Partial Public Class CSimEngine
                 .LogoPath = TeamList.Item(mTeam(p).TeamID).GetLogoPath
                 .MascotName = TeamList.Item(mTeam(p).TeamID).GetMascotName
                 .NormalOff = TeamList.Item(mTeam(p).TeamID).NormalOff
-                ' The count assumes exactly five starters ahead of the x bench players that passed
-                ' the filter.
+                ' This first count assumes five starters ahead of the x bench players that passed
+                ' the filter. It is replaced by the loaded player count once players are read.
                 .NumPlayers = x + 5
                 .OffFocus = TeamList.Item(mTeam(p).TeamID).OffFocus
                 .OffPace = TeamList.Item(mTeam(p).TeamID).OffPace
@@ -448,6 +448,7 @@ Partial Public Class CSimEngine
                     Next c
                 End With
             Next b
+            mTeam(x).NumPlayers = y
         Next x
 
         ' Form variation applies to every non-tournament game. In tournaments it applies only to

@@ -212,7 +212,7 @@ Partial Public Class gamescreen
                 .MascotName = TeamList.Item(mTeam(j).TeamID).GetMascotName
                 .NormalOff = TeamList.Item(mTeam(j).TeamID).NormalOff
                 ' The five starter slots are counted as present; intCount here is the bench count
-                ' from the loop above.
+                ' from the loop above. It is replaced by the loaded player count once players are read.
                 .NumPlayers = intCount + 5
                 .OffFocus = TeamList.Item(mTeam(j).TeamID).OffFocus
                 .OffPace = TeamList.Item(mTeam(j).TeamID).OffPace
@@ -464,6 +464,7 @@ Partial Public Class gamescreen
                 End With
 
             Next i
+            mTeam(j).NumPlayers = intCount
         Next j
 
         Dim bBooster As Boolean
