@@ -514,7 +514,7 @@ Partial Public Class CSimEngine
         'Just make sure that if inbounding, that the play
         'is one-on-one option, off screen, or zone fast.
         If mWorking.PlayerWithBall > 1 And mWorking.IsInbounds = True Then
-            If mPossession.OffenseSet <= 7 Then
+            If intOption <= 7 Then
                 intOption = 0
             End If
         End If
@@ -730,7 +730,7 @@ Partial Public Class CSimEngine
         intRoll = RandomRange(1, 180)
         intOff = intOff + intRoll
 
-        If (mPossession.DefenseSet <> 1) Or (mPossession.DefenseSet <> 6) Then
+        If (mPossession.DefenseSet <> 1) And (mPossession.DefenseSet <> 6) Then
             intDef = 0
         End If
 
@@ -740,7 +740,7 @@ Partial Public Class CSimEngine
             booReturnValue = False
         End If
 
-        If (mPossession.DefenseSet <> 1) Or (mPossession.DefenseSet <> 6) Then
+        If (mPossession.DefenseSet <> 1) And (mPossession.DefenseSet <> 6) Then
             mWorking.FoulOnPlay = False
         Else
             mWorking.FoulOnPlay = CheckForFoul()

@@ -599,7 +599,7 @@ Partial Public Class gamescreen
         End If
 
         'No set play when transition after takeaway
-        If mWorking.PlayerWithBall > 1 And mWorking.IsInbounds = True And mPossession.OffenseSet <= 7 Then roll = 0
+        If mWorking.PlayerWithBall > 1 And mWorking.IsInbounds = True And roll <= 7 Then roll = 0
 
         'If team called a specific play then institute that play type
         If mTeam(mWorking.Possession).PlayCalled > 0 Then

@@ -762,9 +762,8 @@ Partial Public Class gamescreen2d
         End If
 
         If mWorking.PlayerWithBall > 1 And mWorking.IsInbounds = True Then
-            ' This reads the stored mPossession.OffenseSet, not the offset picked above. On an
-            ' inbound by any slot but 1, a stored value of 7 or below resets the call to 0.
-            If mPossession.OffenseSet <= 7 Then
+            ' On an inbound by any slot but 1, a chosen set of 7 or below resets the call to 0.
+            If offset <= 7 Then
                 offset = 0
             End If
         End If
