@@ -15,6 +15,7 @@ Partial Public Class CSimEngine
         Dim intRoll As Integer
         Dim strDecision As String
         Dim intPassTo As Integer
+        Dim blnRightPass As Boolean = mPossession.MadeRightPass
 
         'boost their odds of shooting the ball on offense normal
         'rating avg of 100, divide that (original and 5 min) by avg
@@ -309,9 +310,8 @@ Partial Public Class CSimEngine
 
                 'make sure balls only sent to plsyers who are open (unless it is inbounding and you are in a perfect offense)
                 If mPossession.MadeRightPass Then
-                    ' This reads PlayerDecision, which holds its last stored value and is
-                    ' refreshed just above only when a shot was chosen.
-                    If mPossession.PlayerDecision <> "Dribble/Shot" Then
+                    ' This reads the decision made in this call, so only Dribble/Shot is kept.
+                    If strDecision <> "Dribble/Shot" Then
                         mPossession.PlayerDecision = "Shot"
                         strDecision = mPossession.PlayerDecision
                     End If
@@ -348,9 +348,9 @@ Partial Public Class CSimEngine
         mPossession.NewPlayStarted = False
 
         If mWorking.PotentialAssistBy > 0 Then
-            ' The free-play path has already cleared MadeRightPass above, so on that path a
-            ' pending assist is always taken away here.
-            If mPossession.MadeRightPass = False Then
+            ' This uses the MadeRightPass value read at the start of this call, before the
+            ' free-play path cleared it.
+            If blnRightPass = False Then
                 CheckAssistTakeaway(2) 'need to remove an assist (oncne new player has possession
             End If
         End If
@@ -425,8 +425,8 @@ Partial Public Class CSimEngine
         GetPlayerDecision = strDecision
     End Function
     ''' <summary>
-    ''' Decides whether the handler shoots and writes the result to PlayerDecision: Shot,
-    ''' Dribble/Shot, Pass, or a pass variant naming what stopped the shot.
+    ''' Decides whether the handler shoots and writes the result to PlayerDecision: Shot or a shot
+    ''' variant, Dribble/Shot, Pass, or a pass variant naming what stopped the shot.
     ''' </summary>
     Public Function GetShotDesire() As Boolean
         Dim intRoll As Integer
@@ -544,10 +544,10 @@ Partial Public Class CSimEngine
             End If
         End If
 
-        ' In the last 30 seconds, when the shot clock will not outlast the period, a LastShot team
+        ' In the last 30 seconds, when the shot clock cannot run out first, a LastShot team
         ' with more than 5 seconds left gets a zero threshold and blnReadyToShoot, which leads to
         ' the final Else below and returns Pass.
-        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock <= mWorking.Seconds Then
+        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock >= mWorking.Seconds Then
             'if time is running out don't pass
             If mTeam(mWorking.Possession).LastShot = 1 Then
                 If mWorking.Seconds > 5 Then intModSkill = 0 : blnReadyToShoot = True 'this keeps from passing more
@@ -705,7 +705,6 @@ Partial Public Class CSimEngine
 
             If blnFire = True Then
                 GetShotDesire = blnFire
-                mPossession.PlayerDecision = "Shot"
             Else
                 GetShotDesire = blnFire
                 mPossession.PlayerDecision = "Pass"
@@ -761,9 +760,8 @@ Partial Public Class CSimEngine
 
         If intTotalRating > 0 Then
             For intCount = 1 To 5
-                ' Shares are truncated, and any roll above their sum falls to the final Else.
-                ' Passing 50 in slots 1-3 gives 33 each, so a roll of 100 picks slot 5 whether or
-                ' not it qualified.
+                ' Shares are truncated, so the roll below is drawn over their sum and only
+                ' qualifying slots can be picked.
                 intPercent(intCount) = Int((intRawRate(intCount) / intTotalRating) * 100)
             Next intCount
         End If
@@ -773,7 +771,7 @@ Partial Public Class CSimEngine
             intBestPass = 1 '1 has ball/set up best passer
         Else
             'get random roll
-            intRoll = RandomRange(1, 100)
+            intRoll = RandomRange(1, intPercent(1) + intPercent(2) + intPercent(3) + intPercent(4) + intPercent(5))
             'determine which person (random based on passing ratings
             If intRoll <= intPercent(1) Then
                 intBestPass = 1

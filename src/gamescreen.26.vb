@@ -7,6 +7,7 @@ Partial Public Class gamescreen
     '''Game Loop Code
     Function GetPlayerDecision() As String
         Dim ReturnString As String = ""
+        Dim blnRightPass As Boolean = mPossession.MadeRightPass
 
         Dim i, TempInt, TempChoice As Integer
         Dim ScoringTotal, TopScoring As Integer
@@ -327,12 +328,10 @@ Partial Public Class gamescreen
                 ' Dribble/Shot.
                 If mPossession.MadeRightPass = True Then
                     'forces shot if they open, otherwise drive/shot
-                    If mPossession.PlayerDecision <> "Dribble/Shot" Then
+                    If ReturnString <> "Dribble/Shot" Then
                         mPossession.PlayerDecision = "Shot"
                         ReturnString = mPossession.PlayerDecision
                     End If
-                    ' The flag is cleared before the assist check below, so that check then sees
-                    ' False.
                     mPossession.MadeRightPass = False
                 End If
 
@@ -370,7 +369,7 @@ Partial Public Class gamescreen
         mPossession.NewPlayStarted = False
 
         If mWorking.PotentialAssistBy > 0 Then
-            If mPossession.MadeRightPass = False Then
+            If blnRightPass = False Then
                 CheckAssistTakeaway(2)
             End If
         End If

@@ -18,6 +18,7 @@ Partial Public Class gamescreen2d
         'Called at the very beginning of each sequence to decide what the player will do
         'Either shoot, pass, drive, dribble/shot (no open, just at end of perim drive), or Double (if Double in progress)
         Dim strGameAction As String = "" 'Default, doing nothing
+        Dim blnRightPass As Boolean = mPossession.MadeRightPass
         Dim i, j, p, y As Integer
 
         Dim intTTL(5), intChance(5) As Integer
@@ -305,7 +306,7 @@ Partial Public Class gamescreen2d
 
                 If mPossession.MadeRightPass = True Then
                     'Processes right (good) call, guess can be a shot due to new shot selection by shooter
-                    If mPossession.PlayerDecision <> "Dribble/Shot" Then
+                    If strGameAction <> "Dribble/Shot" Then
                         mPossession.PlayerDecision = "Shot"
                         strGameAction = mPossession.PlayerDecision
                     End If
@@ -343,9 +344,7 @@ Partial Public Class gamescreen2d
         ' This is cleared on every call, so the forced opening pass happens only once per play.
         mPossession.NewPlayStarted = False
 
-        ' MadeRightPass can still be True here only when the free-flow branch did not run, because
-        ' that branch clears it.
-        If mWorking.PotentialAssistBy > 0 And mPossession.MadeRightPass = False Then
+        If mWorking.PotentialAssistBy > 0 And blnRightPass = False Then
             p = 2
             CheckAssistTakeaway(p)
         End If
@@ -671,7 +670,8 @@ Partial Public Class gamescreen2d
     ''' <summary>
     ''' Returns the slot from 1 to 5 that gets the breakaway pass. Eligible players have Passing of
     ''' 30 or more and Handling above 50, and they are weighted by Passing. With no one eligible,
-    ''' slot 1 gets it. Any remainder left over from truncated shares falls to slot 5.
+    ''' slot 1 gets it. The roll runs over the sum of the truncated shares, so only eligible slots
+    ''' can be picked.
     ''' </summary>
     Public Function GetOutlet() As Integer
         'Break down probabilites of passing among the 5 players and choose who gets breakaway pass
@@ -705,7 +705,7 @@ Partial Public Class gamescreen2d
             intOutlet = 1
         Else
 
-            intRoll = RandomRange(1, 100)
+            intRoll = RandomRange(1, intPassChance(1) + intPassChance(2) + intPassChance(3) + intPassChance(4) + intPassChance(5))
             If intRoll <= intPassChance(1) Then
                 intOutlet = 1
             ElseIf intRoll > intPassChance(1) And intRoll <= intPassChance(1) + intPassChance(2) Then
