@@ -17,7 +17,7 @@ Partial Public Class CSimEngine
         Dim TotalProb As Integer = 0
         Dim ctr As Integer, ctr2 As Integer
         Dim RandomNumber As Integer
-        Dim HaveBadGuy As Boolean
+        Dim HaveBadGuy As Integer
         Dim RightPass As Boolean
         Dim MadeRightPass As Boolean
         Dim tempint As Integer
@@ -36,9 +36,9 @@ Partial Public Class CSimEngine
                 'If this is not a selected play  
 
                 'Check to see if we have a bad guy in the lineup
-                HaveBadGuy = False
+                HaveBadGuy = 0
                 For ctr = 1 To 5
-                    If mInGame(mWorking.Possession, ctr).Rating_Scoring > CInt(HaveBadGuy) Then HaveBadGuy = (mInGame(mWorking.Possession, ctr).Rating_Scoring <> 0)
+                    If mInGame(mWorking.Possession, ctr).Rating_Scoring > HaveBadGuy Then HaveBadGuy = mInGame(mWorking.Possession, ctr).Rating_Scoring
                 Next
 
                 For ctr = 1 To 5
