@@ -227,6 +227,7 @@ Partial Public Class CSimEngine
                 AwayLineup(I) = "?"
             Next I
 
+            lngBlankHome = 501
             For I = 1 To 500
                 If mTeam(0).LineupCombo(1, I) = 0 Then
                     lngBlankHome = I
@@ -319,6 +320,7 @@ Partial Public Class CSimEngine
                 mTeam(0).LineupStat(22, lngTempNumber) = mTeam(0).LineupStat(22, lngTempNumber) + (intTemp(1, 9) - mTeam(1).LastTmDrb)
             End If
 
+            lngBlankAway = 501
             For I = 1 To 500
                 If mTeam(1).LineupCombo(1, I) = 0 Then
                     lngBlankAway = I
