@@ -155,6 +155,7 @@ Partial Public Class CSimEngine
                     intLineup(ShootingTeam, j) = mInGame(ShootingTeam, ShootingPlayer).PlayerID
                     ShootingPlayer = j
                     mWorking.PlayerWithBall = ShootingPlayer
+                    Exit For
                 End If
             Next
             If bHaveSub_Pos = False Then
