@@ -149,7 +149,7 @@ Partial Public Class CSimEngine
         End If
 
         ''if timeout
-        If TimeOutFlag = True Then
+        If TimeOutFlag = True And mPossession.PlayFlag <> "ShootTech" Then
             ' With free throws pending, PlayFlag is left alone so the shots resume after the
             ' timeout. Otherwise the trip restarts as a new dead-ball possession.
             If mPossession.PlayFlag = "ShootFreeThrow" Then
@@ -234,9 +234,9 @@ Partial Public Class CSimEngine
             ''Home Team
             mRef.HomeTimesWorked = mRef.HomeTimesWorked + 1
             ' HomeTimesWorked is shared with YellRef (+10) and WorkRefPlayer (checks 25). The
-            ' 5-point drop fires only when the total lands exactly on 20, and a mix of +1 and +10
+            ' 5-point drop fires once the total reaches 20 or more, since a mix of +1 and +10
             ' can step past it.
-            If mRef.HomeTimesWorked = 20 Then
+            If mRef.HomeTimesWorked >= 20 Then
                 ''she's getting worn out and will start to blow the whistle eairly
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.HomeTimesWorked = 0
@@ -262,7 +262,7 @@ Partial Public Class CSimEngine
         Else
             ''Visitor called foul
             mRef.VisitorTimesWorked = mRef.VisitorTimesWorked + 1
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 ''she's getting worn out and will start to blow the whistle eairly
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.VisitorTimesWorked = 0
@@ -310,7 +310,7 @@ Partial Public Class CSimEngine
             ''Home Team
             mRef.HomeTimesWorked = mRef.HomeTimesWorked + 10
             ' Each yell adds 10, so two yells from a count of 0 reach 20 and lower Tolerance.
-            If mRef.HomeTimesWorked = 20 Then
+            If mRef.HomeTimesWorked >= 20 Then
                 ''she's getting worn out and will start to blow the whistle eairly
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.HomeTimesWorked = 0
@@ -340,7 +340,7 @@ Partial Public Class CSimEngine
         Else
             ''visitor team
             mRef.VisitorTimesWorked = mRef.VisitorTimesWorked + 10
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 ''she's getting worn out and will start to blow the whistle eairly
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.VisitorTimesWorked = 0

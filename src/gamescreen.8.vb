@@ -159,10 +159,10 @@ Partial Public Class gamescreen
             End If
         End If
 
-        ' A timeout during free throws keeps the current PlayFlag, so shooting resumes after
-        ' TimeOut. Any other flag, including a ShootTech set above, is replaced by a new dead-ball
+        ' A timeout waits until technical shots are taken. During free throws it keeps the current
+        ' PlayFlag, so shooting resumes after TimeOut. Any other flag is replaced by a new dead-ball
         ' possession that must be inbounded.
-        If TimeOutFlag = True Then
+        If TimeOutFlag = True And mPossession.PlayFlag <> "ShootTech" Then
             If Not mPossession.PlayFlag = "ShootFreeThrow" Then
                 mWorking.IsNewPossession = True
                 mWorking.IsInbounds = False

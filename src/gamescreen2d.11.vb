@@ -177,7 +177,7 @@ Partial Public Class gamescreen2d
 
         ' If a free throw is pending, the flag is kept so the shots resume after the timeout.
         ' Otherwise the possession restarts as a dead-ball inbound.
-        If TimeOutFlag = True Then
+        If TimeOutFlag = True And mPossession.PlayFlag <> "ShootTech" Then
             If mPossession.PlayFlag = "ShootFreeThrow" Then
                 mWorking.IsTimeout = True
             Else
