@@ -862,7 +862,7 @@ Partial Public Class CSimEngine
 					mPossession.FoulShotsLeft = 2
 				End If
 				mPossession.PlayFlag = "ShootFreeThrow"
-			ElseIf mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 5 Then
+			ElseIf mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 7 Then
 				mPossession.PlayFlag = "ContinuePossession"
 			End If
 			If mWorking.Defenders = 1 And mWorking.TeamFoulsAway >= 7 Then
@@ -873,7 +873,7 @@ Partial Public Class CSimEngine
 					mPossession.FoulShotsLeft = 2
 				End If
 				mPossession.PlayFlag = "ShootFreeThrow"
-			ElseIf mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 5 Then
+			ElseIf mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 7 Then
 				mPossession.PlayFlag = "ContinuePossession"
 			End If
 		End If
