@@ -458,7 +458,6 @@ Partial Public Class CSimEngine
                             mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                             If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                                 mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                                mWorking.DefenseLocation(mWorking.BallPosition) = 0
                             End If
                             blnHasPosition = True
                         End If
@@ -467,7 +466,6 @@ Partial Public Class CSimEngine
                         mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         blnHasPosition = True
                     End If
@@ -558,7 +556,6 @@ Partial Public Class CSimEngine
                             mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                             If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                                 mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                                mWorking.DefenseLocation(mWorking.BallPosition) = 0
                             End If
                             blnHasPosition = True
                         End If
@@ -567,7 +564,6 @@ Partial Public Class CSimEngine
                         mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         blnHasPosition = True
                     End If

@@ -516,7 +516,6 @@ Partial Public Class gamescreen
                         mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         PullUpDone = True
                     End If
@@ -526,7 +525,6 @@ Partial Public Class gamescreen
                     mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                     If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                         mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                        mWorking.DefenseLocation(mWorking.BallPosition) = 0
                     End If
                     PullUpDone = True
                 End If
@@ -598,7 +596,6 @@ Partial Public Class gamescreen
                         mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         PullUpDone = True
                     End If
@@ -606,7 +603,6 @@ Partial Public Class gamescreen
                     mWorking.OffenseLocation(mWorking.BallPosition) = mWorking.PlayerWithBall
                     If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                         mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                        mWorking.DefenseLocation(mWorking.BallPosition) = 0
                     End If
                     PullUpDone = True
                 End If

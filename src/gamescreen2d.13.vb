@@ -706,8 +706,6 @@ Partial Public Class gamescreen2d
                         'check to see if defense is man
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            'defensive player is brought man-to-man..ball location is no longer defended
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         bReturn = True
                     End If
@@ -718,8 +716,6 @@ Partial Public Class gamescreen2d
                     'check to see if defense is man
                     If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                         mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                        'defensive player is brought man-to-man..ball location is no longer defended
-                        mWorking.DefenseLocation(mWorking.BallPosition) = 0
                     End If
                     bReturn = True
                 End If
@@ -826,8 +822,6 @@ Partial Public Class gamescreen2d
                         'check to see if defense is man
                         If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                             mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                            'defensive player is brought man-to-man..ball location is no longer defended
-                            mWorking.DefenseLocation(mWorking.BallPosition) = 0
                         End If
                         bReturn = True
                     End If
@@ -838,8 +832,6 @@ Partial Public Class gamescreen2d
                     'check to see if defense is man
                     If mWorking.DefenseLocation(mWorking.BallPosition) = 0 And mPossession.DefenseSet = 1 Then
                         mWorking.DefenseLocation(mWorking.BallPosition) = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
-                        'defensive player is brought man-to-man..ball location is no longer defended
-                        mWorking.DefenseLocation(mWorking.BallPosition) = 0
                     End If
                     bReturn = True
                 End If
