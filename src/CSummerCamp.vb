@@ -818,9 +818,9 @@ For lRecruit = 1 To RecruitList.Count
         bMushyBool = True
     End If
 
-    ' The Country test is repeated because ineligible recruits are still in the sorted list,
+    ' The Year and Country tests are repeated because ineligible recruits are still in the sorted list,
     ' placed after the ranked ones.
-    If bMushyBool = True And RecruitList(iRecruitArray(lRecruit)).Country = 1 Then
+    If bMushyBool = True And RecruitList(iRecruitArray(lRecruit)).Year = 0 And RecruitList(iRecruitArray(lRecruit)).Country = 1 Then
         ' GetRegionByGroup must return 1 to 5 to index iRegional. Adding 3 gives camp types 4 to
         ' 8, for example region 5 becomes the type 8 camp.
         iRegAssign = GetRegionByGroup(RecruitList(iRecruitArray(lRecruit)).GetHomeState)
