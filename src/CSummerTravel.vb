@@ -241,7 +241,7 @@ Public Class CSummerTravel
             ' Booked camps are deducted without any floor, so a budget can go negative. For
             ' example, a region 1 team outside NY booked for camps 4 to 6 pays 3700 + 4600 + 4600
             ' = 12900.
-            For i = 1 To 8
+            For i = 1 To 9
                 If TeamList.Item(t).GetCampVisit(i) Then
                     TeamList.Item(t).CurrentBudget = TeamList.Item(t).CurrentBudget - iCosts(i)
                 End If
@@ -609,6 +609,8 @@ Public Class CSummerTravel
                         ' A score of -100 can never beat the 0 starting value in the top-twenty
                         ' search, so excluded teams are never picked.
                         mTotal(t) = -100
+                        mTeamRec(t) = 0
+                        mPlayRec(t) = 0
                     End If
                 Next
 
