@@ -1347,8 +1347,8 @@ Public Class CTransfers
             For Y = 1 To TeamList.Item(X).NumPlayers 'find top 5 credit players
                 For Z = 1 To 6
                     If PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits > iTopDamage(Z) Then
-                        For BB = Z + 1 To 5
-                            iTopDamage(BB) = iTopDamage(BB + 1)
+                        For BB = 6 To Z + 1 Step -1
+                            iTopDamage(BB) = iTopDamage(BB - 1)
                         Next BB
                         iTopDamage(Z) = PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits
                         Z = 6
@@ -1388,9 +1388,9 @@ Public Class CTransfers
                         End If
                         For Z = 1 To 10
                             If TransferList.Item(X).GetPointsSpent(Y) > iTopDamage(Z) Then
-                                For BB = Z + 1 To 9
-                                    iTopDamage(BB) = iTopDamage(BB + 1)
-                                    iTopID(BB) = iTopID(BB + 1)
+                                For BB = 10 To Z + 1 Step -1
+                                    iTopDamage(BB) = iTopDamage(BB - 1)
+                                    iTopID(BB) = iTopID(BB - 1)
                                 Next BB
                                 iTopDamage(Z) = TransferList.Item(X).GetPointsSpent(Y)
                                 iTopID(Z) = TeamList.Item(Y).TeamID
