@@ -13,7 +13,7 @@ Public Class CPlayerDev
         Dim lTeam As Integer
         Dim lProb As Integer
         Dim TeamCoachDev(363) As Integer
-        Dim lPrimaryWeight As Integer
+        Dim lPrimaryWeight As Double
         ' TeamCoachDev is filled by list position but read by TeamID, so positions must equal
         ' TeamIDs, and no more than 363 teams fit. Example: 70 and 50 give Int(56 + 10) = 66.
         For j = 1 To ModGlobals.TeamList.Count()
@@ -83,8 +83,8 @@ Public Class CPlayerDev
                     .SetBballIQ(.GetBballIQ(1) + Int(((.GetBballIQ(2) - .GetBballIQ(1)) / 2) * (0.1 + (0.05 * lFactor) + (lRandom / 100))), 1)
                     .SetAthletic(.GetAthletic(1) + Int(((.GetAthletic(2) - .GetAthletic(1)) / 2) * (0.1 + (0.05 * lFactor) + (lRandom / 100))), 1)
                     ' The weight reads the ratings just updated, so it must stay after them.
-                    ' lPrimaryWeight is an Integer, so each addition below is rounded to a whole
-                    ' number as it is stored.
+                    ' lPrimaryWeight is a Double, so each addition below keeps its fraction until
+                    ' Credits is set.
                     lPrimaryWeight = 0
                     ' Stats under 10 add nothing, and 10 to 29 add 0.053 per point above 10. Every
                     ' branch reaches 1.0 at 30 and then grows at its own slope. Scoring 40 gives
