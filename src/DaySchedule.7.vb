@@ -111,7 +111,7 @@ Partial Public Class dayschedule
                         ' Outside franchise mode there is no AI fix. The sim is stopped at this
                         ' game with the current sMessage.
                         isOK = -1
-                        g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage & "')")
+                        g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage.Replace("\", "\\").Replace("'", "\'") & "')")
                         Call MessagePumpSet(1000)
                         gameitem = ScheduleList(intDay4Sim).Count
                         bKillSim = True
@@ -481,12 +481,12 @@ Partial Public Class dayschedule
                             'the game was won
                             strMsg = thissch.HomeScore & "-" & thissch.VisitorScore & " WIN vs. " & TeamList.Item(thissch.Visitor).GetSchoolName & " [Record : " & TeamList.Item(thissch.Home).Wins & " -" & TeamList.Item(thissch.Home).Losses & ", " & TeamList.Item(thissch.Home).ConfWins & " -" & TeamList.Item(thissch.Home).ConfLosses & "]"
                             sHaHP = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamewonToast('" & strMsg & "', '" & sHaHP & "')")
+                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
                         Else
                             'we lost
                             strMsg = thissch.HomeScore & "-" & thissch.VisitorScore & " LOSS vs. " & TeamList.Item(thissch.Visitor).GetSchoolName & " [Record : " & TeamList.Item(thissch.Home).Wins & " -" & TeamList.Item(thissch.Home).Losses & ", " & TeamList.Item(thissch.Home).ConfWins & " -" & TeamList.Item(thissch.Home).ConfLosses & "]"
                             sHaHP = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamelostToast('" & strMsg & "', '" & sHaHP & "')")
+                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
                         End If
 
                     ElseIf TeamList.Item(thissch.Visitor).HumanOwned Then
@@ -494,13 +494,13 @@ Partial Public Class dayschedule
                             'the game was lost - homewon
                             strMsg = thissch.VisitorScore & "-" & thissch.HomeScore & " LOSS @ " & TeamList.Item(thissch.Home).GetSchoolName & " [Record : " & TeamList.Item(thissch.Visitor).Wins & " -" & TeamList.Item(thissch.Visitor).Losses & ", " & TeamList.Item(thissch.Visitor).ConfWins & " -" & TeamList.Item(thissch.Visitor).ConfLosses & "]"
                             sHaHP = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamelostToast('" & strMsg & "', '" & sHaHP & "')")
+                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
 
                         Else
                             'we won
                             strMsg = thissch.VisitorScore & "-" & thissch.HomeScore & " WIN @ " & TeamList.Item(thissch.Home).GetSchoolName & " [Record : " & TeamList.Item(thissch.Visitor).Wins & " -" & TeamList.Item(thissch.Visitor).Losses & ", " & TeamList.Item(thissch.Visitor).ConfWins & " -" & TeamList.Item(thissch.Visitor).ConfLosses & "]"
                             sHaHP = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamewonToast('" & strMsg & "', '" & sHaHP & "')")
+                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
                         End If
                     End If
 
@@ -586,7 +586,7 @@ Partial Public Class dayschedule
                     bArePlayingGame = True
                 Else
                     isOK = -1
-                    g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage & "')")
+                    g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage.Replace("\", "\\").Replace("'", "\'") & "')")
                     Call MessagePumpSet(2000)
                     bKillSim = True
                 End If
