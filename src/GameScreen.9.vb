@@ -1092,14 +1092,14 @@ Partial Public Class gamescreen
                 mPossession.IsShootingFoul = True
                 If mWorking.TeamFoulsHome < 10 Then mPossession.FoulShotsLeft = 11 Else mPossession.FoulShotsLeft = 2
                 mPossession.PlayFlag = "ShootFreeThrow"
-            ElseIf mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 5 Then
+            ElseIf mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 7 Then
                 mPossession.PlayFlag = "ContinuePossession"
             End If
             If mWorking.Defenders = 1 And mWorking.TeamFoulsAway >= 7 Then
                 mPossession.IsShootingFoul = True
                 If mWorking.TeamFoulsAway < 10 Then mPossession.FoulShotsLeft = 11 Else mPossession.FoulShotsLeft = 2
                 mPossession.PlayFlag = "ShootFreeThrow"
-            ElseIf mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 5 Then
+            ElseIf mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 7 Then
                 mPossession.PlayFlag = "ContinuePossession"
             End If
         End If
