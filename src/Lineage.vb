@@ -194,7 +194,7 @@ Public Class lineage
                     bRetired(iCounter) = False
                 End If
             Next
-            res1 = g_gameDB.loadDataListSQL("SELECT * FROM CoachHistory Where CoachID = " & i)
+            res1 = g_gameDB.loadDataListSQL("SELECT * FROM CoachHistory Where CoachID = " & CoachList(i).UniqueCID)
             For Each row In res1
                 iYear = row("Season")
                 iTeam = row("TeamID")
@@ -205,7 +205,7 @@ Public Class lineage
                     ' Every other coach recorded with that team in that season joins the tree.
                     res2 = g_gameDB.loadDataListSQL("SELECT * FROM CoachHistory Where TeamID = " & iTeam & " AND Season = " & iYear)
                     For Each row2 In res2
-                        If row2("CoachID") <> i Then
+                        If row2("CoachID") <> CoachList(i).UniqueCID Then
                             bFound = False
                             For iTemp As Integer = 1 To iCounter
                                 If iCoachList(iTemp) = row2("CoachID") Then
@@ -307,14 +307,14 @@ Public Class lineage
 
                         ' data-sort carries the last name so the column sorts by surname, not by
                         ' the shown "First Last".
-                        sOptionList.Append("<tr><td data-sort=" & oCoach.GetLastName & "><a coachID=" & oCoach.CoachID & " class='coach-link'>" & oCoach.GetFirstName & " " & oCoach.GetLastName & "</a></td><td>" & oCoach.CoachWins & "</td><td>" & oCoach.CoachLosses & "</td><td>" & oCoach.Championships & "</td><td>" & oCoach.ConfChamps & "</td><td>" & sTeam & "</td><td>" & sCpos & "</td></tr>")
+                        sOptionList.Append("<tr><td data-sort=""" & oCoach.GetLastName & """><a coachID=" & oCoach.CoachID & " class='coach-link'>" & oCoach.GetFirstName & " " & oCoach.GetLastName & "</a></td><td>" & oCoach.CoachWins & "</td><td>" & oCoach.CoachLosses & "</td><td>" & oCoach.Championships & "</td><td>" & oCoach.ConfChamps & "</td><td>" & sTeam & "</td><td>" & sCpos & "</td></tr>")
                         oCoach = Nothing
                     Else
                         ' Expects a RetiredCoaches row for every retired ID, since res1(0) throws
                         ' when the query returns none. res1 can be reused because its history rows
                         ' are no longer needed.
                         res1 = g_gameDB.loadDataListSQL("SELECT * FROM RetiredCoaches Where CoachID = " & iCoachList(i))
-                        sOptionList.Append("<tr><td data-sort=" & res1(0)("LastName") & "><a retiredcoachID=" & iCoachList(i) & " class='retiredcoach-link'>" &
+                        sOptionList.Append("<tr><td data-sort=""" & res1(0)("LastName") & """><a retiredcoachID=" & iCoachList(i) & " class='retiredcoach-link'>" &
                                                                 res1(0)("FirstName") & " " & res1(0)("LastName") & "</a></td><td>" & res1(0)("Wins") & "</td><td>" & res1(0)("Losses") & "</td><td>" _
                                                                 & res1(0)("MainChamps") & "</td><td>" & res1(0)("ConfChamps") & "</td><td>" & "*Retired" & "</td><td>" & "" & "</td></tr>")
                     End If
