@@ -108,7 +108,7 @@ Partial Module ModGlobals
                 CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).FireRating = -100
                 bribes = bribes & " The findings also concluded that current men's basketball coach " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetFirstName & " " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetLastName & " is suspected of having direct knowledge of the infractions and will likely be removed as head basketball coach at the end of the season."
             Else
-                bribes = bribes & " The findings concluded that current men's basketball coach " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetFirstName & " " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetLastName & " was not involved with any of the activity and will receive no reprimand from the school."
+                If TeamList.Item(iTeam).GetCoachID(1) > 0 Then bribes = bribes & " The findings concluded that current men's basketball coach " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetFirstName & " " & CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).GetLastName & " was not involved with any of the activity and will receive no reprimand from the school."
                 ' The search is by UniqueCID because bribeCoachID is not a list index.
                 For x = 1 To CoachList.Count()
                     If CoachList.Item(x).UniqueCID = bribeCoachID Then
