@@ -472,9 +472,9 @@ Module ModGlobals
                     suffix = "th"
             End Select
         Else
-            ' Above 19 only the last digit decides, so 21 gives "21st", 111 gives "111st" and 112
-            ' gives "112nd".
-            Select Case Convert.ToString(num)(Convert.ToString(num).Length - 1)
+            ' Above 19 the last digit decides, so 21 gives "21st", except that endings 11, 12 and
+            ' 13 take "th", so 111 gives "111th" and 112 gives "112th".
+            Select Case If(num Mod 100 >= 11 AndAlso num Mod 100 <= 13, "0"c, Convert.ToString(num)(Convert.ToString(num).Length - 1))
                 Case "1"
                     suffix = "st"
                 Case "2"
