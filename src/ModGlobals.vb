@@ -320,9 +320,9 @@ Partial Module ModGlobals
         Dim iNumSuggestions = SuggestionList.Count()
         For i = 1 To iNumSuggestions
             SuggestionList.Item(i).TimeExpired = SuggestionList.Item(i).TimeExpired + iDays
-            ' UpdateSuggestion runs only when TimeExpired exactly equals Length after adding
-            ' iDays.
-            If SuggestionList.Item(i).TimeExpired = SuggestionList.Item(i).Length Then UpdateSuggestion(i)
+            ' UpdateSuggestion runs once, on the advance that takes TimeExpired up to or past
+            ' Length.
+            If SuggestionList.Item(i).TimeExpired >= SuggestionList.Item(i).Length And SuggestionList.Item(i).TimeExpired - iDays < SuggestionList.Item(i).Length Then UpdateSuggestion(i)
         Next
 
         League.GameDate = League.GameDate + iDays
