@@ -600,7 +600,7 @@ Public Class selectionshow
                 If TeamList.Item(iTeam).GetDepthChart(i) > 0 Then
                     With PlayerList.Item(TeamList.Item(iTeam).GetDepthChart(i))
                         If .Credits > iCredit Then
-                            iCredit = .GetScoutedCredits(1)
+                            iCredit = .Credits
                             iPlayer = .PlayerID
                         End If
                     End With
