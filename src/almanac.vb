@@ -12,7 +12,7 @@ Public Class almanac
     Dim intTeamID(17) As Integer
     Dim intWins(17) As Integer
     Dim intLosses(17) As Integer
-    Dim intWinPct(17) As Integer
+    Dim intWinPct(17) As Double
     Dim varGB(17) As Double
 
     Public Overrides Sub OnLoadStart(webui As ElectricUI.WebUI, queryStringParams As Specialized.NameValueCollection)
@@ -1460,9 +1460,9 @@ Public Class almanac
                     End If
                 End If
                 ' This check runs after the games-behind step for the same pair, so it compares
-                ' the pair as it stands after any swap above. On equal win pct, the team with more
-                ' wins moves up.
-                If intWinPct(X) = intWinPct(X + 1) Then
+                ' the pair as it stands after any swap above. On equal win pct and equal games
+                ' behind, the team with more wins moves up.
+                If intWinPct(X) = intWinPct(X + 1) And varGB(X) = varGB(X + 1) Then
                     If intWins(X) < intWins(X + 1) Then
                         varGB(17) = varGB(X)
                         varGB(X) = varGB(X + 1)
@@ -1486,9 +1486,10 @@ Public Class almanac
                     End If
                 End If
 
-                ' On equal win pct, the team with fewer losses moves up. If the wins check above
-                ' swapped this pair, this check compares the pair again as swapped.
-                If intWinPct(X) = intWinPct(X + 1) Then
+                ' On equal win pct and equal games behind, the team with fewer losses moves up. If
+                ' the wins check above swapped this pair, this check compares the pair again as
+                ' swapped.
+                If intWinPct(X) = intWinPct(X + 1) And varGB(X) = varGB(X + 1) Then
                     If intLosses(X) > intLosses(X + 1) Then
                         varGB(17) = varGB(X)
                         varGB(X) = varGB(X + 1)
