@@ -936,7 +936,7 @@ Public Class boxscore
                 iMaxLength = 60
             ElseIf iMaxLength > 40 And iMaxLength <= 50 Then
                 iMaxLength = 50
-            Else
+            ElseIf iMaxLength <= 40 Then
                 iMaxLength = 40
             End If
 
