@@ -250,13 +250,13 @@ Public Class buyreports
                         bReport(14) = True
                     End If
                 ' At 100,000 or more, the prestige-based slot iRegion (1-5) replaces the regional
-                ' slot. For example, prestige 85 with a 160,000 budget suggests slots 7 and
-                ' iRegion, which cost 80,000 + 30,000 = 110,000.
+                ' slot. For example, prestige 85 with a 160,000 budget suggests slots 7, iRegion
+                ' and the other four regional slots, which cost 80,000 + 30,000 + 20,000 = 130,000.
                 ElseIf .CurrentBudget >= 100000 Then
                     'have enough to get national play ratings
                     If iPres >= 50 Then
                         For e = 1 To 5
-                            bReport(iRegion + 7) = True
+                            bReport(e + 7) = True
                         Next
                     End If
                     'only select play ratings if Prestige >= 80 and enough to afford Play ratings and regional report
