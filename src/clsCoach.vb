@@ -100,8 +100,8 @@ Public Class clsCoach
         ' " X" and "Y " give x_y.jpg. The result is relative to the coaches folder, not a full
         ' path.
         If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".jpg") = "" And Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".png") = "" Then
-            If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/" & Trim(CoachPhoto)) = "" Then
-                If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/fac/" & Trim(CoachPhoto)) = "" Then
+            If Trim(CoachPhoto) = "" OrElse Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/" & Trim(CoachPhoto)) = "" Then
+                If Trim(CoachPhoto) = "" OrElse Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/coaches/fac/" & Trim(CoachPhoto)) = "" Then
                     GetCoachPhoto = "default.png"
                 Else
                     GetCoachPhoto = "fac/" & Trim(CoachPhoto)
