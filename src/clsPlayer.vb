@@ -131,7 +131,7 @@ Public Class clsPlayer
         ' Dir returns an empty string when nothing matches, so both name-based files must be
         ' absent before the stored photo is tried.
         If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".png") = "" And Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".jpg") = "" Then
-            If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/fac/" & Trim(Photo)) = "" Then
+            If Trim(Photo) = "" OrElse Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/fac/" & Trim(Photo)) = "" Then
                 GetPhoto = "default.png"
             Else
                 GetPhoto = "fac/" & Trim(Photo)
