@@ -152,7 +152,7 @@ Public Class clsRecruit
         ' empty string when nothing matches, so both checks being empty means neither extension
         ' exists.
         If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".png") = "" And Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/" & Trim(LCase(FirstName)) & "_" & Trim(LCase(LastName)) & ".jpg") = "" Then
-            If Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/fac/" & Trim(Photo)) = "" Then
+            If Trim(Photo) = "" OrElse Dir(My.Application.Info.DirectoryPath & "/app/disk/graphics/players/fac/" & Trim(Photo)) = "" Then
                 sPhoto = "default.png"
             Else
                 sPhoto = "fac/" & Trim(Photo)
