@@ -103,7 +103,7 @@ Public Class commishoffice
         Dim tempInt As Integer
         Dim ddctr As Integer = 0
         For ctr = 1 To CoachList.Count
-            If CoachList.Item(ctr).IsHuman = True Then
+            If CoachList.Item(ctr).IsHuman = True Or CoachList.Item(ctr).VactionMode = True Then
                 ddctr += 1
                 coachnames(ddctr) = CoachList.Item(ctr).GetFirstName & " " & CoachList.Item(ctr).GetLastName
                 coachids(ddctr) = CoachList.Item(ctr).CoachID
@@ -573,6 +573,7 @@ Public Class commishoffice
             .TwentyWinSeasons = 0
             .UniqueCID = League.TotalCIDs + 1
         End With
+        If fileExists(My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & pff & " " & pltst & ".coa") = True Then Return Nothing
         CoachList.Add(tempCoach)
         League.TotalCIDs = League.TotalCIDs + 1
         FileSystem.FileCopy(My.Application.Info.DirectoryPath & "/app/data/user.db", My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & pff & " " & pltst & ".coa")
@@ -719,6 +720,7 @@ Public Class commishoffice
             TeamList.Item(CoachList.Item(cid).TeamID).HumanOwned = False
         End If
         CoachList.Item(cid).IsHuman = False
+        CoachList.Item(cid).VactionMode = False
         CoachList.Item(cid).FireRating = 10
         webui.html("#ddcoachselect", getCoaches(), False)
         Return Nothing
@@ -1198,6 +1200,7 @@ Public Class commishoffice
         retval.Add("ok", True)
 
         pSQLite = New SQLite(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & "\DB\" & League.GetSaveName & "edit.db")
+        Try
         row = pSQLite.loadDataListSQL("SELECT * FROM Players ORDER BY PlayerID")
         For Each r In row
             With PlayerList.Item(r.Item("PlayerID"))
@@ -1375,7 +1378,9 @@ Public Class commishoffice
                 .TeamFourthTournChamps = r.Item("TeamFourthTournChamps")
             End With
         Next
-        pSQLite.Dispose()
+        Finally
+            pSQLite.Dispose()
+        End Try
         Return retval
     End Function
 
