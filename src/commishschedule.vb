@@ -269,7 +269,7 @@ Public Class commishschedule
             Next l
             For l = 1 To ScheduleList(iCurrentDay).Count
                 ' The game being replaced and all tournament games are never offered for swapping.
-                If ScheduleList(iCurrentDay).Item(l).GameNo <> iGameNum And ScheduleList(iCurrentDay).Item(l).Tournament = False Then
+                If ScheduleList(iCurrentDay).Item(l).GameNo <> iGameNum And ScheduleList(iCurrentDay).Item(l).Tournament = False And ScheduleList(iCurrentDay).Item(l).Locked = False Then
                     If Not ifound Then
                         iTemp = TeamList.Item(ScheduleList(iCurrentDay).Item(l).Home).CurrentPrestige + TeamList.Item(ScheduleList(iCurrentDay).Item(l).Home).HistoricalPrestige
                         ' A host qualifies only when its combined prestige is within 60 of iTeam's

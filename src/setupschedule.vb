@@ -219,7 +219,7 @@ Public Class setupschedule
             Next x
             For x = 1 To ScheduleList(iGameDate).Count
                 ' The selected game itself and tournament games are never offered for swapping.
-                If ScheduleList(iGameDate).Item(x).GameNo <> iGameNum And Not ScheduleList(iGameDate).Item(x).Tournament Then
+                If ScheduleList(iGameDate).Item(x).GameNo <> iGameNum And Not ScheduleList(iGameDate).Item(x).Tournament And Not ScheduleList(iGameDate).Item(x).Locked Then
                     If Not bIsHome Then
                         iOldPrestigeTot = TeamList.Item(ScheduleList(iGameDate).Item(x).Home).CurrentPrestige + TeamList.Item(ScheduleList(iGameDate).Item(x).Home).HistoricalPrestige
                         ' Only opponents hosting another game that day are offered when the loaded
