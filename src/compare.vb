@@ -278,10 +278,10 @@ Public Class compare
                 sTeamColor = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(TeamList.Item(iTeamID).PrimeColor))
             Else
                 sLogo = "disk://graphics/logos/assn/DDSCB.png"
-                sTeamColor = "000000"
+                sTeamColor = "#000000"
             End If
 
-            If tmpPlayer.TeamID > 0 Then
+            If tmpPlayer.TeamID > 0 And tmpPlayer.TeamID < 500 Then
                 sNumPos = " #" & tmpPlayer.JerseyNum & " - " & UCase$(ConvertFullPosition(tmpPlayer.Position))
                 sSchool = UCase$(TeamList.Item(tmpPlayer.TeamID).GetSchoolName() & " " & TeamList.Item(tmpPlayer.TeamID).GetMascotName())
             Else
@@ -294,7 +294,7 @@ Public Class compare
             ' with "fac/" or named default.png get a jersey overlay; any other photo gets an empty
             ' jersey src.
             If tmpPlayer.GetPhoto().Substring(0, 4) = "fac/" Or tmpPlayer.GetPhoto() = "default.png" Then
-                If iTeamID > 0 Then
+                If iTeamID > 0 And iTeamID < 500 Then
                     ' The existence check looks for the same graphics/players/jerseys path under
                     ' the application folder's app/disk directory. A team without its own jersey
                     ' image falls back to FA.png.
