@@ -430,10 +430,9 @@ Partial Public Class create3
                 For j = 6 To ModGlobals.ConferenceList.Item(i).NumTeams
                     teamHold = teamHold + teamCurrent(j)
                 Next
-                ' Needs more than five teams. With exactly five the loop is empty and this is 0/0,
-                ' whose NaN cannot be stored in the Integer teamHold, so it throws. With fewer
-                ' than five the divisor is negative, the sum is 0, and the result is 0.
-                teamHold = Int(teamHold / (ModGlobals.ConferenceList.Item(i).NumTeams - 5) / 100 * 20)
+                ' Averages the teams beyond the top five. With five or fewer the loop is empty,
+                ' the divisor is held at 1, the sum is 0, and the result is 0.
+                teamHold = Int(teamHold / Math.Max(ModGlobals.ConferenceList.Item(i).NumTeams - 5, 1) / 100 * 20)
 
                 ' Continuing the example: if the rest average 50, they add 50 / 100 * 20 = 10. The
                 ' total of 74 is then scaled by 1.1 to 81.4, and Int floors it to 81.
