@@ -467,7 +467,7 @@ Partial Public Class create3
                         str4 = " - 3rd Asst."
                     End If
 
-                    sbDropDown.Append("<tr><td>" & .TeamID & "</td><td>" & intLevel(i) & "</td><td data-sort=" & .GetSchoolName() & ">" & .GetSchoolName() & str4 & "</td><td data-sort=" & ConferenceList(.ConferenceID).GetConfName & ">" & ConferenceList(.ConferenceID).GetConfName() & "</td><td data-sort=" & .CurrentPrestige + .HistoricalPrestige & ">" & .CurrentPrestige + .HistoricalPrestige & "</td><td data-sort=" & .Facilities & ">" & ConvertToLetter(.Facilities) & "</td><td data-sort=" & .Academics & ">" & ConvertToLetter(.Academics) & "</td></tr>")
+                    sbDropDown.Append("<tr><td>" & .TeamID & "</td><td>" & intLevel(i) & "</td><td data-sort=""" & .GetSchoolName() & """>" & .GetSchoolName() & str4 & "</td><td data-sort=""" & ConferenceList(.ConferenceID).GetConfName & """>" & ConferenceList(.ConferenceID).GetConfName() & "</td><td data-sort=" & .CurrentPrestige + .HistoricalPrestige & ">" & .CurrentPrestige + .HistoricalPrestige & "</td><td data-sort=" & .Facilities & ">" & ConvertToLetter(.Facilities) & "</td><td data-sort=" & .Academics & ">" & ConvertToLetter(.Academics) & "</td></tr>")
 
                 End With
             End If
