@@ -483,6 +483,7 @@ Public Class ticker
                     ' iPlayerTeam holds myGame.POTG, the same key used in the PlayerList lookups
                     ' below.
                     iPlayerTeam = myGame.POTG
+                    sScoreString = ""
 
                     If PlayerList.Item(myGame.POTG).TeamID > 0 Then
 
