@@ -1891,13 +1891,18 @@ Public Class dashboard
         iNumTeams = 0
         For iCntCon = 1 To ConferenceList.Item(iConf).NumTeams
           ' Only DivisionID 1 and 2 are collected. A team with any other DivisionID does not
-          ' appear in the box. Division lists are always ordered by conference record, while the W
-          ' and L columns still switch to the overall record before date 239.
+          ' appear in the box. As in the one-table branch, the order follows the record shown:
+          ' overall before date 239, conference from then on.
           If TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).DivisionID = 1 Then
             iNumTeams = iNumTeams + 1
             intTeamID(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).TeamID
-            intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfWins
-            intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfLosses
+            If League.GameDate < 239 Then
+              intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).Wins
+              intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).Losses
+            Else
+              intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfWins
+              intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfLosses
+            End If
             If (intWins(iNumTeams) + intLosses(iNumTeams)) > 0 Then
               intWinPct(iNumTeams) = ((intWins(iNumTeams) / (intWins(iNumTeams) + intLosses(iNumTeams))) * 100)
             Else
@@ -1913,6 +1918,8 @@ Public Class dashboard
         For iCntCon = 1 To iNumTeams
           Dim clsTempTeam As clsTeam
           clsTempTeam = TeamList.Item(intTeamID(iCntCon))
+          strColor = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(clsTempTeam.PrimeColor))
+          If strColor = "Black" Or strColor = "black" Or strColor = "#000000" Then strColor = "#333333"
           If clsTempTeam.Rank > 0 Then
             sTeam = "#" & clsTempTeam.Rank & " " & clsTempTeam.GetSchoolName()
           Else
@@ -1950,8 +1957,13 @@ Public Class dashboard
           If TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).DivisionID = 2 Then
             iNumTeams = iNumTeams + 1
             intTeamID(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).TeamID
-            intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfWins
-            intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfLosses
+            If League.GameDate < 239 Then
+              intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).Wins
+              intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).Losses
+            Else
+              intWins(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfWins
+              intLosses(iNumTeams) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCntCon)).ConfLosses
+            End If
             If intWins(iNumTeams) + intLosses(iNumTeams) > 0 Then
               intWinPct(iNumTeams) = ((intWins(iNumTeams) / (intWins(iNumTeams) + intLosses(iNumTeams))) * 100)
             Else
@@ -1965,6 +1977,8 @@ Public Class dashboard
         For iCntCon = 1 To iNumTeams
           Dim clsTempTeam As clsTeam
           clsTempTeam = TeamList.Item(intTeamID(iCntCon))
+          strColor = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(clsTempTeam.PrimeColor))
+          If strColor = "Black" Or strColor = "black" Or strColor = "#000000" Then strColor = "#333333"
           If clsTempTeam.Rank > 0 Then
             sTeam = "#" & clsTempTeam.Rank & " " & clsTempTeam.GetSchoolName()
           Else
