@@ -117,8 +117,13 @@ Partial Public Class dayschedule
                     If TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).DivisionID = 1 Then
                         iDivCount += 1
                         intTeamID(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).TeamID
-                        intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfWins
-                        intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfLosses
+                        If League.GameDate < 239 Then
+                            intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).Wins
+                            intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).Losses
+                        Else
+                            intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfWins
+                            intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfLosses
+                        End If
                         If intWins(iDivCount) + intLosses(iDivCount) > 0 Then
                             intWinPct(iDivCount) = CInt(intWins(iDivCount) / (intWins(iDivCount) + intLosses(iDivCount)) * 100)
                         Else
@@ -136,6 +141,7 @@ Partial Public Class dayschedule
                         Else
                             strRank = .GetSchoolName
                         End If
+                        strColor = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle((.PrimeColor)))
 
                         strTeam += "<div class='ui column' style='width:165px; margin-top:-20px'>"
                         strTeam += "<div class='ui tiny fluid label' style='color:white; background-color:" & LightenColor(strColor, 0.15) & "'><b>" & strRank & "</b></div>"
@@ -176,8 +182,13 @@ Partial Public Class dayschedule
                     If TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).DivisionID = 2 Then
                         iDivCount += 1
                         intTeamID(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).TeamID
-                        intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfWins
-                        intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfLosses
+                        If League.GameDate < 239 Then
+                            intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).Wins
+                            intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).Losses
+                        Else
+                            intWins(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfWins
+                            intLosses(iDivCount) = TeamList.Item(ConferenceList.Item(iConf).GetTeams(iCount)).ConfLosses
+                        End If
                         If intWins(iDivCount) + intLosses(iDivCount) > 0 Then
                             intWinPct(iDivCount) = CInt(intWins(iDivCount) / (intWins(iDivCount) + intLosses(iDivCount)) * 100)
                         Else
@@ -195,6 +206,7 @@ Partial Public Class dayschedule
                         Else
                             strRank = .GetSchoolName
                         End If
+                        strColor = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle((.PrimeColor)))
 
                         strTeam += "<div class='ui column' style='width:165px; margin-top:-20px'>"
                         strTeam += "<div class='ui tiny fluid label' style='color:white; background-color:" & LightenColor(strColor, 0.15) & "'><b>" & strRank & "</b></div>"
