@@ -125,7 +125,7 @@ Partial Public Class dayschedule
         Else
             bSimAll = False
         End If
-        If League.GameDate = intDay4Sim Then
+        If League.GameDate - 196 = intDay4Sim Then
             If DaysToSim > 1 Then
                 Dim s As String = "Click Play/Sim and you will sim until " & ConvertDate(League.GameDate + DaysToSim)
                 g_webUI.executeJavaScript("simtodatenotifyToast('" & s & "')")
@@ -153,7 +153,7 @@ Partial Public Class dayschedule
                 ' A coach ID of 0 marks an empty slot. The loops do not stop at the first one, so
                 ' every team and slot missing a coach gets its own toast.
                 If TeamList.Item(i).GetCoachID(coach) = 0 Then
-                    g_webUI.executeJavaScript("_e.include.msgboxToast('" & TeamList.Item(i).GetSchoolName & " needs to hire a coach')")
+                    g_webUI.executeJavaScript("_e.include.msgboxToast('" & TeamList.Item(i).GetSchoolName.Replace("\", "\\").Replace("'", "\'") & " needs to hire a coach')")
                     bPlay = False
 
                 End If
