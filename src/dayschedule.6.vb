@@ -39,7 +39,7 @@ Partial Public Class dayschedule
                             iThisGameToPlay = -1
                             ' The toast shows the sMessage field as it stands after
                             ' CheckForValidRosters returns.
-                            ModGlobals.g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage & "')")
+                            ModGlobals.g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage.Replace("\", "\\").Replace("'", "\'") & "')")
                             ModGlobals.MessagePumpSet(2000)
                             ' This is the same flag cancelProcess raises.
                             ModGlobals.bKillSim = True
@@ -90,6 +90,8 @@ Partial Public Class dayschedule
                         Dim bHomeAlt As Boolean
                         Dim sAwayJersey As String
                         Dim sHomeJersey As String
+                        Dim sAwayHomeJersey As String
+                        Dim sHomeAwayJersey As String
                         Dim sAwayAltJersey As String
                         Dim sHomeAltJersey As String
                         Dim iThisTeam As Integer
@@ -135,8 +137,8 @@ Partial Public Class dayschedule
                                         ModGlobals.AwayControlTemp = 0
                                         bAwayHUC = False
                                     End If
-                                    sAwayJersey = "disk://graphics/jerseys/" + clsTemp.GetHomeJerseyPath
-                                    sHomeJersey = "disk://graphics/jerseys/" + clsTemp.GetAwayJerseyPath
+                                    sAwayHomeJersey = "disk://graphics/jerseys/" + clsTemp.GetHomeJerseyPath
+                                    sAwayJersey = "disk://graphics/jerseys/" + clsTemp.GetAwayJerseyPath
                                     sJerseyTemp = clsTemp.GetAlternateJerseyPath
                                     ' "n_a.gif" means the team has no alternate jersey. The
                                     ' Alternate option (value 2) is added only when another path
@@ -173,8 +175,8 @@ Partial Public Class dayschedule
                                         ModGlobals.HomeControlTemp = 0
                                         bHomeHUC = False
                                     End If
-                                    sAwayJersey = "disk://graphics/jerseys/" + clsTemp.GetHomeJerseyPath
-                                    sHomeJersey = "disk://graphics/jerseys/" + clsTemp.GetAwayJerseyPath
+                                    sHomeJersey = "disk://graphics/jerseys/" + clsTemp.GetHomeJerseyPath
+                                    sHomeAwayJersey = "disk://graphics/jerseys/" + clsTemp.GetAwayJerseyPath
                                     sJerseyTemp = clsTemp.GetAlternateJerseyPath
                                     ' "n_a.gif" again means no alternate jersey, so bHomeAlt stays
                                     ' False and the Alternate option is left out.
@@ -241,7 +243,7 @@ Partial Public Class dayschedule
                         sMatchup += "<i class='dropdown icon'></i>"
                         sMatchup += "<div class='default text'>Select Jersey</div>"
                         sMatchup += "<div id='ddselectawayjersey' class='menu'>"
-                        sMatchup += "<div class='item' data-value='0'><image src='" + sHomeJersey + "'> Home Jersey </div>"
+                        sMatchup += "<div class='item' data-value='0'><image src='" + sAwayHomeJersey + "'> Home Jersey </div>"
                         sMatchup += "<div class='item' data-value='1'><image src='" + sAwayJersey + "'> Away Jersey </div>"
                         If bAwayAlt = True Then
                             sMatchup += "<div class='item' data-value='2'><image src='" + sAwayAltJersey + "'> Alternate Jersey </div>"
@@ -282,7 +284,7 @@ Partial Public Class dayschedule
                         sMatchup += "<div class='default text'>Select Jersey</div>"
                         sMatchup += "<div id='ddselecthomejersey' class='menu'>"
                         sMatchup += "<div class='item' data-value='0'><image src='" + sHomeJersey + "'> Home Jersey </div>"
-                        sMatchup += "<div class='item' data-value='1'><image src='" + sAwayJersey + "'> Away Jersey </div>"
+                        sMatchup += "<div class='item' data-value='1'><image src='" + sHomeAwayJersey + "'> Away Jersey </div>"
                         If bHomeAlt = True Then
                             sMatchup += "<div class='item' data-value='2'><image src='" + sHomeAltJersey + "'> Alternate Jersey </div>"
                         End If
@@ -358,7 +360,7 @@ Partial Public Class dayschedule
                     iThisGameToPlay = i
                 Else
                     iThisGameToPlay = -1
-                    ModGlobals.g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage & "')")
+                    ModGlobals.g_webUI.executeJavaScript("_e.include.msgboxToast('" & sMessage.Replace("\", "\\").Replace("'", "\'") & "')")
                     ModGlobals.MessagePumpSet(2000)
                     ModGlobals.bKillSim = True
                 End If
