@@ -287,7 +287,7 @@ Partial Public Class gamescreen
                 mPossession.PlayFlag = "DetermineAction"
                 mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).Touches += 1
             End If
-            If FastForward = False Then
+            If FastForward = False AndAlso (mWorking.FoulOnPlay = True OrElse (mPossession.PlayFlag = "DetermineAction" AndAlso mPossession.PassedOffDrive = False)) Then
                 sMoveType = "Pass"
                 MoveLoop()
             End If
