@@ -170,7 +170,7 @@ Partial Public Class gamescreen
             ElseIf mInGameStats(mWorking.Possession, mWorking.PotentialAssistBy).Assists = 20 Then
                 SpecialPopup(mWorking.Possession, mInGame(mWorking.Possession, mWorking.PotentialAssistBy).PlayerID, "20assists")
             End If
-        ElseIf (sPlayResult = "Miss" Or sPlayResult = "Block") And mWorking.BallPosition <= 5 Then
+        ElseIf (sPlayResult = "Miss" Or sPlayResult = "Block" Or sPlayResult = "Block2") And mWorking.BallPosition <= 5 Then
             ' Unfouled misses and blocks from position 5 or lower count as 3-point attempts. Made
             ' threes add theirs in the make branch.
             If mWorking.FoulOnPlay = False Then
