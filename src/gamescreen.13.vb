@@ -265,7 +265,7 @@ Partial Public Class gamescreen
                         If mWorking.OffenseLocation(x) = i Then
                             If x = 16 And mWorking.BallPosition = 16 Then 'only away players can offensive rebound this position so give rebounder bonus based on reb rating (no input from defense)
                                 Reduction(i) = Int(mInGame(mWorking.Possession, i).Rating_OReb * 1)
-                            ElseIf x = 12 Or x = 13 Or x >= 14 Then 'away rebounder 
+                            ElseIf x = 12 Or x = 13 Or x > 14 Then 'away rebounder 
                                 Reduction(i) = Int(mInGame(mWorking.Possession, i).Rating_OReb / 2.3)
                             Else
                                 Reduction(i) = 0
