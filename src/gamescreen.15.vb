@@ -385,6 +385,8 @@ Partial Public Class gamescreen
         Else
             '' Shot missed
             mWorking.BasketScored = False
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 += 1
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(1) += 1
             ' A missed heave stays live for the rebound flagged below.
             mWorking.IsInbounds = True
             DisplayPopup = "HeaveMiss"
@@ -492,8 +494,8 @@ Partial Public Class gamescreen
             MessagePumpSet(100)
             '' If no foul then roll for a shot
             intRoll = RandomRange(1, 100)
-            ' A back defender with 5 or more fouls in mStats is never charged with the drawn foul.
-            If intRoll <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mStats(mWorking.Defenders, intBack).Fouls < 5 Then
+            ' A back defender with 5 or more fouls in mInGameStats is never charged with the drawn foul.
+            If intRoll <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mInGameStats(mWorking.Defenders, intBack).Fouls < 5 Then
                 mWorking.FoulOnPlay = True
 
                 ResetShotClock(True)
