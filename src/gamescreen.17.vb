@@ -920,7 +920,6 @@ Partial Public Class gamescreen
                 DisplayGC(mWorking.Minutes & ":" & Format(mWorking.Seconds, "00"), "<img style='height:20px; width:20px' src=disk://graphics/logos/" & mTeam(mWorking.Defenders).LogoPath & ">", mInGame(mWorking.Defenders, intBack).FirstName & " " & mInGame(mWorking.Defenders, intBack).LastName & " personal foul", CStr(mWorking.ScoreAway) & " - " & CStr(mWorking.ScoreHome))
             End If
         ElseIf Situation = "PassStop" Then
-            PlayGameSound("whistle")
             ' Positions 1, 6, 7, 10, 11, 14 and 15 turn a stopped pass into a kicked ball, and
             ' every other position is treated as a deflection out of bounds. The defenders'
             ' colours are used for the banner either way, and neither case writes a log row or

@@ -1030,8 +1030,6 @@ Partial Public Class gamescreen2d
             ' ************ STRING FOR (KICKED) PASS STOPPED BY DEFENSE
 
         ElseIf Situation = "PassStop" Then
-            ' A whistle is played before either path is chosen, and each path plays its own again.
-            PlayGameSound("whistle")
             ' Positions 1, 6, 7, 10, 11, 14 and 15 are treated as kicked-ball spots. Every other
             ' BallPosition, including 16, is narrated as a deflection out of bounds. The two paths
             ' differ in image, text, caption and shot clock handling, so moving a position between
