@@ -315,9 +315,9 @@ Private Sub SetHCPlaces()
 
                                     If PrevOffense(k) = i Then
 
-                                        ' A player whose last spot was 6 to 11 keeps it. Any other
-                                        ' old spot sends him into the random jumper draw below.
-                                        If k >= 6 And k <= 11 Then
+                                        ' A player whose last spot was 6 to 11 or 14 keeps it. Any
+                                        ' other old spot sends him into the random jumper draw below.
+                                        If (k >= 6 And k <= 11) Or k = 14 Then
 
                                             mWorking.OffenseLocation(k) = i
 

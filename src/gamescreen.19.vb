@@ -49,7 +49,7 @@ Partial Public Class gamescreen
             ' <> 2. This path leaves the offense and defense spots from the last step in place, so
             ' players hold position into stage 3. If these spots were cleared like the other
             ' paths, the court would be empty at stage 2.
-            If mPossession.OffenseSet > 10 And mPossession.PlayStage = 2 Then
+            If mPossession.OffenseSet > 10 And mPossession.OffenseSet <= 13 And mPossession.PlayStage = 2 Then
                 'skip I step 2, continuity to step 3
                 mWorking.OffenseLocation(iSide) = mWorking.OffenseLocation(iSide)
                 mWorking.DefenseLocation(iSide) = mWorking.DefenseLocation(iSide)
@@ -270,7 +270,7 @@ Partial Public Class gamescreen
                                     If iOffenseBackupLocation(iOffenseLoc) = iLoc Then
                                         ' Spots 6 to 11 and 14 are the jumper spots, the same set
                                         ' stage 1 draws from.
-                                        If iOffenseLoc >= 6 And iOffenseLoc <= 11 Then
+                                        If (iOffenseLoc >= 6 And iOffenseLoc <= 11) Or iOffenseLoc = 14 Then
                                             'stay where he is
                                             mWorking.OffenseLocation(iOffenseLoc) = iLoc
                                         Else

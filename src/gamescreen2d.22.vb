@@ -244,10 +244,9 @@ Partial Public Class gamescreen2d
                                 ElseIf T <= (mInGame(mWorking.Possession, I).Rating_PrefPost + mInGame(mWorking.Possession, I).Rating_PrefJumper) Then
                                     For N = 1 To 16
                                         If OrigOffense(N) = I Then
-                                            ' Only spots 6-11 count as jumper spots here. Spot 14,
-                                            ' which stage 1 can hand out, does not, so a player on
-                                            ' 14 who rolls this group is moved.
-                                            If N >= 6 And N <= 11 Then
+                                            ' Spots 6-11 and 14 are the jumper spots, the same set
+                                            ' stage 1 draws from.
+                                            If (N >= 6 And N <= 11) Or N = 14 Then
                                                 mWorking.OffenseLocation(N) = I
                                             Else
                                                 Do Until Already = True
