@@ -391,8 +391,8 @@ Partial Public Class gamescreen
                             iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                             iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         Else
-                            iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                            iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                            iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                            iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         End If
                         LocationBall_L = iBallLTemp
                         LocationBall_T = iBallTTemp
@@ -554,8 +554,8 @@ Partial Public Class gamescreen
                     iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                     iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 Else
-                    iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                    iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                    iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                    iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 End If
                 If iBallLTemp > LocationBall_L Then
                     LocationBall_L = LocationBall_L + Int((iBallLTemp - LocationBall_L) * (iStep / iThroughStepFinal))
@@ -893,8 +893,8 @@ Partial Public Class gamescreen
                             iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                             iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         Else
-                            iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                            iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                            iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                            iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         End If
                         LocationBall_L = iBallLTemp
                         LocationBall_T = iBallTTemp
@@ -1050,8 +1050,8 @@ Partial Public Class gamescreen
                     iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                     iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 Else
-                    iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                    iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                    iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                    iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 End If
                 If iBallLTemp > LocationBall_L Then
                     LocationBall_L = LocationBall_L + Int((iBallLTemp - LocationBall_L) * (iStep / iThroughStepFinal))
@@ -1388,8 +1388,8 @@ Partial Public Class gamescreen
                             iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                             iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         Else
-                            iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                            iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                            iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                            iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         End If
                         LocationBall_L = iBallLTemp
                         LocationBall_T = iBallTTemp
@@ -1425,13 +1425,13 @@ Partial Public Class gamescreen
                 If mWorking.Possession = 0 Then
 
                     If mWorking.PotentialAssistBy = 2 Then
-                        iHomeStart_L(1) = 774
-                        iHomeStart_T(1) = 133
+                        iHomeStart_L(1) = 628
+                        iHomeStart_T(1) = 76
                         i = 1
 
                     ElseIf mWorking.PotentialAssistBy = 1 Then
-                        iHomeStart_L(2) = 789
-                        iHomeStart_T(2) = 442
+                        iHomeStart_L(2) = 628
+                        iHomeStart_T(2) = 517
                         i = 2
 
                     End If
@@ -1440,13 +1440,13 @@ Partial Public Class gamescreen
 
 
                     If mWorking.PotentialAssistBy = 2 Then
-                        iAwayStart_L(1) = 199
-                        iAwayStart_T(1) = 450
+                        iAwayStart_L(1) = 344
+                        iAwayStart_T(1) = 505
 
                         i = 1
                     ElseIf mWorking.PotentialAssistBy = 1 Then
-                        iAwayStart_L(2) = 195
-                        iAwayStart_T(2) = 141
+                        iAwayStart_L(2) = 344
+                        iAwayStart_T(2) = 94
                         i = 2
                     End If
 
@@ -1456,12 +1456,12 @@ Partial Public Class gamescreen
 
                 If mWorking.PotentialAssistBy = 2 Then
 
-                    iAwayStart_L(1) = 774
-                    iAwayStart_T(1) = 133
+                    iAwayStart_L(1) = 628
+                    iAwayStart_T(1) = 76
                     i = 1
                 ElseIf mWorking.PotentialAssistBy = 1 Then
-                    iAwayStart_L(2) = 789
-                    iAwayStart_T(2) = 442
+                    iAwayStart_L(2) = 628
+                    iAwayStart_T(2) = 517
                     i = 2
                 End If
 
@@ -1469,13 +1469,13 @@ Partial Public Class gamescreen
 
                 If mWorking.PotentialAssistBy = 2 Then
 
-                    iHomeStart_L(1) = 199
-                    iHomeStart_T(1) = 450
+                    iHomeStart_L(1) = 344
+                    iHomeStart_T(1) = 505
                     i = 1
                 ElseIf mWorking.PotentialAssistBy = 1 Then
 
-                    iHomeStart_L(2) = 195
-                    iHomeStart_T(2) = 141
+                    iHomeStart_L(2) = 344
+                    iHomeStart_T(2) = 94
                     i = 2
 
                 End If
@@ -1533,8 +1533,8 @@ Partial Public Class gamescreen
                     iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                     iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 Else
-                    iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                    iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                    iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                    iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                 End If
                 If iBallLTemp > LocationBall_L Then
                     LocationBall_L = LocationBall_L + Int((iBallLTemp - LocationBall_L) * (iStep / iThroughStepFinal))
@@ -1904,8 +1904,8 @@ Partial Public Class gamescreen
                             iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 2
                             iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         Else
-                            iBallLTemp = LocationHome_L(mWorking.PlayerWithBall) + 30
-                            iBallTTemp = LocationHome_T(mWorking.PlayerWithBall) + 8
+                            iBallLTemp = LocationAway_L(mWorking.PlayerWithBall) + 30
+                            iBallTTemp = LocationAway_T(mWorking.PlayerWithBall) + 8
                         End If
                         LocationBall_L = iBallLTemp
                         LocationBall_T = iBallTTemp
