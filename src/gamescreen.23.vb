@@ -276,7 +276,7 @@ Partial Public Class gamescreen
                     LocationHome_L(4) = 644
                     LocationHome_T(4) = 163
                     LocationHome_L(5) = 786
-                    LocationHome_T(5) = 149
+                    LocationHome_T(5) = 299
                 End If
 
                 LocationBall_L = 33
