@@ -802,8 +802,8 @@ Partial Public Class CSimEngine
 
                 'Base the number if it they are defending their own
                 'ballhandler or not
-                intDef = mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal * 0.5 + 50
-                If mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Position <= 2 Then
+                intDef = mInGame(mWorking.Defenders, intDefender).Rating_Steal * 0.5 + 50
+                If mInGame(mWorking.Defenders, intDefender).Position <= 2 Then
                     intDef = intDef + 1
                 Else
                     intDef = intDef - 3

@@ -84,7 +84,7 @@ Partial Public Class gamescreen : Inherits BasePageHandler : Implements Electric
         intR = RandomRange(1, 180)
         intHandlOff = intHandlOff + intR
 
-        If Not mPossession.DefenseSet = 1 Or Not mPossession.DefenseSet = 6 Then
+        If Not mPossession.DefenseSet = 1 And Not mPossession.DefenseSet = 6 Then
             intStealDef = 0
         End If
 
@@ -95,7 +95,7 @@ Partial Public Class gamescreen : Inherits BasePageHandler : Implements Electric
             ReturnValue = False
         End If
 
-        If Not mPossession.DefenseSet = 1 Or Not mPossession.DefenseSet = 6 Then
+        If Not mPossession.DefenseSet = 1 And Not mPossession.DefenseSet = 6 Then
             mWorking.FoulOnPlay = False
         Else
             mWorking.FoulOnPlay = CheckForFoul(True)
@@ -267,8 +267,8 @@ Partial Public Class gamescreen : Inherits BasePageHandler : Implements Electric
             ' Playing in a zone, checking who has the ball
             intDefender = mWorking.DefenseLocation(mWorking.BallPosition)
             If intDefender > 0 Then
-                intStealDef = mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal * 0.5 + 50
-                If mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Position <= 2 Then
+                intStealDef = mInGame(mWorking.Defenders, intDefender).Rating_Steal * 0.5 + 50
+                If mInGame(mWorking.Defenders, intDefender).Position <= 2 Then
                     intStealDef = intStealDef + 1
                 Else
                     intStealDef = intStealDef - 3

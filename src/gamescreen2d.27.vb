@@ -311,13 +311,13 @@ Partial Public Class gamescreen2d
 
             intDefender = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
         ElseIf mPossession.DefenseSet <= 5 Then
-            ' The defender at the receiving spot is the one credited with a steal, while the
-            ' ratings below come from the ball carrier's DefendedBy.
+            ' The defender at the receiving spot is the one credited with a steal, and the
+            ' ratings below come from him too.
             intDefender = mWorking.DefenseLocation(mWorking.BallPosition)
 
             If intDefender > 0 Then
-                intDefScore = CInt(System.Math.Round(CDbl(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal * 0.5 + 50)))
-                If mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Position <= 2 Then
+                intDefScore = CInt(System.Math.Round(CDbl(mInGame(mWorking.Defenders, intDefender).Rating_Steal * 0.5 + 50)))
+                If mInGame(mWorking.Defenders, intDefender).Position <= 2 Then
                     intDefScore = intDefScore + 1
                 Else
                     intDefScore = intDefScore - 3
