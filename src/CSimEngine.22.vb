@@ -442,10 +442,9 @@ Partial Public Class CSimEngine
 
         'Add ref impact to the equation... a little
         If mWorking.Possession = 0 Then
-            ' Favor difference is added uncapped on both sides here, unlike the defensive check.
-            intPercent = intPercent + mRef.HomeFavor - mRef.VisitorFavor
+            intPercent = intPercent - Math.Min(mRef.HomeFavor - mRef.VisitorFavor, 5)
         Else
-            intPercent = intPercent + mRef.VisitorFavor - mRef.HomeFavor
+            intPercent = intPercent - Math.Min(mRef.VisitorFavor - mRef.HomeFavor, 5)
         End If
         ' Exactly 4 fouls on the ball carrier cuts the chance to 65%.
         If mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).Fouls = 4 Then intPercent = Int(intPercent * 0.65)

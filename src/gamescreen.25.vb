@@ -440,9 +440,9 @@ Partial Public Class gamescreen
 		intRoll = intRoll + Int((mRef.FoulRate - 10) * 0.35)
 
 		If mWorking.Possession = 0 Then
-			intRoll = intRoll + mRef.HomeFavor - mRef.VisitorFavor
+			intRoll = intRoll - Math.Min(mRef.HomeFavor - mRef.VisitorFavor, 5)
 		Else
-			intRoll = intRoll + mRef.VisitorFavor - mRef.HomeFavor
+			intRoll = intRoll - Math.Min(mRef.VisitorFavor - mRef.HomeFavor, 5)
 		End If
 
 		If mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).Fouls = 4 Then

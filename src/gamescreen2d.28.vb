@@ -412,10 +412,9 @@ Partial Public Class gamescreen2d
         'Referee Affects Foul Odds
         intOdds = intOdds + Int((mRef.FoulRate - 10) * 0.35)
         If mWorking.Possession = 0 Then
-            ' Unlike the defensive foul, the favour difference is added here with no cap.
-            intOdds = intOdds + mRef.HomeFavor - mRef.VisitorFavor
+            intOdds = intOdds - Math.Min(mRef.HomeFavor - mRef.VisitorFavor, 5)
         Else
-            intOdds = intOdds + mRef.VisitorFavor - mRef.HomeFavor
+            intOdds = intOdds - Math.Min(mRef.VisitorFavor - mRef.HomeFavor, 5)
         End If
 
         'If the baller has 4 fouls...
