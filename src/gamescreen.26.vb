@@ -579,7 +579,7 @@ Partial Public Class gamescreen
 
         ' A last-shot team holds the ball in the final 30 seconds once the shot clock cannot
         ' expire first. It stops holding at 5 seconds.
-        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock <= mWorking.Seconds Then
+        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock >= mWorking.Seconds Then
             If mTeam(mWorking.Possession).LastShot = 1 Then
                 If mWorking.Seconds > 5 Then
                     'no point in forcing a shot if there is still 5 seconds on the clock.
@@ -793,8 +793,8 @@ Partial Public Class gamescreen
             'create ranges and return outlet based on that
             Dim TempChoice As Integer = ModGlobals.RandomRange(1, 100)
 
-            ' Rolls above the summed shares of slots 1–4 go to slot 5, including the points lost
-            ' to truncation. In the example above, a roll of 100 returns 5.
+            ' Rolls above the summed shares of slots 1–4 go to the last qualifying slot, including
+            ' the points lost to truncation. In the example above, a roll of 100 returns 3.
             If TempChoice <= tempArr2(1) Then
                 ReturnInteger = 1
             ElseIf TempChoice > tempArr2(1) And TempChoice <= tempArr2(1) + tempArr2(2) Then
@@ -805,6 +805,9 @@ Partial Public Class gamescreen
                 ReturnInteger = 4
             Else
                 ReturnInteger = 5
+                Do While tempArr(ReturnInteger) = 0
+                    ReturnInteger -= 1
+                Loop
             End If
 
         End If
