@@ -19,7 +19,7 @@ Partial Public Class gamescreen
         Dim x As Integer
         Dim vals As Integer
         Dim blnGoodPass As Boolean
-        Dim blnFoundGood As Boolean
+        Dim blnFoundGood As Integer
         Dim blnPassFound As Boolean
         Dim blnCouldBeAssist As Boolean = False
         Dim intVariance As Integer
