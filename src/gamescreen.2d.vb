@@ -85,24 +85,24 @@ Implements ICustomPageBackground
 
                     Else
 
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@G", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Minutes", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FGA", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FGM", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FTA", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FTM", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FG3PA", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@FG3PM", .value = 0})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@G", .value = data(0)("G")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Minutes", .value = data(0)("Minutes")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FGA", .value = data(0)("FGA")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FGM", .value = data(0)("FGM")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FTA", .value = data(0)("FTA")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FTM", .value = data(0)("FTM")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FG3PA", .value = data(0)("FG3PA")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@FG3PM", .value = data(0)("FG3PM")})
 
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Points", .value = 0})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Points", .value = data(0)("Points")})
 
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Assists", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@ORebs", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@DRebs", .value = 0})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Assists", .value = data(0)("Assists")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@ORebs", .value = data(0)("ORebs")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@DRebs", .value = data(0)("DRebs")})
 
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Steals", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Blocks", .value = 0})
-                        daTMStats.Add(New insertParameterSQLite With {.name = "@Turnovers", .value = 0})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Steals", .value = data(0)("Steals")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Blocks", .value = data(0)("Blocks")})
+                        daTMStats.Add(New insertParameterSQLite With {.name = "@Turnovers", .value = data(0)("Turnovers")})
 
                     End If
 
@@ -406,13 +406,13 @@ Implements ICustomPageBackground
                         If postGameVictoryAttitude < 0 Then
                             If .Personality >= 80 And x >= 70 Then
                                 .AttitudeC = .AttitudeC + postGameVictoryAttitude
-                            ElseIf .Personality >= 60 And x >= 60 Then
+                            ElseIf .Personality >= 60 And .Personality < 80 And x >= 60 Then
                                 .AttitudeC = .AttitudeC + postGameVictoryAttitude
-                            ElseIf .Personality >= 40 And x >= 45 Then
+                            ElseIf .Personality >= 40 And .Personality < 60 And x >= 45 Then
                                 .AttitudeC = .AttitudeC + postGameVictoryAttitude
-                            ElseIf .Personality >= 20 And x >= 30 Then
+                            ElseIf .Personality >= 20 And .Personality < 40 And x >= 30 Then
                                 .AttitudeC = .AttitudeC + postGameVictoryAttitude
-                            ElseIf .Personality >= 0 And x >= 20 Then
+                            ElseIf .Personality >= 0 And .Personality < 20 And x >= 20 Then
                                 .AttitudeC = .AttitudeC + postGameVictoryAttitude
                             End If
                         Else
