@@ -501,6 +501,7 @@ Partial Public Class gamescreen
                         iRand = RandomRange(1, 100)
 
                         If iRand <= 20 Then
+                            iEff = 100
                         ElseIf iRand <= 50 Then
                             ' The shooting multiplier depends on this roll and on Consistency.
                             ' With Consistency 75 each of these branches gives 99; with
