@@ -351,13 +351,13 @@ Partial Public Class CSimEngine
                         If RND < 0 Then
                             If .Personality >= 80 And RND2 >= 70 Then
                                 .AttitudeC += RND
-                            ElseIf .Personality >= 60 And RND2 >= 60 Then
+                            ElseIf .Personality >= 60 And .Personality < 80 And RND2 >= 60 Then
                                 .AttitudeC += RND
-                            ElseIf .Personality >= 40 And RND2 >= 45 Then
+                            ElseIf .Personality >= 40 And .Personality < 60 And RND2 >= 45 Then
                                 .AttitudeC += RND
-                            ElseIf .Personality >= 20 And RND2 >= 30 Then
+                            ElseIf .Personality >= 20 And .Personality < 40 And RND2 >= 30 Then
                                 .AttitudeC += RND
-                            ElseIf .Personality >= 0 And RND2 >= 20 Then
+                            ElseIf .Personality >= 0 And .Personality < 20 And RND2 >= 20 Then
                                 .AttitudeC += RND
                             End If
                         Else

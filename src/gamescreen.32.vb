@@ -68,21 +68,21 @@ Partial Public Class gamescreen
 						params.Add(New insertParameterSQLite With {.name = "@Blocks", .value = recs(0)("Blocks") + mStats(team, idx).Blocks})
 						params.Add(New insertParameterSQLite With {.name = "@Turnovers", .value = recs(0)("Turnovers") + mStats(team, idx).Turnovers})
 					Else
-						params.Add(New insertParameterSQLite With {.name = "@G", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Minutes", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FGA", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FGM", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FTA", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FTM", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FG3PA", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@FG3PM", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Points", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Assists", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@ORebs", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@DRebs", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Steals", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Blocks", .value = 0})
-						params.Add(New insertParameterSQLite With {.name = "@Turnovers", .value = 0})
+						params.Add(New insertParameterSQLite With {.name = "@G", .value = recs(0)("G")})
+						params.Add(New insertParameterSQLite With {.name = "@Minutes", .value = recs(0)("Minutes")})
+						params.Add(New insertParameterSQLite With {.name = "@FGA", .value = recs(0)("FGA")})
+						params.Add(New insertParameterSQLite With {.name = "@FGM", .value = recs(0)("FGM")})
+						params.Add(New insertParameterSQLite With {.name = "@FTA", .value = recs(0)("FTA")})
+						params.Add(New insertParameterSQLite With {.name = "@FTM", .value = recs(0)("FTM")})
+						params.Add(New insertParameterSQLite With {.name = "@FG3PA", .value = recs(0)("FG3PA")})
+						params.Add(New insertParameterSQLite With {.name = "@FG3PM", .value = recs(0)("FG3PM")})
+						params.Add(New insertParameterSQLite With {.name = "@Points", .value = recs(0)("Points")})
+						params.Add(New insertParameterSQLite With {.name = "@Assists", .value = recs(0)("Assists")})
+						params.Add(New insertParameterSQLite With {.name = "@ORebs", .value = recs(0)("ORebs")})
+						params.Add(New insertParameterSQLite With {.name = "@DRebs", .value = recs(0)("DRebs")})
+						params.Add(New insertParameterSQLite With {.name = "@Steals", .value = recs(0)("Steals")})
+						params.Add(New insertParameterSQLite With {.name = "@Blocks", .value = recs(0)("Blocks")})
+						params.Add(New insertParameterSQLite With {.name = "@Turnovers", .value = recs(0)("Turnovers")})
 					End If
 
 					params.Add(New insertParameterSQLite With {.name = "@PlayerID", .value = mStats(team, idx).PlayerID})
@@ -371,13 +371,13 @@ Partial Public Class gamescreen
 							'be less inclined to lose their attitude.
 							If .Personality >= 80 And j >= 70 Then
 								.AttitudeC += i
-							ElseIf .Personality >= 60 And j >= 60 Then
+							ElseIf .Personality >= 60 And .Personality < 80 And j >= 60 Then
 								.AttitudeC += i
-							ElseIf .Personality >= 40 And j >= 45 Then
+							ElseIf .Personality >= 40 And .Personality < 60 And j >= 45 Then
 								.AttitudeC += i
-							ElseIf .Personality >= 20 And j >= 30 Then
+							ElseIf .Personality >= 20 And .Personality < 40 And j >= 30 Then
 								.AttitudeC += i
-							ElseIf .Personality >= 0 And j >= 20 Then
+							ElseIf .Personality >= 0 And .Personality < 20 And j >= 20 Then
 								.AttitudeC += i
 							End If
 						Else
