@@ -385,7 +385,7 @@ Partial Public Class gamescreen
             ' that bench's count. A lower Tolerance widens the warning band and narrows the favour
             ' band for both teams.
             mRef.HomeTimesWorked = mRef.HomeTimesWorked + 1
-            If mRef.HomeTimesWorked = 20 Then
+            If mRef.HomeTimesWorked >= 20 Then
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.HomeTimesWorked = 0
             End If
@@ -415,7 +415,7 @@ Partial Public Class gamescreen
 
         Else
             mRef.VisitorTimesWorked = mRef.VisitorTimesWorked + 1
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 mRef.Tolerance = mRef.Tolerance - 5
                 mRef.VisitorTimesWorked = 0
             End If

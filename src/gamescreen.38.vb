@@ -33,7 +33,7 @@ Partial Public Class gamescreen
 
         If intTeam = 0 Then
             mRef.HomeTimesWorked += 1
-            If mRef.HomeTimesWorked = 25 Then
+            If mRef.HomeTimesWorked >= 25 Then
                 mRef.Tolerance -= 5
                 mRef.HomeTimesWorked = 0
             End If
@@ -94,7 +94,7 @@ Partial Public Class gamescreen
 
         Else
             mRef.VisitorTimesWorked += 1
-            If mRef.VisitorTimesWorked = 25 Then
+            If mRef.VisitorTimesWorked >= 25 Then
                 mRef.Tolerance -= 5
                 mRef.VisitorTimesWorked = 0
             End If
@@ -127,6 +127,7 @@ Partial Public Class gamescreen
                 End If
             End If
             If mRef.VisitorFavor <= -10 Then
+                mWorking.VisitorTech = True
                 mWorking.TeamFoulsAway += 1
                 If mWorking.TeamFoulsAway > 10 Then mWorking.TeamFoulsAway = 10
                 If mWorking.TeamFoulsAway >= 7 Then mWorking.BonusHome = True
@@ -176,9 +177,9 @@ Partial Public Class gamescreen
 
         If intTeam = 0 Then
             mRef.HomeTimesWorked += 10
-            ' The test is for exactly 20. A count already raised by WorkRefPlayer, for example to
-            ' 3, goes 13, 23 and never matches here.
-            If mRef.HomeTimesWorked = 20 Then
+            ' The test is for 20 or more. A count already raised by WorkRefPlayer, for example to
+            ' 3, goes 13, 23 and is reset at 23.
+            If mRef.HomeTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.HomeTimesWorked = 0
             End If
@@ -226,7 +227,7 @@ Partial Public Class gamescreen
         Else
 
             mRef.VisitorTimesWorked += 10
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.VisitorTimesWorked = 0
             End If
