@@ -126,6 +126,7 @@ Partial Public Class gamescreen
                     ElseIf (mTeam(iSide).Depth_C1 = .PlayerID) Then
                         hDepth = 5
                     Else
+                        hDepth = 0
                         ' The bench loop does not stop at the first match, so a player listed in
                         ' two bench slots gets the later slot's value.
                         For a = 1 To 10
