@@ -170,7 +170,7 @@ Partial Public Class gamescreen
         ' also counted from mStats.
         For t = 0 To 1
             info = 0
-            For i = 1 To 12
+            For i = 1 To 15
                 found = False
                 For j = 1 To 5 'are they in the game?
                     If mPlayers(t, i).PlayerID = mInGame(t, j).PlayerID Then
@@ -212,7 +212,7 @@ Partial Public Class gamescreen
                     End If
                 Next
                 If found = False Then
-                    info = info + mStats(t, i).DRebs
+                    info = info + (mStats(t, i).DRebs + mStats(t, i).ORebs)
                 End If
             Next
             g_webUI.html("#labrebs" & t, "Total Rebounds : " & info, False)
