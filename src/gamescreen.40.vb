@@ -470,6 +470,8 @@ Partial Public Class gamescreen
         Dim iDefender As Integer
         Dim iDefended As Integer
         Dim bCanDef(5) As Boolean
+        Dim tmpInGame As typPlayer
+        Dim tmpInGameStats As typStats
         Dim responseParams As New Dictionary(Of String, Object)
         Side = CInt(HelperLib.getValueFromJSDataObject(jsonObj, "stratdisplayteam"))
         iPosition = CInt(HelperLib.getValueFromJSDataObject(jsonObj, "pos"))
@@ -531,6 +533,8 @@ Partial Public Class gamescreen
                     ' When the incoming player is already on the floor, the player at iPosition
                     ' moves into his old slot first. The loop below then drops the incoming player
                     ' into iPosition, so the swap needs no bench player.
+                    tmpInGame = mInGame(Side, iPlayerPos)
+                    tmpInGameStats = mInGameStats(Side, iPlayerPos)
                     mInGame(Side, iPlayerPos) = mInGame(Side, iPosition)
                     ' Stats move with the player so his fouls and minutes follow him to the new
                     ' slot.
@@ -546,8 +550,13 @@ Partial Public Class gamescreen
                         ' Rating_OffenseAware still point at the roster entry's arrays. The
                         ' outgoing slot is overwritten here without being copied back to mPlayers
                         ' or mStats.
-                        mInGame(Side, iPosition) = (mPlayers(Side, x))
-                        mInGameStats(Side, iPosition) = (mStats(Side, x))
+                        If bIsInGame = True Then
+                            mInGame(Side, iPosition) = tmpInGame
+                            mInGameStats(Side, iPosition) = tmpInGameStats
+                        Else
+                            mInGame(Side, iPosition) = (mPlayers(Side, x))
+                            mInGameStats(Side, iPosition) = (mStats(Side, x))
+                        End If
                         mInGame(Side, iPosition).DefendedBy = iDefender
                         mInGame(Side, iPosition).DefendedByOrig = iDefender
                         ' Setting the counter to the bound ends the loop after this pass, so the
@@ -555,10 +564,10 @@ Partial Public Class gamescreen
                         x = mTeam(Side).NumPlayers
                     End If
                 Next x
+                UpdateOnFloor(Side)
+                g_webUI.executeJavaScript("vbUpdateMatchups()")
             End If
-            UpdateOnFloor(Side)
-            g_webUI.executeJavaScript("vbUpdateMatchups()")
-            responseParams.Add("makesub", True)
+            responseParams.Add("makesub", bCanSub)
         Else
             responseParams.Add("makesub", False)
         End If
