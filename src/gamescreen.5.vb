@@ -100,6 +100,7 @@ Partial Public Class gamescreen
             Next intT
 
             'find a free spot for a new lineup combination
+            intFreeSpot = 501
             For intT = 1 To 500
                 ' A zero first player marks an empty slot. Stored lineups are taken to fill slots
                 ' 1 upward with no gaps, so only slots before the first empty one are searched.
@@ -215,6 +216,7 @@ Partial Public Class gamescreen
             End If
 
             'find a free spot for a new lineup combination
+            intFreeSpotTwo = 501
             For intT = 1 To 500
                 ' The same search for team 1, using its own free spot and its own "?"/"Y"/"N"
                 ' marks.
