@@ -191,6 +191,7 @@ Partial Public Class gamescreen
                         intLineup(ShootingTeam, j) = mInGame(ShootingTeam, ShootingPlayer).PlayerID
                         ShootingPlayer = j
                         mWorking.PlayerWithBall = ShootingPlayer
+                        Exit For
                     End If
                 Next j
                 ' Otherwise the shooter keeps his current slot. The shooter is never subbed out
