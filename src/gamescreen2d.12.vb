@@ -1606,7 +1606,7 @@ Partial Public Class gamescreen2d
                 End If
                 mPossession.PlayFlag = "ShootFreeThrow"
             Else
-                If mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 5 Then
+                If mWorking.Defenders = 0 And mWorking.TeamFoulsHome < 7 Then
                     mPossession.PlayFlag = "ContinuePossession"
                 End If
             End If
@@ -1624,7 +1624,7 @@ Partial Public Class gamescreen2d
                 mPossession.PlayFlag = "ShootFreeThrow"
                 Exit Sub
             End If
-            If mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 5 Then
+            If mWorking.Defenders = 1 And mWorking.TeamFoulsAway < 7 Then
                 mPossession.PlayFlag = "ContinuePossession"
             End If
 
