@@ -170,6 +170,7 @@ Partial Public Class gamescreen2d
         mWorking.FoulOnPlay = False
         Dim bStolen As Boolean = False
         Dim bPassMistake As Boolean = False
+        Dim bPassAnimated As Boolean = False
         Dim J, intRNum1, intTimeOff As Integer
 
         'update timeoff and touches...for now, all passes come off quick decision
@@ -353,6 +354,7 @@ Partial Public Class gamescreen2d
 
                 Else
                     Call DisplayPBP("PassStop")
+                    bPassAnimated = True
 
                     ' Possession is not switched here. The same team restarts from a dead ball
                     ' with a new play.
@@ -376,6 +378,7 @@ Partial Public Class gamescreen2d
             ElseIf mPossession.PassedOffDrive Then
                 'off ball cutting assumed given passed off drive (more open defense)
                 'note: the drive has already started...play will end with result of drive
+                bPassAnimated = True
                 For J = 1 To 16
                     If mWorking.PlayerWithBall = mWorking.OffenseLocation(J) Then
                         mWorking.BallPosition = J
@@ -403,9 +406,9 @@ Partial Public Class gamescreen2d
                 mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).Touches = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).Touches + 1
             End If
 
-            ' This runs after every outcome of the foul branch when not fast-forwarding, including
-            ' a called foul and the PassedOffDrive path, which has already animated once.
-            If FastForward = False Then sMoveType = "Pass" : AnimateMovement()
+            ' This runs after the outcomes of the foul branch that have not already animated, such
+            ' as a called foul, when not fast-forwarding.
+            If FastForward = False And bPassAnimated = False Then sMoveType = "Pass" : AnimateMovement()
         Else
             If mPossession.PassedOffDrive = False And mPossession.PassedOffDouble = False Then
                 'check off ball movement
