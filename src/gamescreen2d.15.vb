@@ -156,7 +156,7 @@ Partial Public Class gamescreen2d
             ElseIf mInGameStats(mWorking.Possession, mWorking.PotentialAssistBy).Assists = 20 Then
                SpecialPopup(mWorking.Possession, mInGame(mWorking.Possession, mWorking.PotentialAssistBy).PlayerID, "20assists")
             End If
-         ElseIf (strResult = "Miss" Or strResult = "Block") And mWorking.BallPosition <= 5 And mWorking.FoulOnPlay = False Then
+         ElseIf (strResult = "Miss" Or strResult = "Block" Or strResult = "Block2") And mWorking.BallPosition <= 5 And mWorking.FoulOnPlay = False Then
             mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 += 1
          End If
          intNewPoints = 0
