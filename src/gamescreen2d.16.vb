@@ -275,7 +275,7 @@ Partial Public Class gamescreen2d
                         If mWorking.OffenseLocation(j) = i Then
                             If j = 16 And mWorking.BallPosition = 16 Then
                                 DReb(i) = Int(mInGame(mWorking.Possession, i).Rating_OReb * 1) 'let's see how it works out
-                            ElseIf j = 12 Or j = 13 Or j >= 14 Then
+                            ElseIf j = 12 Or j = 13 Or j >= 15 Then
                                 DReb(i) = Int((mInGame(mWorking.Possession, i).Rating_OReb / 1.5))                            'We'll see how this works out...
                             Else
                                 DReb(i) = 0
