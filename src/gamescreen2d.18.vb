@@ -329,6 +329,8 @@ Partial Public Class gamescreen2d
             mWorking.BasketScored = False
             ' A miss leaves the ball live for the rebound set below.
             mWorking.IsInbounds = True
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 = (mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA3 + 1)
+            mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(1) = (mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(1) + 1)
             strPopup = "HeaveMiss"
         End If
         Call DisplayPBP(strPopup)
