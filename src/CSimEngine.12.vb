@@ -81,8 +81,6 @@ Partial Public Class CSimEngine
                 pbpPlayType = "FBMake"
                 intOnFloor = 2
             Else
-                mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA + 1
-                mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(16) = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(16) + 1
                 mWorking.BasketScored = False
                 mWorking.IsInbounds = False
                 pbpPlayType = "FBMiss"
@@ -251,9 +249,11 @@ Partial Public Class CSimEngine
                 Loop
             ElseIf mPossession.DefenseSet <= 9 Then
                 intZ = RandomRange(4, 5)
+                If intZ = mWorking.PlayerWithBall Then intZ = 9 - intZ
             ElseIf mPossession.DefenseSet = 10 Then
                 intZ = RandomRange(1, 2)
                 If intZ = 1 Then intZ = 3 Else intZ = 5
+                If intZ = mWorking.PlayerWithBall Then intZ = 8 - intZ
             End If
             ' The passer is kept for FastBreakShot, which credits the assist only on a make, and
             ' for TurnoverBall, which charges him on a "Pass" turnover.

@@ -550,8 +550,6 @@ Partial Public Class gamescreen
                     ShowPopup("2 Points")
                 Else
                     '' And-1 Missed
-                    mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA += 1
-                    mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(16) += 1
                     mWorking.BasketScored = False
                     ' The fouled miss stays a dead ball, unlike a clank, which is live for the
                     ' rebound.

@@ -72,6 +72,7 @@ Partial Public Class gamescreen
             ElseIf mPossession.DefenseSet <= 9 Then
                 'is 7, 8, 9
                 i2 = ModGlobals.RandomRange(4, 5)
+                If i2 = mWorking.PlayerWithBall Then i2 = 9 - i2
             ElseIf mPossession.DefenseSet = 10 Then
                 ' Under DefenseSet 10 the receiver is 3 or 5, each half the time.
                 i2 = ModGlobals.RandomRange(1, 2)
@@ -80,6 +81,7 @@ Partial Public Class gamescreen
                 Else
                     i2 = 5
                 End If
+                If i2 = mWorking.PlayerWithBall Then i2 = 8 - i2
             End If
             ' The stealer becomes the potential assist for the fast break shot.
             mWorking.PotentialAssistBy = mWorking.PlayerWithBall

@@ -52,8 +52,8 @@ Partial Public Class gamescreen2d
         intDefenseAdj = ModGlobals.RandomRange(1, 100)
 
         ' A shooting foul needs a roll within the shooter's draw-foul rating and a back defender
-        ' with fewer than 5 fouls in mStats; the foul itself is added to mInGameStats.
-        If intDefenseAdj <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mStats(mWorking.Defenders, intBack).Fouls < 5 Then
+        ' with fewer than 5 fouls in mInGameStats, where the foul itself is also added.
+        If intDefenseAdj <= mInGame(mWorking.Possession, mWorking.PlayerWithBall).Rating_DrawFoul And mInGameStats(mWorking.Defenders, intBack).Fouls < 5 Then
             mWorking.FoulOnPlay = True
             ResetShotClock(False)
             mWorking.IsDeadball = True
@@ -124,8 +124,6 @@ Partial Public Class gamescreen2d
                 ShowPopup("2 Points")
 
             Else ' Miss
-                mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGA + 1
-                mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(16) = mInGameStats(mWorking.Possession, mWorking.PlayerWithBall).FGLocA(16) + 1
                 mWorking.BasketScored = False
                 mWorking.IsInbounds = False
                 sResult = "FBMiss"
@@ -438,6 +436,10 @@ Partial Public Class gamescreen2d
 
                 iAssistor = ModGlobals.RandomRange(4, 5)
 
+                If iAssistor = mWorking.PlayerWithBall Then
+                    iAssistor = 9 - iAssistor
+                End If
+
             ElseIf mPossession.DefenseSet = 10 Then
 
                 ' Set 10 always passes to slot 3 or slot 5, the only two handlers the set-10
@@ -450,6 +452,10 @@ Partial Public Class gamescreen2d
                 Else
                     iAssistor = 5
 
+                End If
+
+                If iAssistor = mWorking.PlayerWithBall Then
+                    iAssistor = 8 - iAssistor
                 End If
 
             End If
