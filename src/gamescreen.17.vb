@@ -147,7 +147,7 @@ Partial Public Class gamescreen
             Else
                 PlayGameSound("ohh")
             End If
-            If v = 1 Then sGamePBP = sGamePBP & "<br>The referee calls an eight second violation!"
+            If v = 1 Then sGamePBP = sGamePBP & "<br>The referee calls a ten second violation!"
             If v = 2 Then sGamePBP = sGamePBP & "<br>" & mTeam(mWorking.Defenders).SchoolName & " forces a ten second violation!"
             If v = 3 Then sGamePBP = sGamePBP & "<br>" & mTeam(mWorking.Possession).SchoolName & " is whistled for a ten second violation!"
             If v = 4 Then sGamePBP = sGamePBP & "<br>" & mTeam(mWorking.Possession).SchoolName & " is whistled for a backcourt violation!"

@@ -157,13 +157,13 @@ Partial Public Class gamescreen2d
             If PRoll = 2 Then sPBPStory = mTeam(mWorking.Defenders).SchoolName & " forces a ten second violation!"
             If PRoll = 3 Then sPBPStory = mTeam(mWorking.Possession).SchoolName & " is whistled for a ten second violation!"
             If PRoll = 4 Then sPBPStory = mTeam(mWorking.Possession).SchoolName & " is whistled for a backcourt violation!"
-            If PRoll > 4 Then sPBPStory = "The referee calls an eight second violation!"
+            If PRoll > 4 Then sPBPStory = "The referee calls a ten second violation!"
             ' This caption and banner use a plain black label rather than a team colour.
             sPBPRadio = "<div class='ui large black label'>Ten Second violation </div>"
             sPBPRadio2 = "<div class='ui fluid black label' style='text-align:center; border: 2px solid #FFFFFF'> " & sPBPStory & "</div>"
             sGamePBP = sGamePBP & "<br>" & sPBPStory
             ' Logged under the offense's logo and the ball handler's name.
-            DisplayGC(mWorking.Minutes & ":" & Format(mWorking.Seconds, "00"), "<img style='height:20px; width:20px' src=disk://graphics/logos/" & mTeam(mWorking.Possession).LogoPath & ">", mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName & " " & mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName & " eight second violation", mWorking.ScoreAway & " - " & mWorking.ScoreHome)
+            DisplayGC(mWorking.Minutes & ":" & Format(mWorking.Seconds, "00"), "<img style='height:20px; width:20px' src=disk://graphics/logos/" & mTeam(mWorking.Possession).LogoPath & ">", mInGame(mWorking.Possession, mWorking.PlayerWithBall).FirstName & " " & mInGame(mWorking.Possession, mWorking.PlayerWithBall).LastName & " ten second violation", mWorking.ScoreAway & " - " & mWorking.ScoreHome)
 
         ElseIf Situation = "BadPass" Then
             ' Uses the dead-ball turnover image. The log charges the turnover to
