@@ -306,16 +306,18 @@ Partial Public Class CSimEngine
         mWorking.IsNewPossession = True
         ' A dead-ball timeout charges no team a timeout and sets no play.
         If TimeOutTeam = -1 Then 'This is a Dead-ball timeout (they'll still set a timeout)
-            ' Momentum moves toward 0 but is not clamped. For example, -2 becomes +2, and +1
-            ' becomes -1, or -2 in a tournament.
+            ' Momentum moves toward 0 and stops there. For example, -6 becomes -2, and -2
+            ' becomes 0.
             If mWorking.Momentum < 0 Then
                 mWorking.Momentum = mWorking.Momentum + 4
+                If mWorking.Momentum > 0 Then mWorking.Momentum = 0
             ElseIf mWorking.Momentum > 0 Then
                 If Tournament = True Then
                     mWorking.Momentum = mWorking.Momentum - 3
                 Else
                     mWorking.Momentum = mWorking.Momentum - 2
                 End If
+                If mWorking.Momentum < 0 Then mWorking.Momentum = 0
             End If
             mWorking.IsDeadball = True 'Py code
         ElseIf TimeOutTeam = 0 Then

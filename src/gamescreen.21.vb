@@ -34,16 +34,18 @@ Partial Public Class gamescreen
 
         If TimeOutTeam = -1 Then 'In this case, we are using up the media timeout (end of period)
 
-            ' A media timeout has no clamp, so momentum can cross zero. For example, -2 becomes 2,
-            ' and a non-tournament 1 becomes -1.
+            ' A media timeout pulls momentum toward zero and stops there. For example, -6 becomes
+            ' -2, and -2 becomes 0.
             If mWorking.Momentum < 0 Then
                 mWorking.Momentum += 4
+                If mWorking.Momentum > 0 Then mWorking.Momentum = 0
             ElseIf mWorking.Momentum > 0 Then
                 If Tournament = True Then
                     mWorking.Momentum -= 3
                 Else
                     mWorking.Momentum -= 2
                 End If
+                If mWorking.Momentum < 0 Then mWorking.Momentum = 0
             End If
 
             sGamePBP = sGamePBP + "<br><br>Media Timeout."

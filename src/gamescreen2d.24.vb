@@ -26,12 +26,14 @@ Partial Public Class gamescreen2d
             ' -2. A tournament game bleeds a positive value faster.
             If mWorking.Momentum < 0 Then
                 mWorking.Momentum = mWorking.Momentum + 4
+                If mWorking.Momentum > 0 Then mWorking.Momentum = 0
             ElseIf mWorking.Momentum > 0 Then
                 If Tournament = True Then
                     mWorking.Momentum = mWorking.Momentum - 3
                 Else
                     mWorking.Momentum = mWorking.Momentum - 2
                 End If
+                If mWorking.Momentum < 0 Then mWorking.Momentum = 0
             End If
             ' The play-by-play keeps growing during fast-forward. It is only pushed to the page
             ' when FastForward is off.
