@@ -50,16 +50,16 @@ Partial Public Class gamescreen2d
 					LocationAway_T(5) = LocationAway_T(5)
 				ElseIf mPossession.DefenseSet = 6 Then
 					'on an offset from each defender
-					LocationAway_L(1) = LocationHome_L(mInGame(mWorking.Possession, 1).DefendedBy) + 40
-					LocationAway_T(1) = LocationHome_T(mInGame(mWorking.Possession, 1).DefendedBy)
-					LocationAway_L(2) = LocationHome_L(mInGame(mWorking.Possession, 2).DefendedBy) + 40
-					LocationAway_T(2) = LocationHome_T(mInGame(mWorking.Possession, 2).DefendedBy)
-					LocationAway_L(3) = LocationHome_L(mInGame(mWorking.Possession, 3).DefendedBy) + 40
-					LocationAway_T(3) = LocationHome_T(mInGame(mWorking.Possession, 3).DefendedBy)
-					LocationAway_L(4) = LocationHome_L(mInGame(mWorking.Possession, 4).DefendedBy) + 40
-					LocationAway_T(4) = LocationHome_T(mInGame(mWorking.Possession, 4).DefendedBy)
-					LocationAway_L(5) = LocationHome_L(mInGame(mWorking.Possession, 5).DefendedBy) + 40
-					LocationAway_T(5) = LocationHome_T(mInGame(mWorking.Possession, 5).DefendedBy)
+					LocationAway_L(mInGame(mWorking.Possession, 1).DefendedBy) = LocationHome_L(1) + 40
+					LocationAway_T(mInGame(mWorking.Possession, 1).DefendedBy) = LocationHome_T(1)
+					LocationAway_L(mInGame(mWorking.Possession, 2).DefendedBy) = LocationHome_L(2) + 40
+					LocationAway_T(mInGame(mWorking.Possession, 2).DefendedBy) = LocationHome_T(2)
+					LocationAway_L(mInGame(mWorking.Possession, 3).DefendedBy) = LocationHome_L(3) + 40
+					LocationAway_T(mInGame(mWorking.Possession, 3).DefendedBy) = LocationHome_T(3)
+					LocationAway_L(mInGame(mWorking.Possession, 4).DefendedBy) = LocationHome_L(4) + 40
+					LocationAway_T(mInGame(mWorking.Possession, 4).DefendedBy) = LocationHome_T(4)
+					LocationAway_L(mInGame(mWorking.Possession, 5).DefendedBy) = LocationHome_L(5) + 40
+					LocationAway_T(mInGame(mWorking.Possession, 5).DefendedBy) = LocationHome_T(5)
 				ElseIf mPossession.DefenseSet = 7 Then 'deep zone
 					' Sets 7 to 10 use fixed spots that ignore both the defenders' previous spots
 					' and the offense, so they do not depend on earlier calls.
@@ -135,16 +135,16 @@ Partial Public Class gamescreen2d
 					LocationHome_T(5) = LocationHome_T(5)
 				ElseIf mPossession.DefenseSet = 6 Then
 					'on an offset from each defender
-					LocationHome_L(1) = LocationAway_L(mInGame(mWorking.Possession, 1).DefendedBy) - 40
-					LocationHome_T(1) = LocationAway_T(mInGame(mWorking.Possession, 1).DefendedBy)
-					LocationHome_L(2) = LocationAway_L(mInGame(mWorking.Possession, 2).DefendedBy) - 40
-					LocationHome_T(2) = LocationAway_T(mInGame(mWorking.Possession, 2).DefendedBy)
-					LocationHome_L(3) = LocationAway_L(mInGame(mWorking.Possession, 3).DefendedBy) - 40
-					LocationHome_T(3) = LocationAway_T(mInGame(mWorking.Possession, 3).DefendedBy)
-					LocationHome_L(4) = LocationAway_L(mInGame(mWorking.Possession, 4).DefendedBy) - 40
-					LocationHome_T(4) = LocationAway_T(mInGame(mWorking.Possession, 4).DefendedBy)
-					LocationHome_L(5) = LocationAway_L(mInGame(mWorking.Possession, 5).DefendedBy) - 40
-					LocationHome_T(5) = LocationAway_T(mInGame(mWorking.Possession, 5).DefendedBy)
+					LocationHome_L(mInGame(mWorking.Possession, 1).DefendedBy) = LocationAway_L(1) - 40
+					LocationHome_T(mInGame(mWorking.Possession, 1).DefendedBy) = LocationAway_T(1)
+					LocationHome_L(mInGame(mWorking.Possession, 2).DefendedBy) = LocationAway_L(2) - 40
+					LocationHome_T(mInGame(mWorking.Possession, 2).DefendedBy) = LocationAway_T(2)
+					LocationHome_L(mInGame(mWorking.Possession, 3).DefendedBy) = LocationAway_L(3) - 40
+					LocationHome_T(mInGame(mWorking.Possession, 3).DefendedBy) = LocationAway_T(3)
+					LocationHome_L(mInGame(mWorking.Possession, 4).DefendedBy) = LocationAway_L(4) - 40
+					LocationHome_T(mInGame(mWorking.Possession, 4).DefendedBy) = LocationAway_T(4)
+					LocationHome_L(mInGame(mWorking.Possession, 5).DefendedBy) = LocationAway_L(5) - 40
+					LocationHome_T(mInGame(mWorking.Possession, 5).DefendedBy) = LocationAway_T(5)
 				ElseIf mPossession.DefenseSet = 7 Then 'deep zone
 					LocationHome_L(1) = 937
 					LocationHome_T(1) = 293
@@ -221,16 +221,16 @@ Partial Public Class gamescreen2d
 				LocationHome_T(5) = LocationHome_T(5)
 			ElseIf mPossession.DefenseSet = 6 Then
 				'on an offset from each defender
-				LocationHome_L(1) = LocationAway_L(mInGame(mWorking.Possession, 1).DefendedBy) + 40
-				LocationHome_T(1) = LocationAway_T(mInGame(mWorking.Possession, 1).DefendedBy)
-				LocationHome_L(2) = LocationAway_L(mInGame(mWorking.Possession, 2).DefendedBy) + 40
-				LocationHome_T(2) = LocationAway_T(mInGame(mWorking.Possession, 2).DefendedBy)
-				LocationHome_L(3) = LocationAway_L(mInGame(mWorking.Possession, 3).DefendedBy) + 40
-				LocationHome_T(3) = LocationAway_T(mInGame(mWorking.Possession, 3).DefendedBy)
-				LocationHome_L(4) = LocationAway_L(mInGame(mWorking.Possession, 4).DefendedBy) + 40
-				LocationHome_T(4) = LocationAway_T(mInGame(mWorking.Possession, 4).DefendedBy)
-				LocationHome_L(5) = LocationAway_L(mInGame(mWorking.Possession, 5).DefendedBy) + 40
-				LocationHome_T(5) = LocationAway_T(mInGame(mWorking.Possession, 5).DefendedBy)
+				LocationHome_L(mInGame(mWorking.Possession, 1).DefendedBy) = LocationAway_L(1) + 40
+				LocationHome_T(mInGame(mWorking.Possession, 1).DefendedBy) = LocationAway_T(1)
+				LocationHome_L(mInGame(mWorking.Possession, 2).DefendedBy) = LocationAway_L(2) + 40
+				LocationHome_T(mInGame(mWorking.Possession, 2).DefendedBy) = LocationAway_T(2)
+				LocationHome_L(mInGame(mWorking.Possession, 3).DefendedBy) = LocationAway_L(3) + 40
+				LocationHome_T(mInGame(mWorking.Possession, 3).DefendedBy) = LocationAway_T(3)
+				LocationHome_L(mInGame(mWorking.Possession, 4).DefendedBy) = LocationAway_L(4) + 40
+				LocationHome_T(mInGame(mWorking.Possession, 4).DefendedBy) = LocationAway_T(4)
+				LocationHome_L(mInGame(mWorking.Possession, 5).DefendedBy) = LocationAway_L(5) + 40
+				LocationHome_T(mInGame(mWorking.Possession, 5).DefendedBy) = LocationAway_T(5)
 			ElseIf mPossession.DefenseSet = 7 Then 'deep zone
 				LocationHome_L(1) = 531
 				LocationHome_T(1) = 267
@@ -304,16 +304,16 @@ Partial Public Class gamescreen2d
 				LocationAway_T(5) = LocationAway_T(5)
 			ElseIf mPossession.DefenseSet = 6 Then
 				'on an offset from each defender
-				LocationAway_L(1) = LocationHome_L(mInGame(mWorking.Possession, 1).DefendedBy) - 40
-				LocationAway_T(1) = LocationHome_T(mInGame(mWorking.Possession, 1).DefendedBy)
-				LocationAway_L(2) = LocationHome_L(mInGame(mWorking.Possession, 2).DefendedBy) - 40
-				LocationAway_T(2) = LocationHome_T(mInGame(mWorking.Possession, 2).DefendedBy)
-				LocationAway_L(3) = LocationHome_L(mInGame(mWorking.Possession, 3).DefendedBy) - 40
-				LocationAway_T(3) = LocationHome_T(mInGame(mWorking.Possession, 3).DefendedBy)
-				LocationAway_L(4) = LocationHome_L(mInGame(mWorking.Possession, 4).DefendedBy) - 40
-				LocationAway_T(4) = LocationHome_T(mInGame(mWorking.Possession, 4).DefendedBy)
-				LocationAway_L(5) = LocationHome_L(mInGame(mWorking.Possession, 5).DefendedBy) - 40
-				LocationAway_T(5) = LocationHome_T(mInGame(mWorking.Possession, 5).DefendedBy)
+				LocationAway_L(mInGame(mWorking.Possession, 1).DefendedBy) = LocationHome_L(1) - 40
+				LocationAway_T(mInGame(mWorking.Possession, 1).DefendedBy) = LocationHome_T(1)
+				LocationAway_L(mInGame(mWorking.Possession, 2).DefendedBy) = LocationHome_L(2) - 40
+				LocationAway_T(mInGame(mWorking.Possession, 2).DefendedBy) = LocationHome_T(2)
+				LocationAway_L(mInGame(mWorking.Possession, 3).DefendedBy) = LocationHome_L(3) - 40
+				LocationAway_T(mInGame(mWorking.Possession, 3).DefendedBy) = LocationHome_T(3)
+				LocationAway_L(mInGame(mWorking.Possession, 4).DefendedBy) = LocationHome_L(4) - 40
+				LocationAway_T(mInGame(mWorking.Possession, 4).DefendedBy) = LocationHome_T(4)
+				LocationAway_L(mInGame(mWorking.Possession, 5).DefendedBy) = LocationHome_L(5) - 40
+				LocationAway_T(mInGame(mWorking.Possession, 5).DefendedBy) = LocationHome_T(5)
 			ElseIf mPossession.DefenseSet = 7 Then 'deep zone
 				LocationAway_L(1) = 937
 				LocationAway_T(1) = 293
@@ -385,6 +385,7 @@ Partial Public Class gamescreen2d
 		If OutsidePlayers(1) = 3 Then OutsidePlayers(2) = 1 Else OutsidePlayers(2) = 3
 		If OutsidePlayers(1) = 2 Then OutsidePlayers(3) = 1 Else OutsidePlayers(3) = 2
 		OutsidePlayers(4) = 4 : OutsidePlayers(5) = 5
+		If OutsidePlayers(1) > 3 Then OutsidePlayers(OutsidePlayers(1)) = 1
 
 		If mWorking.Half >= 2 Then
 			'away inbound
