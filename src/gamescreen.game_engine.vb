@@ -733,9 +733,8 @@ Partial Public Class gamescreen
 
 
         iDef = ModGlobals.RandomRange(10, 44)
-        ' Steal comes from the assigned defender (DefendedBy). Rating_Defender is read from the
-        ' defending slot that has the ball handler's index.
-        iDef = Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal / 2) + Int(mInGame(mWorking.Defenders, mWorking.PlayerWithBall).Rating_Defender / 2) + iDef
+        ' Steal and Rating_Defender both come from the assigned defender (DefendedBy).
+        iDef = Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal / 2) + Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Defender / 2) + iDef
 
         ' Presses (sets above 5) add 10, or 15 at pressure 4 and up. Otherwise pressure 5, 4, 2
         ' and 1 add 15, 5, -5 and -15, and pressure 3 adds nothing.

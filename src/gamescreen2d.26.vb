@@ -905,7 +905,7 @@ Partial Public Class gamescreen2d
 
         'Defender with the Ball- Will create chance for steal
         rand = RandomRange(10, 44)
-        d1 = Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal / 2) + Int(mInGame(mWorking.Defenders, mWorking.PlayerWithBall).Rating_Defender / 2) + rand
+        d1 = Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal / 2) + Int(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Defender / 2) + rand
 
         'HELP PRESSURE MAKES MORE PLAYERS att the ball MORE DIFFICULT
         If mPossession.DefenseSet > 5 Then
