@@ -318,7 +318,7 @@ Partial Public Class gamescreen
                     GetShotDesire()
 
                     ' The Boolean that GetShotDesire returns is ignored here. Its result is read
-                    ' from PlayerDecision, which may be a Pass variant or Dribble/Shot.
+                    ' from PlayerDecision, which may be a Shot or Pass variant or Dribble/Shot.
                     ReturnString = mPossession.PlayerDecision
 
                 End If
@@ -720,9 +720,6 @@ Partial Public Class gamescreen
 
                 If ReturnBool = True Then
                     GetShotDesire = ReturnBool
-                    ' This replaces the ShotDef, ShotHt, ShotWt and ShotOpen labels set above, so
-                    ' only Shot or Pass leaves this branch.
-                    mPossession.PlayerDecision = "Shot"
                 Else
                     GetShotDesire = ReturnBool
                     mPossession.PlayerDecision = "Pass"

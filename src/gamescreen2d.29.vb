@@ -297,8 +297,8 @@ Partial Public Class gamescreen2d
                 If mPossession.PassedOffDouble = True Then
                     mPossession.PassedOffDouble = False ' Only first time, must pass
                 End If
-                ' The return value is ignored; only PlayerDecision is used. It may be Shot, Pass,
-                ' a pass variant, or Dribble/Shot.
+                ' The return value is ignored; only PlayerDecision is used. It may be Shot, a shot
+                ' or pass variant, Pass, or Dribble/Shot.
                 If strGameAction = "Shot" Then
                     GetShotDesire()
                     strGameAction = mPossession.PlayerDecision
@@ -509,10 +509,10 @@ Partial Public Class gamescreen2d
         End If
 
         ' With LastShot set, the team holds the ball in the final 30 seconds when the shot clock
-        ' will not outlast the game clock. The chance drops to 0, and blnTwoForOne acts as the
+        ' will not run out before the game clock. The chance drops to 0, and blnTwoForOne acts as the
         ' hold flag until 5 seconds remain. Outside that window, LastShot caps the chance at 5
         ' while the shot clock is above 5.
-        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock <= mWorking.Seconds Then
+        If mWorking.Minutes = 0 And mWorking.Seconds <= 30 And mWorking.ShotClock >= mWorking.Seconds Then
             If mTeam(mWorking.Possession).LastShot = 1 Then
                 If mWorking.Seconds > 5 Then
                     intShotChance = 0
@@ -642,7 +642,6 @@ Partial Public Class gamescreen2d
 
             If blnShoot = True Then
                 GetShotDesire = blnShoot
-                mPossession.PlayerDecision = "Shot"
             Else
                 GetShotDesire = blnShoot
                 mPossession.PlayerDecision = "Pass"
