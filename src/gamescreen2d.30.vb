@@ -31,7 +31,7 @@ Partial Public Class gamescreen2d
 		Dim DidRightPass As Boolean
 		Dim FoundTarget As Boolean
 		Dim changed3soptions As Boolean
-		Dim TopScorer As Boolean
+		Dim TopScorer As Integer
 		
 		
 		'Initialize Values
