@@ -155,9 +155,9 @@ Partial Public Class gamescreen2d
                         .Depth_Bench(x) = 0
                     Next
                 End If
-                ' In tournament play, facilities are neutral (1) except for game types 31-33
-                ' and 61-63 played on GameDate 135-138. On those dates the team's own
-                ' Facilities value counts.
+                ' In tournament play, game types 31-33 and 61-63 use the team's own Facilities
+                ' value except on GameDate 135-138, which are neutral (1). Every other
+                ' tournament game is neutral.
                 If Tournament = True Then
                     If GamePlayType = 31 Or GamePlayType = 32 Or GamePlayType = 33 Or GamePlayType = 61 Or GamePlayType = 62 Or GamePlayType = 63 Then
                         If League.GameDate >= 135 And League.GameDate <= 138 Then
@@ -210,9 +210,9 @@ Partial Public Class gamescreen2d
                 .LogoPath = TeamList.Item(mTeam(a).TeamID).GetLogoPath()
                 .MascotName = TeamList.Item(mTeam(a).TeamID).GetMascotName()
                 .NormalOff = TeamList.Item(mTeam(a).TeamID).NormalOff
-                ' NumPlayers counts the five starter slots plus the eligible bench entries
-                ' counted above. The player-loading loop and the injury loop both iterate up
-                ' to this value.
+                ' NumPlayers starts as the five starter slots plus the eligible bench entries
+                ' counted above, and is set to the packed player count once players are
+                ' loaded. The injury loop iterates up to that value.
                 .NumPlayers = intCount + 5
                 .OffFocus = TeamList.Item(mTeam(a).TeamID).OffFocus
                 .OffPace = TeamList.Item(mTeam(a).TeamID).OffPace
@@ -457,6 +457,7 @@ Partial Public Class gamescreen2d
                     Next
                 End With
             Next
+            mTeam(a).NumPlayers = intCount
         Next
 
         '======================================================================================================
@@ -499,6 +500,7 @@ Partial Public Class gamescreen2d
                         PlayerSub = RandomRange(1, 100)
 
                         If PlayerSub <= 20 Then
+                            DebleCutoff = 100
                         ElseIf PlayerSub <= 50 Then
                             ' A 1-100 roll picks how far shooting form may dip, scaled by
                             ' Consistency. With Consistency 50 the cutoffs are 99, 98 and 98
