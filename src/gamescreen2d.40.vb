@@ -280,7 +280,7 @@ Partial Public Class gamescreen2d
             mRef.HomeTimesWorked += 1
             ' Every 20 complaints from one side lower the shared Tolerance by 5. That also makes
             ' later complaints from the other side riskier.
-            If mRef.HomeTimesWorked = 20 Then
+            If mRef.HomeTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.HomeTimesWorked = 0
             End If
@@ -293,18 +293,18 @@ Partial Public Class gamescreen2d
                 mRef.HomeFavor -= 1
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee warns the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             ElseIf intOdds < Int(mRef.Tolerance / 7) Then 'minorly successful
                 mRef.HomeFavor += 1
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee considers the complaint."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastgood('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastgood('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             Else 'no effect
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee ignores the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             End If
 
@@ -317,7 +317,7 @@ Partial Public Class gamescreen2d
 
         Else
             mRef.VisitorTimesWorked += 1
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.VisitorTimesWorked = 0
             End If
@@ -330,18 +330,18 @@ Partial Public Class gamescreen2d
                 mRef.VisitorFavor -= 1
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee warns the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             ElseIf intOdds < Int(mRef.Tolerance / 7) Then 'minorly successful
                 mRef.VisitorFavor += 1
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee considers the complaint."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastgood('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastgood('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             Else 'no effect
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee ignores the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             End If
 
@@ -382,18 +382,18 @@ Partial Public Class gamescreen2d
                 mRef.HomeFavor -= 1
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee warns " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             ElseIf intOdds < Int(mRef.Tolerance / 10) Then 'minorly successful
                 mRef.HomeFavor += 1
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee listens to " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastgood('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastgood('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             Else 'no effect
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee ignores " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             End If
 
@@ -418,8 +418,8 @@ Partial Public Class gamescreen2d
                 ' PrimeColor holds an OLE color and is converted to an HTML color for the team
                 ' label.
                 g_webUI.html("#labpbp", "<div class='ui label' style='background-color:" & ColorTranslator.ToHtml(ColorTranslator.FromOle(CInt(mTeam(intTeam).PrimeColor))) & "; color:white'>" &
-                                        "<img style='height:20px; width:20px; margin-top:-4px' src=disk://graphics/logos/" & mTeam(intTeam).LogoPath &
-                                        "> Technical Foul - " & mInGame(intTeam, intPlayer).PlayerName & " </div>", False)
+                                        "<img style='height:20px; width:20px; margin-top:-4px' src='disk://graphics/logos/" & mTeam(intTeam).LogoPath &
+                                        "'> Technical Foul - " & mInGame(intTeam, intPlayer).PlayerName & " </div>", False)
 
                 Exit Sub
             End If
@@ -436,18 +436,18 @@ Partial Public Class gamescreen2d
                 mRef.VisitorFavor -= 1
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee warns " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             ElseIf intOdds < Int(mRef.Tolerance / 10) Then 'minorly successful
                 mRef.VisitorFavor += 1
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee listens to " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastgood('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastgood('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             Else 'no effect
                 Dim strBadNews As String = mTeam(intTeam).SchoolName & " - The referee ignores " & Trim(Mid(mInGame(intTeam, intPlayer).FirstName, 1, 1)) & ". " & mInGame(intTeam, intPlayer).LastName
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
             End If
 
@@ -471,8 +471,8 @@ Partial Public Class gamescreen2d
 
 
                 g_webUI.html("#labpbp", "<div class='ui label' style='background-color:" & ColorTranslator.ToHtml(ColorTranslator.FromOle(CInt(mTeam(intTeam).PrimeColor))) & "; color:white'>" &
-                                        "<img style='height:20px; width:20px; margin-top:-4px' src=disk://graphics/logos/" & mTeam(intTeam).LogoPath &
-                                        "> Technical Foul - " & mInGame(intTeam, intPlayer).PlayerName & " </div>", False)
+                                        "<img style='height:20px; width:20px; margin-top:-4px' src='disk://graphics/logos/" & mTeam(intTeam).LogoPath &
+                                        "'> Technical Foul - " & mInGame(intTeam, intPlayer).PlayerName & " </div>", False)
             End If
 
 
@@ -503,7 +503,7 @@ Partial Public Class gamescreen2d
             ' A yell counts as ten complaints. Starting from zero, two yells bring the count to
             ' 20, which lowers Tolerance by 5 and resets the count.
             mRef.HomeTimesWorked += 10
-            If mRef.HomeTimesWorked = 20 Then
+            If mRef.HomeTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.HomeTimesWorked = 0
             End If
@@ -516,7 +516,7 @@ Partial Public Class gamescreen2d
                 mRef.HomeFavor -= 2
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee sternly warns the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = False
             ElseIf intOdds < 99 Then 'threatened
@@ -524,13 +524,13 @@ Partial Public Class gamescreen2d
                 mRef.HomeFavor += RandomRange(0, 7) - 3
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee threatens the coach!"
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = True
             Else 'no effect
                 Dim strBadNews As String = mTeam(0).SchoolName & " - The referee ignores the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = False
             End If
@@ -544,7 +544,7 @@ Partial Public Class gamescreen2d
 
         Else
             mRef.VisitorTimesWorked += 10
-            If mRef.VisitorTimesWorked = 20 Then
+            If mRef.VisitorTimesWorked >= 20 Then
                 mRef.Tolerance -= 5
                 mRef.VisitorTimesWorked = 0
             End If
@@ -554,20 +554,20 @@ Partial Public Class gamescreen2d
                 mRef.VisitorFavor -= 2
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee sternly warns the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = False
             ElseIf intOdds < 99 Then 'threatened
                 mRef.VisitorFavor += RandomRange(0, 7) - 3
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee threatens the coach!"
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastbad('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastbad('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = True
             Else 'no effect
                 Dim strBadNews As String = mTeam(1).SchoolName & " - The referee ignores the coach."
                 If Not FastForward Then
-                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews & "')")
+                    g_webUI.executeJavaScript("showToastmeh('" & strBadNews.Replace("\", "\\").Replace("'", "\'") & "')")
                 End If
                 blnTechOdds = False
             End If
