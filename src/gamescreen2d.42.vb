@@ -300,6 +300,12 @@ Partial Public Class gamescreen2d
                 Else
                     stemp = mInGame(iSide, iPCntSub).DefendedByOrig
                     temp = mInGame(iSide, iPCntSub_There).DefendedByOrig
+                    For iPCnt = 1 To mTeam(iSide).NumPlayers
+                        If mPlayers(iSide, iPCnt).PlayerID = iPCntSub_In Then
+                            mPlayers(iSide, iPCnt) = mInGame(iSide, iPCntSub_There)
+                            mStats(iSide, iPCnt) = mInGameStats(iSide, iPCntSub_There)
+                        End If
+                    Next iPCnt
                     mInGame(iSide, iPCntSub_There) = mInGame(iSide, iPCntSub)
                     mInGameStats(iSide, iPCntSub_There) = mInGameStats(iSide, iPCntSub)
                     mInGame(iSide, iPCntSub_There).DefendedBy = stemp
@@ -320,9 +326,11 @@ Partial Public Class gamescreen2d
             End If
             ' The floor display and matchups are redrawn only after a sub succeeds. The caller
             ' reads makesub to tell the outcome.
-            UpdateOnFloor(iSide)
-            g_webUI.executeJavaScript("vbUpdateMatchups()")
-            rData.Add("makesub", True)
+            If CanSub Then
+                UpdateOnFloor(iSide)
+                g_webUI.executeJavaScript("vbUpdateMatchups()")
+            End If
+            rData.Add("makesub", CanSub)
         Else
             rData.Add("makesub", False)
         End If
