@@ -231,7 +231,7 @@ Partial Public Class gamescreen2d
                                 End If
 
                                 If iPos = 1 Or iPos = 14 Or iPos = 15 Or iPos = 16 Then
-                                    NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewAwayTop(mWorking.OffenseLocation(iPos)) + RandomRange(-10, 10)
+                                    NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewHomeTop(mWorking.OffenseLocation(iPos)) + RandomRange(-10, 10)
                                 Else
                                     If iPos = 2 Or iPos = 4 Or iPos = 6 Or iPos = 8 Or iPos = 10 Or iPos = 12 Then
                                         NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewHomeTop(mWorking.OffenseLocation(iPos)) + 15
@@ -241,7 +241,7 @@ Partial Public Class gamescreen2d
                                 End If
                             Else
                                 NewAwayLeft(mWorking.DefenseLocation2(iPos)) = GetLeftCord(1, iPos, 0, 1)
-                                NewHomeTop(mWorking.DefenseLocation2(iPos)) = GetTopCord(1, iPos, 0, 1)
+                                NewAwayTop(mWorking.DefenseLocation2(iPos)) = GetTopCord(1, iPos, 0, 1)
                             End If
                         End If
                     Next iPos
@@ -362,7 +362,7 @@ Partial Public Class gamescreen2d
                                 End If
 
                                 If iPos = 1 Or iPos = 14 Or iPos = 15 Or iPos = 16 Then
-                                    NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewAwayTop(mWorking.OffenseLocation(iPos)) + RandomRange(-10, 10)
+                                    NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewHomeTop(mWorking.OffenseLocation(iPos)) + RandomRange(-10, 10)
                                 Else
                                     If iPos = 2 Or iPos = 4 Or iPos = 6 Or iPos = 8 Or iPos = 10 Or iPos = 12 Then
                                         NewAwayTop(mWorking.DefenseLocation2(iPos)) = NewHomeTop(mWorking.OffenseLocation(iPos)) - 15
@@ -372,7 +372,7 @@ Partial Public Class gamescreen2d
                                 End If
                             Else
                                 NewAwayLeft(mWorking.DefenseLocation2(iPos)) = GetLeftCord(2, iPos, 0, 1)
-                                NewHomeTop(mWorking.DefenseLocation2(iPos)) = GetTopCord(2, iPos, 0, 1)
+                                NewAwayTop(mWorking.DefenseLocation2(iPos)) = GetTopCord(2, iPos, 0, 1)
                             End If
                         End If
                     Next iPos
@@ -484,9 +484,9 @@ Partial Public Class gamescreen2d
                             NewHomeTop(iPos) = LocationHome_T(iPos)
                         Else
                             If LocationAway_L(iPos) > LocationBall_L Then
-                                NewAwayLeft(iPos) = LocationHome_L(iPos) - 50
+                                NewAwayLeft(iPos) = LocationAway_L(iPos) - 50
                             Else
-                                NewAwayLeft(iPos) = LocationHome_L(iPos) + 50
+                                NewAwayLeft(iPos) = LocationAway_L(iPos) + 50
                             End If
                             NewAwayTop(iPos) = LocationAway_T(iPos)
                             If LocationHome_L(iPos) + 100 <= 1120 Then
@@ -550,9 +550,9 @@ Partial Public Class gamescreen2d
                             NewHomeTop(iPos) = LocationHome_T(iPos)
                         Else
                             If LocationAway_L(iPos) < LocationBall_L Then
-                                NewAwayLeft(iPos) = LocationHome_L(iPos) + 50
+                                NewAwayLeft(iPos) = LocationAway_L(iPos) + 50
                             Else
-                                NewAwayLeft(iPos) = LocationHome_L(iPos) - 50
+                                NewAwayLeft(iPos) = LocationAway_L(iPos) - 50
                             End If
                             NewAwayTop(iPos) = LocationAway_T(iPos)
                             If LocationHome_L(iPos) - 100 >= 350 Then
@@ -726,8 +726,8 @@ Partial Public Class gamescreen2d
             End If
 
 
-            LocationBall_L = MoveBallLeft
-            LocationBall_T = MoveBallTop
+            LocationBall_L = BallLeft
+            LocationBall_T = BallTop
             If mWorking.Possession = 1 Then
                 ShooterTop = LocationHome_T(mWorking.PlayerWithBall)
                 ShooterLeft = LocationHome_L(mWorking.PlayerWithBall)
@@ -757,8 +757,8 @@ Partial Public Class gamescreen2d
             End If
 
 
-            LocationBall_L = MoveBallLeft
-            LocationBall_T = MoveBallTop
+            LocationBall_L = BallLeft
+            LocationBall_T = BallTop
             If mWorking.Possession = 0 Then
                 ShooterTop = LocationHome_T(mWorking.PlayerWithBall)
                 ShooterLeft = LocationHome_L(mWorking.PlayerWithBall)
@@ -1370,15 +1370,15 @@ Partial Public Class gamescreen2d
             Else
                 If mWorking.Possession = 0 Then
                     If mWorking.PotentialAssistBy = 2 Then
-                        NewAwayLeft(1) = 705 : NewAwayTop(1) = 480
+                        NewHomeLeft(1) = 705 : NewHomeTop(1) = 480
                     ElseIf mWorking.PotentialAssistBy = 1 Then
-                        NewAwayLeft(2) = 705 : NewAwayTop(2) = 146
+                        NewHomeLeft(2) = 705 : NewHomeTop(2) = 146
                     End If
                 Else
                     If mWorking.PotentialAssistBy = 2 Then
-                        NewHomeLeft(1) = 771 : NewHomeTop(1) = 150
+                        NewAwayLeft(1) = 771 : NewAwayTop(1) = 150
                     ElseIf mWorking.PotentialAssistBy = 1 Then
-                        NewHomeLeft(2) = 798 : NewHomeTop(2) = 478
+                        NewAwayLeft(2) = 798 : NewAwayTop(2) = 478
                     End If
                 End If
             End If
