@@ -53,10 +53,10 @@ Partial Public Class gamescreen2d
 
         ' Arrow value 0 marks the home side; any other value marks the away side.
         If mWorking.PossessionArrow = 0 Then
-            g_webUI.html("#homeposs", "<i class=lparking icon'></i>", False)
+            g_webUI.html("#homeposs", "<i class='parking icon'></i>", False)
             g_webUI.html("#awayposs", "", False)
         Else
-            g_webUI.html("#awayposs", "<i class=lparking icon'></i>", False)
+            g_webUI.html("#awayposs", "<i class='parking icon'></i>", False)
             g_webUI.html("#homeposs", "", False)
         End If
 
