@@ -21,8 +21,8 @@ Partial Public Class gamescreen2d
         ' LineupStat.
         ReDim ChkArray(500)     ' Home Team lineups are record 0 in array
         ReDim ChkArray2(500)    ' Away Team lineups are record 1 in array
-        Dim HomeNewLineup As Integer
-        Dim AwayNewLineup As Integer
+        Dim HomeNewLineup As Integer = 501
+        Dim AwayNewLineup As Integer = 501
         Dim FOHome As Boolean
         Dim FOAway As Boolean
         Dim FOHomePos As Integer
