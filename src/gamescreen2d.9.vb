@@ -164,6 +164,7 @@ Partial Public Class gamescreen2d
                     intLineup(ShootingTeam, tj) = mInGame(ShootingTeam, ShootingPlayer).PlayerID
                     ShootingPlayer = tj
                     mWorking.PlayerWithBall = ShootingPlayer
+                    Exit For
                 End If
             Next
             If tBool = False Then
