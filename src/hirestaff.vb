@@ -440,7 +440,7 @@ Public Class hirestaff
                     If .GetCoachPhoto.Substring(0, 4) = "fac/" Then
 
                         If .CoachStyle > 0 Then
-                            strImagePath = CoachList.Item(UserLoaded).CoachStyle & ".png"
+                            strImagePath = .CoachStyle & ".png"
                             webui.html("#imgclothespic", "<img src='disk:" & "//graphics/coaches/clothes/" & strImagePath & "' style='max-width:185px; max-height:135px'>", False)
                         Else
                             webui.html("#imgclothespic", "<img src='disk:" & "//graphics/coaches/clothes/1.png' style='max-width:185px; max-height:135px'>", False)
@@ -765,6 +765,9 @@ Public Class hirestaff
             aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = 0})
             aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Type", .value = "petitionboard"})
 
+            insertSQL = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
+            g_commishDB.preparedInsert(insertSQL, aPara, Nothing)
+
             If Not bLeagueOK Then
                 If Not League.IsMPLeague Then
                     modProcesses.BoardActions(0)
@@ -1024,7 +1027,7 @@ Public Class hirestaff
     ''' loses or is declined gets an email. All offers of all teams are cleared at the end.
     ''' </summary>
     Private Sub CoachDecisions()
-        Dim i, ii, iii, iCount, iOfferYears, iOfferSalary, iTeamOffer, iPrestige, iAmount, iFit As Integer
+        Dim i, ii, iii, iCount, iOfferYears, iOfferSalary, iTeamOffer, iPrestige, iAmount, iFit, iLose As Integer
         Dim sSubj, insertSQL, strM As String
         Dim aPara As New List(Of Au.DataAccess.insertParameterSQLite)
         Dim bOK As Boolean
@@ -1054,14 +1057,17 @@ Public Class hirestaff
                                     iAmount = CLng(TeamList.Item(iii).GetCoachOfferYears(ii) * TeamList.Item(iii).GetCoachOfferSalary(ii) * 0.01)
                                 End If
 
+                                iLose = iii
                                 If iAmount > iOfferSalary Then
                                     ' iOfferYears holds the slot number (2-4) of the best offer,
                                     ' not a number of years. It is used as the slot index from
                                     ' here on.
+                                    iLose = iTeamOffer
                                     iOfferYears = ii
                                     iOfferSalary = iAmount
                                     iTeamOffer = TeamList.Item(iii).TeamID
-                                ElseIf CoachList.Item(TeamList.Item(iii).GetCoachID(1)).IsHuman Then
+                                End If
+                                If iLose > 0 AndAlso CoachList.Item(TeamList.Item(iLose).GetCoachID(1)).IsHuman Then
                                     strM = "Coach - thank you for the offer to join your staff but right now " _
                                         & "I have better offers on the table from other schools. Thanks again, Coach and " _
                                         & "good luck next season.<br><br><br>" _
@@ -1072,17 +1078,17 @@ Public Class hirestaff
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Subject", .value = "Job Offer"})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Message", .value = strM})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Day", .value = League.GameDate})
-                                    aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(TeamList.Item(iii).GetCoachID(1)).CoachID})
+                                    aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@CoachID", .value = CoachList.Item(TeamList.Item(iLose).GetCoachID(1)).CoachID})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Read", .value = 0})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Player", .value = 0})
-                                    aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(TeamList.Item(iii).GetCoachID(1)).TeamID})
+                                    aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(TeamList.Item(iLose).GetCoachID(1)).TeamID})
                                     aPara.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Type", .value = "asstreject"})
 
                                     insertSQL = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
-                                    g_ownerDB(CoachList.Item(TeamList.Item(iii).GetCoachID(1)).CoachID).preparedInsert(insertSQL, aPara, Nothing)
-                                    If CoachList.Item(TeamList.Item(iii).GetCoachID(1)).CoachID = League.CoachLoaded Then
+                                    g_ownerDB(CoachList.Item(TeamList.Item(iLose).GetCoachID(1)).CoachID).preparedInsert(insertSQL, aPara, Nothing)
+                                    If CoachList.Item(TeamList.Item(iLose).GetCoachID(1)).CoachID = League.CoachLoaded Then
                                         Call PlayNonLoopSound("app\sound\email.wav")
                                     End If
                                 End If

@@ -292,10 +292,12 @@ Public Class CalendarTests
         If asst > 0 Then TeamList(5).SetCoachID(asst, 3)
         FillStaff()
         Dim mails = Rows(g_ownerDB(1), "SELECT COUNT(*) AS n FROM Emails WHERE Subject = 'Year End Tasks'")
+        Dim board = Rows(g_commishDB, "SELECT COUNT(*) AS n FROM Emails WHERE Subject = 'Board Requests'")
         o = At(351, "call sidemenu.loadNextPage {""nextpage"":""hirestaff.html""}", "call loadAdvanceAll")
         Assert.Contains("return: {""finishok"":""Y""}", o)
         Assert.Equal(358, League.GameDate)
         Assert.Equal(mails + 1, Rows(g_ownerDB(1), "SELECT COUNT(*) AS n FROM Emails WHERE Subject = 'Year End Tasks'"))
+        Assert.Equal(board + 1, Rows(g_commishDB, "SELECT COUNT(*) AS n FROM Emails WHERE Subject = 'Board Requests'"))
         Assert.Contains("YEAR END TASKS</b>", o)
     End Sub
 
