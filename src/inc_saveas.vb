@@ -79,9 +79,14 @@ Public Class inc_saveas
 
         ' ___ Create Folder For New Save File ___
         If Dir$(My.Application.Info.DirectoryPath & "\app\disk\saves\" & sFile, vbDirectory) = "" Then
-            ' Only a newly created folder is filled with the current save's .coa files and
-            ' career.cbb. An existing folder that is being overwritten keeps its own files.
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & sFile)
+        End If
+        ' Unless saving under the current name, the folder is filled with the current save's .coa
+        ' files and career.cbb. An existing folder that is being overwritten loses its old .coa files.
+        If Not String.Equals(sFile, League.GetSaveName(), StringComparison.OrdinalIgnoreCase) Then
+            If fileExists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & sFile & "\*.coa") Then
+                Kill(My.Application.Info.DirectoryPath & "\app\disk\saves\" & sFile & "\*.coa")
+            End If
 
             ' ___ copy the recruit files ____
             Dim pattern As String = "*.coa"
