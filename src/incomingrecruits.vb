@@ -70,6 +70,7 @@ Public Class incomingrecruits
         ' Each recruit falls into at most one of the first two counts. Committed to this team
         ' counts as a commitment. An offer counts only while the recruit is still uncommitted. A
         ' recruit committed to another team is counted in neither.
+        If League.TeamLoaded > 0 Then
         For i = 1 To RecruitList.Count
             If RecruitList.Item(i).CommittedTeam = League.TeamLoaded Then
                 'commitments
@@ -123,6 +124,7 @@ Public Class incomingrecruits
 
 
         Next i
+        End If
 
         ' On load the commitments card starts highlighted, matching a commitments table as the
         ' first view.
@@ -260,7 +262,7 @@ Public Class incomingrecruits
 
         strBody.Append("<tbody>")
         For i = 1 To RecruitList.Count
-            If RecruitList.Item(i).CommittedTeam = League.TeamLoaded Then
+            If League.TeamLoaded > 0 And RecruitList.Item(i).CommittedTeam = League.TeamLoaded Then
                 'commitments
                 Signings = g_gameDB.loadDataListSQL("SELECT * FROM Signings WHERE Recruit = " & i)
                 If Signings(0).Item("Type") = "V" Then
