@@ -1135,7 +1135,8 @@ Public Class insights
                         tPPG(tPlayerIdx) = "0.0"
                     End If
                     If (.FGA > 0) Or (.FTA > 0) Or (.Assists > 0) Or (.Turnovers > 0) Then
-                        tTeamStatArray(tPlayerIdx) = Format(100 * (((.FGA + (0.44 * .FTA) + .Turnovers) * (tTeamStats / 5)) / (.Minutes * (TeamStatsList(League.TeamLoaded).TeamFGA + (0.44 * TeamStatsList(League.TeamLoaded).TeamFTA) + TeamStatsList(League.TeamLoaded).TeamTurnovers))), "0.0")
+                        tTeamStats = TeamStatsList(PlayerList(tPlayers).TeamID).TeamG * 240
+                        tTeamStatArray(tPlayerIdx) = Format(100 * (((.FGA + (0.44 * .FTA) + .Turnovers) * (tTeamStats / 5)) / (.Minutes * (TeamStatsList(PlayerList(tPlayers).TeamID).TeamFGA + (0.44 * TeamStatsList(PlayerList(tPlayers).TeamID).TeamFTA) + TeamStatsList(PlayerList(tPlayers).TeamID).TeamTurnovers))), "0.0")
                     Else
                         tTeamStatArray(tPlayerIdx) = 0
                     End If
@@ -1381,19 +1382,18 @@ Public Class insights
             i += 1
         Next
 
-        ' The arrays have count + 1 slots. Rows fill 1 to count in season order and slot 0 stays
-        ' 0.
-        ReDim tYearLabels(i)
-        ReDim tPrestige(i)
+        ' The arrays have count slots. Rows fill 0 to count - 1 in season order.
+        ReDim tYearLabels(i - 1)
+        ReDim tPrestige(i - 1)
 
         i = 0
         tArray = g_gameDB.loadDataListSQL("SELECT * FROM TeamPrestige WHERE TeamID = " & League.TeamLoaded & " ORDER BY Season")
 
         For Each detailDic In tArray
-            i += 1
             ' Season and Prestige are converted to Integer on assignment.
             tYearLabels(i) = detailDic("Season")
             tPrestige(i) = detailDic("Prestige")
+            i += 1
         Next
 
         msg.Add("xlabels", tYearLabels)
