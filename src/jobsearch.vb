@@ -1058,11 +1058,13 @@ Public Class jobsearch
         ' bHire decides how the computer fills vacancies below. When False, each empty head coach
         ' slot gets one RandomRange(1, 100) roll and is only filled on 25 or less, and the loop
         ' stops after one pass, so some vacancies stay open for a later run. When True, iTarget is
-        ' forced to 1, every empty slot is tried, and passes repeat until no team has 0 in slot 1.
+        ' forced to 1, every empty slot is tried, and passes repeat until no team has 0 in slot 1
+        ' or a pass hires no one.
         ' Callers set bHire before calling, but both branches above can overwrite it.
         bFirstHire = False
         bDone = False
         While Not bDone
+            bFirstHire = False
             For j = 1 To TeamList.Count
                 If TeamList.Item(j).GetCoachID(1) = 0 Then
                     ' bug 557 - same coach getting jobs year after year.
@@ -1138,13 +1140,15 @@ Public Class jobsearch
                             End If
                         Next i
                         If iX > 0 Then
-                            ' sMessage names his old role only for slots 1 to 3 and is only used
+                            bFirstHire = True
+                            ' sMessage names his old role for slots 1 to 4 and is only used
                             ' in the story when iTemp is above 0.
                             iTemp = CoachList.Item(iX).TeamID
                             If iTemp > 0 Then
                                 If TeamList.Item(iTemp).GetCoachID(1) = iX Then sMessage = "head coach"
                                 If TeamList.Item(iTemp).GetCoachID(2) = iX Then sMessage = "top assistant coach"
                                 If TeamList.Item(iTemp).GetCoachID(3) = iX Then sMessage = "assistant coach"
+                                If TeamList.Item(iTemp).GetCoachID(4) = iX Then sMessage = "assistant coach"
                             End If
                             CoachList.Item(iX).TeamID = TeamList.Item(j).TeamID
                             TeamList.Item(j).SetCoachID(iX, 1)
@@ -1252,7 +1256,7 @@ Public Class jobsearch
                 End If
             Next j
             ' A random run (bHire False) always ends after one pass. Otherwise another pass starts
-            ' while any slot 1 is still empty.
+            ' while any slot 1 is still empty and the pass just run made a hire.
             If Not bHire Then
                 bDone = True
             Else
@@ -1263,6 +1267,7 @@ Public Class jobsearch
                         PSDoevents()
                     End If
                 Next j
+                If Not bFirstHire Then bDone = True
             End If
         End While
         PSDoevents()
