@@ -1011,7 +1011,7 @@ Public Class leaders
                                 ' In the totals view, rows with a value of 0 are left out, so the
                                 ' shown ranks can skip numbers.
                                 If sValue > 0 Then
-                                    If PlayerList.Item(sPlayerList(i)).TeamID = CoachList.Item(UserLoaded).TeamID Then
+                                    If UserLoaded > 0 AndAlso PlayerList.Item(sPlayerList(i)).TeamID = CoachList.Item(UserLoaded).TeamID Then
                                         If CoachList.Item(UserLoaded).TeamID > 0 Then
                                             sb.Append("<tr><td>" & sRank & "</td>" & "<td>" & "<image src='disk://graphics/logos/" & TeamList.Item(PlayerList.Item(sPlayerList(i)).TeamID).GetLogoPath & "' height='15px' width='15px'>" & "<a playerID = " & PlayerList.Item(sPlayerList(i)).PlayerID & " class ='player-link'><b><i>" & sName & "</i></b></a>" & "</td>" & "<td>" & sValue & "</td></tr>")
                                         Else
@@ -1233,7 +1233,7 @@ Public Class leaders
                                 ' Tempo is the mean of the team's and opponent's possessions. For
                                 ' 71.5 and 68.5 that gives 70.0.
                                 teamtempo = ((dPoss + teamdefto) / 2)
-                                teamoeff = (.TeamPoints / .TeamG) / 100 * teamtempo
+                                teamoeff = (.TeamPoints / .TeamG) / teamtempo * 100
                                 ' Effective FG% counts a three as one and a half makes. For 25 FGM
                                 ' with 8 threes on 60 FGA: (25 + 4) / 60 * 100 = 48.3.
                                 teamefg = (.TeamFGM + (0.5 * .TeamFG3PM)) / .TeamFGA * 100
@@ -1248,7 +1248,7 @@ Public Class leaders
                                 ' 33.3.
                                 teamftr = (.TeamFTA / .TeamFGA) * 100
 
-                                teamdeff = (.OpponentPoints / .TeamG) / 100 * teamtempo
+                                teamdeff = (.OpponentPoints / .TeamG) / teamtempo * 100
                                 teamdefefg = (.OpponentFGM + (0.5 * .OpponentFG3PM)) / .OpponentFGA * 100
                                 teamdefto = .OpponentTurnovers / (.OpponentFGA + (.OpponentFTA * 0.44) + .OpponentTurnovers) * 100
                                 ' Defensive rebound rate is the team's defensive boards out of all
