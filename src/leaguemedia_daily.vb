@@ -550,7 +550,7 @@ Public Class leaguemedia_daily
             ' national award winners
 
             sText = sText & "<div class='ui column' style='width:350px'>"
-            sText = sText & "<div class='ui small label' style='color:white; background-color:" & sBackColor & "'>National Player of the Month Award Winners</div>"
+            sText = sText & "<div class='ui small label' style='color:white; background-color:" & sBackColor & "'>National Player of the Week Award Winners</div>"
             sText = sText & "</div>"
 
             sAwardText = "National Player of the Week"
@@ -611,7 +611,7 @@ Public Class leaguemedia_daily
             ' get conference award winners
 
             sText = sText & "<div class='ui column' style='width:350px'>"
-            sText = sText & "<div class='ui small label' style='color:white; background-color:" & sBackColor & "'>" & ConferenceList.Item(iConfMedia).GetConfName & " Player of the Month Award Winners</div>"
+            sText = sText & "<div class='ui small label' style='color:white; background-color:" & sBackColor & "'>" & ConferenceList.Item(iConfMedia).GetConfName & " Player of the Week Award Winners</div>"
             sText = sText & "</div>"
 
             ' Conference awards are matched by exact text built from the conference name. A
