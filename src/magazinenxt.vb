@@ -133,7 +133,7 @@ Public Class magazinenxt
                                 s = "(NC)"
                             End If
                         Else
-                            s = "<i class='yellow bolt icon'></i><i class='green angle double up icon'></i>" & CInt(151 - .GetRegionRank(1))
+                            s = "<i class='yellow bolt icon'></i><i class='green angle double up icon'></i>" & CInt(If(r = 6, 151, intAmount + 1) - .GetRegionRank(1))
                         End If
                     End If
                     strHTML = strHTML & "<div class='ui column' style='width:200px; height:92px'>"

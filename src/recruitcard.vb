@@ -1794,8 +1794,8 @@ Public Class recruitcard
                 sHTML &= "</div>"
             Next
 
-            ' Regional NXT ranks follow the same rules and the same 151 baseline as the national
-            ' ones.
+            ' Regional NXT ranks follow the same rules as the national ones; a domestic region list
+            ' holds 200, so its baseline is 201, and the others keep 151.
             For i As Integer = 1 To 2
                 If objRecruit.GetRegionRank(i) > 0 Then
                     y(1) = objRecruit.GetRegionRank(i)
@@ -1815,11 +1815,11 @@ Public Class recruitcard
                             End If
                         End If
                     Else
-                        y(2) = "(<font color='red'>-" & 151 - objRecruit.GetRegionRankLast(i) & "</font>)"
+                        y(2) = "(<font color='red'>-" & If(i = 1 And objRecruit.Country = 1, 201, 151) - objRecruit.GetRegionRankLast(i) & "</font>)"
                     End If
                 Else
                     If objRecruit.GetRegionRank(i) > 0 Then
-                        y(2) = "(<font color='green'>+" & 151 - objRecruit.GetRegionRank(i) & "</font>)"
+                        y(2) = "(<font color='green'>+" & If(i = 1 And objRecruit.Country = 1, 201, 151) - objRecruit.GetRegionRank(i) & "</font>)"
                     Else
                         y(2) = "NC"
                     End If
