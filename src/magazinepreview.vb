@@ -365,7 +365,7 @@ Public Class magazinepreview
             sCommand = sCommand & "<p style='color:" & sColor1 & "; font-size:25px; position:fixed; left:944px; top:797px'><b>SG</b></p>"
             sCommand = sCommand & "</div>"
             sCommand = sCommand & "<div style = 'background-color:" & sColor1 & "; height:35px; width:220px; position:fixed; left:940px; top:830px'>"
-            sCommand = sCommand & "<p style='color:white; font-size:14px; position:fixed; 944px; top:837px'>" & .GetFirstName & " <b>" & .GetLastName & " (" & ConvertToYear(.Experience) & ")</b></p>"
+            sCommand = sCommand & "<p style='color:white; font-size:14px; position:fixed; left:944px; top:837px'>" & .GetFirstName & " <b>" & .GetLastName & " (" & ConvertToYear(.Experience) & ")</b></p>"
             sCommand = sCommand & "</div>"
             If Not IsDBNull(ds(0)("PPG2")) Then
                 sCommand = sCommand & "<div style = 'background-color:" & sColor2 & "; height:35px; width:220px; position:fixed; left:940px; top:865px'>"
