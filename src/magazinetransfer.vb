@@ -176,9 +176,17 @@ Public Class magazinetransfer
     End Sub
 
     Function loadMag(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
-        ' Only slots 1 to i are rewritten, so a page with fewer rows leaves the later slots as
-        ' they were.
+        ' All five slots and CardOrder are emptied first, so a page with fewer rows leaves the
+        ' later slots blank.
         iCurrent = HelperLib.getValueFromJSDataObject(jsonObj, "iPage", Nothing)
+        ClearCardOrder()
+        For slot As Integer = 1 To 5
+            g_webUI.html("#imgtransfermagpic" & slot, "", False)
+            g_webUI.html("#imgjerseypic" & slot, "", False)
+            g_webUI.html("#transfermag" & slot & "name", "", False)
+            g_webUI.html("#transfermag" & slot & "info", "", False)
+            g_webUI.html("#transfermag" & slot & "team", "", False)
+        Next slot
         ShowPlayers()
         Return Nothing
     End Function
