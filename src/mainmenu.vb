@@ -403,6 +403,9 @@ Public Class mainmenu
                                     _db.loadDataListSQL("INSERT INTO other.TransferPrev SELECT * FROM TransferPrev")
                                     _db.loadDataListSQL("INSERT INTO other.CampPrev SELECT * FROM CampPrev")
                                     _db.loadDataListSQL("DETACH other")
+                                    Dim dbDisposable As IDisposable = TryCast(_db, IDisposable)
+                                    If dbDisposable IsNot Nothing Then dbDisposable.Dispose()
+                                    _db = Nothing
 
                                     ' clean structure and load it
                                     CleanStructure23()
