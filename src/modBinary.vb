@@ -1453,6 +1453,7 @@ Module modBinary
         ' lists started empty.
         Dim iCount As Integer, jCount As Integer
         FileOpen(1, sFile, OpenMode.Binary, OpenAccess.Read)
+        Try
 
         GetConfig()
         For iCount = 1 To Config.iCoaches
@@ -1515,7 +1516,9 @@ Module modBinary
             GetRecruit()
         Next
 
-        FileClose(1)
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
 

@@ -190,6 +190,20 @@ Public Class LeagueTests
     End Sub
 
     <Fact>
+    Public Sub C1_AFileThatIsNoSaveDoesNotStopTheNextLoad()
+        InLeague()
+        SetLastSave("")
+        League = Nothing
+        Dim t = WithDialog(Path.Combine(Saves, "I4A", "career.cbb"), Sub() Call New EVVITO.mainmenu().loadLoadGame(g_webUI, Nothing))
+        Assert.Contains("error", t)
+        t = WithDialog(Path.Combine(Saves, "I4A.cbb"), Sub() Call New EVVITO.mainmenu().loadLoadGame(g_webUI, Nothing))
+        Assert.DoesNotContain("error", t)
+        Assert.Contains("goto: html/loadleague.html", t)
+        Assert.Equal("I4A", League.GetSaveName())
+        Run("call loadPageItems", "call loadPassword {""user"":1}", "call loadContinue")
+    End Sub
+
+    <Fact>
     Public Sub C2_ContinueLoadsLastSaveOrStaysOnMenu()
         InLeague()
         SetLastSave(Path.Combine(Saves, "I4A.cbb"))
