@@ -77,6 +77,7 @@ Module modBinary23
         ' only work between this FileOpen and the FileClose below. FileOpen raises an error if
         ' number 1 is already open.
         FileOpen(1, sFile, OpenMode.Binary, OpenAccess.Read)
+        Try
         
         ' The header has to be read first because it supplies every count used below. The
         ' exceptions are the 142 schedule slots and the record blocks, whose sizes are fixed or
@@ -183,7 +184,9 @@ Module modBinary23
 
         AddNewTeams()
 
+        Finally
         FileClose(1)
+        End Try
 
 
     End Sub
