@@ -384,7 +384,7 @@ Partial Module modCreatePlayers
             .Rhythm = 0
             .RookieOfMonth = 0
             .SAT = oPlayer.SAT
-            .Scholarship = False
+            .Scholarship = bScholarship
             ' Only rating indexes 1 and 2 are copied. Index 1 feeds Credits and index 2 feeds
             ' CreditsPot below, and indexes 3 and 4 start at zero.
             For i = 1 To 2
