@@ -121,9 +121,9 @@ Partial Module modHTMLReports
 
 
                         If intWins(iDiv) + intLosses(iDiv) > 0 Then
-                            intWinPct(z) = CInt((intWins(iDiv) / (intWins(iDiv) + intLosses(iDiv))) * 100)
+                            intWinPct(iDiv) = CInt((intWins(iDiv) / (intWins(iDiv) + intLosses(iDiv))) * 100)
                         Else
-                            intWinPct(z) = 0
+                            intWinPct(iDiv) = 0
                         End If
                     End If
                 Next z
@@ -174,9 +174,9 @@ Partial Module modHTMLReports
                         End If
 
                         If intWins(iDiv) + intLosses(iDiv) > 0 Then
-                            intWinPct(z) = CInt((intWins(iDiv) / (intWins(iDiv) + intLosses(iDiv))) * 100)
+                            intWinPct(iDiv) = CInt((intWins(iDiv) / (intWins(iDiv) + intLosses(iDiv))) * 100)
                         Else
-                            intWinPct(z) = 0
+                            intWinPct(iDiv) = 0
                         End If
                     End If
                 Next z
