@@ -160,7 +160,7 @@ Partial Module modHTMLReports
             sHTML = sHTML & "<div class='column' style='width:8%'>"
             sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & Format(dRPG, "0.0") & "</div><div class='label' style='color:white'>RPG</div></div></div>"
             sHTML = sHTML & "<div class='column' style='width:13%'>"
-            sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & CStr(.RPIRank) & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
+            sHTML = sHTML & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & sString & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
             sHTML = sHTML & "</div>"
 
             sHTML = sHTML & "</div>"

@@ -48,7 +48,7 @@ Partial Module modHTMLReports
         End If
 
         'open report file
-        If Not Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, FileAttribute.Directory) <> "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
         End If
         ' File number 4 stays open until FileClose at the end, so every PrintLine(4, ...) until
@@ -151,7 +151,7 @@ Partial Module modHTMLReports
             rExport = rExport & "<div class='column' style='width:8%'>"
             rExport = rExport & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & Format(rpg, "0.0") & "</div><div class='label' style='color:white'>RPG</div></div></div>"
             rExport = rExport & "<div class='column' style='width:13%'>"
-            rExport = rExport & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & .RPIRank & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
+            rExport = rExport & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & netRank & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
             rExport = rExport & "</div>"
             rExport = rExport & "</div>"
 
