@@ -38,7 +38,7 @@ Partial Module modHTMLReports
 
         ' Dir returns "" when the folder is missing. The check keeps MkDir from being called on a
         ' folder that already exists, which raises an error.
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, FileAttribute.Directory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
         End If
 
@@ -249,7 +249,7 @@ Partial Module modHTMLReports
         If sPath = "" Then sPath = "\HTML\"
         If sImage = "" Then sImage = "../../../HTML/images/"
 
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, FileAttribute.Directory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
         End If
 

@@ -39,7 +39,7 @@ Partial Module modHTMLReports
 
         ' Dir returns an empty string when the folder is missing. MkDir creates only the last
         ' folder level, so the save folder itself must already exist.
-        If Not Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, FileAttribute.Directory) <> "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
         End If
 

@@ -41,9 +41,9 @@ Partial Module modHTMLReports
             sImage = "../../../HTML/images/"
         End If
 
-        ' Dir with vbDirectory returns an empty string when the folder is missing. Only then is
+        ' Directory.Exists returns False when the folder is missing. Only then is
         ' the output folder created, so repeat runs do not fail on an existing folder.
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, vbDirectory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
         End If
 
@@ -183,8 +183,8 @@ Partial Module modHTMLReports
             Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & Format(rpg, "0.0") & "</div><div class='label' style='color:white'>RPG</div></div></div>"
 
             Temp = Temp & "<div class='column' style='width:13%'>"
-            ' The NET Rank column shows RPIRank as a bare number.
-            Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & .RPIRank & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
+            ' The NET Rank column shows the rank with the RPI value.
+            Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & RPI & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
             ' These four closes end, in order, the stat grid, the text column, the two-column grid
             ' and the outer banner column.
             Temp = Temp & "</div>"
@@ -286,7 +286,7 @@ Partial Module modHTMLReports
             sImage = "../../../HTML/images/"
         End If
 
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, vbDirectory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
         End If
 
@@ -400,7 +400,7 @@ Partial Module modHTMLReports
             Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & Format(rpg, "0.0") & "</div><div class='label' style='color:white'>RPG</div></div></div>"
 
             Temp = Temp & "<div class='column' style='width:13%'>"
-            Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & .RPIRank & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
+            Temp = Temp & "<div class='ui mini horizontal statistic'><div class='value' style='color:white'>" & RPI & "</div><div class='label' style='color:white'>NET Rank</div></div></div>"
             Temp = Temp & "</div>"
             Temp = Temp & "</div>"
             Temp = Temp & "</div>"

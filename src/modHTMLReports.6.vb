@@ -35,7 +35,7 @@ Partial Module modHTMLReports
                     sImage = "../../../HTML/images/"
                 End If
                 ' MkDir makes only the last folder, so the save folder itself must already exist.
-                If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, vbDirectory) = "" Then
+                If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
                     MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
                 End If
                 ' OpenMode.Output replaces any earlier file of the same name. Spaces in the
@@ -118,7 +118,7 @@ Partial Module modHTMLReports
         If sImage = "" Then
             sImage = "../../../HTML/images/"
         End If
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, vbDirectory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
         End If
         ' Each run overwrites Polls.html in the same folder the standings pages use.

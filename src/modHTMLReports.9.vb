@@ -21,7 +21,7 @@ Partial Module modHTMLReports
         If sImage = "" Then sImage = "../../../HTML/images/"
 
         ' MkDir raises an error when the folder already exists, hence the Dir check first.
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath, FileAttribute.Directory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName() & sPath)
         End If
 

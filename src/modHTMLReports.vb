@@ -141,7 +141,7 @@ Partial Module modHTMLReports
         If sLogo = "" Then sLogo = League.GetLogoPath
         ' Dir returns an empty string when the folder is missing. MkDir creates only the last
         ' folder of the path.
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, FileAttribute.Directory) = "" Then
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
         End If
 

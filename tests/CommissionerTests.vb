@@ -249,6 +249,11 @@ Public Class CommissionerTests
         Try
             Dim o = Run("call loadHTML {""b1"":false,""b2"":false,""b3"":false,""b4"":true,""b5"":false}")
             Assert.False(o.Contains("error"), o)
+            ' A Website folder that is there but empty (left by an earlier run) is written into.
+            Directory.Delete(site, True)
+            Directory.CreateDirectory(site)
+            o = Run("call loadHTML {""b1"":false,""b2"":false,""b3"":false,""b4"":true,""b5"":false}")
+            Assert.False(o.Contains("error"), o)
         Finally
             ScheduleList(1).Delete("99001")
             CurrentStatsList(pid).G = 0
