@@ -17,12 +17,13 @@ Partial Module modHTMLReports
         If sPath = "" Then sPath = "\HTML\"
         If sLogo = "" Then sLogo = League.GetLogoPath()
         If sImage = "" Then sImage = "../../../HTML/images/"
-        If Dir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, vbDirectory) = "" Then MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
 
 
         ' Output mode replaces any existing Headlines.html, and file number 4 stays open until
         ' FileClose at the end of the sub.
         FileOpen(4, My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath & "Headlines.html", OpenMode.Output)
+        Try
 
         PrintLine(4, "<html>")
         PrintLine(4, "<head>")
@@ -108,7 +109,9 @@ Partial Module modHTMLReports
         PrintLine(4, "</body>")
         PrintLine(4)
         PrintLine(4, "</html>")
+        Finally
         FileClose(4)
+        End Try
 
     End Sub
 
