@@ -28,14 +28,15 @@ Partial Module modHTMLReports
         If sLogo = "" Then sLogo = League.GetLogoPath
         If sImage = "" Then sImage = "../../../HTML/images/"
 
-        ' Dir$ returns an empty string when the folder is missing, and only then is it created,
-        ' since MkDir raises an error on a folder that already exists.
-        If Dir$(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath, FileAttribute.Directory) = vbNullString Then
+        ' The folder is created only when it is missing, since MkDir raises an error on a folder
+        ' that already exists.
+        If Not System.IO.Directory.Exists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath) Then
             MkDir(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath)
         End If
 
         'SCHEDULE.html
         FileOpen(4, My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & sPath & "Schedule.html", OpenMode.Output)
+        Try
 
         'Start output of HTML file
         PrintLine(4, "<html>")
@@ -191,8 +192,10 @@ Partial Module modHTMLReports
         PrintLine(4)
         PrintLine(4, "</html>")
 
+        Finally
         ' File number 4 is used by every PrintLine above and is released only here.
         FileClose(4)
+        End Try
     End Sub
 
 End Module
