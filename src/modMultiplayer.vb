@@ -785,7 +785,7 @@ Module modMultiplayer
             FileGet(7, oTeam)
 
             If iTeamID = oTeam.TeamID And League.GameDate = oTeam.Day Then
-                For x = 1 To 30
+                For x = 1 To 40
                     TeamList.Item(iTeamID).SetTransferContact(oTeam.TransferContact(x), x)
                 Next x
                 For x = 1 To 15
@@ -1101,6 +1101,7 @@ Module modMultiplayer
             Try
                 clsConnect.DownloadFile(source_file, destination_file)
             Catch ex As Exception
+                g_webUI.executeJavaScript("_e.include.msgboxToast('The league file could not be downloaded - please check your FTP configuration settings')")
             End Try
         Else
             For x = 1 To 1000
