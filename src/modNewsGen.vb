@@ -515,7 +515,7 @@ Module modNewsGen
                             sResult = "lost to"
                         End If
                         sStory = TeamList.Item(iTeam).GetSchoolName & " " & LCase(ConvertFullPosition(.Position)) & " " & .GetFirstName & " " & .GetLastName & " hit " & iFGM & " of " & iFGA & " shots on his way to " & iPoints & " points"
-                        bSort = False
+                        bSort = True
                         If iAssists > 0 Then
                             ' Assists follow the points figure directly, so they open with ", ".
                             ' With 18 points, 4 assists and 6 rebounds the text reads "18 points,
