@@ -111,9 +111,9 @@ Partial Module modProcesses
 
             If intDay4Sim > 72 Then
                 ' One conference is handled per day from sim day 73 on. With intDay = intDay4Sim -
-                ' 71, sim day 73 covers conference 2 and day 80 covers conference 9. Days whose
+                ' 72, sim day 73 covers conference 1 and day 80 covers conference 8. Days whose
                 ' intDay exceeds ConferenceList.Count do nothing.
-                intDay = intDay4Sim - 71
+                intDay = intDay4Sim - 72
                 If intDay <= ConferenceList.Count Then
                     For t As Integer = 1 To ConferenceList.Item(intDay).NumTeams
                         Dim clsTeamTemp As clsTeam
