@@ -52,6 +52,7 @@ Partial Module modProcesses
                 For x = 1 To TeamList.Item(TeamIDX).NumPlayers - 1
                     For y = x + 1 To TeamList.Item(TeamIDX).NumPlayers
                         Trade = False
+                        SkipPass = False
 
                         ' Inside this With, the leading dot is player x. Player y is always
                         ' reached through the full GetCurrentPlayers(y) lookup.
