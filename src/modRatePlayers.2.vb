@@ -1565,12 +1565,15 @@ Partial Module modRatePlayers
                     tempDBValues.Add(New insertParameterSQLite With {.name = "@AdvC", .value = 2})
                 End If
             End If
-            ' Bench value is the sum of our own depth slots 6 to 9 only, compared against the same
+            ' Bench value is the sum of our depth slots 6 to 9 minus the opponent's, compared against the same
             ' ±100 limits. Empty slots (0) are skipped, so they add nothing.
             junctionvalue = 0
             For p2 = 6 To 9
                 If TeamList.Item(iRatingTeam).GetDepthChart(p2) > 0 Then
                     junctionvalue += PlayerList.Item(TeamList.Item(iRatingTeam).GetDepthChart(p2)).GetScoutedCredits(1)
+                End If
+                If TeamList.Item(iTeamToRate).GetDepthChart(p2) > 0 Then
+                    junctionvalue -= PlayerList.Item(TeamList.Item(iTeamToRate).GetDepthChart(p2)).GetScoutedCredits(1)
                 End If
             Next p2
             If junctionvalue >= 100 Then
