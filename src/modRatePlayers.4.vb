@@ -103,7 +103,7 @@ Partial Module modRatePlayers
 
                         ' All three bounds are inclusive: the rating, the position and the height
                         ' must each fall within the row's Min/Max range.
-                        If (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
+                        If dt.Count > 0 AndAlso (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
                            (thisP.Height >= dt(0).Item("MinHT") And thisP.Height <= dt(0).Item("MaxHT")) Then
                             ' Strength is checked first, so a row flagged as both counts only as a
                             ' strength. A row flagged as neither does not end the loop, and
@@ -206,7 +206,7 @@ Partial Module modRatePlayers
                         iRnd = Int(Rnd() * lQuoteCnt) + iLowID
                         dt = g_defaultDB.loadDataListSQL("SELECT * FROM PlayerQuotes WHERE QuoteID = " & iRnd)
 
-                        If (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
+                        If dt.Count > 0 AndAlso (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
                            (thisP.Height >= dt(0).Item("MinHT") And thisP.Height <= dt(0).Item("MaxHT")) Then
                             If dt(0).Item("Strength") = True Then
                                 bFound = True
@@ -304,7 +304,7 @@ Partial Module modRatePlayers
                         iRnd = Int(Rnd() * lQuoteCnt) + iLowID
                         dt = g_defaultDB.loadDataListSQL("SELECT * FROM PlayerQuotes WHERE QuoteID = " & iRnd)
 
-                        If (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
+                        If dt.Count > 0 AndAlso (iValue >= dt(0).Item("Min") And iValue <= dt(0).Item("Max")) AndAlso (thisP.Position >= dt(0).Item("MinPos") And thisP.Position <= dt(0).Item("MaxPos")) AndAlso
                            (thisP.Height >= dt(0).Item("MinHT") And thisP.Height <= dt(0).Item("MaxHT")) Then
                             If dt(0).Item("Strength") = True Then
                                 bFound = True
