@@ -9,7 +9,7 @@ Module modThesaurus
         If sWord = "defeat" Then
             ' Each branch number maps to one phrase. To add a phrase, raise the upper bound here
             ' and add a matching branch.
-            i = ModGlobals.RandomRange(1, 22)
+            i = ModGlobals.RandomRange(1, 23)
             If i = 1 Then
                 GetSynonym = "defeats"
             ElseIf i = 2 Then
@@ -54,7 +54,7 @@ Module modThesaurus
                 GetSynonym = "stops"
             ElseIf i = 22 Then
                 GetSynonym = "stalls"
-            ElseIf i = 22 Then
+            ElseIf i = 23 Then
                 GetSynonym = "triumphs over"
             Else
                 GetSynonym = "defeats"
