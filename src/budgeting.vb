@@ -143,7 +143,7 @@ Public Class budgeting
             End With
         Else
             'Location and labels
-            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & League.GetLeagueLogoPath()(1) & "> Purchase Scouting Reports")
+            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Purchase Scouting Reports")
             webui.html("#budgetarea", "")
             webui.html("#expspendarea", "")
             webui.html("#facilities", "")

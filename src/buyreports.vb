@@ -86,7 +86,7 @@ Public Class buyreports
             End If
         Else
             sHTML = ""
-            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & League.GetLeagueLogoPath()(1) & "> Purchase Scouting Reports")
+            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Purchase Scouting Reports")
             webui.html("#labBudget", "", False)
             webui.html("#labRegion", "", False)
         End If

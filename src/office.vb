@@ -159,7 +159,7 @@ Public Class office
 
             sTitle = sTitle & "<div class='ui column'>"
 
-            sTitle = sTitle & "<img style='margin-left:225px; opacity:0.25' src = disk://graphics/logos/" & League.GetLeagueLogoPath()(1) & "><br><br>"
+            sTitle = sTitle & "<img style='margin-left:225px; opacity:0.25' src = disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "><br><br>"
 
             sTitle = sTitle & "<center><h2>Unemployed</h2></center>"
             sTitle = sTitle & "</div>"

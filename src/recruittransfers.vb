@@ -138,9 +138,9 @@ Public Class recruittransfers
         Else
             sColor = ""
             If League.UseTransferPortal Then
-                webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & League.GetLeagueLogoPath(1) & "> Transfer Portal " + sSession)
+                webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Transfer Portal " + sSession)
             Else
-                webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & League.GetLeagueLogoPath(1) & "> Recruiting Transfers " + sSession)
+                webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Recruiting Transfers " + sSession)
             End If
 
             webui.html("#labBudget", "")

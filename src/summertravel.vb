@@ -137,7 +137,7 @@ Public Class summertravel : Inherits BasePageHandler : Implements ICustomPageBac
             g_webUI.html("#regionarea", html, False)
         Else
             html = ""
-            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & CType(League.GetLeagueLogoPath(1), String) & "> Purchase Scouting Reports")
+            webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Purchase Scouting Reports")
             webui.html("#budgetarea", "", False)
             webui.html("#regionarea", "", False)
             webui.html("#instructionarea", "", False)

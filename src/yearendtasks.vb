@@ -36,7 +36,7 @@ Public Class yearendtasks
             Call webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & TeamList.Item(t).GetLogoPath & "> Year End Tasks")
         Else
             headerhtml = ""
-            Call webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/" & League.GetLeagueLogoPath(1) & "> Year End Tasks")
+            Call webui.setCenterWindowRegion("<img style=vertical-align:middle height=27 src=disk://graphics/logos/assn/" & League.GetLeagueLogoPath() & "> Year End Tasks")
         End If
 
         ' Grey all options, then whiten the saved BoardChoice. A value of 0 leaves none
