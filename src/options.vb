@@ -222,7 +222,7 @@ Public Class options
     Public Function loadChangeLogo(webui As WebUI, jsonObj As Object)
         Dim sFileName As String = ""
         webui.runOnUIThread(Sub()
-                                Dim FD As New OpenFileDialog
+                                Using FD As New OpenFileDialog
                                 FD.InitialDirectory = My.Application.Info.DirectoryPath & "\app\disk\graphics\logos\assn\"
                                 FD.Title = "Available Files"
                                 FD.Filter = "DDS:CB 2024 Files|*.png; *.jpg; *.gif"
@@ -230,6 +230,7 @@ Public Class options
                                     sFileName = FD.SafeFileName
                                     sLogo = sFileName
                                 End If
+                                End Using
                             End Sub)
 
         Return Nothing
