@@ -120,7 +120,7 @@ Public Class phone
 				Dim t As Integer
 				For t = 1 To 50
 					If TeamList(iSchool).GetWatchList(t) > 0 Then
-						sbScript.Append("<div Class='item' data-value='" & PlayerList(TeamList(iSchool).GetWatchList(t)).PlayerID & "'>" & RecruitList(TeamList(iSchool).GetWatchList(t)).GetLastName() & ", " & RecruitList(TeamList(iSchool).GetWatchList(t)).GetFirstName() & "</div>")
+						sbScript.Append("<div Class='item' data-value='" & RecruitList(TeamList(iSchool).GetWatchList(t)).RecruitID & "'>" & RecruitList(TeamList(iSchool).GetWatchList(t)).GetLastName() & ", " & RecruitList(TeamList(iSchool).GetWatchList(t)).GetFirstName() & "</div>")
 						iLen += 1
 					End If
 				Next t
@@ -634,9 +634,29 @@ Public Class phone
 									s.OldRating = p.PrefDrive
 									p.PrefDrive = p.PrefDrive + iChance
 									s.OldRating2 = 0
+									If iChoice(2) = 1 Then
+										s.OldRating2 = p.PrefPerim
+										p.PrefPerim = p.PrefPerim - iChance
+									ElseIf iChoice(2) = 2 Then
+										s.OldRating2 = p.PrefJumper
+										p.PrefJumper = p.PrefJumper - iChance
+									ElseIf iChoice(2) = 3 Then
+										s.OldRating2 = p.PrefPost
+										p.PrefPost = p.PrefPost - iChance
+									End If
 								Else
 									If iChoice(2) = 4 Then 'decrease drive preference
 										s.OldRating = 0
+										If iChoice(1) = 1 Then
+											s.OldRating = p.PrefPerim
+											p.PrefPerim = p.PrefPerim + iChance
+										ElseIf iChoice(1) = 2 Then
+											s.OldRating = p.PrefJumper
+											p.PrefJumper = p.PrefJumper + iChance
+										ElseIf iChoice(1) = 3 Then
+											s.OldRating = p.PrefPost
+											p.PrefPost = p.PrefPost + iChance
+										End If
 
 										s.OldRating2 = p.PrefDrive
 
@@ -995,7 +1015,7 @@ Public Class phone
 					For iTemp = 1 To iGo
 						With SuggestionList(iTemp)
 							If .Player = iCallerList And .Length > .TimeExpired Then
-								If Int(.SuggestionID + 50) = iChoice(1) Then
+								If Int(.SuggestionID - 60) = iChoice(1) Then
 									bok = False
 								End If
 							End If
@@ -1184,7 +1204,7 @@ Public Class phone
 					For iTemp = 1 To iGo
 						With SuggestionList(iTemp)
 							If .Player = iCallerList And .Length > .TimeExpired Then
-								If Int(.SuggestionID + 50) = iChoice(1) Then
+								If Int(.SuggestionID - 50) = iChoice(1) Then
 									bok = False
 								End If
 							End If
