@@ -269,38 +269,32 @@ Partial Public Class playercard
                                                     End If
 
 
-                                                    If iChoice(1) = 4 Then
+                                                    If iChoice(1) = 1 Then
+                                                        s.OldRating = .PrefPerim
+                                                        .PrefPerim += i
+                                                    ElseIf iChoice(1) = 2 Then
+                                                        s.OldRating = .PrefJumper
+                                                        .PrefJumper += i
+                                                    ElseIf iChoice(1) = 3 Then
+                                                        s.OldRating = .PrefPost
+                                                        .PrefPost += i
+                                                    ElseIf iChoice(1) = 4 Then
                                                         s.OldRating = .PrefDrive
                                                         .PrefDrive += i
-                                                        s.OldRating2 = 0
-                                                    Else
-                                                        If iChoice(2) = 4 Then
-                                                            s.OldRating = 0
-                                                            s.OldRating2 = .PrefDrive
-                                                            .PrefDrive -= i
-                                                        Else
-                                                            If iChoice(1) = 1 Then
-                                                                s.OldRating = .PrefPerim
-                                                                .PrefPerim += i
-                                                            ElseIf iChoice(1) = 2 Then
-                                                                s.OldRating = .PrefJumper
-                                                                .PrefJumper += i
-                                                            ElseIf iChoice(1) = 3 Then
-                                                                s.OldRating = .PrefPost
-                                                                .PrefPost += i
-                                                            End If
+                                                    End If
 
-                                                            If iChoice(2) = 1 Then
-                                                                s.OldRating2 = .PrefPerim
-                                                                .PrefPerim -= i
-                                                            ElseIf iChoice(2) = 2 Then
-                                                                s.OldRating2 = .PrefJumper
-                                                                .PrefJumper -= i
-                                                            ElseIf iChoice(2) = 3 Then
-                                                                s.OldRating2 = .PrefPost
-                                                                .PrefPost -= i
-                                                            End If
-                                                        End If
+                                                    If iChoice(2) = 1 Then
+                                                        s.OldRating2 = .PrefPerim
+                                                        .PrefPerim -= i
+                                                    ElseIf iChoice(2) = 2 Then
+                                                        s.OldRating2 = .PrefJumper
+                                                        .PrefJumper -= i
+                                                    ElseIf iChoice(2) = 3 Then
+                                                        s.OldRating2 = .PrefPost
+                                                        .PrefPost -= i
+                                                    ElseIf iChoice(2) = 4 Then
+                                                        s.OldRating2 = .PrefDrive
+                                                        .PrefDrive -= i
                                                     End If
                                                 End With
 
@@ -629,7 +623,7 @@ Partial Public Class playercard
                             'check for an existing suggestion
                             For i = 1 To SuggestionList.Count
                                 With SuggestionList.Item(i)
-                                    If .Player = iCallerList And .Length > .TimeExpired And Int(.SuggestionID + 50) = iChoice(1) Then
+                                    If .Player = iCallerList And .Length > .TimeExpired And .SuggestionID = iChoice(1) + 60 Then
                                         bOK = False
                                     End If
                                 End With
@@ -820,7 +814,7 @@ Partial Public Class playercard
                             'check for an existing suggestion
                             For i = 1 To SuggestionList.Count
                                 With SuggestionList.Item(i)
-                                    If .Player = iCallerList And .Length > .TimeExpired And Int(.SuggestionID + 50) = iChoice(1) Then
+                                    If .Player = iCallerList And .Length > .TimeExpired And .SuggestionID = iChoice(1) + 50 Then
                                         bOK = False
                                     End If
                                 End With
