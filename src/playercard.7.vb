@@ -25,7 +25,7 @@ Partial Public Class playercard
                     ' Setting the counter to 1800 ends the loop at the first empty slot.
                     LoopStart = 1800
                 ElseIf LoopStart = 1800 Then
-                    CardLocation = 1799
+                    CardLocation = 1800
                 End If
             Next
             g_SelectedPID = CardOrder(CardLocation)

@@ -2444,7 +2444,7 @@ Public Class recruitcard
                     i = 1800
                 Else
                     If i = 1800 Then
-                        CardLocation = 1799
+                        CardLocation = 1800
                     End If
                 End If
             Next
