@@ -423,9 +423,9 @@ Inherits BasePageHandler
         Next
 
         iCount = 0
-        e = 109
         For i = 1 To ConferenceList.Count
             bOK = False
+            e = 0
             If ConferenceList.Item(i).ConfTourn Then
                 For j = 109 To 120
                     For k = 1 To ScheduleList(j).Count
@@ -439,7 +439,7 @@ Inherits BasePageHandler
                 Next
                 ' The comparison is strict, so on the final's own day the champion is not yet used
                 ' and the regular-season leader stands in.
-                If League.GameDate - 196 > e Then
+                If e > 0 And League.GameDate - 196 > e Then
                     bOK = True
                     For k = 1 To ScheduleList(e).Count
                         If ScheduleList(e).Item(k).TournamentNumber = ConferenceList.Item(i).ConferenceID + 19 Then
