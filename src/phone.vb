@@ -1826,6 +1826,16 @@ Public Class phone
 									sResponse = sResponse & "<button class='ui large labeled ddscb-blue icon button' id='btn-response3'>"
 									sResponse = sResponse & "<i class='quote left icon'></i>"
 									sResponse = sResponse & "Bribes"
+									sResponse = sResponse & "</button><br /><br /><br />"
+
+									sResponse = sResponse & "<button class='ui large labeled ddscb-blue icon button' id='btn-response4'>"
+									sResponse = sResponse & "<i class='quote left icon'></i>"
+									sResponse = sResponse & "Never mind"
+									sResponse = sResponse & "</button>"
+								Else
+									sResponse = sResponse & "<button class='ui large labeled ddscb-blue icon button' id='btn-response3'>"
+									sResponse = sResponse & "<i class='quote left icon'></i>"
+									sResponse = sResponse & "Never mind"
 									sResponse = sResponse & "</button>"
 								End If
 

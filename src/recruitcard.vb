@@ -2498,8 +2498,8 @@ Public Class recruitcard
 
     ''' <summary>
     ''' Withdraws the offer, cuts this team's interest by 40, and clears the recruit's verbal,
-    ''' signed and committed state. The scholarship goes back to the team's count. Same permission
-    ''' rule as the offer.
+    ''' signed and committed state when he is committed to this team. The scholarship goes back to
+    ''' the team's count. Same permission rule as the offer.
     ''' </summary>
     Public Function loadRCRevokeScholarship()
 
@@ -2510,9 +2510,11 @@ Public Class recruitcard
             With RecruitList.Item(g_SelectedPID)
                 .SetScholarshipOffer(False, rTeam)
                 .SetInterest(.GetInterest(rTeam) - 40, rTeam)
-                .Verbal = False
-                .Signed = False
-                .CommittedTeam = 0
+                If .CommittedTeam = rTeam Then
+                    .Verbal = False
+                    .Signed = False
+                    .CommittedTeam = 0
+                End If
             End With
             TeamList.Item(rTeam).ScholarshipsAvail += 1
         End If
@@ -3380,7 +3382,7 @@ Public Class recruitcard
                                             End If
                                         End If
                                     End If
-                                    g_webUI.html("#responsearea") = ""
+                                    g_webUI.html("#rcresponsearea") = ""
 
                                     EndCall(g_webUI)
 
@@ -3437,6 +3439,15 @@ Public Class recruitcard
                                         sHTML &= "<button class='ui large labeled ddscb-blue icon button' id='btn-response3rc'>"
                                         sHTML &= "<i class='quote left icon'></i>"
                                         sHTML &= "I thought maybe I could offer you some extra reasons to come play for me"
+                                        sHTML &= "</button><br /><br /><br />"
+                                        sHTML &= "<button class='ui large labeled red icon button' id='btn-response4rc'>"
+                                        sHTML &= "<i class='arrow circle left icon'></i>"
+                                        sHTML &= "[stop texting]"
+                                        sHTML &= "</button>"
+                                    Else
+                                        sHTML &= "<button class='ui large labeled red icon button' id='btn-response3rc'>"
+                                        sHTML &= "<i class='arrow circle left icon'></i>"
+                                        sHTML &= "[stop texting]"
                                         sHTML &= "</button>"
                                     End If
 
