@@ -272,7 +272,7 @@ Public Class recruitcard
         rStars(2) = objRecruit.GetWSSNRank(2)
 
         ' Stars from national rank: 1 to 25 gives five, 26 to 125 four, 126 to 400 three, 401 to
-        ' 800 two, and anything worse one. A rank of 90 gives four stars.
+        ' 800 two, anything worse one, and unranked (0) none. A rank of 90 gives four stars.
         If rStars(1) <= 25 Then
             rStars(3) = 5
         Else
@@ -290,6 +290,7 @@ Public Class recruitcard
                 End If
             End If
         End If
+        If rStars(1) <= 0 Then rStars(3) = 0
 
         ' The star helper takes twice the star count, so four stars are passed as 8.
         sRankColor = GetPCRatingStarCodeMed((rStars(3) * 2), "#FFFFFF")
@@ -2116,7 +2117,7 @@ Public Class recruitcard
                         ' From day 274, a Year 0 recruit below the team's minimum test score
                         ' cannot be offered a scholarship. Before that the SAT is not checked.
                         If League.GameDate >= 274 Then
-                            If (objRecruit.SAT < GetMinTestScore(League.TeamLoaded) And objRecruit.Year = 0) Then
+                            If (objRecruit.SAT < GetMinTestScore(rID) And objRecruit.Year = 0) Then
                                 s = "<button type='button' class='ui labeled icon fluid red disabled button' id='btnrc_offerscholarship'>"
                                 s &= "<i class='graduation cap icon'></i>"
                                 s &= "SAT Score Too Low"

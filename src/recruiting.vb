@@ -1053,7 +1053,9 @@ SkipThisOne:
                     ' same rank tiers the star filter uses for ranked recruits.
                     iSAT(1) = curr.GetWSSNRank(1)
                     iSAT(2) = curr.GetWSSNRank(2)
-                    If iSAT(1) <= 25 Then
+                    If iSAT(1) <= 0 Then
+                        iSAT(3) = 0
+                    ElseIf iSAT(1) <= 25 Then
                         iSAT(3) = 5
                     ElseIf iSAT(1) <= 125 Then
                         iSAT(3) = 4
@@ -2071,7 +2073,7 @@ SkipThisOne:
 
     ''' <summary>
     ''' Withdraws the offer, costs 40 interest with this team, clears the recruit's verbal, signing
-    ''' and committed team, and returns the scholarship to the pool.
+    ''' and committed team if he committed to this team, and returns the scholarship to the pool.
     ''' </summary>
     Public Function loadRevokeScholarship(webui As WebUI, jsonObj As Object) As Object
         Dim aMessage As New Dictionary(Of String, Object)
@@ -2083,9 +2085,11 @@ SkipThisOne:
             r = RecruitList.Item(iSelectedPlayer)
             r.SetScholarshipOffer(False, iTeam)
             r.SetInterest(r.GetInterest(iTeam) - 40, iTeam)
-            r.Verbal = False
-            r.Signed = False
-            r.CommittedTeam = 0
+            If r.CommittedTeam = iTeam Then
+                r.Verbal = False
+                r.Signed = False
+                r.CommittedTeam = 0
+            End If
             TeamList.Item(iTeam).ScholarshipsAvail = TeamList.Item(iTeam).ScholarshipsAvail + 1
             webui.html("#labScholarships", TeamList.Item(iTeam).ScholarshipsAvail, False)
 
@@ -2588,7 +2592,7 @@ SkipThisOne:
                         ' minimum test score cannot be offered a scholarship. Junior college
                         ' recruits are exempt.
                         If League.GameDate >= 274 Then
-                            If rr.SAT < GetMinTestScore(League.TeamLoaded) And rr.Year = 0 Then
+                            If rr.SAT < GetMinTestScore(iTeam) And rr.Year = 0 Then
                                 sAction = sAction & "<button type='button' class='ui tiny labeled icon fluid red disabled button' style='font-size:8pt; margin-top:-5px'>"
                             Else
                                 sAction = sAction & "<button type='button' class='ui tiny labeled icon fluid green button' style='font-size:8pt; margin-top:-5px' id='btnOfferScholarship'>"

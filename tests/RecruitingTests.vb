@@ -243,6 +243,22 @@ Public Class RecruitingTests
         Assert.Contains("js: vbEndReveal()", o)
     End Sub
 
+    ''' <summary>Job I3 once I08 has brought verbals (by name it runs after I10): revoking an offer, on the
+    ''' page or on the card, leaves the recruit's verbal with another school.</summary>
+    <Fact>
+    Public Sub I3b_RevokeLeavesAnotherSchoolsVerbal()
+        Dim r = Pick(Function(x) x.Verbal And x.CommittedTeam <> T And Not x.GetScholarshipOffer(T))
+        Dim team = RecruitList(r).CommittedTeam
+        Dim o = Run("go recruiting.html", "call loadOfferScholarship {""iRecruit"":" & r & "}", "call loadRevokeScholarship {""iRecruit"":" & r & "}")
+        Assert.Contains(Name(r) & " has had his scholarship offer revoked!", o)
+        Assert.True(RecruitList(r).Verbal)
+        Assert.Equal(team, RecruitList(r).CommittedTeam)
+        Run("modal recruitcard?recruitID=" & r, "call recruitcard.loadRCOfferScholarship", "call recruitcard.loadRCRevokeScholarship", "close")
+        Assert.False(RecruitList(r).GetScholarshipOffer(T))
+        Assert.True(RecruitList(r).Verbal)
+        Assert.Equal(team, RecruitList(r).CommittedTeam)
+    End Sub
+
     <Fact>
     Public Sub R1_RecruitingClosedUntilJune26()
         Dim s = Start.Value
