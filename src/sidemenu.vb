@@ -223,7 +223,7 @@ Public Class sidemenu
             dr = g_ownerDB(CoachList.Item(League.CoachLoaded).CoachID).loadDataListSQL("SELECT * FROM CoachNotes")
             ' If more than one row exists, the last row read is the one shown.
             For Each mt As Dictionary(Of String, Object) In dr
-                sNotes = mt("Notes")
+                sNotes = System.Net.WebUtility.HtmlEncode(CStr(mt("Notes")).Replace("&#013;&#010;", vbLf)).Replace(vbLf, "&#013;&#010;")
             Next
 
             sCurrentDiv = "<div class='field'>"
@@ -843,8 +843,8 @@ Public Class sidemenu
         sLineBreak = "&#013;&#010;"
         sNotes = HelperLib.getValueFromJSDataObject(jsonObj, "s1", Nothing)
         ' Textarea values arrive with LF line breaks, so replacing Chr(10) alone covers them.
-        ' Storing them as CR LF character references lets OnLoadEnd write the text straight into
-        ' the textarea markup and get the same line breaks back.
+        ' Storing them as CR LF character references lets OnLoadEnd HTML-encode the text for the
+        ' textarea markup and keep the same line breaks.
         sNotes = sNotes.Replace(Chr(10), sLineBreak)
 
         params1 = New List(Of DataAccess.insertParameterSQLite)
@@ -949,10 +949,10 @@ Public Class sidemenu
             ' Slot 1 of a team's coach list is the recruiting coach. Only that coach may open
             ' assignments, and TeamLoaded switches to their own team if another team is being
             ' viewed.
-            If TeamList.Item(League.TeamLoaded).GetCoachID(1) = League.CoachLoaded Then   'recruiting coach on team already loaded
+            If League.TeamLoaded > 0 AndAlso TeamList.Item(League.TeamLoaded).GetCoachID(1) = League.CoachLoaded Then   'recruiting coach on team already loaded
                 webui.GoToPage("html/assignments.html", True)
             Else
-                If TeamList.Item(CoachList.Item(League.CoachLoaded).TeamID).GetCoachID(1) = League.CoachLoaded Then       'recruiting coach is on a team but a different team is loaded
+                If CoachList.Item(League.CoachLoaded).TeamID > 0 AndAlso TeamList.Item(CoachList.Item(League.CoachLoaded).TeamID).GetCoachID(1) = League.CoachLoaded Then       'recruiting coach is on a team but a different team is loaded
                     League.TeamLoaded = CoachList.Item(League.CoachLoaded).TeamID
                     webui.GoToPage("html/assignments.html", True)
                 Else

@@ -229,9 +229,9 @@ Public Class usermenu
             ' first visit. With several rows, the last one read wins.
             listData = g_ownerDB(CoachList.Item(League.CoachLoaded).CoachID).loadDataListSQL("SELECT * FROM CoachNotes")
             For Each row As Dictionary(Of String, Object) In listData
-                sNotes = row("Notes")
+                sNotes = System.Net.WebUtility.HtmlEncode(CStr(row("Notes")).Replace("&#013;&#010;", vbLf)).Replace(vbLf, "&#013;&#010;")
             Next
-            ' Notes go into the textarea unescaped. Line breaks are stored as the &#013;&#010;
+            ' Notes are HTML-encoded for the textarea. Line breaks are stored as the &#013;&#010;
             ' entity pair, which the textarea renders as a line break.
             sigString = "<div class='field'>"
             'setup textbox

@@ -33,6 +33,8 @@ Public Class StaffTests
         Assert.Equal(0, CoachList.Item(1).TeamID)
         Assert.False(TeamList.Item(5).HumanOwned)
         Assert.True(File.Exists(Path.Combine(My.Application.Info.DirectoryPath, "app", "disk", "saves", "I5C", "Bo Gray.coa")))
+        ' Without a team the coach is refused the assignments screen.
+        Assert.Contains("js: _e.include.msgboxToast('You cannot enter the coach assignments screen')", Run("call sidemenu.loadAssign"))
     End Sub
 
     <Fact>
