@@ -1318,8 +1318,8 @@ Public Class staff
                     ElseIf iType2 = 5 Then
                         sDefType = "3-2 zone"
                     End If
-                    sReport = sReport & "<br />Our primary defense run is " & sDefType & ".<br /><br />"
                     If iType2 > 0 Then
+                        sReport = sReport & "<br />Our primary defense run is " & sDefType & ".<br /><br />"
                         iNum = 0
                         iCount2 = 0
                         iCount3 = 0
@@ -1379,8 +1379,8 @@ Public Class staff
                         ElseIf iType2 = 10 Then
                             sPressType = "2-2-1 half court press"
                         End If
-                        sReport = sReport & "<br />Our primary pressure defense run is " & sPressType & ".<br /><br />"
                         If iType2 > 0 Then
+                            sReport = sReport & "<br />Our primary pressure defense run is " & sPressType & ".<br /><br />"
                             iNum = 0
                             iCount2 = 0
                             iCount3 = 0
@@ -1419,9 +1419,11 @@ Public Class staff
                                 End If
                             End If
                         End If
-                        ' Closes the detail and label divs opened at the start of the report.
-                        sReport = sReport & "</div></div>"
+                    Else
+                        sReport = sReport & "<br />I think it would be wise if we chose a primary defensive set and spent time practicing it.<br /><br />"
                     End If
+                    ' Closes the detail and label divs opened at the start of the report.
+                    sReport = sReport & "</div></div>"
                 End With
             End If
         End If
