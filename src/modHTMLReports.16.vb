@@ -152,7 +152,7 @@ Partial Module modHTMLReports
             teamMinutes = .TeamG * 240
             dPoss = 0
             If .TeamG > 0 Then
-                dPoss = 0.5 * ((.OpponentFGA + 0.4 * .OpponentFTA - 1.07 * (.OpponentOffRebounds / (.OpponentOffRebounds + .TeamDefRebounds)) * (.OpponentFGA - .OpponentFGM) + .OpponentTurnovers) + (.TeamFGA + 0.4 * .TeamFTA - 1.07 * (.TeamOffRebounds / (.TeamOffRebounds + .TeamDefRebounds)) * (.TeamFGA - .TeamFGM) + .TeamTurnovers))
+                dPoss = 0.5 * ((.OpponentFGA + 0.4 * .OpponentFTA - 1.07 * (.OpponentOffRebounds / (.OpponentOffRebounds + .TeamDefRebounds)) * (.OpponentFGA - .OpponentFGM) + .OpponentTurnovers) + (.TeamFGA + 0.4 * .TeamFTA - 1.07 * (.TeamOffRebounds / (.TeamOffRebounds + .OpponentDefRebounds)) * (.TeamFGA - .TeamFGM) + .TeamTurnovers))
             End If
         End With
 
@@ -215,7 +215,7 @@ Partial Module modHTMLReports
                 If .G > 0 Then
                     If .FGA > 0 Or .FTA > 0 Then
                         sTS = Format(.Points / (2 * (.FGA + (.FTA * 0.44))), ".000")
-                        sEFG = Format((.FGM + (0.5 * .FG3PM)) / .FGA, ".000")
+                        If .FGA > 0 Then sEFG = Format((.FGM + (0.5 * .FG3PM)) / .FGA, ".000") Else sEFG = ".000"
                     Else
                         sTS = ".000"
                         sEFG = ".000"

@@ -330,7 +330,7 @@ Public Class search
                             If .FGA > 0 Or .FTA > 0 Then
                                 ' This is (FGM + 0.5 * 3PM) / FGA. For example, 8 made with 2
                                 ' threes on 18 attempts gives 9 / 18 = .500.
-                                sEFGPct = Format((.FGM + (0.5 * .FG3PM)) / .FGA, ".000")
+                                If .FGA > 0 Then sEFGPct = Format((.FGM + (0.5 * .FG3PM)) / .FGA, ".000") Else sEFGPct = ".000"
                                 ' This is Points / (2 * (FGA + 0.44 * FTA)). For example, 44
                                 ' points, 40 FGA and 25 FTA give 44 / 102 = .431.
                                 sTSPct = Format(.Points / (2 * (.FGA + (.FTA * 0.44))), ".000")

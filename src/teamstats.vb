@@ -439,7 +439,7 @@ Public Class teamstats
                     ' Possession estimate averaged over the opponent side and the team side. Each
                     ' side is FGA plus 0.4 times FTA, minus 1.07 times an offensive-rebound share
                     ' times missed field goals, plus turnovers. With no team games it stays 0.
-                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
+                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.OpponentDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
                 End If
                 TmpTeam = Nothing
                 For j = 1 To iTotalPlayers
@@ -493,7 +493,7 @@ Public Class teamstats
                                 ' Despite its name, dTFGA holds (FGM + 0.5 * 3PM) / FGA, and it is
                                 ' written under the EFG% header. Example: 110 FGM with 30 threes
                                 ' on 220 FGA gives 125 / 220 = .568.
-                                dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000")
+                                If playerstats.FGA > 0 Then dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000") Else dTFGA = ".000"
                                 ' Despite its name, dTEFG holds points / (2 * (FGA + 0.44 * FTA)),
                                 ' and it is written under the TS% header. Example: 300 points on
                                 ' 220 FGA and 50 FTA gives 300 / 484 = .620.
@@ -805,7 +805,7 @@ Public Class teamstats
                 If TmpTeam.TeamG > 0 Then
                     ' Same possession estimate as in the per-game advanced table. It is rebuilt
                     ' here because each display mode declares its own copy.
-                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
+                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.OpponentDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
                 End If
                 TmpTeam = Nothing
                 For j = 1 To iTotalPlayers
@@ -851,7 +851,7 @@ Public Class teamstats
                             Dim teamMinutes As Integer
                             teamMinutes = ModGlobals.TeamStatsList.Item(ModGlobals.League.TeamLoaded).TeamG * 240
                             If playerstats.FGA > 0 Or playerstats.FTA > 0 Then
-                                dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000")
+                                If playerstats.FGA > 0 Then dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000") Else dTFGA = ".000"
                                 dTEFG = Format(playerstats.Points / (2 * (playerstats.FGA + (playerstats.FTA * 0.44))), ".000")
                             Else
                                 dTFGA = ".000"
@@ -1147,7 +1147,7 @@ Public Class teamstats
                 If TmpTeam.TeamG > 0 Then
                     ' Same possession estimate as in the per-game advanced table, rebuilt for the
                     ' totals mode.
-                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
+                    dFT = 0.5 * ((TmpTeam.OpponentFGA + 0.4 * TmpTeam.OpponentFTA - 1.07 * (TmpTeam.OpponentOffRebounds / (TmpTeam.OpponentOffRebounds + TmpTeam.TeamDefRebounds)) * (TmpTeam.OpponentFGA - TmpTeam.OpponentFGM) + TmpTeam.OpponentTurnovers) + (TmpTeam.TeamFGA + 0.4 * TmpTeam.TeamFTA - 1.07 * (TmpTeam.TeamOffRebounds / (TmpTeam.TeamOffRebounds + TmpTeam.OpponentDefRebounds)) * (TmpTeam.TeamFGA - TmpTeam.TeamFGM) + TmpTeam.TeamTurnovers))
                 End If
                 TmpTeam = Nothing
                 For j = 1 To iTotalPlayers
@@ -1193,7 +1193,7 @@ Public Class teamstats
                             Dim teamMinutes As Integer
                             teamMinutes = ModGlobals.TeamStatsList.Item(ModGlobals.League.TeamLoaded).TeamG * 240
                             If playerstats.FGA > 0 Or playerstats.FTA > 0 Then
-                                dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000")
+                                If playerstats.FGA > 0 Then dTFGA = Format((playerstats.FGM + (0.5 * playerstats.FG3PM)) / playerstats.FGA, ".000") Else dTFGA = ".000"
                                 dTEFG = Format(playerstats.Points / (2 * (playerstats.FGA + (playerstats.FTA * 0.44))), ".000")
                             Else
                                 dTFGA = ".000"
