@@ -135,8 +135,6 @@ Implements ICustomPageBackground
                 'Check to see if user canceled the dialog
                 If response <> vbCancel Then
 
-                    webui.executeJavaScript("vbDisableButtons()")
-
                     TMFile = Foldopen.SafeFileName
                     sFile = My.Application.Info.DirectoryPath & "\app\disk\tournaments\" & TMFile
 
@@ -148,6 +146,13 @@ Implements ICustomPageBackground
                     ' This reads the single FileName row that loadMakeTM writes: the league save
                     ' name and the bracket size.
                     drValues = g_miscDB.loadDataListSQL("SELECT * FROM FileName")
+                    If drValues.Count = 0 Then
+                        webui.executeJavaScript("_e.include.msgboxToast('That tournament file has no saved bracket.')")
+                        Exit Sub
+                    End If
+
+                    webui.executeJavaScript("vbDisableButtons()")
+
                     sLeagueFile = drValues(0)("FileName")
                     iTMTeamsUsed = drValues(0)("NumTeams")
 

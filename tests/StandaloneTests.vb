@@ -94,6 +94,11 @@ Public Class StandaloneTests
                               "call loadNextGame")
         Assert.Contains("page: tournamentmaker", o)
         Assert.Contains("return: {""region"":1,""ok"":true}", o)
+        ' A tournament begun but never saved has no bracket: opening it is refused, and the page stays usable.
+        PageHost.Open("tournamentmakersetup.html", MakerSteps("O3unsaved"))
+        o = PageHost.Open("tournamentmakersetup.html", Picked(Path.Combine(tournaments, "O3unsaved.trn"), "call loadLoadTM"))
+        Assert.Contains("That tournament file has no saved bracket.", o)
+        Assert.DoesNotContain("vbDisableButtons", o)
     End Sub
 
     <Fact>
