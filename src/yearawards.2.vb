@@ -60,6 +60,7 @@ Partial Public Class yearawards
                 strSQL = "INSERT INTO Awards (PlayerID, PlayerName, Season, AwardName, TeamID) VALUES (@PlayerID, @PlayerName, @Season, @AwardName, @TeamID)"
                 g_gameDB.preparedInsert(strSQL, paramList, Nothing)
 
+                paramList = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerID", .value = PlayerList(DPOY(j)).UniquePID})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerName", .value = PlayerList(DPOY(j)).GetFirstName + " " + PlayerList(DPOY(j)).GetLastName})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
@@ -72,6 +73,7 @@ Partial Public Class yearawards
                 strSQL = "INSERT INTO Awards (PlayerID, PlayerName, Season, AwardName, TeamID) VALUES (@PlayerID, @PlayerName, @Season, @AwardName, @TeamID)"
                 g_gameDB.preparedInsert(strSQL, paramList, Nothing)
 
+                paramList = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerID", .value = PlayerList(FOY(j)).UniquePID})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerName", .value = PlayerList(FOY(j)).GetFirstName + " " + PlayerList(FOY(j)).GetLastName})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
@@ -87,6 +89,7 @@ Partial Public Class yearawards
                 ' Coach awards use the same Awards columns. PlayerID holds the coach's UniqueCID
                 ' and PlayerName holds the coach's name. The coach is the one in slot 1 of team
                 ' COY(j), so that team must have a coach index there that CoachList can use.
+                paramList = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerID", .value = CoachList(TeamList(COY(j)).GetCoachID(1)).UniqueCID})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerName", .value = CoachList(TeamList(COY(j)).GetCoachID(1)).GetFirstName + " " + CoachList(TeamList(COY(j)).GetCoachID(1)).GetLastName})
                 paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
@@ -106,6 +109,7 @@ Partial Public Class yearawards
 
                 ' Each all-team has exactly five slots, 1 to 5. Slot 0 is never read.
                 For i = 1 To 5
+                    paramList = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerID", .value = PlayerList(AllTeam1(i, j)).UniquePID})
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerName", .value = PlayerList(AllTeam1(i, j)).GetFirstName + " " + PlayerList(AllTeam1(i, j)).GetLastName})
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
@@ -127,6 +131,7 @@ Partial Public Class yearawards
                 ' Second-team players raise the same AllAmericanPlayers or AllConfPlayers counters
                 ' as first-team players. The two teams are not counted apart.
                 For i = 1 To 5
+                    paramList = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerID", .value = PlayerList(AllTeam2(i, j)).UniquePID})
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@PlayerName", .value = PlayerList(AllTeam2(i, j)).GetFirstName + " " + PlayerList(AllTeam2(i, j)).GetLastName})
                     paramList.Add(New Au.DataAccess.insertParameterSQLite With {.name = "@Season", .value = League.SeasonID})
