@@ -83,6 +83,7 @@ Partial Public Class yearawards
 
                     'COACHING HISTORY TABLE
                     If TeamList.Item(.TeamID).GetCoachID(1) = .CoachID Or TeamList.Item(.TeamID).GetCoachID(2) = .CoachID Or TeamList.Item(.TeamID).GetCoachID(3) = .CoachID Or TeamList.Item(.TeamID).GetCoachID(4) = .CoachID Then
+                        parameters = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@Season", .value = League.SeasonID})
                         parameters.Add(New ElectricUI.Au.DataAccess.insertParameterSQLite() With {.name = "@TeamID", .value = CoachList.Item(C).TeamID})
 
