@@ -191,9 +191,10 @@ Public Class yearendtasks
         Dim NewPos As Integer
         Dim newPosFound As Boolean
 
-        ' Needs a loaded user coach. His team's TeamID tags every email sent below and is used for
-        ' the scholarship check.
+        ' Needs a loaded user coach. His team's TeamID, or League.TeamLoaded when that is 0, tags
+        ' every email sent below and is used for the scholarship check.
         TeamID = CoachList.Item(UserLoaded).TeamID
+        If TeamID <= 0 Then TeamID = League.TeamLoaded
 
         For x = 1 To 15
             ' Only slots with both a player and a chosen pitch are settled; a TaskID of 0 (No
