@@ -184,15 +184,15 @@ Partial Public Class yearawards
                 ' Reached only with Wins <= Losses. No history or rep changes here.
                 ElseIf .WinPct >= 450 Then
                     If ConferenceList.Item(.ConferenceID).Prestige >= 60 Then
-                        .CurrentPrestige = 4
-                    Else
-                        .CurrentPrestige = 2
-                    End If
-                ElseIf .WinPct >= 200 Then
-                    If ConferenceList.Item(.ConferenceID).Prestige >= 60 Then
                         .CurrentPrestige = 5
                     Else
                         .CurrentPrestige = 3
+                    End If
+                ElseIf .WinPct >= 200 Then
+                    If ConferenceList.Item(.ConferenceID).Prestige >= 60 Then
+                        .CurrentPrestige = 4
+                    Else
+                        .CurrentPrestige = 2
                     End If
                     ' History drops only above 10, unless Supported is set. This keeps weak
                     ' programs from sinking further through this branch alone.
