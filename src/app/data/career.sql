@@ -1,7 +1,7 @@
 -- career.db: empty template of a league's history database. It is copied to
--- saves/<league>/career.cbb (create3.3.vb:46, mainmenu.vb:355) and opened as g_gameDB.
+-- saves/<league>/career.cbb (create3.BuildLeague.vb:46, mainmenu.vb:355) and opened as g_gameDB.
 --
--- create3.3.vb:60-81 then runs "INSERT INTO other.X SELECT * FROM X" from default.db for all 22
+-- create3.BuildLeague.vb:60-81 then runs "INSERT INTO other.X SELECT * FROM X" from default.db for all 22
 -- tables, so default.sql declares the same tables with the same columns in the same order.
 -- Keep the two files in step.
 --
@@ -11,12 +11,12 @@
 
 BEGIN;
 
--- CEndSeason.3.vb:471, yearawards.2.vb:24-141
+-- CEndSeason.UpdatePlayers.vb:471, yearawards.UpdateData.vb:24-141
 CREATE TABLE Awards (
   PlayerID INTEGER, PlayerName TEXT, Season INTEGER, AwardName TEXT, TeamID INTEGER
 );
 
--- CRecruiting.5.vb:233; rows are deleted by ID (CEndSeason.vb:94)
+-- CRecruiting.CheckSignings.vb:233; rows are deleted by ID (CEndSeason.vb:94)
 CREATE TABLE Bribes (
   ID INTEGER PRIMARY KEY, BribeID INTEGER, SeasonID INTEGER, CoachID INTEGER, TeamID INTEGER, Player TEXT
 );
@@ -26,20 +26,20 @@ CREATE TABLE CampPrev (
   CampID INTEGER, RecID INTEGER, FirstName TEXT, LastName TEXT
 );
 
--- CSchedule.7.vb:26, CSimEngine.19.vb:55; TournID 1-19 early-season events, 20+ conference
+-- CSchedule.UpdateDB.vb:26, CSimEngine.UpdateDB.vb:55; TournID 1-19 early-season events, 20+ conference
 -- tournaments (ConfID + 19), 90-93 postseason
 CREATE TABLE Champions (
   SeasonID INTEGER, ChampID INTEGER, ChampSchool TEXT, ChampMascot TEXT, Loser TEXT,
   ChampScore INTEGER, LoserScore INTEGER, TournID INTEGER
 );
 
--- yearawards.3.vb:291; Postseason is text such as "... Tournament (2nd Round)" or ""
+-- yearawards.UpdateCoaches.vb:291; Postseason is text such as "... Tournament (2nd Round)" or ""
 CREATE TABLE CoachHistory (
   Season INTEGER, TeamID INTEGER, Team TEXT, CoachName TEXT, CoachID INTEGER,
   Wins INTEGER, Losses INTEGER, ConfWins INTEGER, ConfLosses INTEGER, Postseason TEXT, Rank INTEGER
 );
 
--- CEndSeason.2.vb:135 (same columns as SeasonStats, without Key)
+-- CEndSeason.UpdateStats.vb:135 (same columns as SeasonStats, without Key)
 CREATE TABLE LastSeason (
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
   G INTEGER, GS INTEGER, Minutes INTEGER, MPG REAL,
@@ -56,7 +56,7 @@ CREATE TABLE MediaNews (
   Conf INTEGER, Conf2 INTEGER, StoryValue INTEGER, PersonType TEXT
 );
 
--- CEndSeason.4.vb:42; WinPct is the team's win percentage times 1000
+-- CEndSeason.UpdateTeams.vb:42; WinPct is the team's win percentage times 1000
 CREATE TABLE PastStandings (
   Season INTEGER, Team TEXT, TeamID INTEGER, Wins INTEGER, Losses INTEGER, WinPct REAL,
   ConfWins INTEGER, ConfLosses INTEGER, ConferenceID INTEGER, DivisionID INTEGER,
@@ -70,24 +70,24 @@ CREATE TABLE Ratings (
   DReb INTEGER, Block INTEGER, Steal INTEGER, Defender INTEGER
 );
 
--- yearawards.3.vb:41
+-- yearawards.UpdateCoaches.vb:41
 CREATE TABLE RatingsCoach (
   CoachID INTEGER, SeasonID INTEGER, OffSkill INTEGER, DefSkill INTEGER, DevPlayer INTEGER,
   Scouting INTEGER, Recruiting INTEGER, Reputation INTEGER
 );
 
--- modProcesses.2.vb:158
+-- modProcesses.RankClassesAndBoard.vb:158
 CREATE TABLE RecClass (
   TeamID INTEGER, TeamRank INTEGER, PlayerID INTEGER, Points INTEGER
 );
 
--- CEndSeason.3.vb:486
+-- CEndSeason.UpdatePlayers.vb:486
 CREATE TABLE RecruitingHistory (
   UniqueID INTEGER, TeamID INTEGER, Season INTEGER, FirstName TEXT, LastName TEXT,
   WSSNRank INTEGER, NXTRank INTEGER, HomeCity TEXT, HomeState TEXT
 );
 
--- office.vb:573, yearawards.4.vb:1145
+-- office.vb:573, yearawards.UpdateTeams.vb:1145
 CREATE TABLE RetiredCoaches (
   CoachID INTEGER, FirstName TEXT, LastName TEXT, Mentor INTEGER, Wins INTEGER, Losses INTEGER,
   ConfChamps INTEGER, MainAppear INTEGER, MainChamps INTEGER, Sweet16s INTEGER, Final4s INTEGER,
@@ -114,7 +114,7 @@ CREATE TABLE SeasonPrev (
   PlayerID12 INTEGER, PPG12 REAL, APG12 REAL, RPG12 REAL, BPG12 REAL, SPG12 REAL, FG12 REAL, FT12 REAL
 );
 
--- CEndSeason.2.vb:130; Key orders rows within a season ("ORDER BY SeasonID Desc, Key Desc")
+-- CEndSeason.UpdateStats.vb:130; Key orders rows within a season ("ORDER BY SeasonID Desc, Key Desc")
 CREATE TABLE SeasonStats (
   Key INTEGER PRIMARY KEY,
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
@@ -126,27 +126,27 @@ CREATE TABLE SeasonStats (
   DQ INTEGER, DoubleDoubles INTEGER, TripleDoubles INTEGER
 );
 
--- CRecruiting.4.vb:104, CRecruiting.5.vb:387; Type "V" (verbal) or "S" (signed)
+-- CRecruiting.CheckVerbals.vb:104, CRecruiting.CheckSignings.vb:387; Type "V" (verbal) or "S" (signed)
 CREATE TABLE Signings (
   Recruit INTEGER, Day INTEGER, Team INTEGER, Type TEXT
 );
 
--- CEndSeason.vb:229, create3.3.vb:797
+-- CEndSeason.vb:229, create3.BuildLeague.vb:797
 CREATE TABLE TeamPrestige (
   TeamID INTEGER, Prestige INTEGER, Season INTEGER
 );
 
--- CEndSeason.4.vb:567; points per game
+-- CEndSeason.UpdateTeams.vb:567; points per game
 CREATE TABLE TeamsLast (
   TeamID INTEGER, Wins INTEGER, Losses INTEGER, PtsScored REAL, PtsAllowed REAL
 );
 
--- Only ever copied (create3.3.vb:74, mainmenu.vb:397); no code reads or writes its columns.
+-- Only ever copied (create3.BuildLeague.vb:74, mainmenu.vb:397); no code reads or writes its columns.
 CREATE TABLE TourneyHistory (
   SeasonID INTEGER, TournID INTEGER, TeamID INTEGER, Seed INTEGER, Result TEXT
 );
 
--- CEndSeason.2.vb:258 (same columns as SeasonStats)
+-- CEndSeason.UpdateStats.vb:258 (same columns as SeasonStats)
 CREATE TABLE TourneyStats (
   Key INTEGER PRIMARY KEY,
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
@@ -158,7 +158,7 @@ CREATE TABLE TourneyStats (
   DQ INTEGER, DoubleDoubles INTEGER, TripleDoubles INTEGER
 );
 
--- CEndSeason.6.vb:208, CTransfers.vb:1062 and others; the code always writes [Transaction]
+-- CEndSeason.StartNewSeason.vb:208, CTransfers.vb:1062 and others; the code always writes [Transaction]
 CREATE TABLE Transactions (
   PlayerID INTEGER, PlayerName TEXT, Day INTEGER, Season INTEGER, [Transaction] TEXT, TeamID INTEGER
 );

@@ -1,9 +1,9 @@
 -- commish.db: empty template of the commissioner's mailbox. It is copied to
--- saves/<league>/commish.coa (create3.3.vb:487) and opened as g_commishDB.
+-- saves/<league>/commish.coa (create3.BuildLeague.vb:487) and opened as g_commishDB.
 
 BEGIN;
 
--- One row, inserted for multiplayer leagues only (create3.3.vb:518), read at
+-- One row, inserted for multiplayer leagues only (create3.BuildLeague.vb:518), read at
 -- commishoffice.vb:70 and loadleague.vb:202, updated without WHERE (commishoffice.vb:176).
 CREATE TABLE Commish (
   Password TEXT

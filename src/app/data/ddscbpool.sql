@@ -1,6 +1,6 @@
 -- ddscbpool.db: empty template of the pro-draft export read by a linked game. It is copied to
--- saves/<league>/PBdraft.rkf (modProcesses.13.vb:92, 71 columns inserted at :470) and to
--- the save's draft pool file (modProcesses.14.vb:29, the same columns plus PlayerID at :638).
+-- saves/<league>/PBdraft.rkf (modProcesses.DumpRookies.vb:92, 71 columns inserted at :470) and to
+-- the save's draft pool file (modProcesses.DumpDDSPBRookies.vb:29, the same columns plus PlayerID at :638).
 -- Nothing in this program reads it back.
 
 BEGIN;

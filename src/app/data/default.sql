@@ -1,14 +1,14 @@
 -- default.db: the reference league every new career starts from (g_defaultDB, mainmenu.vb:57;
--- create.vb:96-331; create2.vb:365-690; create3.3.vb:54-84). All names of schools, places and
+-- create.vb:96-331; create2.vb:365-690; create3.BuildLeague.vb:54-84). All names of schools, places and
 -- conferences are invented.
 --
 -- Rules the code imposes (see the file:line notes at each table):
 --  * Teams: exactly 363 rows, TeamID 1..363 in ORDER BY order (clsTeamList.Item takes a position).
 --  * Conferences: ConfID 1..N (N <= 33), at most 16 teams each, NumTeams adding up to 363.
---    A team's ConfID is its conference's position in ConferenceList (cSchedule.vb:200).
+--    A team's ConfID is its conference's position in ConferenceList (CSchedule.vb:200).
 --  * Teams of one-division conferences have DivID 0: almanac.vb:711 treats any DivisionID above 0
---    as a two-division conference, and realignment writes 0 (CEndSeason.5.vb:128).
---  * CoachH/Coach1-3 are 0: create3.4.vb:64 keeps any non-zero coach id and the default league
+--    as a two-division conference, and realignment writes 0 (CEndSeason.MoveTeams.vb:128).
+--  * CoachH/Coach1-3 are 0: create3.SetupCoaches.vb:64 keeps any non-zero coach id and the default league
 --    has no Coaches table.
 --  * Every text column read into the game has a value (no NULL), because the setters take String.
 
@@ -16,11 +16,11 @@ BEGIN;
 
 ------------------------------------------------------------------------------------------------
 -- Conferences (create.vb:267, create2.vb:612, editdatabase.vb:102,316; updated by
--- editdatabase.vb:422). ConfType picks the schedule template (cSchedule.vb:117-173, all types
+-- editdatabase.vb:422). ConfType picks the schedule template (CSchedule.vb:117-173, all types
 -- exist in schedule.db); TourneyType picks the conference tournament bracket
--- (modProcesses.8.vb); NumInTourney is the bracket size. ConfTourney is read into a Boolean.
--- "Academia" is one of the abbreviations realignment leaves alone (CEndSeason.5.vb:50); it has
--- no tournament, so its regular-season leader takes the bid (CSchedule.6.vb:97).
+-- (modProcesses.ConferenceTournaments.vb); NumInTourney is the bracket size. ConfTourney is read into a Boolean.
+-- "Academia" is one of the abbreviations realignment leaves alone (CEndSeason.MoveTeams.vb:50); it has
+-- no tournament, so its regular-season leader takes the bid (CSchedule.PostSeason.vb:97).
 ------------------------------------------------------------------------------------------------
 CREATE TABLE Conferences (
   ConfID INTEGER PRIMARY KEY, ConfName TEXT, ConfAbbrev TEXT,
@@ -63,8 +63,8 @@ INSERT INTO Conferences (ConfID, ConfName, ConfAbbrev, ConfType, TourneyType, Co
 ------------------------------------------------------------------------------------------------
 -- ConferencesRel: the tiers of a relegation league (create2.vb:579, same columns). Teams are
 -- placed by prestige: tiers 1-22 take 16 teams each and tier 23 the remaining 11
--- (create2.vb:890-911); movement and tournament champions assume this (CEndSeason.5.vb:576-664).
--- Relegation leagues use one division (create3.6.vb:450-457).
+-- (create2.vb:890-911); movement and tournament champions assume this (CEndSeason.MoveTeams.vb:576-664).
+-- Relegation leagues use one division (create3.SetupTeams.vb:450-457).
 ------------------------------------------------------------------------------------------------
 CREATE TABLE ConferencesRel (
   ConfID INTEGER PRIMARY KEY, ConfName TEXT, ConfAbbrev TEXT,
@@ -88,10 +88,10 @@ FROM tier;
 ------------------------------------------------------------------------------------------------
 -- Teams (create.vb:112, create2.vb:381, editdatabase.vb:160,208; updated by editdatabase.vb:377).
 -- Generated from the conference list: teams are numbered conference by conference.
--- HistoricalPrestige is on a 0-80 scale and CurrentPrestige on 0-20 (create3.3.vb:384-385);
+-- HistoricalPrestige is on a 0-80 scale and CurrentPrestige on 0-20 (create3.BuildLeague.vb:384-385);
 -- Academics and Facilities run 1-12 (GetMinTestScore, CRecruitReports.vb:56); colours are OLE
 -- colours (ColorTranslator.FromOle). NonConfRival pairs are symmetric and cross conferences
--- (the rivalry game of CSchedule.5.vb:152-230 is booked for both teams).
+-- (the rivalry game of CSchedule.NonConference.vb:152-230 is booked for both teams).
 ------------------------------------------------------------------------------------------------
 CREATE TABLE Teams (
   TeamID INTEGER PRIMARY KEY,
@@ -116,7 +116,7 @@ CREATE TABLE Teams (
 );
 
 -- Build-time helpers (TEMP tables vanish when the build closes the database).
--- Tier 1 conferences are the strongest. Region follows GetRegionByGroup (Modglobals.5.vb:649).
+-- Tier 1 conferences are the strongest. Region follows GetRegionByGroup (ModGlobals.Regions.vb:649).
 CREATE TEMP TABLE conf_plan (ConfID INTEGER PRIMARY KEY, Tier INTEGER, Region INTEGER, RivalConf INTEGER);
 INSERT INTO conf_plan VALUES
   (1,1,1,2), (2,1,2,1), (3,1,3,4), (4,1,4,3), (5,1,3,6), (6,1,5,5),
@@ -132,7 +132,7 @@ INSERT INTO tier_plan VALUES
   (2, 24, 28, 3, 12, 4,  6000, 6000),
   (3,  6, 25, 1,  9, 1,  2500, 4500);
 
--- The 50 state codes of GetStateNumber (ModGlobals.7.vb:6), numbered 1..50, with their region.
+-- The 50 state codes of GetStateNumber (ModGlobals.StatesAndRatings.vb:6), numbered 1..50, with their region.
 CREATE TEMP TABLE states (StateNo INTEGER PRIMARY KEY, Code TEXT, Region INTEGER);
 INSERT INTO states VALUES
   (1,'AL',2), (2,'AK',5), (3,'AZ',5), (4,'AR',2), (5,'CA',5), (6,'CO',4), (7,'CT',1), (8,'DE',1),
@@ -247,11 +247,11 @@ ORDER BY t.TeamID;
 ------------------------------------------------------------------------------------------------
 -- Injuries (create.vb:331, create2.vb:690, always from default.db). The simulation draws ids by
 -- tier: 1-10 major, 11-20 minor, 21-30 sit-out, 31-40 insignificant, 41-50 normal, 51-54 tough
--- (CSimEngine.19.vb:268-274,438-442; gamescreen.33.vb:254-391). 55 and 56 are set directly:
--- 55 for academic ineligibility (CEndSeason.6.vb:193) and 56 for a transfer sitting out
+-- (CSimEngine.UpdateDB.vb:268-274,438-442; gamescreen.UpdateDB.vb:254-391). 55 and 56 are set directly:
+-- 55 for academic ineligibility (CEndSeason.StartNewSeason.vb:193) and 56 for a transfer sitting out
 -- (CRecruitReports.vb:924); the roster code then reads InjuryList.Item(55/56) like any injury
 -- (CRosterSetup.vb:138-147). InjuryCode: 1-4 play hurt, 5-6 out, 7 always out
--- (CSimEngine.2.vb:522-668). MaxTime is in days (length = MaxTime/2+1 plus a roll of the same).
+-- (CSimEngine.Initialize.vb:522-668). MaxTime is in days (length = MaxTime/2+1 plus a roll of the same).
 -- Eff* are percentages applied to the ratings while hurt (CRosterSetup.vb:147-222).
 ------------------------------------------------------------------------------------------------
 CREATE TABLE Injuries (
@@ -320,7 +320,7 @@ INSERT INTO Injuries (InjuryID, InjuryName, InjuryCode, MaxTime, EffScoring, Eff
   (56, 'Transfer Sitting Out',    7, 366, 100, 100, 100, 100, 100, 100, 100, 100, 100);
 
 ------------------------------------------------------------------------------------------------
--- US names (ModGlobals.8.vb:49,59): read in table order into 4000-slot arrays; a name is drawn
+-- US names (ModGlobals.NamesAndStarCodes.vb:49,59): read in table order into 4000-slot arrays; a name is drawn
 -- weighted by Frequency, and the sum of the frequencies must fit an Integer.
 ------------------------------------------------------------------------------------------------
 CREATE TABLE USFirstName (Id INTEGER PRIMARY KEY, FirstName TEXT NOT NULL, Frequency INTEGER NOT NULL);
@@ -378,9 +378,9 @@ INSERT INTO USLastName (LastName, Frequency) VALUES
   ('Jennings',2), ('Kirby',2), ('Langley',2), ('Mabry',2), ('Norwood',2), ('Oakes',2);
 
 ------------------------------------------------------------------------------------------------
--- HighSchools (ModGlobals.8.vb:69-88): SELECT * in table order; every one of the 50 state codes
+-- HighSchools (ModGlobals.NamesAndStarCodes.vb:69-88): SELECT * in table order; every one of the 50 state codes
 -- must be present because recruits draw RandomRange(1, count of the state)
--- (modCreateRecruits.2.vb:151, modCreatePlayers.2.vb:450). At most 1000 per state and 14000 in
+-- (modCreateRecruits.CreateRecruit.vb:151, modCreatePlayers.CreatePlayer.vb:450). At most 1000 per state and 14000 in
 -- all. HomeTown is read as both "Hometown" and "HomeTown". Region is the GetRegionByGroup group.
 -- 16 invented schools per state, each in an invented town.
 ------------------------------------------------------------------------------------------------
@@ -413,10 +413,10 @@ FROM towns JOIN school_kinds sk ON sk.i = k % 6
 ORDER BY StateNo, k;
 
 ------------------------------------------------------------------------------------------------
--- Countries (modCreateRecruits.2.vb:177): ids follow GetCountry (ModGlobals.7.vb:351). An
+-- Countries (modCreateRecruits.CreateRecruit.vb:177): ids follow GetCountry (ModGlobals.StatesAndRatings.vb:351). An
 -- international recruit draws 5..29 and remaps 6, 10, 13, 14, 27, 28, 29, so the ids in use are
 -- 5, 7, 8, 9, 11, 12, 15-26, 31, 39, 44 and 45; each of them has rows in NonUSFirstName and
--- NonUSLastName under the same Country text (ModGlobals.8.vb:141-214).
+-- NonUSLastName under the same Country text (ModGlobals.NamesAndStarCodes.vb:141-214).
 ------------------------------------------------------------------------------------------------
 CREATE TABLE Countries (Id INTEGER PRIMARY KEY, Country TEXT NOT NULL);
 INSERT INTO Countries (Id, Country) VALUES
@@ -480,7 +480,7 @@ SELECT item, 7 - n, Country FROM split WHERE n > 0
 ORDER BY (SELECT rowid FROM nonus_names x WHERE x.Country = split.Country), n;
 
 ------------------------------------------------------------------------------------------------
--- PlayerQuotes (modRatePlayers.4.vb:54-305): scouting notes. For each code 1..12 the code counts
+-- PlayerQuotes (modRatePlayers.GetQuotes.vb:54-305): scouting notes. For each code 1..12 the code counts
 -- the rows and draws QuoteID = lowest id + Int(Rnd * count), so the ids of a code must be
 -- consecutive; rows are inserted code by code. A row fits when the rated value, the position and
 -- the height lie within Min..Max, MinPos..MaxPos and MinHT..MaxHT (all inclusive). Strength and
@@ -547,18 +547,18 @@ INSERT INTO PlayerQuotes (Code, Quote, Strength, Weakness, Min, Max, MinPos, Max
 
 ------------------------------------------------------------------------------------------------
 -- History tables copied into every new career.cbb by "INSERT INTO other.X SELECT * FROM X"
--- (create3.3.vb:60-81). They must have exactly the columns, in the same order, of career.sql;
+-- (create3.BuildLeague.vb:60-81). They must have exactly the columns, in the same order, of career.sql;
 -- the block below is the same text as there. They start empty, except TeamsLast, which holds a
 -- made-up previous season so that the first preseason previews have numbers to rank
 -- (modNewsGen.vb:627-698; the table is cleared and refilled at each season end,
--- CEndSeason.4.vb:345,567).
+-- CEndSeason.UpdateTeams.vb:345,567).
 ------------------------------------------------------------------------------------------------
--- CEndSeason.3.vb:471, yearawards.2.vb:24-141
+-- CEndSeason.UpdatePlayers.vb:471, yearawards.UpdateData.vb:24-141
 CREATE TABLE Awards (
   PlayerID INTEGER, PlayerName TEXT, Season INTEGER, AwardName TEXT, TeamID INTEGER
 );
 
--- CRecruiting.5.vb:233; rows are deleted by ID (CEndSeason.vb:94)
+-- CRecruiting.CheckSignings.vb:233; rows are deleted by ID (CEndSeason.vb:94)
 CREATE TABLE Bribes (
   ID INTEGER PRIMARY KEY, BribeID INTEGER, SeasonID INTEGER, CoachID INTEGER, TeamID INTEGER, Player TEXT
 );
@@ -568,20 +568,20 @@ CREATE TABLE CampPrev (
   CampID INTEGER, RecID INTEGER, FirstName TEXT, LastName TEXT
 );
 
--- CSchedule.7.vb:26, CSimEngine.19.vb:55; TournID 1-19 early-season events, 20+ conference
+-- CSchedule.UpdateDB.vb:26, CSimEngine.UpdateDB.vb:55; TournID 1-19 early-season events, 20+ conference
 -- tournaments (ConfID + 19), 90-93 postseason
 CREATE TABLE Champions (
   SeasonID INTEGER, ChampID INTEGER, ChampSchool TEXT, ChampMascot TEXT, Loser TEXT,
   ChampScore INTEGER, LoserScore INTEGER, TournID INTEGER
 );
 
--- yearawards.3.vb:291; Postseason is text such as "... Tournament (2nd Round)" or ""
+-- yearawards.UpdateCoaches.vb:291; Postseason is text such as "... Tournament (2nd Round)" or ""
 CREATE TABLE CoachHistory (
   Season INTEGER, TeamID INTEGER, Team TEXT, CoachName TEXT, CoachID INTEGER,
   Wins INTEGER, Losses INTEGER, ConfWins INTEGER, ConfLosses INTEGER, Postseason TEXT, Rank INTEGER
 );
 
--- CEndSeason.2.vb:135 (same columns as SeasonStats, without Key)
+-- CEndSeason.UpdateStats.vb:135 (same columns as SeasonStats, without Key)
 CREATE TABLE LastSeason (
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
   G INTEGER, GS INTEGER, Minutes INTEGER, MPG REAL,
@@ -598,7 +598,7 @@ CREATE TABLE MediaNews (
   Conf INTEGER, Conf2 INTEGER, StoryValue INTEGER, PersonType TEXT
 );
 
--- CEndSeason.4.vb:42; WinPct is the team's win percentage times 1000
+-- CEndSeason.UpdateTeams.vb:42; WinPct is the team's win percentage times 1000
 CREATE TABLE PastStandings (
   Season INTEGER, Team TEXT, TeamID INTEGER, Wins INTEGER, Losses INTEGER, WinPct REAL,
   ConfWins INTEGER, ConfLosses INTEGER, ConferenceID INTEGER, DivisionID INTEGER,
@@ -612,24 +612,24 @@ CREATE TABLE Ratings (
   DReb INTEGER, Block INTEGER, Steal INTEGER, Defender INTEGER
 );
 
--- yearawards.3.vb:41
+-- yearawards.UpdateCoaches.vb:41
 CREATE TABLE RatingsCoach (
   CoachID INTEGER, SeasonID INTEGER, OffSkill INTEGER, DefSkill INTEGER, DevPlayer INTEGER,
   Scouting INTEGER, Recruiting INTEGER, Reputation INTEGER
 );
 
--- modProcesses.2.vb:158
+-- modProcesses.RankClassesAndBoard.vb:158
 CREATE TABLE RecClass (
   TeamID INTEGER, TeamRank INTEGER, PlayerID INTEGER, Points INTEGER
 );
 
--- CEndSeason.3.vb:486
+-- CEndSeason.UpdatePlayers.vb:486
 CREATE TABLE RecruitingHistory (
   UniqueID INTEGER, TeamID INTEGER, Season INTEGER, FirstName TEXT, LastName TEXT,
   WSSNRank INTEGER, NXTRank INTEGER, HomeCity TEXT, HomeState TEXT
 );
 
--- office.vb:573, yearawards.4.vb:1145
+-- office.vb:573, yearawards.UpdateTeams.vb:1145
 CREATE TABLE RetiredCoaches (
   CoachID INTEGER, FirstName TEXT, LastName TEXT, Mentor INTEGER, Wins INTEGER, Losses INTEGER,
   ConfChamps INTEGER, MainAppear INTEGER, MainChamps INTEGER, Sweet16s INTEGER, Final4s INTEGER,
@@ -656,7 +656,7 @@ CREATE TABLE SeasonPrev (
   PlayerID12 INTEGER, PPG12 REAL, APG12 REAL, RPG12 REAL, BPG12 REAL, SPG12 REAL, FG12 REAL, FT12 REAL
 );
 
--- CEndSeason.2.vb:130; Key orders rows within a season ("ORDER BY SeasonID Desc, Key Desc")
+-- CEndSeason.UpdateStats.vb:130; Key orders rows within a season ("ORDER BY SeasonID Desc, Key Desc")
 CREATE TABLE SeasonStats (
   Key INTEGER PRIMARY KEY,
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
@@ -668,27 +668,27 @@ CREATE TABLE SeasonStats (
   DQ INTEGER, DoubleDoubles INTEGER, TripleDoubles INTEGER
 );
 
--- CRecruiting.4.vb:104, CRecruiting.5.vb:387; Type "V" (verbal) or "S" (signed)
+-- CRecruiting.CheckVerbals.vb:104, CRecruiting.CheckSignings.vb:387; Type "V" (verbal) or "S" (signed)
 CREATE TABLE Signings (
   Recruit INTEGER, Day INTEGER, Team INTEGER, Type TEXT
 );
 
--- CEndSeason.vb:229, create3.3.vb:797
+-- CEndSeason.vb:229, create3.BuildLeague.vb:797
 CREATE TABLE TeamPrestige (
   TeamID INTEGER, Prestige INTEGER, Season INTEGER
 );
 
--- CEndSeason.4.vb:567; points per game
+-- CEndSeason.UpdateTeams.vb:567; points per game
 CREATE TABLE TeamsLast (
   TeamID INTEGER, Wins INTEGER, Losses INTEGER, PtsScored REAL, PtsAllowed REAL
 );
 
--- Only ever copied (create3.3.vb:74, mainmenu.vb:397); no code reads or writes its columns.
+-- Only ever copied (create3.BuildLeague.vb:74, mainmenu.vb:397); no code reads or writes its columns.
 CREATE TABLE TourneyHistory (
   SeasonID INTEGER, TournID INTEGER, TeamID INTEGER, Seed INTEGER, Result TEXT
 );
 
--- CEndSeason.2.vb:258 (same columns as SeasonStats)
+-- CEndSeason.UpdateStats.vb:258 (same columns as SeasonStats)
 CREATE TABLE TourneyStats (
   Key INTEGER PRIMARY KEY,
   SeasonID INTEGER, PlayerID INTEGER, PlayerName TEXT, Team TEXT, TeamID INTEGER,
@@ -700,7 +700,7 @@ CREATE TABLE TourneyStats (
   DQ INTEGER, DoubleDoubles INTEGER, TripleDoubles INTEGER
 );
 
--- CEndSeason.6.vb:208, CTransfers.vb:1062 and others; the code always writes [Transaction]
+-- CEndSeason.StartNewSeason.vb:208, CTransfers.vb:1062 and others; the code always writes [Transaction]
 CREATE TABLE Transactions (
   PlayerID INTEGER, PlayerName TEXT, Day INTEGER, Season INTEGER, [Transaction] TEXT, TeamID INTEGER
 );

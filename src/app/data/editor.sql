@@ -3,8 +3,8 @@
 --    saves/<league>/DB/<league>edit.db (commishoffice.vb:976): Players, Coaches and Teams are
 --    written with the column lists at commishoffice.vb:1071,1138,1168 and read back by name at
 --    commishoffice.vb:1201,1284,1349 (the import matches rows by position, ORDER BY id);
---  * the draft list, copied to saves/<league>/rookies.cbb (modProcesses.13.vb:46): Rookies,
---    written at modProcesses.13.vb:76 and read at CSummerTravel.vb:841,867.
+--  * the draft list, copied to saves/<league>/rookies.cbb (modProcesses.DumpRookies.vb:46): Rookies,
+--    written at modProcesses.DumpRookies.vb:76 and read at CSummerTravel.vb:841,867.
 -- Booleans of the player record (Depth*, Redshirt, RedshirtUsed, Scholarship) are BOOLEAN so that
 -- they read back as Boolean.
 

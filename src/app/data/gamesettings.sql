@@ -1,12 +1,12 @@
 -- gamesettings.db: the user's settings, one row per table, updated in place (UPDATE without WHERE).
 --
 -- Settings is read with SELECT * and by column position (mainmenu.vb:74,288;
--- gamescreen.36.vb:330-350; gamescreen2d.39.vb:415-435):
+-- gamescreen.DeadballAndPopups.vb:330-350; gamescreen2d.DeadballAndPopups.vb:415-435):
 --   0 Id, 1 LastSave (assigned to a String, so never NULL), 2 AutoSub, 3 PauseAtStops,
 --   4 ShowHalf, 5 Speed, 6 GameSounds.
 -- Columns 2, 3, 4 and 6 are compared with True, so they are BOOLEAN. AppSounds (7) is written
 -- (Hamburger_Helper.vb:131,152) and read back the same way by the main menu; DashboardByName is
--- written (dashboard.vb:1765,1789) but never read back. Speed 5 is the game's own default (gamescreen.2.vb:478).
+-- written (dashboard.vb:1765,1789) but never read back. Speed 5 is the game's own default (gamescreen.PageEvents.vb:478).
 --
 -- RecruitSettings is read by name (recruiting.vb:398-409) and updated without WHERE
 -- (recruiting.vb:567-573,1799); a second row would break the read. Values are the code's own

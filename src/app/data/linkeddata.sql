@@ -1,5 +1,5 @@
 -- linkeddata.db: empty template of the linked-league export, copied to
--- the save's linked-league file when missing (modProcesses.15.vb:27). Each table is emptied
+-- the save's linked-league file when missing (modProcesses.DumpLinkedData.vb:27). Each table is emptied
 -- (:34-39) and refilled (:46-183). Nothing in this program reads it back.
 
 BEGIN;

@@ -1,7 +1,7 @@
 -- playercreation.db: 700 shot-profile templates (g_playercreationDB, mainmenu.vb:58).
 --
 -- When draft prospects are exported, each player is matched to the closest template
--- (modProcesses.13.vb:256-378, modProcesses.14.vb:365-492): shot locations are compared with the
+-- (modProcesses.DumpRookies.vb:256-378, modProcesses.DumpDDSPBRookies.vb:365-492): shot locations are compared with the
 -- player's post, perimeter and jumper preferences, then the seven _POT ratings and the position
 -- decide. If nothing matches, a random PlayerID from 1..700 is read back with "(0)", so every id
 -- 1..700 must exist. From the chosen row the export copies DunkRate, RARate, the five tendencies

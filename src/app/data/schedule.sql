@@ -1,4 +1,4 @@
--- schedule.db: conference round-robin templates, read by CSchedule (cSchedule.vb, CSchedule.2-4.vb).
+-- schedule.db: conference round-robin templates, read by CSchedule (CSchedule.vb and its Conferences* pieces).
 --
 -- One table per conference type. Each row is one game:
 --   WeekNumber  conference week, 1..10. The game day is (WeekNumber - 1) * 7 + the base day of
@@ -10,7 +10,7 @@
 --   Home, Away  1-based slots in the conference's team list (1..N).
 -- Each round (one GameNumber of one week) has every team at most once.
 --
--- The first usable week depends on the non-conference scheduler (CSchedule.5.vb): types whose
+-- The first usable week depends on the non-conference scheduler (CSchedule.NonConference.vb): types whose
 -- teams keep non-conference week 7 open must not use conference week 1 (same days), and types
 -- that also keep week 8 open must not use week 2. Every template here ends on week 10, and
 -- starts late enough to respect that rule.

@@ -14,13 +14,13 @@ CREATE TABLE Seeds (
   Region INTEGER, Seed INTEGER, TeamID INTEGER
 );
 
--- tournamentmakersetup.vb:569-636; updated by the game screens and CSimEngine.25.vb:156-275
+-- tournamentmakersetup.vb:569-636; updated by the game screens and CSimEngine.GetShotResult.vb:156-275
 CREATE TABLE Scores (
   Region INTEGER, GameNumber INTEGER, Home INTEGER DEFAULT 0, Away INTEGER DEFAULT 0,
   HomeScore INTEGER DEFAULT 0, AwayScore INTEGER DEFAULT 0
 );
 
--- Counting columns are written by CSimEngine.18.vb:83,129 and the game screens. The per-game
+-- Counting columns are written by CSimEngine.AddTMStats.vb:83,129 and the game screens. The per-game
 -- columns are never written but are read (tournamentmaker.vb:743-760), so they default to 0.
 CREATE TABLE Stats (
   PlayerID INTEGER, PlayerName TEXT, Team TEXT,

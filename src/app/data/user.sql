@@ -1,12 +1,12 @@
 -- user.db: empty template of one human coach's mailbox and scouting notes. It is copied to
--- saves/<league>/<First Last>.coa (create3.3.vb:482, commishoffice.vb:578, office.vb:835-839)
+-- saves/<league>/<First Last>.coa (create3.BuildLeague.vb:482, commishoffice.vb:578, office.vb:835-839)
 -- and opened as g_ownerDB(CoachID).
 
 BEGIN;
 
 -- 120 INSERT sites name all eleven columns after ID; ActionNeeded, ActionTaken and Read are
--- compared with 0 and 1 (modProcesses.4.vb:77-105), so they are INTEGER. ID is updated by
--- "WHERE ID = @ID" (modProcesses.4.vb:99).
+-- compared with 0 and 1 (modProcesses.CheckEndSimDay.vb:77-105), so they are INTEGER. ID is updated by
+-- "WHERE ID = @ID" (modProcesses.CheckEndSimDay.vb:99).
 CREATE TABLE Emails (
   ID INTEGER PRIMARY KEY,
   [From] TEXT, Subject TEXT, Message TEXT,
@@ -20,13 +20,13 @@ CREATE TABLE CoachNotes (
   Notes TEXT, CoachID INTEGER
 );
 
--- CRecruiting.3.vb:339,849; CRecruiting.6.vb:1323; CSummerCamp.vb:641,654
+-- CRecruiting.ApplyRecruiting.vb:339,849; CRecruiting.GetFeedback.vb:1323; CSummerCamp.vb:641,654
 CREATE TABLE RecruitNotes (
   RecruitID INTEGER, Date INTEGER, Note TEXT
 );
 
--- Full insert at CRecruiting.6.vb:174; partial inserts of (RecruitID, PARInfoUnlocked) at
--- phone.vb:1569, recruitcard.vb:3079 and modRatePlayers.5.vb:145 are followed by
+-- Full insert at CRecruiting.GetFeedback.vb:174; partial inserts of (RecruitID, PARInfoUnlocked) at
+-- phone.vb:1569, recruitcard.vb:3079 and modRatePlayers.RateRecruit.vb:145 are followed by
 -- "TimesScouted = TimesScouted + 1" and reads of the other columns, so all default to 0.
 -- PARInfoUnlocked is compared with True (recruitcard.vb:1320).
 CREATE TABLE RecruitSkills (
@@ -45,13 +45,13 @@ CREATE TABLE RecruitSkills (
   PARInfoUnlocked BOOLEAN DEFAULT 0
 );
 
--- modRatePlayers.2.vb:596,1083; modRatePlayers.3.vb:769
+-- modRatePlayers.RatePlayers.vb:596,1083; modRatePlayers.RateIndivPlayer.vb:769
 CREATE TABLE Scouted (
   PlayerID INTEGER, Strengths TEXT, Weaknesses TEXT
 );
 
--- modRatePlayers.2.vb:1585; Home is compared with True (scoutreport.vb:123); the id is read
--- as "ID" and "Id" (modRatePlayers.2.vb:1589, staff.vb:1194).
+-- modRatePlayers.RatePlayers.vb:1585; Home is compared with True (scoutreport.vb:123); the id is read
+-- as "ID" and "Id" (modRatePlayers.RatePlayers.vb:1589, staff.vb:1194).
 CREATE TABLE ScoutReport (
   ID INTEGER PRIMARY KEY,
   Report TEXT, GameDate INTEGER, Home BOOLEAN, OppID INTEGER, Rank INTEGER, OppRank INTEGER,

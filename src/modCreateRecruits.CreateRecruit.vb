@@ -677,7 +677,7 @@ Partial Module modCreateRecruits
             .Country = tempplayer.Country
             .SetPhoto(imgNum)
             ' Val reads the number before ".png": "1005.png" is model 1005, and "default.png" is
-            ' model 0, as create3.5 sets when there is no photo.
+            ' model 0, as create3.SetupPlayers.vb sets when there is no photo.
             .ModelNumber = Val(imgNum)
         End With
     End Sub

@@ -57,7 +57,7 @@ Partial Module modRatePlayers
 
             .SetScoutedCredits(Int(dblcredits - 390), iTeam)
 
-            ' The skill readings go to the coach whose database GetFeedback (CRecruiting.6.vb)
+            ' The skill readings go to the coach whose database GetFeedback (CRecruiting.GetFeedback.vb)
             ' uses: the head coach when human, otherwise the recruiting coach when human.
             If CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).IsHuman = True Then
                 iUserCoachID = CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).CoachID
