@@ -7,7 +7,7 @@ Public Class _incModal
     Implements IPageModal
 
 
-    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
         'optional code that executes when shown from hyperlink, globally rather than locally, 
         'global links replace the whole page, local links just insert/swap around a <div>
 

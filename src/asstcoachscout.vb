@@ -11,7 +11,7 @@ Public Class asstcoachscout
 
     Private ReadOnly sSkill() As String = {"", "scorer", "passer", "ball handler", "rebounder", "shot blocker", "thief"}
 
-    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
     End Sub
     Public Sub OnHostPageLoad(webui As WebUI, activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad
     End Sub

@@ -16,8 +16,8 @@ Public Class coachcard
     ''' <summary>
     ''' Takes the coach from a coach-link's coachID. Rendering happens only in OnShow.
     ''' </summary>
-    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements ElectricUI.IPageModal.OnShowFromLink
-        ModGlobals.g_SelectedCID = CInt(quueryStringParams("coachID"))
+    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements ElectricUI.IPageModal.OnShowFromLink
+        ModGlobals.g_SelectedCID = CInt(queryStringParams("coachID"))
     End Sub
 
     Public Sub OnHostPageLoad(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler) Implements ElectricUI.IPageModal.OnHostPageLoad

@@ -7,7 +7,7 @@ Public Class demo
     ''' <summary>
     ''' The demo modal needs no setup or teardown, so these handlers are empty.
     ''' </summary>
-    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements ElectricUI.IPageModal.OnShowFromLink
+    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements ElectricUI.IPageModal.OnShowFromLink
 
     End Sub
     Public Sub OnHostPageLoad(webui As ElectricUI.WebUI, activePageHandler As ElectricUI.IPageHandler) Implements ElectricUI.IPageModal.OnHostPageLoad

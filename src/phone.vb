@@ -13,7 +13,7 @@ Public Class phone
 	Dim iSubjectList As Integer
 	Dim iChoice(3) As Integer
 
-	Public Sub OnShowFromLink(ByVal webui As WebUI, ByVal activePageHandler As IPageHandler, ByVal quueryStringParams As System.Collections.Generic.Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+	Public Sub OnShowFromLink(ByVal webui As WebUI, ByVal activePageHandler As IPageHandler, ByVal queryStringParams As System.Collections.Generic.Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
 	End Sub
 	Public Sub OnHostPageLoad(ByVal webui As WebUI, ByVal activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad
 	End Sub

@@ -17,8 +17,8 @@ Partial Public Class playercard
     Dim iChoice(3) As Integer
     Dim sType As String
 
-    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        g_SelectedPID = CInt(quueryStringParams("playerID"))
+    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        g_SelectedPID = CInt(queryStringParams("playerID"))
         CardLocation = Array.IndexOf(CardOrder, g_SelectedPID) ' previous/next step from this card's slot
     End Sub
 

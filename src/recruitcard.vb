@@ -60,8 +60,8 @@ Public Class recruitcard
     Private iTime As Integer
 
     ' Pagemodal overridables
-    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        g_SelectedPID = CInt(quueryStringParams("recruitID"))
+    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        g_SelectedPID = CInt(queryStringParams("recruitID"))
         CardLocation = Array.IndexOf(CardOrder, g_SelectedPID) ' previous/next step from this card's slot
     End Sub
 

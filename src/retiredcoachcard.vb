@@ -7,8 +7,8 @@ Public Class retiredcoachcard : Implements IPageModal
 
     Public Sub OnShowFromLink(ByVal webui As WebUI,
                               ByVal activePageHandler As IPageHandler,
-                              ByVal quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        g_SelectedRCID = CInt(quueryStringParams("retiredcoachID"))
+                              ByVal queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        g_SelectedRCID = CInt(queryStringParams("retiredcoachID"))
     End Sub
     Public Sub OnHostPageLoad(ByVal webui As WebUI,
                               ByVal activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad

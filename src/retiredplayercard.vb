@@ -9,8 +9,8 @@ Public Class retiredplayercard
 
     Private sColor As String
 
-    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        g_SelectedRPID = CInt(quueryStringParams("retiredplayerID"))
+    Public Sub OnShowFromLink(webui As WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        g_SelectedRPID = CInt(queryStringParams("retiredplayerID"))
     End Sub
 
     Public Sub OnHostPageLoad(webui As WebUI, activePageHandler As IPageHandler) Implements IPageModal.OnHostPageLoad

@@ -16,8 +16,8 @@ Public Class schoolreveal : Implements IPageModal
     ''' never used.
     ''' </summary>
     Dim iSpot(5) As Integer
-    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As IPageHandler, quueryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
-        'quueryStringParams contains any params from the the href. For example: <href="PopUpsExample.html&param1=hello" ...
+    Public Sub OnShowFromLink(webui As ElectricUI.WebUI, activePageHandler As IPageHandler, queryStringParams As Dictionary(Of String, Object)) Implements IPageModal.OnShowFromLink
+        'queryStringParams contains any params from the the href. For example: <href="PopUpsExample.html&param1=hello" ...
     End Sub
 
     ' OnHostPageLoad():
