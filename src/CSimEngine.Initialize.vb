@@ -273,7 +273,7 @@ Partial Public Class CSimEngine
                 mCoach(x).Temper = CoachList.Item(TeamList.Item(mTeam(x).TeamID).GetCoachID(1)).Temper
                 mCoach(x).CrashDefReb = .CrashDefReb
                 mCoach(x).CrashOffReb = .CrashOffReb
-                mCoach(x).DefIntensity = .DefIntesity
+                mCoach(x).DefIntensity = .DefIntensity
             End With
         Next x
 

@@ -46,7 +46,7 @@ Public Class clsCoach
     Public PlayerPref As Integer
     Public FullCtD As Integer
     Public ZoneD As Integer
-    Public DefIntesity As Integer
+    Public DefIntensity As Integer
     Public CrashDefReb As Integer
     Public CrashOffReb As Integer
     Public Ambition As Integer

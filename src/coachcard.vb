@@ -494,13 +494,13 @@ Public Class coachcard
             a(4) = "Never Crash"
         End If
 
-        If cl_obj_coa.DefIntesity >= 9 Then
+        If cl_obj_coa.DefIntensity >= 9 Then
             a(5) = "Tenacious"
-        ElseIf cl_obj_coa.DefIntesity >= 7 Then
+        ElseIf cl_obj_coa.DefIntensity >= 7 Then
             a(5) = "Slightly High"
-        ElseIf cl_obj_coa.DefIntesity >= 5 Then
+        ElseIf cl_obj_coa.DefIntensity >= 5 Then
             a(5) = "Normal"
-        ElseIf cl_obj_coa.DefIntesity >= 3 Then
+        ElseIf cl_obj_coa.DefIntensity >= 3 Then
             a(5) = "Slightly Low"
         Else
             a(5) = "Sag"

@@ -758,7 +758,7 @@ Public Class create2
                 .CrashDefReb = rec("DefCrash")
                 .CrashOffReb = rec("OffCrash")
                 .CurrentRep = rec("CurrentRep")
-                .DefIntesity = rec("DefIntensity")
+                .DefIntensity = rec("DefIntensity")
                 ' Destiny is a random number from 1 to 200.
                 .Destiny = (Int(Rnd() * 200) + 1)
                 .DevPoints = 0

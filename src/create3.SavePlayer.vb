@@ -123,7 +123,7 @@ Partial Public Class create3
             .UniqueCID = League.TotalCIDs + 1
             .CrashDefReb = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i13", Nothing)
             .CrashOffReb = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i11", Nothing)
-            .DefIntesity = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i12", Nothing)
+            .DefIntensity = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i12", Nothing)
             .FullCtD = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i14", Nothing)
             .OffPace = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i10", Nothing)
             .PlayerPref = ElectricUI.HelperLib.getValueFromJSDataObject(jsonObj, "i8", Nothing)

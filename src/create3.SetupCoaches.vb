@@ -162,7 +162,7 @@ Partial Public Class create3
                         .CurrentRep = Int(PrevCP / 500 * 20)
                         .CrashDefReb = RandomRange(2, 9)
                         .CrashOffReb = RandomRange(2, 9)
-                        .DefIntesity = RandomRange(1, 10)
+                        .DefIntensity = RandomRange(1, 10)
                         .Destiny = RandomRange(1, 200)
                         .DevPoints = 0
                         .Discipline = RandomRange(1, 5)
@@ -605,7 +605,7 @@ Partial Public Class create3
                 .CurrentRep = Int(PrevCP / 500 * 20)
                 .CrashDefReb = RandomRange(2, 9)
                 .CrashOffReb = RandomRange(2, 9)
-                .DefIntesity = RandomRange(1, 10)
+                .DefIntensity = RandomRange(1, 10)
                 .DevPoints = 0
                 .Discipline = RandomRange(1, 5)
                 .DraftedPlayers = 0

@@ -301,7 +301,7 @@ Partial Public Class gamescreen
                 .Temper = CoachList.Item(TeamList.Item(mTeam(j).TeamID).GetCoachID(1)).Temper
                 .CrashDefReb = CoachList.Item(TeamList.Item(mTeam(j).TeamID).GetCoachID(1)).CrashDefReb
                 .CrashOffReb = CoachList.Item(TeamList.Item(mTeam(j).TeamID).GetCoachID(1)).CrashOffReb
-                .DefIntensity = CoachList.Item(TeamList.Item(mTeam(j).TeamID).GetCoachID(1)).DefIntesity
+                .DefIntensity = CoachList.Item(TeamList.Item(mTeam(j).TeamID).GetCoachID(1)).DefIntensity
             End With
         Next
 

@@ -295,7 +295,7 @@ Partial Public Class gamescreen2d
                 .Temper = CoachList.Item(TeamList.Item(mTeam(a).TeamID).GetCoachID(1)).Temper
                 .CrashDefReb = CoachList.Item(TeamList.Item(mTeam(a).TeamID).GetCoachID(1)).CrashDefReb
                 .CrashOffReb = CoachList.Item(TeamList.Item(mTeam(a).TeamID).GetCoachID(1)).CrashOffReb
-                .DefIntensity = CoachList.Item(TeamList.Item(mTeam(a).TeamID).GetCoachID(1)).DefIntesity
+                .DefIntensity = CoachList.Item(TeamList.Item(mTeam(a).TeamID).GetCoachID(1)).DefIntensity
             End With
         Next
         ' The game bonus is a sixth of the bonus value, truncated. A HomeBonus of 13 gives 2,

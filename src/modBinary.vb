@@ -237,7 +237,7 @@ Module modBinary
             tCore.CrashDefReb = .CrashDefReb
             tCore.CrashOffReb = .CrashOffReb
             tCore.CurrentRep = .CurrentRep
-            tCore.DefIntesity = .DefIntesity
+            tCore.DefIntensity = .DefIntensity
             tCore.DefSkill(1) = .GetDefSkill(1)
             tCore.DefSkill(2) = .GetDefSkill(2)
             tCore.Destiny = .Destiny
@@ -1578,7 +1578,7 @@ Module modBinary
             .CrashDefReb = tCore.CrashDefReb
             .CrashOffReb = tCore.CrashOffReb
             .CurrentRep = tCore.CurrentRep
-            .DefIntesity = tCore.DefIntesity
+            .DefIntensity = tCore.DefIntensity
             .SetDefSkill(tCore.DefSkill(1), 1)
             .SetDefSkill(tCore.DefSkill(2), 2)
             .Destiny = tCore.Destiny

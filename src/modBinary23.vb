@@ -247,7 +247,7 @@ Module modBinary23
             .CrashDefReb = Input.CrashDefReb
             .CrashOffReb = Input.CrashOffReb
             .CurrentRep = Input.CurrentRep
-            .DefIntesity = Input.DefIntesity
+            .DefIntensity = Input.DefIntensity
             ' These two-slot coach arrays are indexed 1 and 2.
             .SetDefSkill(Input.DefSkill(1), 1)
             .SetDefSkill(Input.DefSkill(2), 2)

@@ -107,7 +107,7 @@ Module modMultiplayer
         Dim PlayerPref As Integer
         Dim FullCtD As Integer
         Dim ZoneD As Integer
-        Dim DefIntesity As Integer
+        Dim DefIntensity As Integer
         Dim CrashDefReb As Integer
         Dim CrashOffReb As Integer
         Dim OffPace As Integer
@@ -246,7 +246,7 @@ Module modMultiplayer
         oNPData.PlayerPref = oCoach.PlayerPref
         oNPData.FullCtD = oCoach.FullCtD
         oNPData.ZoneD = oCoach.ZoneD
-        oNPData.DefIntesity = oCoach.DefIntesity
+        oNPData.DefIntensity = oCoach.DefIntensity
         oNPData.CrashDefReb = oCoach.CrashDefReb
         oNPData.CrashOffReb = oCoach.CrashOffReb
         oNPData.OffPace = oCoach.OffPace
@@ -649,7 +649,7 @@ Module modMultiplayer
                 oCoach.PlayerPref = oNPData.PlayerPref
                 oCoach.FullCtD = oNPData.FullCtD
                 oCoach.ZoneD = oNPData.ZoneD
-                oCoach.DefIntesity = oNPData.DefIntesity
+                oCoach.DefIntensity = oNPData.DefIntensity
                 oCoach.CrashDefReb = oNPData.CrashDefReb
                 oCoach.CrashOffReb = oNPData.CrashOffReb
                 oCoach.OffPace = oNPData.OffPace

@@ -65,7 +65,7 @@ Module modUserTypes
         Dim PlayerPref As Integer
         Dim FullCtD As Integer
         Dim ZoneD As Integer
-        Dim DefIntesity As Integer
+        Dim DefIntensity As Integer
         Dim CrashDefReb As Integer
         Dim CrashOffReb As Integer
 

@@ -362,7 +362,7 @@ Public Class office
         MyReturnVar.Add("phil2", c.Rotation)
         MyReturnVar.Add("phil3", c.OffPace)
         MyReturnVar.Add("phil4", c.CrashOffReb)
-        MyReturnVar.Add("phil5", c.DefIntesity)
+        MyReturnVar.Add("phil5", c.DefIntensity)
         MyReturnVar.Add("phil6", c.CrashDefReb)
 
         MyReturnVar.Add("phil7", c.FullCtD)
@@ -441,7 +441,7 @@ Public Class office
         Dim iValue As Integer
 
         iValue = HelperLib.getValueFromJSDataObject(jsonObj, "i1", Nothing)
-        CoachList.Item(League.CoachLoaded).DefIntesity = iValue
+        CoachList.Item(League.CoachLoaded).DefIntensity = iValue
 
         Return Nothing
 
@@ -605,7 +605,7 @@ Public Class office
         c.ContractYears = 0
         c.CrashDefReb = RandomRange(2, 9)
         c.CrashOffReb = RandomRange(2, 9)
-        c.DefIntesity = RandomRange(1, 10)
+        c.DefIntensity = RandomRange(1, 10)
         c.Destiny = RandomRange(1, 200)
         c.DevPoints = 0
         c.Discipline = RandomRange(1, 5)

@@ -1227,7 +1227,7 @@ Partial Public Class yearawards
                         .ContractYears = 0 'year remaining on contract
                         .CrashDefReb = RandomRange(2, 9) 'opponent off rebounds
                         .CrashOffReb = RandomRange(2, 9) 'own off rebounds
-                        .DefIntesity = RandomRange(1, 10) 'pressure defense
+                        .DefIntensity = RandomRange(1, 10) 'pressure defense
                         .Destiny = RandomRange(1, 200) 'legacy deterioration
                         .DevPoints = 0 'current dev points
                         .Discipline = RandomRange(1, 5) 'fan attendance/gpas
