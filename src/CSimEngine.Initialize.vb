@@ -140,7 +140,7 @@ Partial Public Class CSimEngine
                 ' Tournament games of types 31 to 33 and 61 to 63 use the team's own Facilities
                 ' except on dates 135 to 138. All other tournament games use 1.
                 If Tournament = True Then
-                    If GameType = 31 Or GameType = 32 Or GameType = 33 Or GameType = 61 Or GameType = 62 Or GameType = 63 Then
+                    If GameType = GameTypes.Tournament Or GameType = GameTypes.CustomTournament Or GameType = GameTypes.ChallengeTournament Or GameType = GameTypes.DailyTournament Or GameType = GameTypes.CustomDailyTournament Or GameType = GameTypes.ChallengeDailyTournament Then
                         If League.GameDate >= 135 And League.GameDate <= 138 Then
                             .Facilities = 1
                         Else
@@ -457,13 +457,13 @@ Partial Public Class CSimEngine
         If Tournament = False Then
             UseFT = True
         Else
-            If TournamentNumber = 91 Or TournamentNumber = 93 Then
+            If TournamentNumber = TournamentTypes.NCAA Or TournamentNumber = TournamentTypes.NIT Then
                 If League.GameDate >= 332 Then
                     UseFT = False
                 Else
                     UseFT = True
                 End If
-            ElseIf TournamentNumber = 92 Then
+            ElseIf TournamentNumber = TournamentTypes.WNIT Then
                 If League.GameDate >= 331 Then
                     UseFT = False
                 Else

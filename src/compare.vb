@@ -491,7 +491,7 @@ Public Class compare
                         ' Mode 0 multiplies by ten before banding, so a stored 8 bands like 80
                         ' (yellow green). Any other mode bands the stored value directly. The
                         ' number shown on the label is always the unscaled iRatings value.
-                        If League.DisplayMode = 0 Then
+                        If League.DisplayMode = eDisplayMode.RealDraft Then
                             tmpy = iRatings(x, y) * 10
                         Else
                             tmpy = iRatings(x, y)
@@ -643,7 +643,7 @@ Public Class compare
                 End If
                 str = "<div class='ui four column grid'>"
                 For y = 1 To 16
-                    If League.DisplayMode = 0 Then
+                    If League.DisplayMode = eDisplayMode.RealDraft Then
                         tmpy = iRatings(iSide, y) * 10
                     Else
                         tmpy = iRatings(iSide, y)

@@ -200,11 +200,11 @@ Partial Public Class dayschedule
                             ModGlobals.GamePlayType = 1
                         ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 90 Then
                             ModGlobals.GamePlayType = 2
-                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 91 Then
+                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.NCAA Then
                             ModGlobals.GamePlayType = 31
-                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 92 Then
+                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.WNIT Then
                             ModGlobals.GamePlayType = 32
-                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 93 Then
+                        ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.NIT Then
                             ModGlobals.GamePlayType = 33
                         Else
                             ModGlobals.GamePlayType = 1
@@ -461,11 +461,11 @@ Partial Public Class dayschedule
                     ModGlobals.GamePlayType = 1
                 ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 90 Then
                     ModGlobals.GamePlayType = 2
-                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 91 Then
+                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.NCAA Then
                     ModGlobals.GamePlayType = 31
-                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 92 Then
+                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.WNIT Then
                     ModGlobals.GamePlayType = 32
-                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = 93 Then
+                ElseIf ModGlobals.ScheduleList(ModGlobals.intDay4Sim).Item(iThisGameToPlay).TournamentNumber = TournamentTypes.NIT Then
                     ModGlobals.GamePlayType = 33
                 Else
                     ModGlobals.GamePlayType = 1

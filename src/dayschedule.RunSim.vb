@@ -161,11 +161,11 @@ Partial Public Class dayschedule
                     SimGame.GameType = 4
                 ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = 90 Then
                     SimGame.GameType = 5 'CCCAA
-                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = 91 Then
+                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = TournamentTypes.NCAA Then
                     SimGame.GameType = 61 'Naia Mens
-                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = 92 Then
+                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = TournamentTypes.WNIT Then
                     SimGame.GameType = 62 'Naia Mens
-                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = 93 Then
+                ElseIf ScheduleList(intDay4Sim).Item(isOK).TournamentNumber = TournamentTypes.NIT Then
                     SimGame.GameType = 63 'Naia Mens
                 Else
                     SimGame.GameType = 4

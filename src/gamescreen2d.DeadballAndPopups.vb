@@ -100,7 +100,7 @@ Partial Public Class gamescreen2d
                 g_webUI.Audio.play("ingame\ohh.wav", False)
             ElseIf sSound = "chant" Then
                 ' Chants are skipped for GamePlayType 0, 6 and 100.
-                If GamePlayType <> 0 And GamePlayType <> 6 And GamePlayType <> 100 Then
+                If GamePlayType <> eLeaguePlayType.LocalOffline And GamePlayType <> eLeaguePlayType.Playoffs And GamePlayType <> eLeaguePlayType.Custom Then
                     Dim iRand As Integer
 
                     iRand = RandomRange(1, 10)

@@ -159,7 +159,7 @@ Partial Public Class gamescreen2d
                 ' value except on GameDate 135-138, which are neutral (1). Every other
                 ' tournament game is neutral.
                 If Tournament = True Then
-                    If GamePlayType = 31 Or GamePlayType = 32 Or GamePlayType = 33 Or GamePlayType = 61 Or GamePlayType = 62 Or GamePlayType = 63 Then
+                    If GamePlayType = GameTypes.Tournament Or GamePlayType = GameTypes.CustomTournament Or GamePlayType = GameTypes.ChallengeTournament Or GamePlayType = GameTypes.DailyTournament Or GamePlayType = GameTypes.CustomDailyTournament Or GamePlayType = GameTypes.ChallengeDailyTournament Then
                         If League.GameDate >= 135 And League.GameDate <= 138 Then
                             .Facilities = 1
                         Else
@@ -473,13 +473,13 @@ Partial Public Class gamescreen2d
         If Tournament = False Then
             ShootingOverride = True
         Else
-            If TournamentNumber = 91 Or TournamentNumber = 93 Then
+            If TournamentNumber = TournamentTypes.NCAA Or TournamentNumber = TournamentTypes.NIT Then
                 If League.GameDate < 332 Then
                     ShootingOverride = True
                 Else
                     ShootingOverride = False
                 End If
-            ElseIf TournamentNumber = 92 Then
+            ElseIf TournamentNumber = TournamentTypes.WNIT Then
                 If League.GameDate < 331 Then
                     ShootingOverride = True
                 Else

@@ -128,7 +128,7 @@ Public Class jobsearch
                 If iSelectedTeam > 0 Then
                     ' GameType 3 applies the hire at once; other game types hand it to
                     ' CreateHeadCoachBinary.
-                    If League.GameType = 3 Then
+                    If League.GameType = SchoolType.iHighSchool Then
                         Call UniverseModeHire()
                     Else
                         CreateHeadCoachBinary(League.CoachLoaded, iSelectedTeam)
@@ -304,7 +304,7 @@ Public Class jobsearch
         iTeam = 0
         iOpen = 0
         ' Does the user last coach a team in this league?
-        If League.GameType <> 2 Then
+        If League.GameType <> SchoolType.iAssoc Then
             If League.GameType = 0 Then
                 ' CoachHistory.CoachID is compared with UniqueCID, not CoachID. If several rows
                 ' match, the last one read wins.

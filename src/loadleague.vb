@@ -92,7 +92,7 @@ Public Class loadleague
         JustImported = False
 
         If g_IsDemo = True Then
-            If League.IsMPLeague = True And League.GameType = 2 Then
+            If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
                 objData.Add("Deny", True)
                 webui.html("#hello-msg", "You cannot load a multiplayer league while using the demo.", False)
             Else
@@ -100,7 +100,7 @@ Public Class loadleague
                     objData.Add("Deny", True)
                     webui.html("#hello-msg", "You cannot load a non-demo league while using the demo.", False)
                 Else
-                    If League.GameType = 3 Then
+                    If League.GameType = SchoolType.iHighSchool Then
                         objData.Add("Deny", False)
                         webui.html("#hello-msg", "In universe leagues you enter and control all advancement as the commissioner and change to human coaches to perform their duties.", False)
                     Else
@@ -110,7 +110,7 @@ Public Class loadleague
                 End If
             End If
         Else
-            If League.GameType = 3 Then
+            If League.GameType = SchoolType.iHighSchool Then
                 objData.Add("Deny", False)
                 webui.html("#hello-msg", "In universe leagues you enter and control all advancement as the commissioner and change to human coaches to perform their duties.", False)
             Else
@@ -145,7 +145,7 @@ Public Class loadleague
         Dim users(CoachList.Count) As String
         Dim userIDs(CoachList.Count) As Integer
 
-        If League.GameType = 3 Then
+        If League.GameType = SchoolType.iHighSchool Then
             If FileExists(My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/commish.coa") = True Then
                 html.Append("<div Class='item' data-value= 0>" & "Commissioner's Office" & "</div>")
             End If
@@ -194,7 +194,7 @@ Public Class loadleague
 
         UserLoaded = getValueFromJSDataObject(jsonObj, "user", Nothing)
 
-        If League.IsMPLeague = True And League.GameType = 2 Then
+        If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
             UserLoaded = getValueFromJSDataObject(jsonObj, "user", Nothing)
             If UserLoaded > 0 Then
                 webui.html("#userPW", "<input type='hidden' name='userPassword' value ='" & CoachList(UserLoaded).GetCoachPassword & "'>", False)

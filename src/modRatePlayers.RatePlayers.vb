@@ -419,8 +419,8 @@ Partial Module modRatePlayers
                         ' scale. p3 is reused here as that scale multiplier, 1 or 10, once the
                         ' coach loop above has finished with it. Any other mode takes the raw
                         ' branch further down.
-                        If League.DisplayMode = 0 Or League.DisplayMode = 2 Then
-                            If League.DisplayMode = 0 Then p3 = 1 Else p3 = 10
+                        If League.DisplayMode = eDisplayMode.RealDraft Or League.DisplayMode = eDisplayMode.RealDraftDecimal Then
+                            If League.DisplayMode = eDisplayMode.RealDraft Then p3 = 1 Else p3 = 10
                             For p2 = 1 To 2
                                 ' (rating + p4 - 20) / 7.3, times the multiplier. Example:
                                 ' Athletic 56 with p4 = 0 gives 36 / 7.3 = 4.93, shown as 4 in
@@ -495,7 +495,7 @@ Partial Module modRatePlayers
                                 ' The clamp comes last so the converted values end within 1 to 10
                                 ' (mode 0) or 10 to 100 (mode 2). FGD and DrawFoul are not
                                 ' clamped.
-                                If League.DisplayMode = 0 Then
+                                If League.DisplayMode = eDisplayMode.RealDraft Then
                                     If .GetAthletic(p2 + 2) > 10 Then .SetAthletic(10, p2 + 2) Else If .GetAthletic(p2 + 2) < 1 Then .SetAthletic(1, p2 + 2)
                                     If .GetBballIQ(p2 + 2) > 10 Then .SetBballIQ(10, p2 + 2) Else If .GetBballIQ(p2 + 2) < 1 Then .SetBballIQ(1, p2 + 2)
                                     If .GetScoring(p2 + 2) > 10 Then .SetScoring(10, p2 + 2) Else If .GetScoring(p2 + 2) < 1 Then .SetScoring(1, p2 + 2)
@@ -938,8 +938,8 @@ Partial Module modRatePlayers
                         ' Same display conversion and clamps as the self-rating path, with p as
                         ' the slot loop variable. p is overwritten again when the schedule search
                         ' starts.
-                        If League.DisplayMode = 0 Or League.DisplayMode = 2 Then
-                            If League.DisplayMode = 0 Then p3 = 1 Else p3 = 10
+                        If League.DisplayMode = eDisplayMode.RealDraft Or League.DisplayMode = eDisplayMode.RealDraftDecimal Then
+                            If League.DisplayMode = eDisplayMode.RealDraft Then p3 = 1 Else p3 = 10
                             For p = 1 To 2
                                 .SetAthletic(Int(((.GetAthletic(p) + p4) - 20) / 7.3 * p3), p + 2) 'BASE ON 50
                                 .SetBballIQ(Int(((.GetBballIQ(p) + p4) - 20) / 7.3 * p3), p + 2) 'BASE ON 50
@@ -991,7 +991,7 @@ Partial Module modRatePlayers
                                 .SetFT(Int(((.GetFT(p + 2) - 40) / 5.5) * p3), p + 2)
                                 .SetFG3(Int(.GetFG3(p + 2) / 5 * p3), p + 2)
                                 .SetFGJ(Int(((.GetFGJ(p + 2) - 20) / 3.5) * p3), p + 2)
-                                If League.DisplayMode = 0 Then
+                                If League.DisplayMode = eDisplayMode.RealDraft Then
                                     If .GetAthletic(p + 2) > 10 Then .SetAthletic(10, p + 2) Else If .GetAthletic(p + 2) < 1 Then .SetAthletic(1, p + 2)
                                     If .GetBballIQ(p + 2) > 10 Then .SetBballIQ(10, p + 2) Else If .GetBballIQ(p + 2) < 1 Then .SetBballIQ(1, p + 2)
                                     If .GetScoring(p + 2) > 10 Then .SetScoring(10, p + 2) Else If .GetScoring(p + 2) < 1 Then .SetScoring(1, p + 2)

@@ -369,7 +369,7 @@ Public Class office
         MyReturnVar.Add("phil8", c.ZoneD)
 
         ' Returns "T" only when both hold: a multiplayer league and GameType 2.
-        If League.IsMPLeague And League.GameType = 2 Then
+        If League.IsMPLeague And League.GameType = SchoolType.iAssoc Then
             MyReturnVar.Add("mp", "T")
         Else
             MyReturnVar.Add("mp", "F")

@@ -600,7 +600,7 @@ Public Class phone
 						Next iTemp
 
 						If bok = True Then
-							If League.IsMPLeague = True And League.GameType = 2 Then
+							If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
 								If CoachList(UserLoaded).TeamID > 0 Then
 									'Create a suggestion and send to database
 									Call CreateMPSuggestion(iChoice(3) * 7, iCallerList, 3, 3, (iChoice(1) * 10) + iChoice(2), iSchool, 0, iChoice(2), iChoice(1))
@@ -756,7 +756,7 @@ Public Class phone
 							Next iTemp
 
 							If bok = True Then
-								If League.IsMPLeague = True And League.GameType = 2 Then
+								If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
 									If CoachList(UserLoaded).TeamID > 0 Then
 										'Create a suggestion and send to database
 										Call CreateMPSuggestion(iChoice(3) * 7, iCallerList, 3, 3, (iChoice(1) * 10) + iChoice(2), iSchool, 0, iChoice(2), iChoice(1))
@@ -1027,7 +1027,7 @@ Public Class phone
 					End If
 
 					If bok = True Then
-						If League.IsMPLeague = True And League.GameType = 2 Then
+						If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
 							If CoachList(UserLoaded).TeamID > 0 Then
 								'Create a suggestion and send to database
 								Call CreateMPSuggestion(iChoice(3) * 7, iCallerList, 3, 3, iChoice(1) + 60, iSchool, 0, 60, iChoice(1))
@@ -1215,7 +1215,7 @@ Public Class phone
 					End If
 
 					If bok = True Then
-						If League.IsMPLeague = True And League.GameType = 2 Then
+						If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
 							If CoachList(UserLoaded).TeamID > 0 Then
 								'Create a suggestion and send to database
 								Call CreateMPSuggestion(iChoice(3) * 7, iCallerList, 3, 3, iChoice(1) + 50, iSchool, 0, 50, iChoice(1))

@@ -223,7 +223,7 @@ Partial Public Class playercard
                                     If bOK Then
 
                                         'set up a match suggestion that runs this week
-                                        If League.IsMPLeague And League.GameType = 2 Then
+                                        If League.IsMPLeague And League.GameType = SchoolType.iAssoc Then
                                             'multiplayer game
                                             If CoachList.Item(UserLoaded).TeamID > 0 Then
                                                 ' In a multiplayer league (GameType 2) this branch
@@ -370,7 +370,7 @@ Partial Public Class playercard
                                         If bOK Then
 
                                             'set up a match suggestion that runs this week
-                                            If League.IsMPLeague And League.GameType = 2 Then
+                                            If League.IsMPLeague And League.GameType = SchoolType.iAssoc Then
                                                 'multiplayer game
                                                 If CoachList.Item(UserLoaded).TeamID > 0 Then
                                                     CreateMPSuggestion(iChoice(3) * 7, iCallerList, 3, 3, iChoice(1) * 10 + iChoice(2), hf, 0, iChoice(2), iChoice(1))
@@ -640,7 +640,7 @@ Partial Public Class playercard
                             If bOK Then
 
                                 'set up a match suggestion that runs this week
-                                If League.IsMPLeague And League.GameType = 2 Then
+                                If League.IsMPLeague And League.GameType = SchoolType.iAssoc Then
                                     'multiplayer game
                                     If CoachList.Item(UserLoaded).TeamID > 0 Then
                                         ' Same call order as the field list below, with ID
@@ -828,7 +828,7 @@ Partial Public Class playercard
                             If bOK Then
 
                                 'set up a match suggestion that runs this week
-                                If League.IsMPLeague And League.GameType = 2 Then
+                                If League.IsMPLeague And League.GameType = SchoolType.iAssoc Then
                                     'multiplayer game
                                     If CoachList.Item(UserLoaded).TeamID > 0 Then
                                         ' Same call order as the field list below, with ID

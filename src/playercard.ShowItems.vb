@@ -565,7 +565,7 @@ Partial Public Class playercard
             ' In display mode 0 the chart values are the ratings multiplied by 10, so a rating of
             ' 7 is sent as 70. Any other mode sends the rating unchanged. The HTML grid above
             ' always shows the unscaled rating.
-            If League.DisplayMode = 0 Then
+            If League.DisplayMode = eDisplayMode.RealDraft Then
                 alist.Add("fgi", .GetFGI(3) * 10)
                 alist.Add("fgj", .GetFGJ(3) * 10)
                 alist.Add("fg3", .GetFG3(3) * 10)

@@ -484,7 +484,7 @@ Public Class staff
         intCoach = TeamList(League.TeamLoaded).GetCoachID(intPosition)
 
         ' Changed to allow for offline now
-        If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = 3 Then
+        If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = SchoolType.iHighSchool Then
             ' Up to day 56 the text promises no charge. loadAcceptFireCoach uses the same cutoff
             ' to refund that year's salary.
             If League.GameDate <= 56 Then
@@ -592,7 +592,7 @@ Public Class staff
         ' If in offline season then no raise is needed
         If TeamList(League.TeamLoaded).CurrentBudget > iRaise Or League.GameDate >= 351 Then
             ' Coach is willing to accept the change
-            If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = 3 Then
+            If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = SchoolType.iHighSchool Then
                 ' Offline Dynasty / MP Commish Leages / Viewer
                 webui.html("#promotecoachtext", "<div class='description'>" & CoachList.Item(intCoach).GetFirstName & " " & CoachList.Item(intCoach).GetLastName & " is very interested in the promotion and gladly will accept it with a raise of $" & Format(iRaise, "0,000") & ". If you wish to promote the coach, click <b><i>Accept</i></b>. If you have changed your mind, click <b><i>Cancel</i></b>.</div>", False)
                 dataPayload.Add("active", "Y")
@@ -651,7 +651,7 @@ Public Class staff
         ' A roll above iOdds means he accepts the demotion (intSituation 0). Otherwise he
         ' threatens to quit (1).
         lWhim = RandomRange(1, 100)
-        If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = 3 Then
+        If (League.IsMPLeague <> True) Or UserLoaded = 0 Or League.GameType = SchoolType.iHighSchool Then
             ' Offline Dynasty / MP Commish Leages / Viewer
 
             If lWhim > iOdds Then

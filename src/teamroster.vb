@@ -521,7 +521,7 @@ Public Class teamroster : Inherits BasePageHandler : Implements ICustomPageBackg
         ' Outside single-player leagues, unless UserLoaded is 0 or GameType is 3, the dialog is
         ' informational only: "active" is N and the text asks the user to go through the
         ' commissioner.
-        If League.IsMPLeague = False Or UserLoaded = 0 Or League.GameType = 3 Then
+        If League.IsMPLeague = False Or UserLoaded = 0 Or League.GameType = SchoolType.iHighSchool Then
             If PlayerList.Item(intPlayerToCut).Scholarship = False Then
                 webui.html("#cutplayertext", "<div Class='description'>If you wish to cut " & PlayerList.Item(CurrentID).GetFirstName & " " & PlayerList.Item(CurrentID).GetLastName & ", press <b><i>Accept</i></b>. If you wish to cancel this operation, press <b><i>Cancel</i></b>.</div>", False)
             ElseIf League.GameDate < 56 And League.SeasonID <> League.FirstYear And League.UseTransferPortal = True Then
@@ -631,7 +631,7 @@ Public Class teamroster : Inherits BasePageHandler : Implements ICustomPageBackg
 
         ' These are the same league conditions as for cutting. "active" N tells the page the user
         ' cannot confirm the redshirt.
-        If League.IsMPLeague = False Or UserLoaded = 0 Or League.GameType = 3 Then
+        If League.IsMPLeague = False Or UserLoaded = 0 Or League.GameType = SchoolType.iHighSchool Then
             params.Add("active", "Y")
         Else
             params.Add("active", "N")

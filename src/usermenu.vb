@@ -497,8 +497,8 @@ Public Class usermenu
             Else
                 ' In a multiplayer league, GameType 3 grants the commissioner login and GameType 2
                 ' leaves MPCommishLogin as it was.
-                If League.GameType = 2 Then
-                ElseIf League.GameType = 3 Then
+                If League.GameType = SchoolType.iAssoc Then
+                ElseIf League.GameType = SchoolType.iHighSchool Then
                     MPCommishLogin = True
                 End If
                 If CoachList.Item(UserLoaded).TeamID > 0 Then
