@@ -752,7 +752,7 @@ Partial Public Class CSimEngine
                 iCh = iHandling(1) + iHandling(2)
                 ' This guards against division by zero when both handling ratings are 0.
                 If iCh <= 0 Then iCh = 1
-                iHandling(1) = CInt(Int(iHandling(1) / CDbl(iCh) * 100))
+                iHandling(1) = CInt(Int(iHandling(1) / iCh * 100))
                 iHandling(2) = 100 - iHandling(1)
 
                 iRan = RandomRange(1, 100)

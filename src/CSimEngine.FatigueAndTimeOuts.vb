@@ -685,17 +685,17 @@ Partial Public Class CSimEngine
         'Check Takeaway
         If iType = 1 Then
             ' Passing 55 gives 20% here with iType 1, and 16% with any other iType.
-            If (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 90.0#) Then 'Py code line
+            If (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 90.0#) Then 'Py code line
                 Odds = 0
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 80.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 80.0#) Then 'Py code line
                 Odds = 0
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 70.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 70.0#) Then 'Py code line
                 Odds = 5
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 60.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 60.0#) Then 'Py code line
                 Odds = 10
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 50.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 50.0#) Then 'Py code line
                 Odds = 20
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 40.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 40.0#) Then 'Py code line
                 Odds = 30
             Else
                 Odds = 35
@@ -703,17 +703,17 @@ Partial Public Class CSimEngine
         Else
             ' Any iType other than 1 uses this table. It is lower below 60 (16, 20 and 24 against
             ' 20, 30 and 35) and one point higher in the 70s.
-            If (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 90.0#) Then 'Py code line
+            If (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 90.0#) Then 'Py code line
                 Odds = 0
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 80.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 80.0#) Then 'Py code line
                 Odds = 0
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 70.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 70.0#) Then 'Py code line
                 Odds = 6
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 60.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 60.0#) Then 'Py code line
                 Odds = 10
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 50.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 50.0#) Then 'Py code line
                 Odds = 16
-            ElseIf (CDbl(mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing) >= 40.0#) Then 'Py code line
+            ElseIf (mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Passing >= 40.0#) Then 'Py code line
                 Odds = 20
             Else
                 Odds = 24

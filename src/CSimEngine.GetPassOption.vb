@@ -48,7 +48,7 @@ Partial Public Class CSimEngine
                         PlayerProb(ctr) = 0
                     Else
                         'Figure out the percentage 
-                        If mInGame(mWorking.Possession, ctr).Rating_Scoring = CInt(HaveBadGuy) And CInt(HaveBadGuy) <= 30 Then
+                        If mInGame(mWorking.Possession, ctr).Rating_Scoring = HaveBadGuy And HaveBadGuy <= 30 Then
                             ' Worked example: Rating_Scoring 60 and Rating_Passing 50 give Int(264
                             ' + 30) = 294, roughly five times the other formula's result for the
                             ' same ratings.

@@ -172,7 +172,7 @@ Partial Public Class CSimEngine
 						' = 75, Temp = 37, so about 0.75 × 0.37, or roughly 28% of calls.
 						Temp = CInt(Int(j / 2))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							i = RandomRange(1, 100)
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							' Player 1 throws long to player 4 on 20% of rolls and otherwise
@@ -295,7 +295,7 @@ Partial Public Class CSimEngine
 						' the ball before PlayFlag hands off to "PassStealFastBreak".
 						Temp = CInt(Int((100 - j) / 2))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
 								mWorking.PotentialAssistBy = 1
@@ -370,7 +370,7 @@ Partial Public Class CSimEngine
 					If i <= j Then
 						Temp = CInt(Int(j / 2))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							i = RandomRange(1, 100)
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
@@ -488,7 +488,7 @@ Partial Public Class CSimEngine
 						' and Int gives 7.
 						Temp = CInt(Int((100 - j) * 0.3))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
 								mWorking.PotentialAssistBy = 1
@@ -557,7 +557,7 @@ Partial Public Class CSimEngine
 					If i <= j Then
 						Temp = CInt(Int(j / 2))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							i = RandomRange(1, 100)
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
@@ -645,7 +645,7 @@ Partial Public Class CSimEngine
 						' Set 9 takes 10% of the remainder. With j = 75 this gives 2.
 						Temp = CInt(Int((100 - j) * 0.1))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
 								mWorking.PotentialAssistBy = 1
@@ -715,7 +715,7 @@ Partial Public Class CSimEngine
 					If i <= j Then
 						Temp = CInt(Int(j / 2))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							i = RandomRange(1, 100)
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
@@ -798,7 +798,7 @@ Partial Public Class CSimEngine
 						' whichever guard passed.
 						Temp = CInt(Int((100 - j) * 0.1))
 						i = RandomRange(1, 100)
-						If i <= CInt(Temp) Then
+						If i <= Temp Then
 							TakeTimeOff(GetTimeOffClock(1, 2))
 							If mWorking.PlayerWithBall = 1 Then
 								mWorking.PotentialAssistBy = 1

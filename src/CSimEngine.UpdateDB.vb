@@ -274,12 +274,12 @@ Partial Public Class CSimEngine
                 intInjuryPtr = RandomRange(21, 30)   'Sit Out Injuries
             End If
 
-            strInjuryType = CStr(InjuryList(intInjuryPtr).InjuryCode)
+            strInjuryType = InjuryList(intInjuryPtr).InjuryCode
             ' MaxTime is halved, floored and raised by 1. For example, MaxTime 10 gives 6 and
             ' MaxTime 7 gives 4. The length on the next line is that value plus a second roll from
             ' 1 to that value, so MaxTime 10 gives 7 to 12 days if RandomRange includes both
             ' bounds.
-            intMaxTime = CInt(Int(CDbl(InjuryList(intInjuryPtr).MaxTime) / 2) + 1)
+            intMaxTime = CInt(Int(InjuryList(intInjuryPtr).MaxTime / 2) + 1)
             intInjuryLength = RandomRange(1, intMaxTime) + intMaxTime
 
             With PlayerList(mPlayers(InjuredTeam, InjuredPlayer).PlayerID)
@@ -317,7 +317,7 @@ Partial Public Class CSimEngine
                 ' Every injury entry is written with TeamID 0, not the player's team.
                 ListOfParams.Add(New insertParameterSQLite With {
                                  .name = "@TeamID",
-                                 .value = CInt(0)
+                                 .value = 0
                                  })
 
                 Dim strQuery As String = "INSERT INTO Transactions (PlayerID, PlayerName, Day, Season, [Transaction], " &
@@ -332,8 +332,8 @@ Partial Public Class CSimEngine
             ' The new length is rolled from the MaxTime of the injury already stored, not from a
             ' new draw.
             intInjuryPtr = PlayerList(mPlayers(InjuredTeam, InjuredPlayer).PlayerID).InjuryID
-            strInjuryType = CStr(InjuryList(intInjuryPtr).InjuryCode)
-            intMaxTime = CInt(Int(CDbl(InjuryList(intInjuryPtr).MaxTime) / 2) + 1)
+            strInjuryType = InjuryList(intInjuryPtr).InjuryCode
+            intMaxTime = CInt(Int(InjuryList(intInjuryPtr).MaxTime / 2) + 1)
             intInjuryLength = RandomRange(1, intMaxTime) + intMaxTime
             ' The remaining time only ever grows here: the longer of the current TimeInjured and
             ' the new roll is kept. InjuryLength, DayInjured and InjuryID keep the first injury's
@@ -365,7 +365,7 @@ Partial Public Class CSimEngine
                                  })
                 ListOfParams.Add(New insertParameterSQLite With {
                                  .name = "@TeamID",
-                                 .value = CInt(0)
+                                 .value = 0
                                  })
 
                 Dim strQuery As String = "INSERT INTO Transactions (PlayerID, PlayerName, Day, Season, [Transaction], " &
@@ -404,7 +404,7 @@ Partial Public Class CSimEngine
             ' a percentage: ratio 450 at 100 stays 450, at 200 becomes 225 and at 50 becomes 900.
             ' The player is hurt on a roll of 5 or less in that range, so a larger slider means
             ' more injuries.
-            intInjuryFactor = CInt(Int(intInjuryRatio / (CDbl(League.InjuryFactor) / 100)))
+            intInjuryFactor = CInt(Int(intInjuryRatio / (League.InjuryFactor / 100)))
             If RandomRange(1, intInjuryFactor) <= 5 Then
                 ' Only players with more than 60 seconds on court can be hurt. The roll above is
                 ' made whatever the playing time.
@@ -442,8 +442,8 @@ Partial Public Class CSimEngine
             intInjuryPtr = RandomRange(1, 10)   'Major Injuries
         End If
 
-        strInjuryType = CStr(InjuryList(intInjuryPtr).InjuryCode)
-        intMaxTime = CInt(Int(CDbl(InjuryList(intInjuryPtr).MaxTime) / 2) + 1)
+        strInjuryType = InjuryList(intInjuryPtr).InjuryCode
+        intMaxTime = CInt(Int(InjuryList(intInjuryPtr).MaxTime / 2) + 1)
         ' The length is rolled before checking for an existing injury, so it is used in both
         ' branches below.
         intInjuryLength = RandomRange(1, intMaxTime) + intMaxTime
@@ -482,7 +482,7 @@ Partial Public Class CSimEngine
                                      })
                     ListOfParams.Add(New insertParameterSQLite With {
                                      .name = "@TeamID",
-                                     .value = CInt(0)
+                                     .value = 0
                                      })
 
                     Dim strQuery As String = "INSERT INTO Transactions (PlayerID, PlayerName, Day, Season, [Transaction], " &
@@ -525,7 +525,7 @@ Partial Public Class CSimEngine
                                      })
                     ListOfParams.Add(New insertParameterSQLite With {
                                      .name = "@TeamID",
-                                     .value = CInt(0)
+                                     .value = 0
                                      })
 
                     Dim strQuery As String = "INSERT INTO Transactions (PlayerID, PlayerName, Day, Season, [Transaction], " &

@@ -12,27 +12,27 @@ Partial Public Class gamescreen2d
         Dim intValue As Integer
 
         ' Example: steal 80 gives 46; athletic 90 or more raises it to 69.
-        intDefScore = CInt(System.Math.Round(CDbl(mInGame(mWorking.Defenders, intDef).Rating_Steal * 0.2 + 30)))
+        intDefScore = CInt(System.Math.Round(mInGame(mWorking.Defenders, intDef).Rating_Steal * 0.2 + 30))
         If mInGame(mWorking.Defenders, intDef).Rating_Athletic >= 90 Then
-            intDefScore = CInt(Int(CDbl(intDefScore * 1.5)))
+            intDefScore = CInt(Int(intDefScore * 1.5))
         ElseIf mInGame(mWorking.Defenders, intDef).Rating_Athletic >= 80 Then
-            intDefScore = CInt(Int(CDbl(intDefScore * 1.3)))
+            intDefScore = CInt(Int(intDefScore * 1.3))
         ElseIf mInGame(mWorking.Defenders, intDef).Rating_Athletic >= 70 Then
-            intDefScore = CInt(Int(CDbl(intDefScore * 1.1)))
+            intDefScore = CInt(Int(intDefScore * 1.1))
         ElseIf mInGame(mWorking.Defenders, intDef).Rating_Athletic >= 50 Then
-            intDefScore = CInt(Int(CDbl(intDefScore * 1)))
+            intDefScore = CInt(Int(intDefScore * 1))
         Else
-            intDefScore = CInt(Int(CDbl(intDefScore * 0.9)))
+            intDefScore = CInt(Int(intDefScore * 0.9))
         End If
 
         ' Example: handling 80 gives 40 + 20 = 60.
-        intAtkScoreOG = CInt(System.Math.Round(CDbl(40 + (Int(CDbl(0.25 * mInGame(mWorking.Possession, intOff).Rating_Handling))))))
+        intAtkScoreOG = CInt(System.Math.Round(40 + (Int(0.25 * mInGame(mWorking.Possession, intOff).Rating_Handling))))
 
         '   Adjust skill levels for current energy levels and small random variables
-        intValue = CInt(Int(CDbl((100 - mInGame(mWorking.Defenders, intDef).Rating_CurrentEnergy) / 5)))
+        intValue = CInt(Int((100 - mInGame(mWorking.Defenders, intDef).Rating_CurrentEnergy) / 5))
         ' The defender loses a point per 5 energy missing, the ball handler only one per 10.
         intDefScore = intDefScore - intValue
-        intValue = CInt(Int(CDbl((100 - mInGame(mWorking.Possession, intOff).Rating_CurrentEnergy) / 10)))
+        intValue = CInt(Int((100 - mInGame(mWorking.Possession, intOff).Rating_CurrentEnergy) / 10))
         intAtkScoreOG = intAtkScoreOG - intValue
         intValue = RandomRange(1, 10)
         intDefScore = intDefScore + intValue
@@ -78,9 +78,9 @@ Partial Public Class gamescreen2d
             ' Position 1 or 2 gets steal*0.2+2, others steal*0.1; a steal rating of 70 gives 16
             ' against 7.
             If mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Position <= 2 Then
-                intDefScore = CInt(Int(CDbl(intDefScore * 0.2)) + 2)
+                intDefScore = CInt(Int(intDefScore * 0.2) + 2)
             Else
-                intDefScore = CInt(Int(CDbl(intDefScore * 0.1)) + 0)
+                intDefScore = CInt(Int(intDefScore * 0.1) + 0)
             End If
 
             intDefender = mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy
@@ -89,9 +89,9 @@ Partial Public Class gamescreen2d
             intDefScore = mInGame(mWorking.Defenders, mWorking.DefenseLocation(mWorking.BallPosition)).Rating_Steal
 
             If mInGame(mWorking.Defenders, mWorking.DefenseLocation(mWorking.BallPosition)).Position <= 2 Then
-                intDefScore = CInt(Int(CDbl(intDefScore * 0.2)) + 4)
+                intDefScore = CInt(Int(intDefScore * 0.2) + 4)
             Else
-                intDefScore = CInt(Int(CDbl(intDefScore * 0.1)) + 2)
+                intDefScore = CInt(Int(intDefScore * 0.1) + 2)
             End If
 
             intDefender = mWorking.DefenseLocation(mWorking.BallPosition)
@@ -108,7 +108,7 @@ Partial Public Class gamescreen2d
         ' Halves the handling score when Position exceeds the slot number by more than two, e.g.
         ' 80 becomes 40.
         If mInGame(mWorking.Possession, mWorking.PlayerWithBall).Position > mWorking.PlayerWithBall + 2 Then
-            intAtkScoreOG = CInt(Int((CDbl(intAtkScoreOG) * 0.5)))  '50% chance
+            intAtkScoreOG = CInt(Int((intAtkScoreOG * 0.5)))  '50% chance
         End If
 
         ' Low pressure (2 or less) costs the defense 5 points, high pressure (4 or more) adds 2.
@@ -277,9 +277,9 @@ Partial Public Class gamescreen2d
                 intDefScore = intDefScore + mInGame(mWorking.Defenders, ctr2).Rating_DefenseAware(mPossession.DefenseSet)
             Next
 
-            intAtkScore = CInt(Int(CDbl(intAtkScore / 5)))
-            intDefScore = CInt(Int(CDbl(intDefScore / 5 * 0.95)))
-            intAtkScore = CInt(Int((CDbl(intAtkScore) * CDbl(1 - CDbl(intDefScore) / 100))))
+            intAtkScore = CInt(Int(intAtkScore / 5))
+            intDefScore = CInt(Int(intDefScore / 5 * 0.95))
+            intAtkScore = CInt(Int((intAtkScore * (1 - intDefScore / 100))))
 
 
             '   Showing the PlayerWithBall will know if the pass setup is correct or not
@@ -302,7 +302,7 @@ Partial Public Class gamescreen2d
         Dim bStolen As Boolean
 
         If mPossession.DefenseSet = 1 Or mPossession.DefenseSet = 6 Then
-            intDefScore = CInt(System.Math.Round(CDbl(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal * 0.2 + 35)))
+            intDefScore = CInt(System.Math.Round(mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Rating_Steal * 0.2 + 35))
             If mInGame(mWorking.Defenders, mInGame(mWorking.Possession, mWorking.PlayerWithBall).DefendedBy).Position <= 2 Then
                 intDefScore = intDefScore + 1
             Else
@@ -316,7 +316,7 @@ Partial Public Class gamescreen2d
             intDefender = mWorking.DefenseLocation(mWorking.BallPosition)
 
             If intDefender > 0 Then
-                intDefScore = CInt(System.Math.Round(CDbl(mInGame(mWorking.Defenders, intDefender).Rating_Steal * 0.5 + 50)))
+                intDefScore = CInt(System.Math.Round(mInGame(mWorking.Defenders, intDefender).Rating_Steal * 0.5 + 50))
                 If mInGame(mWorking.Defenders, intDefender).Position <= 2 Then
                     intDefScore = intDefScore + 1
                 Else
@@ -334,9 +334,9 @@ Partial Public Class gamescreen2d
 
                 ' Team awareness average plus 35, capped at 100, scales the steal score. Example:
                 ' an average of 60 gives 95, so the score keeps 95%.
-                intDefenderScore = CInt(System.Math.Round(CDbl(CInt(Int(intDefenderScore / 5))) + 35))
+                intDefenderScore = CInt(System.Math.Round(Int(intDefenderScore / 5) + 35))
                 If intDefenderScore > 100 Then intDefenderScore = 100
-                intDefScore = CInt(Int(CDbl(intDefScore) * (intDefenderScore / 100)))
+                intDefScore = CInt(Int(intDefScore * (intDefenderScore / 100)))
 
             Else
                 intDefScore = -100
@@ -346,19 +346,19 @@ Partial Public Class gamescreen2d
             ' The spot scaling only applies in sets 2 to 5: up to 5 is unchanged, 6 to 9 get
             ' +2.5%, 10, 11 and 14 get +5%, the rest +10%.
             If mWorking.BallPosition <= 5 Then
-                intDefScore = CInt(Int((CDbl(intDefScore) * 1)))
+                intDefScore = CInt(Int((intDefScore * 1)))
             ElseIf mWorking.BallPosition <= 9 Then
-                intDefScore = CInt(Int((CDbl(intDefScore) * 1.025)))
+                intDefScore = CInt(Int((intDefScore * 1.025)))
             ElseIf mWorking.BallPosition <= 11 Or mWorking.BallPosition = 14 Then
-                intDefScore = CInt(Int((CDbl(intDefScore) * 1.05)))
+                intDefScore = CInt(Int((intDefScore * 1.05)))
             Else
-                intDefScore = CInt(Int((CDbl(intDefScore) * 1.1)))
+                intDefScore = CInt(Int((intDefScore * 1.1)))
             End If
 
         End If
 
         ' The attacking side uses the passer (PotentialAssistBy), not the receiver.
-        intAtkScoreOG = CInt(System.Math.Round(CDbl(40 + Int(0.25 * mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Handling))))
+        intAtkScoreOG = CInt(System.Math.Round(40 + Int(0.25 * mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Rating_Handling)))
         If mInGame(mWorking.Possession, mWorking.PotentialAssistBy).Position > mWorking.PotentialAssistBy + 2 Then
             intAtkScoreOG = CInt(Int(intAtkScoreOG * 0.5))  '50% chance
         End If

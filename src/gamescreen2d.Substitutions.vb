@@ -54,17 +54,17 @@ Partial Public Class gamescreen2d
                 If mStats(iSide, iPCnt).FGA = 0 Then
                     row3_data_sort = "-"
                 Else
-                    row3_data_sort = Format(CDbl(mStats(iSide, iPCnt).FGM / mStats(iSide, iPCnt).FGA), ".000")
+                    row3_data_sort = Format(mStats(iSide, iPCnt).FGM / mStats(iSide, iPCnt).FGA, ".000")
                 End If
                 If mStats(iSide, iPCnt).FTA = 0 Then
                     row4_data_sort = "-"
                 Else
-                    row4_data_sort = Format(CDbl(mStats(iSide, iPCnt).FTM / mStats(iSide, iPCnt).FTA), ".000")
+                    row4_data_sort = Format(mStats(iSide, iPCnt).FTM / mStats(iSide, iPCnt).FTA, ".000")
                 End If
                 If mStats(iSide, iPCnt).FGA3 = 0 Then
                     row5_data_sort = "-"
                 Else
-                    row5_data_sort = Format(CDbl(mStats(iSide, iPCnt).FGM3 / mStats(iSide, iPCnt).FGA3), ".000")
+                    row5_data_sort = Format(mStats(iSide, iPCnt).FGM3 / mStats(iSide, iPCnt).FGA3, ".000")
                 End If
                 'determine if player is out or playing
                 iEN = CInt(Int(mPlayers(iSide, iPCnt).Rating_CurrentEnergy))

@@ -513,7 +513,7 @@ Partial Module modCreatePlayers
 
             ' Int floors the value. At 400 or more, 190 is subtracted; below that it is halved. So
             ' 761 becomes 571 and 399 becomes 199, while 400 becomes 210.
-            .Credits = Int(dblCredit - 0)
+            .Credits = Int(dblCredit)
             If .Credits >= 400 Then
                 .Credits = .Credits - 190
             Else

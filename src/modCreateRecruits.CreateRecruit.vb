@@ -445,7 +445,7 @@ Partial Module modCreateRecruits
             RecruitWSSNScore *= 82
 
             If .GetDefender(1) >= 85 Then RecruitWSSNScore += 200
-            .Credits = Int(RecruitWSSNScore - 0)
+            .Credits = Int(RecruitWSSNScore)
             ' Totals of 400 or more lose 190 and lower ones are halved, so 399 gives 199 while 400
             ' gives 210, and 761 gives 571.
             If .Credits >= 400 Then

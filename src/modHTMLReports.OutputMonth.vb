@@ -324,11 +324,11 @@ Partial Module modHTMLReports
         ' The first entry may not be the best team, so some values can be negative. The gap
         ' between any two teams does not depend on the reference team, so the ascending sort is
         ' still right.
-        varGB(intFirstNum) = CDbl(0)
+        varGB(intFirstNum) = 0
         For intFirstLoop = intFirstNum + 1 To (intFirstNum + intTotalNum) - 1
             ' Games behind = ((leader wins - wins) + (losses - leader losses)) / 2. For a 10-2
             ' leader and an 8-4 team this is (2 + 2) / 2 = 2.
-            varGB(intFirstLoop) = CDbl(((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2))
+            varGB(intFirstLoop) = ((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2)
         Next intFirstLoop
         ' This does intTotalNum bubble passes over adjacent pairs, which is enough to settle the
         ' whole range.
@@ -407,9 +407,9 @@ Partial Module modHTMLReports
 
         ' Recomputed from whichever team now leads, so the leader shows 0 and the others are
         ' measured from it.
-        varGB(intFirstNum) = CDbl(0)
+        varGB(intFirstNum) = 0
         For intFirstLoop = intFirstNum + 1 To (intFirstNum + intTotalNum) - 1
-            varGB(intFirstLoop) = CDbl(((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2))
+            varGB(intFirstLoop) = ((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2)
         Next intFirstLoop
 
         For intFirstLoop = 1 To (intTotalNum - 1)
@@ -488,9 +488,9 @@ Partial Module modHTMLReports
 
         ' A tied team may have taken first place, so games behind is measured again from the new
         ' leader.
-        varGB(intFirstNum) = CDbl(0)
+        varGB(intFirstNum) = 0
         For intFirstLoop = intFirstNum + 1 To (intFirstNum + intTotalNum) - 1
-            varGB(intFirstLoop) = CDbl(((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2))
+            varGB(intFirstLoop) = ((intWins(intFirstNum) - intWins(intFirstLoop)) / 2) + ((intLosses(intFirstLoop) - intLosses(intFirstNum)) / 2)
         Next intFirstLoop
 
     End Sub

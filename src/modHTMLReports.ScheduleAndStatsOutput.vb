@@ -86,7 +86,7 @@ Partial Module modHTMLReports
                             sLeaders = "<td>-</td><td>-</td><td>-</td>"
                         End If
 
-                        CurrentOutput.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td>" & sOpponent & "</td><td>" & sResult & "</td><td>" & sRecord & "</td>" & sLeaders & "</tr>")
+                        CurrentOutput.Append("<tr><td>" & ConvertShortDate(.GameDate + 196) & "</td><td>" & sOpponent & "</td><td>" & sResult & "</td><td>" & sRecord & "</td>" & sLeaders & "</tr>")
                     End If
                 End With
             Next i
