@@ -3,7 +3,7 @@ Imports EVVITO
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs H1-H11: the side menu's Advance button and each calendar stage's page, on one quick-start
+''' The side menu's Advance button and each calendar stage's page, on one quick-start
 ''' league (coach 1 Ann Lee at team 5) shared by the class. Each test sets League.GameDate and the
 ''' smallest state its stage needs, then presses Advance / opens the stage page through the host.
 ''' H09a_F9_K6 reads the awards H09a stored back on the team pages and in the almanac, so it runs after H09a.

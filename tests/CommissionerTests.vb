@@ -4,7 +4,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs M1-M11: the commissioner's office, options, tournament names, human coaches, conference swaps,
+''' The commissioner's office, options, tournament names, human coaches, conference swaps,
 ''' the player and coach editors, the edit.db export and import, the HTML website and the default
 ''' database editor. One league (I10A) is built for the class and reused in memory.
 ''' </summary>

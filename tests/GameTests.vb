@@ -3,7 +3,7 @@ Imports EVVITO
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs J1-J12: the season's day schedule, sims and live games, on one quick-start league (coach
+''' The season's day schedule, sims and live games, on one quick-start league (coach
 ''' Ann Lee at team 5) whose schedule is built as day 141 builds it. A test picks the day it needs
 ''' by setting League.GameDate.
 ''' </summary>

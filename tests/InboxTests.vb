@@ -2,7 +2,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Job D6: the inbox page lists the logged-in user's mail, opening one marks it read, and the skip
+''' The inbox page lists the logged-in user's mail, opening one marks it read, and the skip
 ''' summer mail reaches SkipSummer. Its own league, since the commissioner advances it to day 56.
 ''' </summary>
 Public Class InboxTests

@@ -5,7 +5,7 @@ Imports EVVITO.ModGlobals
 Imports Xunit
 
 ''' <summary>
-''' Jobs K1-K12 and L1-L4 on one league that has played a day: built once, with the recruiting
+''' One league that has played a day: built once, with the recruiting
 ''' weeks that make the watch list, the schedule and the season preview, then the first game day
 ''' simulated through the day schedule's own sim.
 ''' </summary>

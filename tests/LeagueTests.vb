@@ -7,7 +7,7 @@ Imports EVVITO.ModGlobals
 Imports Xunit
 
 ''' <summary>
-''' Jobs A2, A4-A6, B1-B5 and C1-C8: league creation, saves, loading and login, through the pages on the
+''' League creation, saves, loading and login, through the pages on the
 ''' host. One quick-start league (I4A) is built for the class and reused; the menu page itself is never
 ''' opened (its load runs the licence check): its functions are called on an instance, and calls that go
 ''' back to it use a host without page classes.

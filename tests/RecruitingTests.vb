@@ -12,7 +12,7 @@ Public Class ByNameOrderer
 End Class
 
 ''' <summary>
-''' Jobs I1-I10 on one league (I7A): day 1 tries the recruiting page, then budgeting and summer travel
+''' One league (I7A): day 1 tries the recruiting page, then budgeting and summer travel
 ''' lead to day 57 where recruiting opens. I01-I07 act in the first week, I08 advances the weeks to
 ''' day 141, and the later tests use the commitments made by then.
 ''' </summary>
@@ -243,7 +243,7 @@ Public Class RecruitingTests
         Assert.Contains("js: vbEndReveal()", o)
     End Sub
 
-    ''' <summary>Job I3 once I08 has brought verbals (by name it runs after I10): revoking an offer, on the
+    ''' <summary>Once I08 has brought verbals (by name it runs after I10): revoking an offer, on the
     ''' page or on the card, leaves the recruit's verbal with another school.</summary>
     <Fact>
     Public Sub I3b_RevokeLeavesAnotherSchoolsVerbal()

@@ -3,7 +3,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs E2-E4 and G4 on their own league (I5C), in name order: the coach retires from team 5 and
+''' Tests on their own league (I5C), in name order: the coach retires from team 5 and
 ''' starts anew without a team (E2), applies in the carousel on day 344 (E3), finishes it (E4) and,
 ''' now head coach of team 5, fills a staff vacancy in the hiring stage of day 351 (G4).
 ''' </summary>

@@ -3,7 +3,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs O1-O5: the exhibition game, the tournament maker (make, open, run) and the linked-league
+''' The exhibition game, the tournament maker (make, open, run) and the linked-league
 ''' exports, on one quick-start league saved as O12.
 ''' </summary>
 Public Class StandaloneTests

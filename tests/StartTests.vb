@@ -3,7 +3,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Jobs A1 and A2: the start opens the main menu, which shows the last save and then runs the licence check.
+''' The start opens the main menu, which shows the last save and then runs the licence check.
 ''' The program runs as its own process, since the licence refusal ends it with Environment.Exit.
 ''' </summary>
 Public Class StartTests

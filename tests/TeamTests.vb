@@ -3,7 +3,7 @@ Imports Xunit
 Imports EVVITO.ModGlobals
 
 ''' <summary>
-''' Jobs D1-D5, E1, F1-F13, G1-G3 and the ticker on one quick-start league (coach Ann Lee, team 5), logged in on
+''' The team pages and the ticker on one quick-start league (coach Ann Lee, team 5), logged in on
 ''' the dashboard; each test runs host commands on it and reads what the host printed.
 ''' </summary>
 Public Class TeamTests
