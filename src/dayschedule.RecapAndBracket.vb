@@ -297,7 +297,6 @@ Partial Public Class dayschedule
     End Function
 
     Private Function GetMOP() As Integer
-        Dim id As Integer
         Dim myList As clsSortedList
         Dim z As Integer
         Dim y As Integer
@@ -348,8 +347,7 @@ Partial Public Class dayschedule
         z = myList.Count()
         ' The entry in the last position after sorting is converted back to an Integer and
         ' returned as the player ID.
-        id = CInt(CStr(myList.Item(z)))
-        Return id
+        Return CInt(CStr(myList.Item(z)))
 
     End Function
 

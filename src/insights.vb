@@ -1411,12 +1411,10 @@ Public Class insights
     ''' </summary>
     Private Function addsuffix(ByVal num As Integer) As String
 
-        Dim tempstring As String
         Dim suffix As String = Nothing
 
         If num < 0 Then
-            tempstring = "Error"
-            Return tempstring
+            Return "Error"
         End If
 
         ' Below 20 the table covers 11, 12 and 13, which take "th".
@@ -1450,8 +1448,7 @@ Public Class insights
         End If
 
         ' For 0 no Case matches, so suffix stays Nothing and the result is just "0".
-        tempstring = Convert.ToString(num) & suffix
-        Return tempstring
+        Return Convert.ToString(num) & suffix
 
     End Function
 

@@ -14,7 +14,6 @@ Partial Module modCreatePlayers
         Dim j As Integer
         Dim iRand As Integer
         Dim aSet(7) As Integer
-        Dim bumper As New List(Of Dictionary(Of String, Object))
         Dim iYear As Integer
         Dim iAge As Integer
         Dim iExp As Integer

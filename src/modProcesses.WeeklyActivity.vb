@@ -10,16 +10,12 @@ Partial Module modProcesses
         Dim highindex As Integer
         Dim currentindex As Integer
         Dim opponentID As Integer
-        Dim tempCITP As String
 
         Dim MyAward As New clsAward
         Dim MyPractice As New CPractice
         Dim MyRecruits As New CRecruiting
         Dim MyEndSeason As New CEndSeason
 
-
-        ' define season variables
-        tempCITP = ModGlobals.League.SeasonID
 
         ' Runs only on this exact date.
         If ModGlobals.League.GameDate = 308 Then

@@ -16,7 +16,6 @@ Partial Module modRatePlayers
         Dim iInflation As Integer
         Dim cParams As List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
         Dim sQuery As String
-        Dim lstDummy As List(Of Dictionary(Of String, Object))
         Dim hasHumanCoach As Boolean
         Dim assignedCoachID As Integer
         Dim i2 As Integer
@@ -24,8 +23,6 @@ Partial Module modRatePlayers
 
 
         cParams = New List(Of ElectricUI.Au.DataAccess.insertParameterSQLite)
-
-        lstDummy = New List(Of Dictionary(Of String, Object))
 
         If League.IsMPLeague = False Then
 

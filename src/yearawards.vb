@@ -388,7 +388,6 @@ Partial Public Class yearawards
     ''' </summary>
     Private Function GetCodeBlock(ByVal sColor As String, ByVal iSpot As Integer, ByVal sJersey As String, ByVal sTrophyFile As String, ByVal sAwardName As String, ByVal sTeam As String, ByVal bPlayer As Boolean) As String
 
-        Dim sReturn As String
         Dim sDisp As String
         sDisp = ""
         sDisp = "<div class='card' style='width:260px'>"
@@ -460,8 +459,7 @@ Partial Public Class yearawards
         sDisp = sDisp & "</span>"
         sDisp = sDisp & "</div>"
         sDisp = sDisp & "</div>"
-        sReturn = sDisp
-        Return sReturn
+        Return sDisp
     End Function
     Public Function loadEndAwards(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         Dim x As New CRecruiting
