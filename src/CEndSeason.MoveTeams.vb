@@ -12,9 +12,9 @@ Partial Public Class CEndSeason
     Private Sub MoveTeams()
 
         Dim i, j, h, k, m, NewPrestige, NewConference, SchoolRegion, Team As Integer
-        Dim ConfUnfilled_Region, Independent As Integer
+        Dim SameRegionCount, Independent As Integer
         Dim Located As Boolean
-        Dim AOB As Boolean
+        Dim bPrestigeOK As Boolean
         Dim InsertList As New List(Of insertParameterSQLite)
         Dim msg As String
         msg = ""
@@ -53,7 +53,7 @@ Partial Public Class CEndSeason
                     k = ConferenceList.Item(i).NumTeams
 
                     For m = 1 To k
-                        AOB = False
+                        bPrestigeOK = False
                         ' The For limit k was read once when the loop began. After a team leaves
                         ' and k drops, m can pass the last occupied slot, and this guard skips
                         ' those emptied slots.
@@ -61,9 +61,9 @@ Partial Public Class CEndSeason
                             ' A team becomes a move candidate when its current plus historical
                             ' prestige reaches twice its conference's prestige, e.g. conference
                             ' prestige 6 needs a sum of 12.
-                            If TeamList.Item(ConferenceList.Item(i).GetTeams(m)).CurrentPrestige + TeamList.Item(ConferenceList.Item(i).GetTeams(m)).HistoricalPrestige >= ConferenceList.Item(i).Prestige * 2 Then AOB = True
+                            If TeamList.Item(ConferenceList.Item(i).GetTeams(m)).CurrentPrestige + TeamList.Item(ConferenceList.Item(i).GetTeams(m)).HistoricalPrestige >= ConferenceList.Item(i).Prestige * 2 Then bPrestigeOK = True
                         End If
-                        If AOB = True Then
+                        If bPrestigeOK = True Then
                             Team = TeamList.Item(ConferenceList.Item(i).GetTeams(m)).TeamID
                             SchoolRegion = GetRegionByGroup(TeamList.Item(ConferenceList.Item(i).GetTeams(m)).GetState)
                             NewPrestige = ConferenceList.Item(i).Prestige
@@ -71,7 +71,7 @@ Partial Public Class CEndSeason
                             'conf picker ***********************
                             For j = 1 To ConferenceList.Count
                                 Located = False
-                                AOB = False
+                                bPrestigeOK = False
                                 ' Each match raises NewPrestige, so after the loop NewConference
                                 ' is the highest-prestige conference passing both checks. Among
                                 ' equal prestige the first listed wins. A target needs fewer than
@@ -81,21 +81,21 @@ Partial Public Class CEndSeason
                                 If ConferenceList.Item(j).Prestige > NewPrestige And ConferenceList.Item(j).NumTeams < 12 And ConferenceList.Item(j).GetConfAbbrev <> "Ivy" And ConferenceList.Item(j).GetConfAbbrev <> "Academia" Then
 
                                     'Prestige check(75%) ---------------
-                                    If TeamList.Item(ConferenceList.Item(i).GetTeams(m)).CurrentPrestige + TeamList.Item(ConferenceList.Item(i).GetTeams(m)).HistoricalPrestige >= ConferenceList.Item(j).Prestige * 0.75 Then AOB = True
+                                    If TeamList.Item(ConferenceList.Item(i).GetTeams(m)).CurrentPrestige + TeamList.Item(ConferenceList.Item(i).GetTeams(m)).HistoricalPrestige >= ConferenceList.Item(j).Prestige * 0.75 Then bPrestigeOK = True
 
                                     'region presence check -------------
-                                    ConfUnfilled_Region = 0
+                                    SameRegionCount = 0
                                     For h = 1 To ConferenceList.Item(j).NumTeams
-                                        If GetRegionByGroup(TeamList.Item(ConferenceList.Item(j).GetTeams(h)).GetState) = SchoolRegion Then ConfUnfilled_Region = ConfUnfilled_Region + 1
+                                        If GetRegionByGroup(TeamList.Item(ConferenceList.Item(j).GetTeams(h)).GetState) = SchoolRegion Then SameRegionCount = SameRegionCount + 1
                                     Next h
                                     ' At least three members of the target must share the team's
                                     ' region.
-                                    If ConfUnfilled_Region >= 3 Then Located = True
+                                    If SameRegionCount >= 3 Then Located = True
 
                                 End If
 
                                 'set values
-                                If AOB = True And Located = True Then   'removed PrestigeOK Testing
+                                If bPrestigeOK = True And Located = True Then   'removed PrestigeOK Testing
                                     NewPrestige = ConferenceList.Item(j).Prestige
                                     NewConference = ConferenceList.Item(j).ConferenceID
                                 End If
@@ -323,14 +323,14 @@ Partial Public Class CEndSeason
                         'conf picker ***********************
                         For j = 1 To ConferenceList.Count
                             Located = False
-                            AOB = False
+                            bPrestigeOK = False
                             ' Unlike the first pass, Ivy and Academia are not excluded here,
                             ' NewPrestige starts at 0, and one same-region member is enough for
                             ' Located. The same 75% prestige check applies.
                             If ConferenceList.Item(j).Prestige > NewPrestige And ConferenceList.Item(j).NumTeams < 12 Then
 
                                 'Prestige check(75%) ---------------
-                                If TeamList.Item(Team).CurrentPrestige + TeamList.Item(Team).HistoricalPrestige >= ConferenceList.Item(j).Prestige * 0.75 Then AOB = True
+                                If TeamList.Item(Team).CurrentPrestige + TeamList.Item(Team).HistoricalPrestige >= ConferenceList.Item(j).Prestige * 0.75 Then bPrestigeOK = True
 
                                 'region presence check -------------
                                 For k = 1 To ConferenceList.Item(j).NumTeams
@@ -341,7 +341,7 @@ Partial Public Class CEndSeason
                             End If
 
                             'set values
-                            If AOB = True And Located = True Then   'removed PrestigeOK Testing
+                            If bPrestigeOK = True And Located = True Then   'removed PrestigeOK Testing
                                 NewPrestige = ConferenceList.Item(j).Prestige
                                 NewConference = ConferenceList.Item(j).ConferenceID
                             End If

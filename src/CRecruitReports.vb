@@ -20,7 +20,7 @@ Public Class CRecruitReports
         Dim m As Integer
         Dim p As Integer
         Dim q As Integer
-        Dim numPatch As Integer
+        Dim numTeams As Integer
         Dim recTemp As Integer
         Dim intBudget As Integer
         Dim intTemp As Integer
@@ -30,9 +30,9 @@ Public Class CRecruitReports
 
         'UPDATE MISSING TEAM FACILITIES
 
-        numPatch = ModGlobals.TeamList.Count()
+        numTeams = ModGlobals.TeamList.Count()
         i = 1
-        Do Until i > numPatch
+        Do Until i > numTeams
             ' Spending is chosen automatically for computer teams, for every team under
             ' AutoOffseason, and for teams whose head coach is not human. In a multiplayer league,
             ' a human team's own choices are only deducted. A single-player human team is left
@@ -93,10 +93,10 @@ Public Class CRecruitReports
         Loop
 
         'Facilities by rank
-        numPatch = ModGlobals.TeamList.Count()
+        numTeams = ModGlobals.TeamList.Count()
         i = 1
 
-        Do Until i > numPatch
+        Do Until i > numTeams
             TempFac(1) = 1
             TempFac(2) = 1
             TempFac(3) = 1
@@ -128,10 +128,10 @@ Public Class CRecruitReports
 
         'RESET REC REPORT VARIABLES
 
-        numPatch = ModGlobals.TeamList.Count()
+        numTeams = ModGlobals.TeamList.Count()
         i = 1
 
-        Do Until i > numPatch
+        Do Until i > numTeams
             j = 1
             Do
                 ' All 14 report flags are cleared for every team before the new reports are built.
@@ -704,9 +704,9 @@ Public Class CRecruitReports
         Dim tempEnd As Integer
         Dim strReason As String
         Dim bCheckPortal As Boolean
-        Dim intNumPatch As Integer
-        Dim intNumPatch2 As Integer
-        Dim intNumPatch3 As Integer
+        Dim intListCount As Integer
+        Dim intListCount2 As Integer
+        Dim intListCount3 As Integer
         Dim m As Integer
         Dim intTemp As Integer
         Dim dblTemp As Double
@@ -720,9 +720,9 @@ Public Class CRecruitReports
         ModGlobals.TransferList = New clsTransferList
 
         'Get List of All Transfers
-        intNumPatch = ModGlobals.TeamList.Count()
+        intListCount = ModGlobals.TeamList.Count()
         i = 1
-        Do Until i > intNumPatch
+        Do Until i > intListCount
             q = 0
             strMsg = ""
             strReason = ""
@@ -733,9 +733,9 @@ Public Class CRecruitReports
                 intHighDepth(j) = 0
                 j = j + 1
             Loop Until j > 5
-            intNumPatch2 = ModGlobals.TeamList(i).NumPlayers
+            intListCount2 = ModGlobals.TeamList(i).NumPlayers
             j = 1
-            Do Until j > intNumPatch2
+            Do Until j > intListCount2
                 With ModGlobals.PlayerList(ModGlobals.TeamList(i).GetCurrentPlayers(j))
                     If .Credits > intHighDepth(.Position) Then
                         intHighDepth(.Position) = .Credits
@@ -743,9 +743,9 @@ Public Class CRecruitReports
                 End With
                 j = j + 1
             Loop
-            intNumPatch2 = ModGlobals.TeamList(i).NumPlayers
+            intListCount2 = ModGlobals.TeamList(i).NumPlayers
             j = 1
-            Do Until j > intNumPatch2
+            Do Until j > intListCount2
                 TransRoll = False
                 strReason = ""
                 If ModGlobals.TeamList(i).GetCurrentPlayers(j) > 0 Then
@@ -930,12 +930,12 @@ Public Class CRecruitReports
                         ' season.
                         .HasTransferred = True
                         strMsg = strMsg & "<a playerID=" & .PlayerID & " class='player-link'>" & .GetFirstName() & " " & .GetLastName() & "</a>" & strReason & "<br>"
-                        intNumPatch3 = ModGlobals.TeamList(i).NumPlayers - 1
+                        intListCount3 = ModGlobals.TeamList(i).NumPlayers - 1
                         m = j
                         ' This closes the gap left by the departing player by moving every later
                         ' roster entry one slot to the left. The last slot is cleared afterwards,
                         ' and NumPlayers then drops by one.
-                        Do Until m > intNumPatch3
+                        Do Until m > intListCount3
                             ModGlobals.TeamList(i).SetCurrentPlayers(ModGlobals.TeamList(i).GetCurrentPlayers(m + 1), m)
                             m = m + 1
                         Loop
@@ -994,9 +994,9 @@ Public Class CRecruitReports
             End If
             i = i + 1
         Loop
-        intNumPatch = ModGlobals.CoachList.Count()
+        intListCount = ModGlobals.CoachList.Count()
         i = 1
-        Do Until i > intNumPatch
+        Do Until i > intListCount
             ' Session emails go only to human coaches who have a team and are at Level 1.
             If ModGlobals.CoachList(i).IsHuman = True And ModGlobals.CoachList(i).TeamID > 0 And ModGlobals.CoachList(i).Level = 1 Then
                 If ModGlobals.League.UseTransferPortal = True Then
@@ -1045,9 +1045,9 @@ Public Class CRecruitReports
         sSQL = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, " & "ActionTaken, Read, Player, TeamID, Type) " & "VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded," & " @ActionTaken, @Read, @Player, @TeamID, @Type)"
         ModGlobals.g_commishDB.preparedInsert(sSQL, dPlayerList)
         'Rank and Find Top Ten Schools for Each Transfer
-        intNumPatch = ModGlobals.TransferList.Count()
+        intListCount = ModGlobals.TransferList.Count()
         i = 1
-        Do Until i > intNumPatch
+        Do Until i > intListCount
             j = 1
             Do
                 ' TransferRankList is indexed by TeamList position and sized to 363. A league with
@@ -1062,9 +1062,9 @@ Public Class CRecruitReports
             ' depth slot for his position, he must have more Credits than that player. The score
             ' is prestige plus 0 to 9.
             If ModGlobals.PlayerList(ModGlobals.TransferList(i).PlayerID).CreditsPot >= 930 Then
-                intNumPatch2 = ModGlobals.TeamList.Count()
+                intListCount2 = ModGlobals.TeamList.Count()
                 j = 1
-                Do Until j > intNumPatch2
+                Do Until j > intListCount2
                     ' TransferFrom is compared with a TeamID here but used as a TeamList index
                     ' below, so TeamID and list position must agree.
                     If ModGlobals.TransferList(i).TransferFrom <> ModGlobals.TeamList(j).TeamID Then
@@ -1093,9 +1093,9 @@ Public Class CRecruitReports
                     j = j + 1
                 Loop
             Else
-                intNumPatch2 = ModGlobals.TeamList.Count()
+                intListCount2 = ModGlobals.TeamList.Count()
                 j = 1
-                Do Until j > intNumPatch2
+                Do Until j > intListCount2
                     ' Other transfers consider only schools with a prestige at most 5 above their
                     ' old school's. A school near his home state gets full weight, or 0.75 when he
                     ' only beats depth slot 10 or that slot is empty. Schools farther away use
@@ -1189,9 +1189,9 @@ Public Class CRecruitReports
             Do
                 highScore = 0
                 rankingPosition = 0
-                intNumPatch3 = ModGlobals.TeamList.Count()
+                intListCount3 = ModGlobals.TeamList.Count()
                 k = 1
-                Do Until k > intNumPatch3
+                Do Until k > intListCount3
                     ' Strict > means that among tied scores, the team earliest in TeamList is
                     ' picked first.
                     If TransferRankList(k) > highScore Then
@@ -1219,9 +1219,9 @@ Public Class CRecruitReports
         Do
             tempStart = 0
             tempEnd = 0
-            intNumPatch = ModGlobals.TransferList.Count()
+            intListCount = ModGlobals.TransferList.Count()
             i = 1
-            Do Until i > intNumPatch
+            Do Until i > intListCount
                 ' This builds a top 25 by Credits through repeated selection, skipping players
                 ' already chosen. Players with 0 Credits are never picked, and unused slots stay
                 ' 0.
@@ -1251,9 +1251,9 @@ Public Class CRecruitReports
         ModGlobals.g_gameDB.executeSQL("DELETE FROM TransferPrev")
         j = 1
         Do
-            intNumPatch = ModGlobals.TransferList.Count()
+            intListCount = ModGlobals.TransferList.Count()
             i = 1
-            Do Until i > intNumPatch
+            Do Until i > intListCount
                 ' tempRank holds PlayerID values, but they are used here as PlayerList indexes.
                 ' This only works while a player's PlayerID equals his position in PlayerList.
                 If ModGlobals.TransferList(i).PlayerID = ModGlobals.PlayerList(tempRank(j)).PlayerID Then

@@ -717,29 +717,29 @@ Public Class CRosterSetup
     ''' </summary>
     Public Sub UpdateSubMatrix(intTeam As Integer)
         Dim lCount As Integer, lCount2 As Integer, lCount3 As Integer, lCount4 As Integer, lMinutes As Integer, lTemp As Integer, bCheck As Boolean, lNumPlayers As Integer
-        Dim cHME As clsTeam = TeamList.Item(intTeam)
+        Dim cTeam As clsTeam = TeamList.Item(intTeam)
         For lCount = 1 To 5
             ' Columns 1 to 20 are the play segments. Columns 21 and 22 are the bench columns
             ' filled at the end, so all 22 are cleared.
             For lCount2 = 1 To 22
-                cHME.SetSubMatrix(0, lCount, lCount2)
+                cTeam.SetSubMatrix(0, lCount, lCount2)
             Next lCount2
         Next lCount
         lNumPlayers = 0
         For lCount = 1 To 15
-            If cHME.GetDepthChart(lCount) > 0 Then
+            If cTeam.GetDepthChart(lCount) > 0 Then
                 ' Redshirts and players with InjuryID of 55 or more are left out of the count.
                 ' Later loops treat the first lNumPlayers depth slots as the players who are
                 ' available.
-                If Not PlayerList.Item(cHME.GetDepthChart(lCount)).Redshirt And PlayerList.Item(cHME.GetDepthChart(lCount)).InjuryID < 55 Then lNumPlayers += 1
+                If Not PlayerList.Item(cTeam.GetDepthChart(lCount)).Redshirt And PlayerList.Item(cTeam.GetDepthChart(lCount)).InjuryID < 55 Then lNumPlayers += 1
             End If
         Next lCount
         'First assign time for 5 starters
-        If cHME.GetDepthChart(1) > 0 Then AssignTime(intTeam, cHME.GetDepthChart(1), 1)
-        If cHME.GetDepthChart(2) > 0 Then AssignTime(intTeam, cHME.GetDepthChart(2), 2)
-        If cHME.GetDepthChart(3) > 0 Then AssignTime(intTeam, cHME.GetDepthChart(3), 3)
-        If cHME.GetDepthChart(4) > 0 Then AssignTime(intTeam, cHME.GetDepthChart(4), 4)
-        If cHME.GetDepthChart(5) > 0 Then AssignTime(intTeam, cHME.GetDepthChart(5), 5)
+        If cTeam.GetDepthChart(1) > 0 Then AssignTime(intTeam, cTeam.GetDepthChart(1), 1)
+        If cTeam.GetDepthChart(2) > 0 Then AssignTime(intTeam, cTeam.GetDepthChart(2), 2)
+        If cTeam.GetDepthChart(3) > 0 Then AssignTime(intTeam, cTeam.GetDepthChart(3), 3)
+        If cTeam.GetDepthChart(4) > 0 Then AssignTime(intTeam, cTeam.GetDepthChart(4), 4)
+        If cTeam.GetDepthChart(5) > 0 Then AssignTime(intTeam, cTeam.GetDepthChart(5), 5)
         ' At most slots 6 to 12 receive planned bench minutes. Deeper players only appear through
         ' the gap fill or the bench columns.
         If lNumPlayers > 12 Then
@@ -749,90 +749,90 @@ Public Class CRosterSetup
         End If
         'Then assign minimum time in possible positions for other players
         For lCount = 6 To lTemp 'Must be at least 6 because starters are assigned first
-            If cHME.GetDepthChart(lCount) > 0 Then
-                lMinutes = MinToPlay(intTeam, PlayerList.Item(cHME.GetDepthChart(lCount)).Credits, False)
+            If cTeam.GetDepthChart(lCount) > 0 Then
+                lMinutes = MinToPlay(intTeam, PlayerList.Item(cTeam.GetDepthChart(lCount)).Credits, False)
                 ' A player's natural row is filled first, before any other row he is flagged for.
                 For lCount2 = 1 To 20
-                    If cHME.GetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).Position, lCount2) = 0 _
+                    If cTeam.GetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).Position, lCount2) = 0 _
                     And lMinutes > 0 Then
-                        cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, PlayerList.Item(cHME.GetDepthChart(lCount)).Position, lCount2)
+                        cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, PlayerList.Item(cTeam.GetDepthChart(lCount)).Position, lCount2)
                         ' Each segment is 2 minutes, so 12 planned minutes fill up to six
                         ' segments.
                         lMinutes -= 2
                     End If
                 Next lCount2
-                If PlayerList.Item(cHME.GetDepthChart(lCount)).DepthPG Then
+                If PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthPG Then
                     For lCount2 = 1 To 20
-                        If cHME.GetSubMatrix(1, lCount2) = 0 _
+                        If cTeam.GetSubMatrix(1, lCount2) = 0 _
                         And lMinutes > 0 Then
                             ' This keeps a player from being placed in two rows during the same
                             ' segment.
                             bCheck = True
                             For lCount3 = 1 To 5
-                                If cHME.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID Then bCheck = False
+                                If cTeam.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID Then bCheck = False
                             Next lCount3
                             If bCheck = True Then
-                                cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, 1, lCount2)
+                                cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, 1, lCount2)
                                 lMinutes -= 2
                             End If
                         End If
                     Next lCount2
                 End If
-                If PlayerList.Item(cHME.GetDepthChart(lCount)).DepthSG Then
+                If PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthSG Then
                     For lCount2 = 1 To 20
-                        If cHME.GetSubMatrix(2, lCount2) = 0 _
+                        If cTeam.GetSubMatrix(2, lCount2) = 0 _
                         And lMinutes > 0 Then
                             bCheck = True
                             For lCount3 = 1 To 5
-                                If cHME.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID Then bCheck = False
+                                If cTeam.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID Then bCheck = False
                             Next lCount3
                             If bCheck = True Then
-                                cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, 2, lCount2)
+                                cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, 2, lCount2)
                                 lMinutes -= 2
                             End If
                         End If
                     Next lCount2
                 End If
-                If PlayerList.Item(cHME.GetDepthChart(lCount)).DepthSF Then
+                If PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthSF Then
                     For lCount2 = 1 To 20
-                        If cHME.GetSubMatrix(3, lCount2) = 0 _
+                        If cTeam.GetSubMatrix(3, lCount2) = 0 _
                         And lMinutes > 0 Then
                             bCheck = True
                             For lCount3 = 1 To 5
-                                If cHME.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID Then bCheck = False
+                                If cTeam.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID Then bCheck = False
                             Next lCount3
                             If bCheck = True Then
-                                cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, 3, lCount2)
+                                cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, 3, lCount2)
                                 lMinutes -= 2
                             End If
                         End If
                     Next lCount2
                 End If
-                If PlayerList.Item(cHME.GetDepthChart(lCount)).DepthPF Then
+                If PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthPF Then
                     For lCount2 = 1 To 20
-                        If cHME.GetSubMatrix(4, lCount2) = 0 _
+                        If cTeam.GetSubMatrix(4, lCount2) = 0 _
                         And lMinutes > 0 Then
                             bCheck = True
                             For lCount3 = 1 To 5
-                                If cHME.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID Then bCheck = False
+                                If cTeam.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID Then bCheck = False
                             Next lCount3
                             If bCheck = True Then
-                                cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, 4, lCount2)
+                                cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, 4, lCount2)
                                 lMinutes -= 2
                             End If
                         End If
                     Next lCount2
                 End If
-                If PlayerList.Item(cHME.GetDepthChart(lCount)).DepthC Then
+                If PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthC Then
                     For lCount2 = 1 To 20
-                        If cHME.GetSubMatrix(5, lCount2) = 0 _
+                        If cTeam.GetSubMatrix(5, lCount2) = 0 _
                         And lMinutes > 0 Then
                             bCheck = True
                             For lCount3 = 1 To 5
-                                If cHME.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID Then bCheck = False
+                                If cTeam.GetSubMatrix(lCount3, lCount2) = PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID Then bCheck = False
                             Next lCount3
                             If bCheck = True Then
-                                cHME.SetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).PlayerID, 5, lCount2)
+                                cTeam.SetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).PlayerID, 5, lCount2)
                                 lMinutes -= 2
                             End If
                         End If
@@ -843,29 +843,29 @@ Public Class CRosterSetup
         'Then fill in the rest
         For lCount = 1 To 5
             For lCount2 = 1 To 20
-                If cHME.GetSubMatrix(lCount, lCount2) = 0 Then
+                If cTeam.GetSubMatrix(lCount, lCount2) = 0 Then
                     ' Candidates are tried in depth order, so starters are offered the open
                     ' segments before bench players. A segment stays 0 if nobody eligible is free.
                     For lCount3 = 1 To lNumPlayers
-                        If cHME.GetDepthChart(lCount3) > 0 Then
+                        If cTeam.GetDepthChart(lCount3) > 0 Then
                             bCheck = False
-                            If lCount = 1 And PlayerList.Item(cHME.GetDepthChart(lCount3)).DepthPG Then
+                            If lCount = 1 And PlayerList.Item(cTeam.GetDepthChart(lCount3)).DepthPG Then
                                 bCheck = True
-                            ElseIf lCount = 2 And PlayerList.Item(cHME.GetDepthChart(lCount3)).DepthSG Then
+                            ElseIf lCount = 2 And PlayerList.Item(cTeam.GetDepthChart(lCount3)).DepthSG Then
                                 bCheck = True
-                            ElseIf lCount = 3 And PlayerList.Item(cHME.GetDepthChart(lCount3)).DepthSF Then
+                            ElseIf lCount = 3 And PlayerList.Item(cTeam.GetDepthChart(lCount3)).DepthSF Then
                                 bCheck = True
-                            ElseIf lCount = 4 And PlayerList.Item(cHME.GetDepthChart(lCount3)).DepthPF Then
+                            ElseIf lCount = 4 And PlayerList.Item(cTeam.GetDepthChart(lCount3)).DepthPF Then
                                 bCheck = True
-                            ElseIf lCount = 5 And PlayerList.Item(cHME.GetDepthChart(lCount3)).DepthC Then
+                            ElseIf lCount = 5 And PlayerList.Item(cTeam.GetDepthChart(lCount3)).DepthC Then
                                 bCheck = True
                             End If
                             If bCheck Then
                                 For lCount4 = 1 To 5
-                                    If cHME.GetSubMatrix(lCount4, lCount2) = cHME.GetDepthChart(lCount3) Then bCheck = False
+                                    If cTeam.GetSubMatrix(lCount4, lCount2) = cTeam.GetDepthChart(lCount3) Then bCheck = False
                                 Next lCount4
                                 If bCheck Then
-                                    cHME.SetSubMatrix(cHME.GetDepthChart(lCount3), lCount, lCount2)
+                                    cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount3), lCount, lCount2)
                                     lCount3 = lNumPlayers
                                 End If
                             End If
@@ -877,38 +877,38 @@ Public Class CRosterSetup
         'Bench positions
         For lCount = 1 To 5
             ' Column 21 copies segment 1 of each row, the opening lineup.
-            cHME.SetSubMatrix(cHME.GetSubMatrix(lCount, 1), lCount, 21)
+            cTeam.SetSubMatrix(cTeam.GetSubMatrix(lCount, 1), lCount, 21)
         Next lCount
         'Insert Backup5-1 into the bench positions if they are playing the position
         For lCount = lNumPlayers To 1 Step -1
-            If cHME.GetDepthChart(lCount) > 0 Then
-                If cHME.GetSubMatrix(PlayerList.Item(cHME.GetDepthChart(lCount)).Position, 22) = 0 Then
-                    cHME.SetSubMatrix(cHME.GetDepthChart(lCount), PlayerList.Item(cHME.GetDepthChart(lCount)).Position, 22)
+            If cTeam.GetDepthChart(lCount) > 0 Then
+                If cTeam.GetSubMatrix(PlayerList.Item(cTeam.GetDepthChart(lCount)).Position, 22) = 0 Then
+                    cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), PlayerList.Item(cTeam.GetDepthChart(lCount)).Position, 22)
                 Else
                     For lCount2 = 1 To 5
-                        If lCount2 = 1 And PlayerList.Item(cHME.GetDepthChart(lCount)).DepthPG Then
-                            If cHME.GetSubMatrix(lCount2, 22) = 0 Then
-                                cHME.SetSubMatrix(cHME.GetDepthChart(lCount), lCount2, 22)
+                        If lCount2 = 1 And PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthPG Then
+                            If cTeam.GetSubMatrix(lCount2, 22) = 0 Then
+                                cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), lCount2, 22)
                                 lCount2 = 5
                             End If
-                        ElseIf lCount2 = 2 And PlayerList.Item(cHME.GetDepthChart(lCount)).DepthSG Then
-                            If cHME.GetSubMatrix(lCount2, 22) = 0 Then
-                                cHME.SetSubMatrix(cHME.GetDepthChart(lCount), lCount2, 22)
+                        ElseIf lCount2 = 2 And PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthSG Then
+                            If cTeam.GetSubMatrix(lCount2, 22) = 0 Then
+                                cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), lCount2, 22)
                                 lCount2 = 5
                             End If
-                        ElseIf lCount2 = 3 And PlayerList.Item(cHME.GetDepthChart(lCount)).DepthSF Then
-                            If cHME.GetSubMatrix(lCount2, 22) = 0 Then
-                                cHME.SetSubMatrix(cHME.GetDepthChart(lCount), lCount2, 22)
+                        ElseIf lCount2 = 3 And PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthSF Then
+                            If cTeam.GetSubMatrix(lCount2, 22) = 0 Then
+                                cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), lCount2, 22)
                                 lCount2 = 5
                             End If
-                        ElseIf lCount2 = 4 And PlayerList.Item(cHME.GetDepthChart(lCount)).DepthPF Then
-                            If cHME.GetSubMatrix(lCount2, 22) = 0 Then
-                                cHME.SetSubMatrix(cHME.GetDepthChart(lCount), lCount2, 22)
+                        ElseIf lCount2 = 4 And PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthPF Then
+                            If cTeam.GetSubMatrix(lCount2, 22) = 0 Then
+                                cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), lCount2, 22)
                                 lCount2 = 5
                             End If
-                        ElseIf lCount2 = 5 And PlayerList.Item(cHME.GetDepthChart(lCount)).DepthC Then
-                            If cHME.GetSubMatrix(lCount2, 22) = 0 Then
-                                cHME.SetSubMatrix(cHME.GetDepthChart(lCount), lCount2, 22)
+                        ElseIf lCount2 = 5 And PlayerList.Item(cTeam.GetDepthChart(lCount)).DepthC Then
+                            If cTeam.GetSubMatrix(lCount2, 22) = 0 Then
+                                cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount), lCount2, 22)
                                 lCount2 = 5
                             End If
                         End If
@@ -919,15 +919,15 @@ Public Class CRosterSetup
         'Finally go through and assign a player at each open spot, even if they aren't qualified
         For lCount = 1 To 5
             ' This takes any player not already in column 22, again starting from the deepest.
-            If cHME.GetSubMatrix(lCount, 22) = 0 Then
+            If cTeam.GetSubMatrix(lCount, 22) = 0 Then
                 For lCount2 = lNumPlayers To 1 Step -1
-                    If cHME.GetDepthChart(lCount2) > 0 Then
+                    If cTeam.GetDepthChart(lCount2) > 0 Then
                         bCheck = True
                         For lCount3 = 1 To 5
-                            If cHME.GetSubMatrix(lCount3, 22) = cHME.GetDepthChart(lCount2) Then bCheck = False
+                            If cTeam.GetSubMatrix(lCount3, 22) = cTeam.GetDepthChart(lCount2) Then bCheck = False
                         Next lCount3
                         If bCheck Then
-                            cHME.SetSubMatrix(cHME.GetDepthChart(lCount2), lCount, 22)
+                            cTeam.SetSubMatrix(cTeam.GetDepthChart(lCount2), lCount, 22)
                             lCount2 = 1
                         End If
                     End If

@@ -21,7 +21,7 @@ Partial Public Class CSimEngine
         Dim PlayerOfGameID(2) As Integer 'bestpir, bestplayer, bestteam
         Dim Tourney As Integer
         Dim StatList As New List(Of insertParameterSQLite)
-        Dim Ft As Integer
+        Dim iDoubleFigures As Integer
         Dim iTeam As Integer
         Dim iVisitor As Integer
         ' HomeID and VisitorID are captured here and used only for UpdateDB and championship
@@ -288,8 +288,8 @@ Partial Public Class CSimEngine
                 ' The schedule is indexed by GameDate - 196, and the game log below stores the
                 ' same offset as its date, so the two must change together. Example: GameDate 240
                 ' reads day 44. The loop runs from 1 to the day's count.
-                Dim PWS As Integer = ScheduleList(ModGlobals.League.GameDate - 196).Count
-                For i = 1 To PWS
+                Dim iGamesToday As Integer = ScheduleList(ModGlobals.League.GameDate - 196).Count
+                For i = 1 To iGamesToday
                     If ScheduleList(ModGlobals.League.GameDate - 196)(i).Home = mTeam(0).TeamID And ScheduleList(ModGlobals.League.GameDate - 196)(i).Visitor = mTeam(1).TeamID Then
                         ' Tourney is set only here, and only when Tournament is true. Otherwise it
                         ' stays 0 and no branch of the UpdateDB chain below matches.
@@ -541,7 +541,7 @@ Partial Public Class CSimEngine
                     For j = 1 To mTeam(i).NumPlayers
                         With CurrentStatsList(mPlayers(i, j).PlayerID)
                             'Player
-                            Ft = 0
+                            iDoubleFigures = 0
                             ' GamesPlayedIn is set to 1 only for players with seconds on court,
                             ' and G below adds it. WeekG and MonthG are counted only in this
                             ' branch.
@@ -608,20 +608,20 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Fouls = 5 Then .DQ = .DQ + 1
 
                             'DOUBLE/TRIPLE DOUBLE
-                            If mStats(i, j).Points >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Assists >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Steals >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
-                            ' Ft counts the categories with 10 or more among points, rebounds,
+                            If mStats(i, j).Points >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Assists >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Steals >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Blocks >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            ' iDoubleFigures counts the categories with 10 or more among points, rebounds,
                             ' assists, steals and blocks. Two makes a double-double. Three or more
                             ' makes a triple-double and also counts as a double-double. Both the
                             ' per-competition entry and the career PlayerList entry are updated.
-                            ' Example: 12 points, 11 rebounds and 4 assists give Ft = 2.
-                            If Ft = 2 Then
+                            ' Example: 12 points, 11 rebounds and 4 assists give iDoubleFigures = 2.
+                            If iDoubleFigures = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                            ElseIf Ft >= 3 Then
+                            ElseIf iDoubleFigures >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
@@ -757,7 +757,7 @@ Partial Public Class CSimEngine
                         With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 1
-                            Ft = 0
+                            iDoubleFigures = 0
                             If mStats(i, j).SecondsPlayed > 0 Then
                                 mStats(i, j).GamesPlayedIn = 1
                                 If mStats(i, j).SecondsPlayed > 60 Then
@@ -811,15 +811,15 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Fouls = 5 Then .DQ = .DQ + 1
 
                             'DOUBLE/TRIPLE DOUBLE
-                            If mStats(i, j).Points >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Assists >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Steals >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
-                            If Ft = 2 Then
+                            If mStats(i, j).Points >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Assists >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Steals >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Blocks >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If iDoubleFigures = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                            ElseIf Ft >= 3 Then
+                            ElseIf iDoubleFigures >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
@@ -887,7 +887,7 @@ Partial Public Class CSimEngine
                         With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 2 'MATCH With CONST STATS
-                            Ft = 0
+                            iDoubleFigures = 0
                             If mStats(i, j).SecondsPlayed > 0 Then
                                 mStats(i, j).GamesPlayedIn = 1
                                 If mStats(i, j).SecondsPlayed > 60 Then
@@ -941,15 +941,15 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Fouls = 5 Then .DQ = .DQ + 1
 
                             'DOUBLE/TRIPLE DOUBLE
-                            If mStats(i, j).Points >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Assists >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Steals >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
-                            If Ft = 2 Then
+                            If mStats(i, j).Points >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Assists >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Steals >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Blocks >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If iDoubleFigures = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                            ElseIf Ft >= 3 Then
+                            ElseIf iDoubleFigures >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
@@ -1019,7 +1019,7 @@ Partial Public Class CSimEngine
                         With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 3
-                            Ft = 0
+                            iDoubleFigures = 0
                             If mStats(i, j).SecondsPlayed > 0 Then
                                 mStats(i, j).GamesPlayedIn = 1
                                 If mStats(i, j).SecondsPlayed > 60 Then
@@ -1073,15 +1073,15 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Fouls = 5 Then .DQ = .DQ + 1
 
                             'DOUBLE/TRIPLE DOUBLE
-                            If mStats(i, j).Points >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Assists >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Steals >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
-                            If Ft = 2 Then
+                            If mStats(i, j).Points >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Assists >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Steals >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Blocks >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If iDoubleFigures = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                            ElseIf Ft >= 3 Then
+                            ElseIf iDoubleFigures >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
@@ -1146,7 +1146,7 @@ Partial Public Class CSimEngine
                         With TourneyStatsList(mPlayers(i, j).PlayerID)
                             'Player
                             .TournamentID = 4
-                            Ft = 0
+                            iDoubleFigures = 0
                             If mStats(i, j).SecondsPlayed > 0 Then
                                 mStats(i, j).GamesPlayedIn = 1
                                 If mStats(i, j).SecondsPlayed > 60 Then
@@ -1201,15 +1201,15 @@ Partial Public Class CSimEngine
                             If mStats(i, j).Fouls = 5 Then .DQ = .DQ + 1
 
                             'DOUBLE/TRIPLE DOUBLE
-                            If mStats(i, j).Points >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Assists >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Steals >= 10 Then Ft = Ft + 1
-                            If mStats(i, j).Blocks >= 10 Then Ft = Ft + 1
-                            If Ft = 2 Then
+                            If mStats(i, j).Points >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).ORebs + mStats(i, j).DRebs >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Assists >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Steals >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If mStats(i, j).Blocks >= 10 Then iDoubleFigures = iDoubleFigures + 1
+                            If iDoubleFigures = 2 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1
-                            ElseIf Ft >= 3 Then
+                            ElseIf iDoubleFigures >= 3 Then
                                 .DoubleDoubles = .DoubleDoubles + 1
                                 .TripleDoubles = .TripleDoubles + 1
                                 PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles = PlayerList(mPlayers(i, j).PlayerID).DoubleDoubles + 1

@@ -205,7 +205,7 @@ Partial Public Class CSimEngine
         ' for its team. The end of this routine writes them back crossed.
         Dim intDefense(4) As Integer
         Dim intOffense(4) As Integer
-        Dim bFounded(5) As Boolean
+        Dim bFound(5) As Boolean
         mWorking.PotentialAssistBy = 0
         intBack = 0
         ' intBack is the defender who gets back. For sets up to 6 it is the first player found
@@ -236,15 +236,15 @@ Partial Public Class CSimEngine
         ' Set 10 forces the outlet pass by fixing the roll at 1.
         If mPossession.DefenseSet = 10 Then intX = 1
         If intX < 85 Then
-            ' bFounded(5) serves here only as a loop flag; the array is cleared again before its
+            ' bFound(5) serves here only as a loop flag; the array is cleared again before its
             ' use below.
-            bFounded(5) = False
+            bFound(5) = False
             If mPossession.DefenseSet <= 6 Then
-                Do While bFounded(5) = False
+                Do While bFound(5) = False
                     ' Rerolls until the receiver is a different slot from the ball handler.
                     intZ = RandomRange(1, 5)
                     If intZ <> mWorking.PlayerWithBall Then
-                        bFounded(5) = True
+                        bFound(5) = True
                     End If
                 Loop
             ElseIf mPossession.DefenseSet <= 9 Then
@@ -267,27 +267,27 @@ Partial Public Class CSimEngine
         Next intX
         If mPossession.DefenseSet <= 6 Then
             ' Each of the two passes takes a different branch, because Defenders is 0 or 1.
-            ' bFounded is cleared per pass so a player listed in several slots is taken once.
+            ' bFound is cleared per pass so a player listed in several slots is taken once.
             ' Excluding intBack or the ball handler leaves at most four players, and any unfilled
             ' entry stays 0. Slot 16 is not scanned.
             For intX = 0 To 1
                 For intY = 1 To 5
-                    bFounded(intY) = False
+                    bFound(intY) = False
                 Next intY
                 intZ = 0
                 For intY = 1 To 15
                     If mWorking.Defenders = intX Then
                         If mWorking.OffenseLocation(intY) > 0 And mWorking.OffenseLocation(intY) <> intBack Then
-                            If bFounded(mWorking.OffenseLocation(intY)) = False Then
-                                bFounded(mWorking.OffenseLocation(intY)) = True
+                            If bFound(mWorking.OffenseLocation(intY)) = False Then
+                                bFound(mWorking.OffenseLocation(intY)) = True
                                 intZ = intZ + 1
                                 intOffense(intZ) = mWorking.OffenseLocation(intY)
                             End If
                         End If
                     Else
                         If mWorking.DefenseLocation(intY) > 0 And mWorking.DefenseLocation(intY) <> mWorking.PlayerWithBall Then
-                            If bFounded(mWorking.DefenseLocation(intY)) = False Then
-                                bFounded(mWorking.DefenseLocation(intY)) = True
+                            If bFound(mWorking.DefenseLocation(intY)) = False Then
+                                bFound(mWorking.DefenseLocation(intY)) = True
                                 intZ = intZ + 1
                                 intDefense(intZ) = mWorking.DefenseLocation(intY)
                             End If

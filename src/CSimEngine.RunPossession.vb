@@ -21,7 +21,7 @@ Partial Public Class CSimEngine
 
         Dim iScoreAdv As Integer
         Dim ScoreDiffLine As Integer = 100
-        Dim GameClockEditted As Integer
+        Dim SubColumn As Integer
 
         Dim bBlowout As Boolean = False
 
@@ -90,14 +90,14 @@ Partial Public Class CSimEngine
             PossessionsPerHalf = 10
         End If
 
-        GameClockEditted = 0
+        SubColumn = 0
 
         ' Plan column is (Half - 1) * 10 + slot, so columns 1-10 cover the first half and 11-20
         ' the second. For example, Half 2 with 7 minutes left gives 10 + 7 = 17. Overtime uses
         ' column 21 and a blowout uses column 22.
-        GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+        SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
         If mWorking.Half > 2 Then
-            GameClockEditted = 21
+            SubColumn = 21
         ElseIf mWorking.Half = 2 And mWorking.Minutes <= 4 Then
             Dim iBlowoutKeep As Integer
             If mWorking.Minutes <= 1 Then
@@ -107,13 +107,13 @@ Partial Public Class CSimEngine
             End If
 
             If bBlowoutOn Then
-                GameClockEditted = 22
+                SubColumn = 22
                 ' bBlowout stays False here, so the per-team checks below leave column 22 in place
                 ' for both teams.
                 bBlowout = False
             Else
                 If mWorking.ScoreHome - mWorking.ScoreAway >= iBlowoutKeep Or mWorking.ScoreAway - mWorking.ScoreHome >= iBlowoutKeep Then
-                    GameClockEditted = 22
+                    SubColumn = 22
                     bBlowout = False
                     bBlowoutOn = True
                 End If
@@ -141,16 +141,16 @@ Partial Public Class CSimEngine
         ' need to check the player that has the ball
         If ShootingPlayer > 0 And ((ShootingTeam = 0 And HomeControl = 0) Or (ShootingTeam = 1 And VisitorControl = 0)) Then
             bHaveSub_Pos = False
-            ' GameClockEditted is recomputed per team, because in a blowout only the leading team
+            ' SubColumn is recomputed per team, because in a blowout only the leading team
             ' uses column 22.
             If bBlowout And ScoreDiffLine = ShootingTeam Then
-                GameClockEditted = 22
+                SubColumn = 22
             ElseIf bBlowout And ScoreDiffLine <> ShootingTeam Then
-                GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+                SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
             End If
 
             For j = 1 To 5
-                If mTeam(ShootingTeam).SubMatrix(j, GameClockEditted) = mInGame(ShootingTeam, ShootingPlayer).PlayerID Then
+                If mTeam(ShootingTeam).SubMatrix(j, SubColumn) = mInGame(ShootingTeam, ShootingPlayer).PlayerID Then
                     bHaveSub_Pos = True
                     intLineup(ShootingTeam, j) = mInGame(ShootingTeam, ShootingPlayer).PlayerID
                     ShootingPlayer = j
@@ -166,9 +166,9 @@ Partial Public Class CSimEngine
         For t = 0 To 1
             If (t = 0 And HomeControl = 0) Or (t = 1 And VisitorControl = 0) Then
                 If bBlowout And ScoreDiffLine = t Then
-                    GameClockEditted = 22
+                    SubColumn = 22
                 ElseIf bBlowout And ScoreDiffLine <> t Then
-                    GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+                    SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
                 End If
 
                 ' First pass: take the plan's player for each slot unless he is in foul trouble or
@@ -176,9 +176,9 @@ Partial Public Class CSimEngine
                 For j = 1 To 5
                     If intLineup(t, j) = 0 Then
 
-                        If Not IsInFoulTrouble(t, mTeam(t).SubMatrix(j, GameClockEditted)) Then
-                            If Not IsPlayerTired(t, mTeam(t).SubMatrix(j, GameClockEditted)) Then
-                                intLineup(t, j) = mTeam(t).SubMatrix(j, GameClockEditted)
+                        If Not IsInFoulTrouble(t, mTeam(t).SubMatrix(j, SubColumn)) Then
+                            If Not IsPlayerTired(t, mTeam(t).SubMatrix(j, SubColumn)) Then
+                                intLineup(t, j) = mTeam(t).SubMatrix(j, SubColumn)
                             End If
                         End If
                     End If
@@ -190,9 +190,9 @@ Partial Public Class CSimEngine
         For t = 0 To 1
             If (t = 0 And HomeControl = 0) Or (t = 1 And VisitorControl = 0) Then
                 If bBlowout And ScoreDiffLine = t Then
-                    GameClockEditted = 22
+                    SubColumn = 22
                 ElseIf bBlowout And ScoreDiffLine <> t Then
-                    GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+                    SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
                 End If
                 For j = 1 To 5
                     If intLineup(t, j) = 0 Then
@@ -220,9 +220,9 @@ Partial Public Class CSimEngine
         For t = 0 To 1
             If (t = 0 And HomeControl = 0) Or (t = 1 And VisitorControl = 0) Then
                 If bBlowout And ScoreDiffLine = t Then
-                    GameClockEditted = 22
+                    SubColumn = 22
                 ElseIf bBlowout And ScoreDiffLine <> t Then
-                    GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+                    SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
                 End If
                 For j = 1 To 5
                     If intLineup(t, j) = 0 Then
@@ -248,9 +248,9 @@ Partial Public Class CSimEngine
         For t = 0 To 1
             If (t = 0 And HomeControl = 0) Or (t = 1 And VisitorControl = 0) Then
                 If bBlowout And ScoreDiffLine = t Then
-                    GameClockEditted = 22
+                    SubColumn = 22
                 ElseIf bBlowout And ScoreDiffLine <> t Then
-                    GameClockEditted = (mWorking.Half - 1) * 10 + PossessionsPerHalf
+                    SubColumn = (mWorking.Half - 1) * 10 + PossessionsPerHalf
                 End If
                 For j = 1 To 5
                     If intLineup(t, j) = 0 Then
@@ -404,7 +404,7 @@ Partial Public Class CSimEngine
                             End If
                             mPossession.PlayFlag = "NewH"
                         Else
-                            sGamePBP = sGamePBP & "<br>That's the end of the game.<br>The final score is " & mTeam(0).SchoolName & " " & CStr(.ScoreHome) & " and " & mTeam(1).SchoolName & " " & CStr(.ScoreAway) & "<br><br>"
+                            sGamePBP = sGamePBP & "<br>That's the end of the game.<br>The final score is " & mTeam(0).SchoolName & " " & .ScoreHome & " and " & mTeam(1).SchoolName & " " & .ScoreAway & "<br><br>"
                             mPossession.PlayFlag = "EndGame"
                         End If
                     End If

@@ -15,7 +15,7 @@ Partial Public Class CSimEngine
 		Dim SwitchPossessionHere As Boolean
 		Dim ContinuePossessionHere As Boolean
 
-		Dim ReturnMe As Boolean
+		Dim bTenSeconds As Boolean
 
 		Dim j As Integer
 		Dim Check As Integer
@@ -66,7 +66,7 @@ Partial Public Class CSimEngine
 							' end the possession.
 							If TurnOver = False And mWorking.FoulOnPlay = False Then
 								SwitchPossessionHere = CheckForOffenseMistake()
-								If SwitchPossessionHere = False Then ReturnMe = CheckForTenSeconds()
+								If SwitchPossessionHere = False Then bTenSeconds = CheckForTenSeconds()
 							End If
 
 							If TurnOver = True And mWorking.FoulOnPlay = False Then   'Stolen!
@@ -87,12 +87,12 @@ Partial Public Class CSimEngine
 								NewPossession()
 								mWorking.BallPosition = 1
 								mPossession.PlayFlag = "ContinuePossession"
-							ElseIf TurnOver = False And ReturnMe = True And mWorking.FoulOnPlay = False Then
+							ElseIf TurnOver = False And bTenSeconds = True And mWorking.FoulOnPlay = False Then
 								TurnoverBall()
 								NewPossession()
 								mWorking.BallPosition = 1
 								mPossession.PlayFlag = "ContinuePossession"
-							ElseIf TurnOver = False And SwitchPossessionHere = False And ReturnMe = False And mWorking.FoulOnPlay = False Then   'Did not turn the ball over; advance the ball
+							ElseIf TurnOver = False And SwitchPossessionHere = False And bTenSeconds = False And mWorking.FoulOnPlay = False Then   'Did not turn the ball over; advance the ball
 								mWorking.BallPosition = 1
 								mPossession.PlayFlag = "DetermineAction"
 								DisplayPBP("BallUp")

@@ -736,9 +736,9 @@ Public Class CTransfers
         Dim X, Y, A, C, Z(5), iPrestige As Integer
         Dim bNoInjured As Boolean
         Dim iInjured, iLowDamage, iHighDamage As Integer
-        Dim iSearchDamage, iSearchPlayer, iScoreValue, iScoreWinner, iRandomValue As Integer
+        Dim iSearchTransfer, iSearchPlayer, iScoreValue, iScoreWinner, iRandomValue As Integer
         ' Sized for at most 1500 transfer entries and 363 teams; index 0 is unused.
-        Dim iSaveDam(1500), iSaveTeam(363), iPSort(363), K As Integer
+        Dim iBestOffer(1500), iSaveTeam(363), iPSort(363), K As Integer
 
         For X = 1 To TeamList.Count
             iSaveTeam(X) = 0
@@ -763,10 +763,10 @@ Public Class CTransfers
                 End If
             Next Y
         Next
-        ' iSaveDam(C) holds the highest prestige sum of any team that offered to transfer entry C
+        ' iBestOffer(C) holds the highest prestige sum of any team that offered to transfer entry C
         ' during this call.
         For X = 1 To 1500
-            iSaveDam(X) = 0
+            iBestOffer(X) = 0
         Next X
         For X = 1 To TeamList.Count
             If TeamList.Item(iSaveTeam(X)).HumanOwned = False Or League.AutoOffseason = True Or CoachList.Item(TeamList.Item(iSaveTeam(X)).GetCoachID(1)).IsHuman = False Then
@@ -833,7 +833,7 @@ Public Class CTransfers
                 If TeamList.Item(iSaveTeam(X)).ScholarshipsAvail > 0 Then
                     For Y = 1 To TeamList.Item(iSaveTeam(X)).ScholarshipsAvail
                         iSearchPlayer = 0
-                        iSearchDamage = 0
+                        iSearchTransfer = 0
                         iScoreWinner = -1000
                         ' Y counts offers made in this call, so roster plus offers never passes
                         ' 15. Without the portal each offer also raises iInjured, so a team makes
@@ -861,7 +861,7 @@ Public Class CTransfers
                                     ' a clearly stronger team only if it is his first choice.
                                     ' Example: a recorded 80 against a team at 70 gives 70 + 7 =
                                     ' 77 < 80, so that team is skipped unless it is ranked first.
-                                    If iPrestige + Int(iPrestige / 10) < iSaveDam(C) Then
+                                    If iPrestige + Int(iPrestige / 10) < iBestOffer(C) Then
                                         If TransferList.Item(C).GetTopTen(1) <> iSaveTeam(X) Then
                                             bNoInjured = False
                                         End If
@@ -900,7 +900,7 @@ Public Class CTransfers
                                         If .CreditsPot + iRandomValue + iScoreValue > iScoreWinner Then
                                             iScoreWinner = .CreditsPot + iRandomValue + iScoreValue
                                             iSearchPlayer = TransferList.Item(C).PlayerID
-                                            iSearchDamage = C
+                                            iSearchTransfer = C
                                         End If
                                     End If
                                 End With
@@ -908,14 +908,14 @@ Public Class CTransfers
                             If iSearchPlayer > 0 Then
                                 TeamList.Item(iSaveTeam(X)).ScholarshipsAvail = TeamList.Item(iSaveTeam(X)).ScholarshipsAvail - 1
                                 Z(PlayerList.Item(iSearchPlayer).Position) = Z(PlayerList.Item(iSearchPlayer).Position) + 1
-                                TransferList.Item(iSearchDamage).SetScholarshipOffer(True, TeamList.Item(iSaveTeam(X)).TeamID)
+                                TransferList.Item(iSearchTransfer).SetScholarshipOffer(True, TeamList.Item(iSaveTeam(X)).TeamID)
                                 If League.UseTransferPortal = False Then
                                     iInjured = iInjured + 1
                                 End If
                                 ' Keeps the highest prestige offer seen for this entry, which the
                                 ' check above uses against later, lower teams.
-                                If iPrestige > iSaveDam(iSearchDamage) Then
-                                    iSaveDam(iSearchDamage) = iPrestige
+                                If iPrestige > iBestOffer(iSearchTransfer) Then
+                                    iBestOffer(iSearchTransfer) = iPrestige
                                 End If
                             End If
                         End If
@@ -933,7 +933,7 @@ Public Class CTransfers
         Dim rl As New CRosterSetup
         Dim X, Y, A, B, C, Z, BB, iBestPoints As Integer
         Dim bFound As Boolean
-        Dim iTopDamage(10), iTopID(10) As Integer
+        Dim iTopValue(10), iTopID(10) As Integer
         Dim params As New List(Of insertParameterSQLite)
         Dim sSQL, sBody As String
         Dim iSaveTeam(363) As Integer
@@ -1342,25 +1342,25 @@ Public Class CTransfers
         For X = 1 To TeamList.Count
             iSaveTeam(X) = 0
             For Y = 1 To 10
-                iTopDamage(Y) = 0
+                iTopValue(Y) = 0
             Next Y
             For Y = 1 To TeamList.Item(X).NumPlayers 'find top 5 credit players
                 For Z = 1 To 6
-                    If PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits > iTopDamage(Z) Then
+                    If PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits > iTopValue(Z) Then
                         For BB = 6 To Z + 1 Step -1
-                            iTopDamage(BB) = iTopDamage(BB - 1)
+                            iTopValue(BB) = iTopValue(BB - 1)
                         Next BB
-                        iTopDamage(Z) = PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits
+                        iTopValue(Z) = PlayerList.Item(TeamList.Item(X).GetCurrentPlayers(Y)).Credits
                         Z = 6
                     End If
                 Next Z
             Next Y
-            iSaveTeam(X) = iTopDamage(6)
+            iSaveTeam(X) = iTopValue(6)
         Next X
         'check those sorted values to see if valid and store
         For X = 1 To TransferList.Count 'sort the top 10 values for each player offer
             For Y = 1 To 10
-                iTopDamage(Y) = 0
+                iTopValue(Y) = 0
                 iTopID(Y) = 0
             Next Y
 
@@ -1387,12 +1387,12 @@ Public Class CTransfers
                             TransferList.Item(X).SetPointsSpent(Int(TransferList.Item(X).GetPointsSpent(Y) * 0.5), Y)
                         End If
                         For Z = 1 To 10
-                            If TransferList.Item(X).GetPointsSpent(Y) > iTopDamage(Z) Then
+                            If TransferList.Item(X).GetPointsSpent(Y) > iTopValue(Z) Then
                                 For BB = 10 To Z + 1 Step -1
-                                    iTopDamage(BB) = iTopDamage(BB - 1)
+                                    iTopValue(BB) = iTopValue(BB - 1)
                                     iTopID(BB) = iTopID(BB - 1)
                                 Next BB
-                                iTopDamage(Z) = TransferList.Item(X).GetPointsSpent(Y)
+                                iTopValue(Z) = TransferList.Item(X).GetPointsSpent(Y)
                                 iTopID(Z) = TeamList.Item(Y).TeamID
                                 Z = 10
                             End If
