@@ -12,8 +12,8 @@ Partial Public Class gamescreen
     ''' </summary>
     Public Function loadMotivatePlayers(webui As WebUI, jsonObj As Object) As Object
         Dim StartIdx As Integer
-        Dim StaffPlayedWon As Integer
-        Dim StaffPlayedLost As Integer
+        Dim GoodRollMax As Integer
+        Dim BadRollMin As Integer
 
         Dim Team As Integer
         Dim Strategy As Integer
@@ -207,20 +207,20 @@ Partial Public Class gamescreen
                         ' Personality 85 gives a boost on 30 or under and a drop on 80 or over;
                         ' Personality 10 gives 15 and 60. If StaffID matches no player, both stay
                         ' 0 and none of the single-player branches changes anyone.
-                        StaffPlayedWon = 30
-                        StaffPlayedLost = 80
+                        GoodRollMax = 30
+                        BadRollMin = 80
                     ElseIf PlayerList(mPlayers(Team, StartIdx).PlayerID).Personality >= 60 Then
-                        StaffPlayedWon = 25
-                        StaffPlayedLost = 70
+                        GoodRollMax = 25
+                        BadRollMin = 70
                     ElseIf PlayerList(mPlayers(Team, StartIdx).PlayerID).Personality >= 40 Then
-                        StaffPlayedWon = 20
-                        StaffPlayedLost = 70
+                        GoodRollMax = 20
+                        BadRollMin = 70
                     ElseIf PlayerList(mPlayers(Team, StartIdx).PlayerID).Personality >= 20 Then
-                        StaffPlayedWon = 20
-                        StaffPlayedLost = 65
+                        GoodRollMax = 20
+                        BadRollMin = 65
                     Else
-                        StaffPlayedWon = 15
-                        StaffPlayedLost = 60
+                        GoodRollMax = 15
+                        BadRollMin = 60
                     End If
                 End If
             Next
@@ -228,7 +228,7 @@ Partial Public Class gamescreen
             If Strategy = 1 Then
                 If mTeam(Team).MotivatesUsed(Strategy) <= 2 Then
                     AttChng = RandomRange(1, 100)
-                    If AttChng <= StaffPlayedWon Then
+                    If AttChng <= GoodRollMax Then
                         For StartIdx = 1 To mTeam(Team).NumPlayers
                             If mPlayers(Team, StartIdx).PlayerID = StaffID Then
                                 strExp = mPlayers(Team, StartIdx).FirstName & " is really fired up!"
@@ -246,7 +246,7 @@ Partial Public Class gamescreen
                                 mPlayers(Team, StartIdx).Rating_Steal = Int(mPlayers(Team, StartIdx).Rating_Steal * 1.05)
                             End If
                         Next
-                    ElseIf AttChng >= StaffPlayedLost Then
+                    ElseIf AttChng >= BadRollMin Then
                         For StartIdx = 1 To mTeam(Team).NumPlayers
                             If mPlayers(Team, StartIdx).PlayerID = StaffID Then
                                 strExp = mPlayers(Team, StartIdx).FirstName & " has tuned you out!"
@@ -295,7 +295,7 @@ Partial Public Class gamescreen
             ElseIf Strategy = 2 Then
                 If mTeam(Team).MotivatesUsed(Strategy) <= 5 Then
                     AttChng = RandomRange(1, 100)
-                    If AttChng <= StaffPlayedWon Then
+                    If AttChng <= GoodRollMax Then
                         For StartIdx = 1 To mTeam(Team).NumPlayers
                             If mPlayers(Team, StartIdx).PlayerID = StaffID Then
                                 strExp = mPlayers(Team, StartIdx).FirstName & " nods along in agreement!"
@@ -313,7 +313,7 @@ Partial Public Class gamescreen
                                 mPlayers(Team, StartIdx).Rating_Steal = Int(mPlayers(Team, StartIdx).Rating_Steal * 1.03)
                             End If
                         Next
-                    ElseIf AttChng >= StaffPlayedLost + 20 Then
+                    ElseIf AttChng >= BadRollMin + 20 Then
                         For StartIdx = 1 To mTeam(Team).NumPlayers
                             If mPlayers(Team, StartIdx).PlayerID = StaffID Then
                                 strExp = mPlayers(Team, StartIdx).FirstName & " seems less motivated."
@@ -350,8 +350,8 @@ Partial Public Class gamescreen
                 If mTeam(Team).MotivatesUsed(Strategy) <= 10 Then
                     AttChng = RandomRange(1, 100)
                     ' Success here needs a roll five lower than the other approaches:
-                    ' StaffPlayedWon 30 gives 25 or under. This approach has no failing roll.
-                    If AttChng <= StaffPlayedWon - 5 Then
+                    ' GoodRollMax 30 gives 25 or under. This approach has no failing roll.
+                    If AttChng <= GoodRollMax - 5 Then
                         For StartIdx = 1 To mTeam(Team).NumPlayers
                             If mPlayers(Team, StartIdx).PlayerID = StaffID Then
                                 strExp = mPlayers(Team, StartIdx).FirstName & " seems a little more motivated!"

@@ -16,7 +16,7 @@ Partial Public Class gamescreen
         Dim j As Integer
         Dim OTeam As Integer
         Dim OPlayer As Integer
-        Dim DidProg As Integer
+        Dim iTeam As Integer
         Dim MaxValue As Integer
         Dim MaxPoints As Integer
         Dim TourneyNum As Integer
@@ -87,70 +87,70 @@ Partial Public Class gamescreen
             ' The five players on the floor hold the latest ratings and stats, so they are copied
             ' back over their roster entries by PlayerID. Everything after this reads mPlayers and
             ' mStats only, so this copy must come first.
-            For DidProg = 0 To 1
-                For i = 1 To mTeam(DidProg).NumPlayers
+            For iTeam = 0 To 1
+                For i = 1 To mTeam(iTeam).NumPlayers
                     For j = 1 To 5
-                        If mPlayers(DidProg, i).PlayerID = mInGame(DidProg, j).PlayerID Then
-                            mPlayers(DidProg, i) = mInGame(DidProg, j)
-                            mStats(DidProg, i) = mInGameStats(DidProg, j)
+                        If mPlayers(iTeam, i).PlayerID = mInGame(iTeam, j).PlayerID Then
+                            mPlayers(iTeam, i) = mInGame(iTeam, j)
+                            mStats(iTeam, i) = mInGameStats(iTeam, j)
                         End If
                     Next j
                 Next i
-            Next DidProg
+            Next iTeam
 
             MaxValue = 0
             ' The winning side is scanned first so that its best value becomes the bar the other
             ' side must double. Anything but a home lead is treated as a visitor win, here and in
             ' every later win/loss split.
             If mWorking.ScoreHome > mWorking.ScoreAway Then
-                DidProg = 0
-                For i = 1 To mTeam(DidProg).NumPlayers
+                iTeam = 0
+                For i = 1 To mTeam(iTeam).NumPlayers
                     CurVal = 0
                     ' This is the player of the game value: points x2 + offensive and defensive
                     ' rebounds + assists + steals x2 + blocks x2. For example, 20 pts, 8 reb, 3
                     ' ast, 2 stl and 1 blk give 40 + 8 + 3 + 4 + 2 = 57. The strict > means a tie
                     ' keeps the earlier roster slot.
-                    CurVal = (mStats(DidProg, i).Points * 2) + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-                    + mStats(DidProg, i).Assists + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2)
+                    CurVal = (mStats(iTeam, i).Points * 2) + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+                    + mStats(iTeam, i).Assists + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2)
                     If CurVal > MaxValue Then
-                        OTeam = DidProg
+                        OTeam = iTeam
                         OPlayer = i
                         MaxValue = CurVal
                     End If
                 Next i
-                DidProg = 1
-                For i = 1 To mTeam(DidProg).NumPlayers
+                iTeam = 1
+                For i = 1 To mTeam(iTeam).NumPlayers
                     CurVal = 0
-                    CurVal = (mStats(DidProg, i).Points * 2) + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-                     + mStats(DidProg, i).Assists + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2)
+                    CurVal = (mStats(iTeam, i).Points * 2) + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+                     + mStats(iTeam, i).Assists + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2)
                     ' The losing team's player only takes player of the game by more than doubling
                     ' the winner's best value. If the winner's best is 57, the loser needs 115 or
                     ' more. A value exactly double keeps the winner's player.
                     If CurVal > (MaxValue * 2) Then
-                        OTeam = DidProg
+                        OTeam = iTeam
                         OPlayer = i
                         MaxValue = CurVal
                     End If
                 Next i
             Else
-                DidProg = 1
-                For i = 1 To mTeam(DidProg).NumPlayers
+                iTeam = 1
+                For i = 1 To mTeam(iTeam).NumPlayers
                     CurVal = 0
-                    CurVal = (mStats(DidProg, i).Points * 2) + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-                    + mStats(DidProg, i).Assists + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2)
+                    CurVal = (mStats(iTeam, i).Points * 2) + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+                    + mStats(iTeam, i).Assists + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2)
                     If CurVal > MaxValue Then
-                        OTeam = DidProg
+                        OTeam = iTeam
                         OPlayer = i
                         MaxValue = CurVal
                     End If
                 Next i
-                DidProg = 0
-                For i = 1 To mTeam(DidProg).NumPlayers
+                iTeam = 0
+                For i = 1 To mTeam(iTeam).NumPlayers
                     CurVal = 0
-                    CurVal = (mStats(DidProg, i).Points * 2) + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-                     + mStats(DidProg, i).Assists + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2)
+                    CurVal = (mStats(iTeam, i).Points * 2) + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+                     + mStats(iTeam, i).Assists + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2)
                     If CurVal > (MaxValue * 2) Then
-                        OTeam = DidProg
+                        OTeam = iTeam
                         OPlayer = i
                         MaxValue = CurVal
                     End If
@@ -180,15 +180,15 @@ Partial Public Class gamescreen
 
                 ' Career single-game highs are raised only when this game beats them. A tie leaves
                 ' the stored value unchanged.
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        If mStats(DidProg, i).Points > PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighPoints Then PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighPoints = mStats(DidProg, i).Points
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs > PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighRebounds Then PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighRebounds = mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs
-                        If mStats(DidProg, i).Assists > PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighAssists Then PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighAssists = mStats(DidProg, i).Assists
-                        If mStats(DidProg, i).Steals > PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighSteals Then PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighSteals = mStats(DidProg, i).Steals
-                        If mStats(DidProg, i).Blocks > PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighBlocks Then PlayerList.Item(mPlayers(DidProg, i).PlayerID).HighBlocks = mStats(DidProg, i).Blocks
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        If mStats(iTeam, i).Points > PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighPoints Then PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighPoints = mStats(iTeam, i).Points
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs > PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighRebounds Then PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighRebounds = mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs
+                        If mStats(iTeam, i).Assists > PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighAssists Then PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighAssists = mStats(iTeam, i).Assists
+                        If mStats(iTeam, i).Steals > PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighSteals Then PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighSteals = mStats(iTeam, i).Steals
+                        If mStats(iTeam, i).Blocks > PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighBlocks Then PlayerList.Item(mPlayers(iTeam, i).PlayerID).HighBlocks = mStats(iTeam, i).Blocks
                     Next i
-                Next DidProg
+                Next iTeam
 
                 MaxPoints = 0
                 tTopPlayer = 0
@@ -460,18 +460,18 @@ Partial Public Class gamescreen
 
                 ' One clsGameStat per rostered player, including players with no minutes, is added
                 ' to that player's game list.
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
                         xStat = New clsGameStat
-                        xStat.PlayerID = mPlayers(DidProg, i).PlayerID
+                        xStat.PlayerID = mPlayers(iTeam, i).PlayerID
                         ' GameDate is stored with the same 196 offset used for ScheduleList, so
                         ' game logs and schedule slots share one index.
                         xStat.GameDate = League.GameDate - 196
 
                         xStat.SetGameID(GamePlayedID)
-                        xStat.SetTeam(mTeam(DidProg).SchoolName)
-                        xStat.TeamID = mTeam(DidProg).TeamID
-                        If DidProg = 0 Then
+                        xStat.SetTeam(mTeam(iTeam).SchoolName)
+                        xStat.TeamID = mTeam(iTeam).TeamID
+                        If iTeam = 0 Then
                             xStat.SetOpponent(mTeam(1).SchoolName)
                             xStat.OpponentID = mTeam(1).TeamID
                         Else
@@ -486,58 +486,58 @@ Partial Public Class gamescreen
                         ' Box score minutes round down from seconds. Any time from 1 to 60 seconds
                         ' counts as 1 minute and 0 seconds as 0, so 95 s gives 1 and 125 s gives
                         ' 2.
-                        If mStats(DidProg, i).SecondsPlayed > 60 Then
-                            xStat.Minutes = Int(mStats(DidProg, i).SecondsPlayed / 60)
-                        ElseIf mStats(DidProg, i).SecondsPlayed > 0 Then
+                        If mStats(iTeam, i).SecondsPlayed > 60 Then
+                            xStat.Minutes = Int(mStats(iTeam, i).SecondsPlayed / 60)
+                        ElseIf mStats(iTeam, i).SecondsPlayed > 0 Then
                             xStat.Minutes = 1
                         Else
                             xStat.Minutes = 0
                         End If
-                        xStat.FGA = mStats(DidProg, i).FGA
-                        xStat.FGM = mStats(DidProg, i).FGM
-                        xStat.FTA = mStats(DidProg, i).FTA
-                        xStat.FTM = mStats(DidProg, i).FTM
-                        xStat.FG3PA = mStats(DidProg, i).FGA3
-                        xStat.FG3PM = mStats(DidProg, i).FGM3
-                        xStat.Points = mStats(DidProg, i).Points
-                        xStat.ORebs = mStats(DidProg, i).ORebs
-                        xStat.DRebs = mStats(DidProg, i).DRebs
-                        xStat.Assists = mStats(DidProg, i).Assists
-                        xStat.Steals = mStats(DidProg, i).Steals
-                        xStat.Blocks = mStats(DidProg, i).Blocks
-                        xStat.Turnovers = mStats(DidProg, i).Turnovers
-                        xStat.Fouls = mStats(DidProg, i).Fouls
+                        xStat.FGA = mStats(iTeam, i).FGA
+                        xStat.FGM = mStats(iTeam, i).FGM
+                        xStat.FTA = mStats(iTeam, i).FTA
+                        xStat.FTM = mStats(iTeam, i).FTM
+                        xStat.FG3PA = mStats(iTeam, i).FGA3
+                        xStat.FG3PM = mStats(iTeam, i).FGM3
+                        xStat.Points = mStats(iTeam, i).Points
+                        xStat.ORebs = mStats(iTeam, i).ORebs
+                        xStat.DRebs = mStats(iTeam, i).DRebs
+                        xStat.Assists = mStats(iTeam, i).Assists
+                        xStat.Steals = mStats(iTeam, i).Steals
+                        xStat.Blocks = mStats(iTeam, i).Blocks
+                        xStat.Turnovers = mStats(iTeam, i).Turnovers
+                        xStat.Fouls = mStats(iTeam, i).Fouls
                         ' PlusMinus is filled from OnFloor.
-                        xStat.PlusMinus = mStats(DidProg, i).OnFloor
-                        xStat.Position = mPlayers(DidProg, i).Position
+                        xStat.PlusMinus = mStats(iTeam, i).OnFloor
+                        xStat.Position = mPlayers(iTeam, i).Position
                         ' Starter is set only when GamesStarted is exactly 1, and Rookie only when
                         ' Experience is 0. Otherwise both keep whatever a new clsGameStat holds.
-                        If mStats(DidProg, i).GamesStarted = 1 Then xStat.Starter = True
-                        If mPlayers(DidProg, i).Experience = 0 Then xStat.Rookie = True
-                        xStat.StartingPosition = mStats(DidProg, i).StartingPosition
-                        PlayerList.Item(mPlayers(DidProg, i).PlayerID).clsGameStatsList.Add(xStat)
+                        If mStats(iTeam, i).GamesStarted = 1 Then xStat.Starter = True
+                        If mPlayers(iTeam, i).Experience = 0 Then xStat.Rookie = True
+                        xStat.StartingPosition = mStats(iTeam, i).StartingPosition
+                        PlayerList.Item(mPlayers(iTeam, i).PlayerID).clsGameStatsList.Add(xStat)
                     Next i
-                Next DidProg
+                Next iTeam
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
 
 
                         ' A player whose endurance has reached 0 gets an injury when InjuryID is
                         ' below 51. Otherwise, only players not already injured (TimeInjured = 0)
                         ' get the post-game injury roll, so a current injury is not stacked with a
                         ' new one.
-                        If mPlayers(DidProg, i).Rating_Endurance = 0 And mPlayers(DidProg, i).InjuryID < 51 Then
-                            AssignInjury(DidProg, i)
+                        If mPlayers(iTeam, i).Rating_Endurance = 0 And mPlayers(iTeam, i).InjuryID < 51 Then
+                            AssignInjury(iTeam, i)
 
-                        ElseIf PlayerList.Item(mPlayers(DidProg, i).PlayerID).TimeInjured = 0 Then
-                            If PostGameInjury(DidProg, i) = True Then
-                                AssignPostGameInjury(DidProg, i)
+                        ElseIf PlayerList.Item(mPlayers(iTeam, i).PlayerID).TimeInjured = 0 Then
+                            If PostGameInjury(iTeam, i) = True Then
+                                AssignPostGameInjury(iTeam, i)
                             End If
                         End If
 
                     Next i
-                Next DidProg
+                Next iTeam
                 ' Records are checked after career highs, box scores and injuries are written, so
                 ' the check sees this game's final numbers.
                 CheckForRecords()
@@ -566,30 +566,30 @@ Partial Public Class gamescreen
 
                 UpdatePlayerIntangibles()
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        Dim CurrStats As clsStat = CurrentStatsList.Item(mPlayers(DidProg, i).PlayerID)
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        Dim CurrStats As clsStat = CurrentStatsList.Item(mPlayers(iTeam, i).PlayerID)
                         DublDubs = 0
 
 
                         ' GamesPlayedIn is forced to 1 only for players who were on the floor. G
                         ' then adds it, so a player with no seconds adds whatever GamesPlayedIn
                         ' already held. Minutes use the same rounding as the box score.
-                        If mStats(DidProg, i).SecondsPlayed > 0 Then
-                            mStats(DidProg, i).GamesPlayedIn = 1
-                            If mStats(DidProg, i).SecondsPlayed > 60 Then
-                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(DidProg, i).SecondsPlayed / 60)
+                        If mStats(iTeam, i).SecondsPlayed > 0 Then
+                            mStats(iTeam, i).GamesPlayedIn = 1
+                            If mStats(iTeam, i).SecondsPlayed > 60 Then
+                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(iTeam, i).SecondsPlayed / 60)
                             Else
                                 CurrStats.Minutes = CurrStats.Minutes + 1
                             End If
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).WeekG = PlayerList.Item(mPlayers(DidProg, i).PlayerID).WeekG + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).MonthG = PlayerList.Item(mPlayers(DidProg, i).PlayerID).MonthG + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).WeekG = PlayerList.Item(mPlayers(iTeam, i).PlayerID).WeekG + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).MonthG = PlayerList.Item(mPlayers(iTeam, i).PlayerID).MonthG + 1
                         End If
 
-                        CurrStats.G = CurrStats.G + mStats(DidProg, i).GamesPlayedIn
-                        CurrStats.GS = CurrStats.GS + mStats(DidProg, i).GamesStarted
-                        CurrStats.FGA = CurrStats.FGA + mStats(DidProg, i).FGA
-                        CurrStats.FGM = CurrStats.FGM + mStats(DidProg, i).FGM
+                        CurrStats.G = CurrStats.G + mStats(iTeam, i).GamesPlayedIn
+                        CurrStats.GS = CurrStats.GS + mStats(iTeam, i).GamesStarted
+                        CurrStats.FGA = CurrStats.FGA + mStats(iTeam, i).FGA
+                        CurrStats.FGM = CurrStats.FGM + mStats(iTeam, i).FGM
                         ' Shooting percentages are recomputed from cumulative made/attempted and
                         ' set to 0 when there are no attempts. 45 of 100 gives 0.45.
                         If CurrStats.FGA > 0 Then
@@ -598,29 +598,29 @@ Partial Public Class gamescreen
                             CurrStats.FGPct = 0
                         End If
 
-                        CurrStats.FTA = CurrStats.FTA + mStats(DidProg, i).FTA
-                        CurrStats.FTM = CurrStats.FTM + mStats(DidProg, i).FTM
+                        CurrStats.FTA = CurrStats.FTA + mStats(iTeam, i).FTA
+                        CurrStats.FTM = CurrStats.FTM + mStats(iTeam, i).FTM
                         If CurrStats.FTA > 0 Then
                             CurrStats.FTPct = CurrStats.FTM / CurrStats.FTA
                         Else
                             CurrStats.FTPct = 0
                         End If
 
-                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(DidProg, i).FGA3
-                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(DidProg, i).FGM3
+                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(iTeam, i).FGA3
+                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(iTeam, i).FGM3
                         If CurrStats.FG3PA > 0 Then
                             CurrStats.FG3PPct = CurrStats.FG3PM / CurrStats.FG3PA
                         Else
                             CurrStats.FG3PPct = 0
                         End If
-                        CurrStats.Points = CurrStats.Points + mStats(DidProg, i).Points
-                        CurrStats.Assists = CurrStats.Assists + mStats(DidProg, i).Assists
-                        CurrStats.ORebs = CurrStats.ORebs + mStats(DidProg, i).ORebs
-                        CurrStats.DRebs = CurrStats.DRebs + mStats(DidProg, i).DRebs
-                        CurrStats.Steals = CurrStats.Steals + mStats(DidProg, i).Steals
-                        CurrStats.Blocks = CurrStats.Blocks + mStats(DidProg, i).Blocks
-                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(DidProg, i).Turnovers
-                        CurrStats.Fouls = CurrStats.Fouls + mStats(DidProg, i).Fouls
+                        CurrStats.Points = CurrStats.Points + mStats(iTeam, i).Points
+                        CurrStats.Assists = CurrStats.Assists + mStats(iTeam, i).Assists
+                        CurrStats.ORebs = CurrStats.ORebs + mStats(iTeam, i).ORebs
+                        CurrStats.DRebs = CurrStats.DRebs + mStats(iTeam, i).DRebs
+                        CurrStats.Steals = CurrStats.Steals + mStats(iTeam, i).Steals
+                        CurrStats.Blocks = CurrStats.Blocks + mStats(iTeam, i).Blocks
+                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(iTeam, i).Turnovers
+                        CurrStats.Fouls = CurrStats.Fouls + mStats(iTeam, i).Fouls
 
                         ' Per-game averages are recomputed from the running totals after this game
                         ' is added, and only once G is above 0, which avoids dividing by zero.
@@ -637,7 +637,7 @@ Partial Public Class gamescreen
                         End If
 
                         ' A disqualification is counted only at exactly 5 fouls.
-                        If mStats(DidProg, i).Fouls = 5 Then
+                        If mStats(iTeam, i).Fouls = 5 Then
                             CurrStats.DQ = CurrStats.DQ + 1
                         End If
 
@@ -647,52 +647,52 @@ Partial Public Class gamescreen
                         ' triple-double, so 12 pts, 10 reb, 11 ast adds one to each. The player's
                         ' career totals in PlayerList rise alongside the season or tournament
                         ' totals.
-                        If mStats(DidProg, i).Points >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Assists >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Steals >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Blocks >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Points >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Assists >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Steals >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Blocks >= 10 Then DublDubs = DublDubs + 1
 
                         If DublDubs = 2 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
                         ElseIf DublDubs >= 3 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
                             CurrStats.TripleDoubles = CurrStats.TripleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles + 1
                         End If
                         ' Shot location attempts and makes are kept in 16 zones, each added to its
                         ' running total.
                         For j = 1 To 16
-                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(DidProg, i).FGLocA(j), j)
-                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(DidProg, i).FGLocM(j), j)
+                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(iTeam, i).FGLocA(j), j)
+                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(iTeam, i).FGLocM(j), j)
                         Next j
 
-                        CurrStats.Touches = CurrStats.Touches + mStats(DidProg, i).Touches
-                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(DidProg, i).OnFloor
-                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(DidProg, i).OffFloor
+                        CurrStats.Touches = CurrStats.Touches + mStats(iTeam, i).Touches
+                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(iTeam, i).OnFloor
+                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(iTeam, i).OffFloor
 
-                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(DidProg, i).DrivesFaced
-                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(DidProg, i).DrivesStopped
+                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(iTeam, i).DrivesFaced
+                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(iTeam, i).DrivesStopped
 
-                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(DidProg, i).ShotsFaced
-                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(DidProg, i).PointsAllowed
-                        CurrStats.TOForced = CurrStats.TOForced + mStats(DidProg, i).TOForced
+                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(iTeam, i).ShotsFaced
+                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(iTeam, i).PointsAllowed
+                        CurrStats.TOForced = CurrStats.TOForced + mStats(iTeam, i).TOForced
 
-                        CurrStats.Charges = CurrStats.Charges + mStats(DidProg, i).Charges
-                        CurrStats.Techs = CurrStats.Techs + mStats(DidProg, i).Techs
+                        CurrStats.Charges = CurrStats.Charges + mStats(iTeam, i).Charges
+                        CurrStats.Techs = CurrStats.Techs + mStats(iTeam, i).Techs
 
                         ' The weekly and monthly scores use the same weighting as player of the
                         ' game: points x2 + assists + rebounds + steals x2 + blocks x2.
-                        PlayerList.Item(mPlayers(DidProg, i).PlayerID).WeekScore = PlayerList.Item(mPlayers(DidProg, i).PlayerID).WeekScore + ((mStats(DidProg, i).Points * 2) + mStats(DidProg, i).Assists + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-                   + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2))
+                        PlayerList.Item(mPlayers(iTeam, i).PlayerID).WeekScore = PlayerList.Item(mPlayers(iTeam, i).PlayerID).WeekScore + ((mStats(iTeam, i).Points * 2) + mStats(iTeam, i).Assists + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+                   + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2))
 
-                        PlayerList.Item(mPlayers(DidProg, i).PlayerID).MonthScore = PlayerList.Item(mPlayers(DidProg, i).PlayerID).MonthScore + ((mStats(DidProg, i).Points * 2) + mStats(DidProg, i).Assists + mStats(DidProg, i).ORebs + mStats(DidProg, i).DRebs _
-         + (mStats(DidProg, i).Steals * 2) + (mStats(DidProg, i).Blocks * 2))
+                        PlayerList.Item(mPlayers(iTeam, i).PlayerID).MonthScore = PlayerList.Item(mPlayers(iTeam, i).PlayerID).MonthScore + ((mStats(iTeam, i).Points * 2) + mStats(iTeam, i).Assists + mStats(iTeam, i).ORebs + mStats(iTeam, i).DRebs _
+         + (mStats(iTeam, i).Steals * 2) + (mStats(iTeam, i).Blocks * 2))
                         CurrStats = Nothing
                     Next i
-                Next DidProg
+                Next iTeam
 
                 ' Home and away splits are kept here alongside total wins and losses. The
                 ' head-to-head counts are stored per opponent team ID.
@@ -825,9 +825,9 @@ Partial Public Class gamescreen
                 ' totals and home/away splits are not updated for these games.
                 PlayerList.Item(POP).PlayerOfGame = PlayerList.Item(POP).PlayerOfGame + 1
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(DidProg, i).PlayerID)
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(iTeam, i).PlayerID)
 
                         ' TournamentID is overwritten on every game, so the stats row carries the
                         ' ID of the last tournament branch that touched it.
@@ -836,48 +836,48 @@ Partial Public Class gamescreen
                         DublDubs = 0
 
 
-                        If mStats(DidProg, i).SecondsPlayed > 0 Then
-                            mStats(DidProg, i).GamesPlayedIn = 1
-                            If mStats(DidProg, i).SecondsPlayed > 60 Then
-                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(DidProg, i).SecondsPlayed / 60)
+                        If mStats(iTeam, i).SecondsPlayed > 0 Then
+                            mStats(iTeam, i).GamesPlayedIn = 1
+                            If mStats(iTeam, i).SecondsPlayed > 60 Then
+                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(iTeam, i).SecondsPlayed / 60)
                             Else
                                 CurrStats.Minutes = CurrStats.Minutes + 1
                             End If
                         End If
 
-                        CurrStats.G = CurrStats.G + mStats(DidProg, i).GamesPlayedIn
-                        CurrStats.GS = CurrStats.GS + mStats(DidProg, i).GamesStarted
-                        CurrStats.FGA = CurrStats.FGA + mStats(DidProg, i).FGA
-                        CurrStats.FGM = CurrStats.FGM + mStats(DidProg, i).FGM
+                        CurrStats.G = CurrStats.G + mStats(iTeam, i).GamesPlayedIn
+                        CurrStats.GS = CurrStats.GS + mStats(iTeam, i).GamesStarted
+                        CurrStats.FGA = CurrStats.FGA + mStats(iTeam, i).FGA
+                        CurrStats.FGM = CurrStats.FGM + mStats(iTeam, i).FGM
                         If CurrStats.FGA > 0 Then
                             CurrStats.FGPct = CurrStats.FGM / CurrStats.FGA
                         Else
                             CurrStats.FGPct = 0
                         End If
 
-                        CurrStats.FTA = CurrStats.FTA + mStats(DidProg, i).FTA
-                        CurrStats.FTM = CurrStats.FTM + mStats(DidProg, i).FTM
+                        CurrStats.FTA = CurrStats.FTA + mStats(iTeam, i).FTA
+                        CurrStats.FTM = CurrStats.FTM + mStats(iTeam, i).FTM
                         If CurrStats.FTA > 0 Then
                             CurrStats.FTPct = CurrStats.FTM / CurrStats.FTA
                         Else
                             CurrStats.FTPct = 0
                         End If
 
-                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(DidProg, i).FGA3
-                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(DidProg, i).FGM3
+                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(iTeam, i).FGA3
+                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(iTeam, i).FGM3
                         If CurrStats.FG3PA > 0 Then
                             CurrStats.FG3PPct = CurrStats.FG3PM / CurrStats.FG3PA
                         Else
                             CurrStats.FG3PPct = 0
                         End If
-                        CurrStats.Points = CurrStats.Points + mStats(DidProg, i).Points
-                        CurrStats.Assists = CurrStats.Assists + mStats(DidProg, i).Assists
-                        CurrStats.ORebs = CurrStats.ORebs + mStats(DidProg, i).ORebs
-                        CurrStats.DRebs = CurrStats.DRebs + mStats(DidProg, i).DRebs
-                        CurrStats.Steals = CurrStats.Steals + mStats(DidProg, i).Steals
-                        CurrStats.Blocks = CurrStats.Blocks + mStats(DidProg, i).Blocks
-                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(DidProg, i).Turnovers
-                        CurrStats.Fouls = CurrStats.Fouls + mStats(DidProg, i).Fouls
+                        CurrStats.Points = CurrStats.Points + mStats(iTeam, i).Points
+                        CurrStats.Assists = CurrStats.Assists + mStats(iTeam, i).Assists
+                        CurrStats.ORebs = CurrStats.ORebs + mStats(iTeam, i).ORebs
+                        CurrStats.DRebs = CurrStats.DRebs + mStats(iTeam, i).DRebs
+                        CurrStats.Steals = CurrStats.Steals + mStats(iTeam, i).Steals
+                        CurrStats.Blocks = CurrStats.Blocks + mStats(iTeam, i).Blocks
+                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(iTeam, i).Turnovers
+                        CurrStats.Fouls = CurrStats.Fouls + mStats(iTeam, i).Fouls
 
                         If CurrStats.G > 0 Then
                             CurrStats.MPG = CurrStats.Minutes / CurrStats.G
@@ -891,50 +891,50 @@ Partial Public Class gamescreen
                             CurrStats.TOPG = CurrStats.Turnovers / CurrStats.G
                         End If
 
-                        If mStats(DidProg, i).Fouls = 5 Then
+                        If mStats(iTeam, i).Fouls = 5 Then
                             CurrStats.DQ = CurrStats.DQ + 1
                         End If
 
 
-                        If mStats(DidProg, i).Points >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Assists >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Steals >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Blocks >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Points >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Assists >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Steals >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Blocks >= 10 Then DublDubs = DublDubs + 1
 
                         If DublDubs = 2 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
                         ElseIf DublDubs >= 3 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
                             CurrStats.TripleDoubles = CurrStats.TripleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles + 1
                         End If
                         For j = 1 To 16
-                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(DidProg, i).FGLocA(j), j)
-                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(DidProg, i).FGLocM(j), j)
+                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(iTeam, i).FGLocA(j), j)
+                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(iTeam, i).FGLocM(j), j)
                         Next j
 
-                        CurrStats.Touches = CurrStats.Touches + mStats(DidProg, i).Touches
-                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(DidProg, i).OnFloor
-                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(DidProg, i).OffFloor
+                        CurrStats.Touches = CurrStats.Touches + mStats(iTeam, i).Touches
+                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(iTeam, i).OnFloor
+                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(iTeam, i).OffFloor
 
-                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(DidProg, i).DrivesFaced
-                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(DidProg, i).DrivesStopped
+                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(iTeam, i).DrivesFaced
+                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(iTeam, i).DrivesStopped
 
-                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(DidProg, i).ShotsFaced
-                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(DidProg, i).PointsAllowed
-                        CurrStats.TOForced = CurrStats.TOForced + mStats(DidProg, i).TOForced
+                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(iTeam, i).ShotsFaced
+                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(iTeam, i).PointsAllowed
+                        CurrStats.TOForced = CurrStats.TOForced + mStats(iTeam, i).TOForced
 
 
-                        CurrStats.Charges = CurrStats.Charges + mStats(DidProg, i).Charges
-                        CurrStats.Techs = CurrStats.Techs + mStats(DidProg, i).Techs
+                        CurrStats.Charges = CurrStats.Charges + mStats(iTeam, i).Charges
+                        CurrStats.Techs = CurrStats.Techs + mStats(iTeam, i).Techs
 
 
                         CurrStats = Nothing
                     Next i
-                Next DidProg
+                Next iTeam
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
                     TeamList.Item(mTeam(0).TeamID).Wins = TeamList.Item(mTeam(0).TeamID).Wins + 1
@@ -967,57 +967,57 @@ Partial Public Class gamescreen
                 ' Types 31 and 61 add to TourneyStatsList with TournamentID 2.
                 PlayerList.Item(POP).PlayerOfGame = PlayerList.Item(POP).PlayerOfGame + 1
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(DidProg, i).PlayerID)
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(iTeam, i).PlayerID)
 
                         CurrStats.TournamentID = 2
 
                         DublDubs = 0
 
 
-                        If mStats(DidProg, i).SecondsPlayed > 0 Then
-                            mStats(DidProg, i).GamesPlayedIn = 1
-                            If mStats(DidProg, i).SecondsPlayed > 60 Then
-                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(DidProg, i).SecondsPlayed / 60)
+                        If mStats(iTeam, i).SecondsPlayed > 0 Then
+                            mStats(iTeam, i).GamesPlayedIn = 1
+                            If mStats(iTeam, i).SecondsPlayed > 60 Then
+                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(iTeam, i).SecondsPlayed / 60)
                             Else
                                 CurrStats.Minutes = CurrStats.Minutes + 1
                             End If
                         End If
 
-                        CurrStats.G = CurrStats.G + mStats(DidProg, i).GamesPlayedIn
-                        CurrStats.GS = CurrStats.GS + mStats(DidProg, i).GamesStarted
-                        CurrStats.FGA = CurrStats.FGA + mStats(DidProg, i).FGA
-                        CurrStats.FGM = CurrStats.FGM + mStats(DidProg, i).FGM
+                        CurrStats.G = CurrStats.G + mStats(iTeam, i).GamesPlayedIn
+                        CurrStats.GS = CurrStats.GS + mStats(iTeam, i).GamesStarted
+                        CurrStats.FGA = CurrStats.FGA + mStats(iTeam, i).FGA
+                        CurrStats.FGM = CurrStats.FGM + mStats(iTeam, i).FGM
                         If CurrStats.FGA > 0 Then
                             CurrStats.FGPct = CurrStats.FGM / CurrStats.FGA
                         Else
                             CurrStats.FGPct = 0
                         End If
 
-                        CurrStats.FTA = CurrStats.FTA + mStats(DidProg, i).FTA
-                        CurrStats.FTM = CurrStats.FTM + mStats(DidProg, i).FTM
+                        CurrStats.FTA = CurrStats.FTA + mStats(iTeam, i).FTA
+                        CurrStats.FTM = CurrStats.FTM + mStats(iTeam, i).FTM
                         If CurrStats.FTA > 0 Then
                             CurrStats.FTPct = CurrStats.FTM / CurrStats.FTA
                         Else
                             CurrStats.FTPct = 0
                         End If
 
-                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(DidProg, i).FGA3
-                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(DidProg, i).FGM3
+                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(iTeam, i).FGA3
+                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(iTeam, i).FGM3
                         If CurrStats.FG3PA > 0 Then
                             CurrStats.FG3PPct = CurrStats.FG3PM / CurrStats.FG3PA
                         Else
                             CurrStats.FG3PPct = 0
                         End If
-                        CurrStats.Points = CurrStats.Points + mStats(DidProg, i).Points
-                        CurrStats.Assists = CurrStats.Assists + mStats(DidProg, i).Assists
-                        CurrStats.ORebs = CurrStats.ORebs + mStats(DidProg, i).ORebs
-                        CurrStats.DRebs = CurrStats.DRebs + mStats(DidProg, i).DRebs
-                        CurrStats.Steals = CurrStats.Steals + mStats(DidProg, i).Steals
-                        CurrStats.Blocks = CurrStats.Blocks + mStats(DidProg, i).Blocks
-                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(DidProg, i).Turnovers
-                        CurrStats.Fouls = CurrStats.Fouls + mStats(DidProg, i).Fouls
+                        CurrStats.Points = CurrStats.Points + mStats(iTeam, i).Points
+                        CurrStats.Assists = CurrStats.Assists + mStats(iTeam, i).Assists
+                        CurrStats.ORebs = CurrStats.ORebs + mStats(iTeam, i).ORebs
+                        CurrStats.DRebs = CurrStats.DRebs + mStats(iTeam, i).DRebs
+                        CurrStats.Steals = CurrStats.Steals + mStats(iTeam, i).Steals
+                        CurrStats.Blocks = CurrStats.Blocks + mStats(iTeam, i).Blocks
+                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(iTeam, i).Turnovers
+                        CurrStats.Fouls = CurrStats.Fouls + mStats(iTeam, i).Fouls
 
                         If CurrStats.G > 0 Then
                             CurrStats.MPG = CurrStats.Minutes / CurrStats.G
@@ -1031,50 +1031,50 @@ Partial Public Class gamescreen
                             CurrStats.TOPG = CurrStats.Turnovers / CurrStats.G
                         End If
 
-                        If mStats(DidProg, i).Fouls = 5 Then
+                        If mStats(iTeam, i).Fouls = 5 Then
                             CurrStats.DQ = CurrStats.DQ + 1
                         End If
 
 
-                        If mStats(DidProg, i).Points >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Assists >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Steals >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Blocks >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Points >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Assists >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Steals >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Blocks >= 10 Then DublDubs = DublDubs + 1
 
                         If DublDubs = 2 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
                         ElseIf DublDubs >= 3 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
                             CurrStats.TripleDoubles = CurrStats.TripleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles + 1
                         End If
                         For j = 1 To 16
-                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(DidProg, i).FGLocA(j), j)
-                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(DidProg, i).FGLocM(j), j)
+                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(iTeam, i).FGLocA(j), j)
+                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(iTeam, i).FGLocM(j), j)
                         Next j
 
-                        CurrStats.Touches = CurrStats.Touches + mStats(DidProg, i).Touches
-                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(DidProg, i).OnFloor
-                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(DidProg, i).OffFloor
+                        CurrStats.Touches = CurrStats.Touches + mStats(iTeam, i).Touches
+                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(iTeam, i).OnFloor
+                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(iTeam, i).OffFloor
 
-                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(DidProg, i).DrivesFaced
-                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(DidProg, i).DrivesStopped
+                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(iTeam, i).DrivesFaced
+                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(iTeam, i).DrivesStopped
 
-                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(DidProg, i).ShotsFaced
-                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(DidProg, i).PointsAllowed
-                        CurrStats.TOForced = CurrStats.TOForced + mStats(DidProg, i).TOForced
+                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(iTeam, i).ShotsFaced
+                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(iTeam, i).PointsAllowed
+                        CurrStats.TOForced = CurrStats.TOForced + mStats(iTeam, i).TOForced
 
 
-                        CurrStats.Charges = CurrStats.Charges + mStats(DidProg, i).Charges
-                        CurrStats.Techs = CurrStats.Techs + mStats(DidProg, i).Techs
+                        CurrStats.Charges = CurrStats.Charges + mStats(iTeam, i).Charges
+                        CurrStats.Techs = CurrStats.Techs + mStats(iTeam, i).Techs
 
 
                         CurrStats = Nothing
                     Next i
-                Next DidProg
+                Next iTeam
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
                     TeamList.Item(mTeam(0).TeamID).Wins = TeamList.Item(mTeam(0).TeamID).Wins + 1
@@ -1108,57 +1108,57 @@ Partial Public Class gamescreen
                 ' Types 32 and 62 add to TourneyStatsList with TournamentID 3.
                 PlayerList.Item(POP).PlayerOfGame = PlayerList.Item(POP).PlayerOfGame + 1
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(DidProg, i).PlayerID)
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(iTeam, i).PlayerID)
 
                         CurrStats.TournamentID = 3
 
                         DublDubs = 0
 
 
-                        If mStats(DidProg, i).SecondsPlayed > 0 Then
-                            mStats(DidProg, i).GamesPlayedIn = 1
-                            If mStats(DidProg, i).SecondsPlayed > 60 Then
-                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(DidProg, i).SecondsPlayed / 60)
+                        If mStats(iTeam, i).SecondsPlayed > 0 Then
+                            mStats(iTeam, i).GamesPlayedIn = 1
+                            If mStats(iTeam, i).SecondsPlayed > 60 Then
+                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(iTeam, i).SecondsPlayed / 60)
                             Else
                                 CurrStats.Minutes = CurrStats.Minutes + 1
                             End If
                         End If
 
-                        CurrStats.G = CurrStats.G + mStats(DidProg, i).GamesPlayedIn
-                        CurrStats.GS = CurrStats.GS + mStats(DidProg, i).GamesStarted
-                        CurrStats.FGA = CurrStats.FGA + mStats(DidProg, i).FGA
-                        CurrStats.FGM = CurrStats.FGM + mStats(DidProg, i).FGM
+                        CurrStats.G = CurrStats.G + mStats(iTeam, i).GamesPlayedIn
+                        CurrStats.GS = CurrStats.GS + mStats(iTeam, i).GamesStarted
+                        CurrStats.FGA = CurrStats.FGA + mStats(iTeam, i).FGA
+                        CurrStats.FGM = CurrStats.FGM + mStats(iTeam, i).FGM
                         If CurrStats.FGA > 0 Then
                             CurrStats.FGPct = CurrStats.FGM / CurrStats.FGA
                         Else
                             CurrStats.FGPct = 0
                         End If
 
-                        CurrStats.FTA = CurrStats.FTA + mStats(DidProg, i).FTA
-                        CurrStats.FTM = CurrStats.FTM + mStats(DidProg, i).FTM
+                        CurrStats.FTA = CurrStats.FTA + mStats(iTeam, i).FTA
+                        CurrStats.FTM = CurrStats.FTM + mStats(iTeam, i).FTM
                         If CurrStats.FTA > 0 Then
                             CurrStats.FTPct = CurrStats.FTM / CurrStats.FTA
                         Else
                             CurrStats.FTPct = 0
                         End If
 
-                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(DidProg, i).FGA3
-                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(DidProg, i).FGM3
+                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(iTeam, i).FGA3
+                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(iTeam, i).FGM3
                         If CurrStats.FG3PA > 0 Then
                             CurrStats.FG3PPct = CurrStats.FG3PM / CurrStats.FG3PA
                         Else
                             CurrStats.FG3PPct = 0
                         End If
-                        CurrStats.Points = CurrStats.Points + mStats(DidProg, i).Points
-                        CurrStats.Assists = CurrStats.Assists + mStats(DidProg, i).Assists
-                        CurrStats.ORebs = CurrStats.ORebs + mStats(DidProg, i).ORebs
-                        CurrStats.DRebs = CurrStats.DRebs + mStats(DidProg, i).DRebs
-                        CurrStats.Steals = CurrStats.Steals + mStats(DidProg, i).Steals
-                        CurrStats.Blocks = CurrStats.Blocks + mStats(DidProg, i).Blocks
-                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(DidProg, i).Turnovers
-                        CurrStats.Fouls = CurrStats.Fouls + mStats(DidProg, i).Fouls
+                        CurrStats.Points = CurrStats.Points + mStats(iTeam, i).Points
+                        CurrStats.Assists = CurrStats.Assists + mStats(iTeam, i).Assists
+                        CurrStats.ORebs = CurrStats.ORebs + mStats(iTeam, i).ORebs
+                        CurrStats.DRebs = CurrStats.DRebs + mStats(iTeam, i).DRebs
+                        CurrStats.Steals = CurrStats.Steals + mStats(iTeam, i).Steals
+                        CurrStats.Blocks = CurrStats.Blocks + mStats(iTeam, i).Blocks
+                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(iTeam, i).Turnovers
+                        CurrStats.Fouls = CurrStats.Fouls + mStats(iTeam, i).Fouls
 
                         If CurrStats.G > 0 Then
                             CurrStats.MPG = CurrStats.Minutes / CurrStats.G
@@ -1172,50 +1172,50 @@ Partial Public Class gamescreen
                             CurrStats.TOPG = CurrStats.Turnovers / CurrStats.G
                         End If
 
-                        If mStats(DidProg, i).Fouls = 5 Then
+                        If mStats(iTeam, i).Fouls = 5 Then
                             CurrStats.DQ = CurrStats.DQ + 1
                         End If
 
 
-                        If mStats(DidProg, i).Points >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Assists >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Steals >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Blocks >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Points >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Assists >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Steals >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Blocks >= 10 Then DublDubs = DublDubs + 1
 
                         If DublDubs = 2 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
                         ElseIf DublDubs >= 3 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
                             CurrStats.TripleDoubles = CurrStats.TripleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles + 1
                         End If
                         For j = 1 To 16
-                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(DidProg, i).FGLocA(j), j)
-                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(DidProg, i).FGLocM(j), j)
+                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(iTeam, i).FGLocA(j), j)
+                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(iTeam, i).FGLocM(j), j)
                         Next j
 
-                        CurrStats.Touches = CurrStats.Touches + mStats(DidProg, i).Touches
-                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(DidProg, i).OnFloor
-                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(DidProg, i).OffFloor
+                        CurrStats.Touches = CurrStats.Touches + mStats(iTeam, i).Touches
+                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(iTeam, i).OnFloor
+                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(iTeam, i).OffFloor
 
-                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(DidProg, i).DrivesFaced
-                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(DidProg, i).DrivesStopped
+                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(iTeam, i).DrivesFaced
+                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(iTeam, i).DrivesStopped
 
-                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(DidProg, i).ShotsFaced
-                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(DidProg, i).PointsAllowed
-                        CurrStats.TOForced = CurrStats.TOForced + mStats(DidProg, i).TOForced
+                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(iTeam, i).ShotsFaced
+                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(iTeam, i).PointsAllowed
+                        CurrStats.TOForced = CurrStats.TOForced + mStats(iTeam, i).TOForced
 
 
-                        CurrStats.Charges = CurrStats.Charges + mStats(DidProg, i).Charges
-                        CurrStats.Techs = CurrStats.Techs + mStats(DidProg, i).Techs
+                        CurrStats.Charges = CurrStats.Charges + mStats(iTeam, i).Charges
+                        CurrStats.Techs = CurrStats.Techs + mStats(iTeam, i).Techs
 
 
                         CurrStats = Nothing
                     Next i
-                Next DidProg
+                Next iTeam
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
                     TeamList.Item(mTeam(0).TeamID).Wins = TeamList.Item(mTeam(0).TeamID).Wins + 1
@@ -1249,57 +1249,57 @@ Partial Public Class gamescreen
                 ' Types 33 and 63 add to TourneyStatsList with TournamentID 4.
                 PlayerList.Item(POP).PlayerOfGame = PlayerList.Item(POP).PlayerOfGame + 1
 
-                For DidProg = 0 To 1
-                    For i = 1 To mTeam(DidProg).NumPlayers
-                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(DidProg, i).PlayerID)
+                For iTeam = 0 To 1
+                    For i = 1 To mTeam(iTeam).NumPlayers
+                        Dim CurrStats As clsStat = TourneyStatsList.Item(mPlayers(iTeam, i).PlayerID)
 
                         CurrStats.TournamentID = 4
 
                         DublDubs = 0
 
 
-                        If mStats(DidProg, i).SecondsPlayed > 0 Then
-                            mStats(DidProg, i).GamesPlayedIn = 1
-                            If mStats(DidProg, i).SecondsPlayed > 60 Then
-                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(DidProg, i).SecondsPlayed / 60)
+                        If mStats(iTeam, i).SecondsPlayed > 0 Then
+                            mStats(iTeam, i).GamesPlayedIn = 1
+                            If mStats(iTeam, i).SecondsPlayed > 60 Then
+                                CurrStats.Minutes = CurrStats.Minutes + Int(mStats(iTeam, i).SecondsPlayed / 60)
                             Else
                                 CurrStats.Minutes = CurrStats.Minutes + 1
                             End If
                         End If
 
-                        CurrStats.G = CurrStats.G + mStats(DidProg, i).GamesPlayedIn
-                        CurrStats.GS = CurrStats.GS + mStats(DidProg, i).GamesStarted
-                        CurrStats.FGA = CurrStats.FGA + mStats(DidProg, i).FGA
-                        CurrStats.FGM = CurrStats.FGM + mStats(DidProg, i).FGM
+                        CurrStats.G = CurrStats.G + mStats(iTeam, i).GamesPlayedIn
+                        CurrStats.GS = CurrStats.GS + mStats(iTeam, i).GamesStarted
+                        CurrStats.FGA = CurrStats.FGA + mStats(iTeam, i).FGA
+                        CurrStats.FGM = CurrStats.FGM + mStats(iTeam, i).FGM
                         If CurrStats.FGA > 0 Then
                             CurrStats.FGPct = CurrStats.FGM / CurrStats.FGA
                         Else
                             CurrStats.FGPct = 0
                         End If
 
-                        CurrStats.FTA = CurrStats.FTA + mStats(DidProg, i).FTA
-                        CurrStats.FTM = CurrStats.FTM + mStats(DidProg, i).FTM
+                        CurrStats.FTA = CurrStats.FTA + mStats(iTeam, i).FTA
+                        CurrStats.FTM = CurrStats.FTM + mStats(iTeam, i).FTM
                         If CurrStats.FTA > 0 Then
                             CurrStats.FTPct = CurrStats.FTM / CurrStats.FTA
                         Else
                             CurrStats.FTPct = 0
                         End If
 
-                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(DidProg, i).FGA3
-                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(DidProg, i).FGM3
+                        CurrStats.FG3PA = CurrStats.FG3PA + mStats(iTeam, i).FGA3
+                        CurrStats.FG3PM = CurrStats.FG3PM + mStats(iTeam, i).FGM3
                         If CurrStats.FG3PA > 0 Then
                             CurrStats.FG3PPct = CurrStats.FG3PM / CurrStats.FG3PA
                         Else
                             CurrStats.FG3PPct = 0
                         End If
-                        CurrStats.Points = CurrStats.Points + mStats(DidProg, i).Points
-                        CurrStats.Assists = CurrStats.Assists + mStats(DidProg, i).Assists
-                        CurrStats.ORebs = CurrStats.ORebs + mStats(DidProg, i).ORebs
-                        CurrStats.DRebs = CurrStats.DRebs + mStats(DidProg, i).DRebs
-                        CurrStats.Steals = CurrStats.Steals + mStats(DidProg, i).Steals
-                        CurrStats.Blocks = CurrStats.Blocks + mStats(DidProg, i).Blocks
-                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(DidProg, i).Turnovers
-                        CurrStats.Fouls = CurrStats.Fouls + mStats(DidProg, i).Fouls
+                        CurrStats.Points = CurrStats.Points + mStats(iTeam, i).Points
+                        CurrStats.Assists = CurrStats.Assists + mStats(iTeam, i).Assists
+                        CurrStats.ORebs = CurrStats.ORebs + mStats(iTeam, i).ORebs
+                        CurrStats.DRebs = CurrStats.DRebs + mStats(iTeam, i).DRebs
+                        CurrStats.Steals = CurrStats.Steals + mStats(iTeam, i).Steals
+                        CurrStats.Blocks = CurrStats.Blocks + mStats(iTeam, i).Blocks
+                        CurrStats.Turnovers = CurrStats.Turnovers + mStats(iTeam, i).Turnovers
+                        CurrStats.Fouls = CurrStats.Fouls + mStats(iTeam, i).Fouls
 
                         If CurrStats.G > 0 Then
                             CurrStats.MPG = CurrStats.Minutes / CurrStats.G
@@ -1313,50 +1313,50 @@ Partial Public Class gamescreen
                             CurrStats.TOPG = CurrStats.Turnovers / CurrStats.G
                         End If
 
-                        If mStats(DidProg, i).Fouls = 5 Then
+                        If mStats(iTeam, i).Fouls = 5 Then
                             CurrStats.DQ = CurrStats.DQ + 1
                         End If
 
 
-                        If mStats(DidProg, i).Points >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).DRebs + mStats(DidProg, i).ORebs >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Assists >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Steals >= 10 Then DublDubs = DublDubs + 1
-                        If mStats(DidProg, i).Blocks >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Points >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).DRebs + mStats(iTeam, i).ORebs >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Assists >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Steals >= 10 Then DublDubs = DublDubs + 1
+                        If mStats(iTeam, i).Blocks >= 10 Then DublDubs = DublDubs + 1
 
                         If DublDubs = 2 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
                         ElseIf DublDubs >= 3 Then
                             CurrStats.DoubleDoubles = CurrStats.DoubleDoubles + 1
                             CurrStats.TripleDoubles = CurrStats.TripleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).DoubleDoubles + 1
-                            PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(DidProg, i).PlayerID).TripleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).DoubleDoubles + 1
+                            PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles = PlayerList.Item(mPlayers(iTeam, i).PlayerID).TripleDoubles + 1
                         End If
                         For j = 1 To 16
-                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(DidProg, i).FGLocA(j), j)
-                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(DidProg, i).FGLocM(j), j)
+                            CurrStats.SetFGLocA(CurrStats.GetFGLocA(j) + mStats(iTeam, i).FGLocA(j), j)
+                            CurrStats.SetFGLocM(CurrStats.GetFGLocM(j) + mStats(iTeam, i).FGLocM(j), j)
                         Next j
 
-                        CurrStats.Touches = CurrStats.Touches + mStats(DidProg, i).Touches
-                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(DidProg, i).OnFloor
-                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(DidProg, i).OffFloor
+                        CurrStats.Touches = CurrStats.Touches + mStats(iTeam, i).Touches
+                        CurrStats.OnFloor = CurrStats.OnFloor + mStats(iTeam, i).OnFloor
+                        CurrStats.OffFloor = CurrStats.OffFloor + mStats(iTeam, i).OffFloor
 
-                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(DidProg, i).DrivesFaced
-                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(DidProg, i).DrivesStopped
+                        CurrStats.DrivesFaced = CurrStats.DrivesFaced + mStats(iTeam, i).DrivesFaced
+                        CurrStats.DrivesStopped = CurrStats.DrivesStopped + mStats(iTeam, i).DrivesStopped
 
-                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(DidProg, i).ShotsFaced
-                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(DidProg, i).PointsAllowed
-                        CurrStats.TOForced = CurrStats.TOForced + mStats(DidProg, i).TOForced
+                        CurrStats.ShotsFaced = CurrStats.ShotsFaced + mStats(iTeam, i).ShotsFaced
+                        CurrStats.PointsAllowed = CurrStats.PointsAllowed + mStats(iTeam, i).PointsAllowed
+                        CurrStats.TOForced = CurrStats.TOForced + mStats(iTeam, i).TOForced
 
 
-                        CurrStats.Charges = CurrStats.Charges + mStats(DidProg, i).Charges
-                        CurrStats.Techs = CurrStats.Techs + mStats(DidProg, i).Techs
+                        CurrStats.Charges = CurrStats.Charges + mStats(iTeam, i).Charges
+                        CurrStats.Techs = CurrStats.Techs + mStats(iTeam, i).Techs
 
 
                         CurrStats = Nothing
                     Next i
-                Next DidProg
+                Next iTeam
 
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
                     TeamList.Item(mTeam(0).TeamID).Wins = TeamList.Item(mTeam(0).TeamID).Wins + 1

@@ -12,7 +12,7 @@ Partial Public Class gamescreen
     ''' change in fast-forward too; only animation and sound are skipped.
     ''' </summary>
     Private Sub ShootTech()
-        Dim intShooter, Continuing As Integer
+        Dim intShooter, intCounter As Integer
         Dim intRoll, intMod As Integer
         Dim intMinutes, intRatingBest As Integer
         Dim intResult As Integer
@@ -32,16 +32,16 @@ Partial Public Class gamescreen
         '' Only 5 shooters for free throws
         intShooter = 1
         intRatingBest = 0
-        Continuing = 1
+        intCounter = 1
         ' Strict > keeps the lowest slot on a tie. Only the five on the floor for the team in
         ' possession are searched.
-        For Continuing = 1 To 5
-            If mInGame(mWorking.Possession, Continuing).Rating_FT > intRatingBest Then
-                intShooter = Continuing
+        For intCounter = 1 To 5
+            If mInGame(mWorking.Possession, intCounter).Rating_FT > intRatingBest Then
+                intShooter = intCounter
                 mWorking.PlayerWithBall = intShooter
-                intRatingBest = mInGame(mWorking.Possession, Continuing).Rating_FT
+                intRatingBest = mInGame(mWorking.Possession, intCounter).Rating_FT
             End If
-        Next Continuing
+        Next intCounter
 
         '' Display roll pop-up
         DisplayTechFT()
@@ -158,10 +158,10 @@ Partial Public Class gamescreen
     ''' change here.
     ''' </summary>
     Private Sub FastBreak()
-        Dim Continuing, intCounter2, killswitch, intPosition, intDefPosition, intRoll, intRoll2, intBlock As Integer
+        Dim intCounter, intCounter2, killswitch, intPosition, intDefPosition, intRoll, intRoll2, intBlock As Integer
         Dim intMinutes, intRatingBest, intPosSeconds, intTeamSeconds As Integer
         Dim intResult As Integer
-        Dim iExit, i As Integer
+        Dim iPassCount, i As Integer
         Dim intShots As Integer
         Dim intOffPositionPass(5), intDefPositionPass(5) As Integer
         Dim blnAssignedDefense(5) As Boolean
@@ -172,19 +172,19 @@ Partial Public Class gamescreen
         ' filled offense spot, scanning 1 to 16 in order.
         If mPossession.DefenseSet <= 5 Then ''Defense sets Off vs Man, Add vs Zone, and Add vs Man
             intBack = 0
-            For Continuing = 1 To 16
-                If mWorking.OffenseLocation(Continuing) > 0 Then
+            For intCounter = 1 To 16
+                If mWorking.OffenseLocation(intCounter) > 0 Then
                     If intBack = 0 Then
-                        intBack = mWorking.OffenseLocation(Continuing)
+                        intBack = mWorking.OffenseLocation(intCounter)
                     End If
                 End If
             Next
         ElseIf mPossession.DefenseSet = 6 Then ''Off vs 2-3 matchup
             ' When more than one defender's DefendedBy matches the ball carrier, the last one
             ' wins.
-            For Continuing = 1 To 5
-                If mInGame(mWorking.Defenders, Continuing).DefendedBy = mWorking.PlayerWithBall Then
-                    intBack = Continuing
+            For intCounter = 1 To 5
+                If mInGame(mWorking.Defenders, intCounter).DefendedBy = mWorking.PlayerWithBall Then
+                    intBack = intCounter
                 End If
             Next
         ElseIf mPossession.DefenseSet <= 9 Then ''Off vs BOB, Off vs 2-3 Zone, and Off vs 3-2 Zone
@@ -196,13 +196,13 @@ Partial Public Class gamescreen
         If intBack = 0 Then intBack = 1
 
         '' Zero out locations
-        For Continuing = 1 To 4
-            intOffPositionPass(Continuing) = 0
-            intDefPositionPass(Continuing) = 0
+        For intCounter = 1 To 4
+            intOffPositionPass(intCounter) = 0
+            intDefPositionPass(intCounter) = 0
         Next
 
-        For Continuing = 1 To 5
-            blnAssignedDefense(Continuing) = False
+        For intCounter = 1 To 5
+            blnAssignedDefense(intCounter) = False
         Next
 
         '' Put everyone else in a position - we only assign to whoever is near the basket
@@ -212,20 +212,20 @@ Partial Public Class gamescreen
             ' than intBack fill the defense list. For the other index, defenders away from the
             ' ball fill the offense list. Spot 16 is not scanned.
             For x = 0 To 1
-                iExit = 0
+                iPassCount = 0
                 For iCounter = 1 To 15
                     If mWorking.Defenders = x Then
                         If mWorking.OffenseLocation(iCounter) > 0 And mWorking.OffenseLocation(iCounter) <> intBack Then
-                            iExit += 1
-                            intDefPositionPass(iExit) = mWorking.OffenseLocation(iCounter)
+                            iPassCount += 1
+                            intDefPositionPass(iPassCount) = mWorking.OffenseLocation(iCounter)
                         End If
                     Else
                         If mWorking.DefenseLocation(iCounter) > 0 And mWorking.DefenseLocation(iCounter) <> mWorking.PlayerWithBall Then
                             ' A defender listed in more than one spot is taken only once.
                             If blnAssignedDefense(mWorking.DefenseLocation(iCounter)) = False Then
                                 blnAssignedDefense(mWorking.DefenseLocation(iCounter)) = True
-                                iExit += 1
-                                intOffPositionPass(iExit) = mWorking.DefenseLocation(iCounter)
+                                iPassCount += 1
+                                intOffPositionPass(iPassCount) = mWorking.DefenseLocation(iCounter)
                             End If
                         End If
                     End If
@@ -299,10 +299,10 @@ Partial Public Class gamescreen
         End If
 
         '' Clean locations
-        For Continuing = 1 To 16
-            mWorking.OffenseLocation(Continuing) = 0
-            mWorking.DefenseLocation(Continuing) = 0
-            mWorking.DefenseLocation2(Continuing) = 0
+        For intCounter = 1 To 16
+            mWorking.OffenseLocation(intCounter) = 0
+            mWorking.DefenseLocation(intCounter) = 0
+            mWorking.DefenseLocation2(intCounter) = 0
         Next
 
 
@@ -338,7 +338,7 @@ Partial Public Class gamescreen
     ''' leaves a live rebound.
     ''' </summary>
     Private Sub Heave()
-        Dim Continuing As Integer
+        Dim intCounter As Integer
         Dim intCounter2 As Integer
         Dim killswitch As Integer
         Dim intPosition As Integer
@@ -397,32 +397,32 @@ Partial Public Class gamescreen
         If iScore > 0 Then
             ' Plus-minus: the five on the floor gain the points for the scoring side and lose them
             ' for the defending side.
-            For Continuing = 1 To 5
-                mInGameStats(mWorking.Possession, Continuing).OnFloor += iScore
-                mInGameStats(mWorking.Defenders, Continuing).OnFloor -= iScore
+            For intCounter = 1 To 5
+                mInGameStats(mWorking.Possession, intCounter).OnFloor += iScore
+                mInGameStats(mWorking.Defenders, intCounter).OnFloor -= iScore
             Next
             ' Roster slots 1-12 whose PlayerID matches none of the five on the floor get the
             ' OffFloor change instead. Matching is by PlayerID because roster and lineup slot
             ' numbers do not correspond.
-            For Continuing = 1 To 12
+            For intCounter = 1 To 12
                 Dim blnSkip As Boolean
                 blnSkip = False
                 For intCounter2 = 1 To 5
-                    If mPlayers(mWorking.Possession, Continuing).PlayerID = mInGame(mWorking.Possession, intCounter2).PlayerID Then
+                    If mPlayers(mWorking.Possession, intCounter).PlayerID = mInGame(mWorking.Possession, intCounter2).PlayerID Then
                         blnSkip = True
                     End If
                 Next intCounter2
                 If blnSkip = False Then
-                    mStats(mWorking.Possession, Continuing).OffFloor += iScore
+                    mStats(mWorking.Possession, intCounter).OffFloor += iScore
                 End If
                 blnSkip = False
                 For intCounter2 = 1 To 5
-                    If mPlayers(mWorking.Defenders, Continuing).PlayerID = mInGame(mWorking.Defenders, intCounter2).PlayerID Then
+                    If mPlayers(mWorking.Defenders, intCounter).PlayerID = mInGame(mWorking.Defenders, intCounter2).PlayerID Then
                         blnSkip = True
                     End If
                 Next intCounter2
                 If blnSkip = False Then
-                    mStats(mWorking.Defenders, Continuing).OffFloor -= iScore
+                    mStats(mWorking.Defenders, intCounter).OffFloor -= iScore
                 End If
             Next
         End If
@@ -453,7 +453,7 @@ Partial Public Class gamescreen
     ''' </summary>
     Private Sub FastBreakShot()
         Dim iMinutes As Integer
-        Dim Continuing As Integer
+        Dim intCounter As Integer
         Dim intCounter2 As Integer
         Dim killswitch As Integer
         Dim intPosition As Integer
@@ -659,29 +659,29 @@ Partial Public Class gamescreen
             DisplayPBP(DisplayPopup)
 
             If iScore > 0 Then
-                For Continuing = 1 To 5
-                    mInGameStats(mWorking.Possession, Continuing).OnFloor += iScore
-                    mInGameStats(mWorking.Defenders, Continuing).OnFloor -= iScore
+                For intCounter = 1 To 5
+                    mInGameStats(mWorking.Possession, intCounter).OnFloor += iScore
+                    mInGameStats(mWorking.Defenders, intCounter).OnFloor -= iScore
                 Next
                 ' The same on-floor and off-floor split as for the heave.
-                For Continuing = 1 To 12
+                For intCounter = 1 To 12
                     blnSkip = False
                     For intCounter2 = 1 To 5
-                        If mPlayers(mWorking.Possession, Continuing).PlayerID = mInGame(mWorking.Possession, intCounter2).PlayerID Then
+                        If mPlayers(mWorking.Possession, intCounter).PlayerID = mInGame(mWorking.Possession, intCounter2).PlayerID Then
                             blnSkip = True
                         End If
                     Next intCounter2
                     If blnSkip = False Then
-                        mStats(mWorking.Possession, Continuing).OffFloor += iScore
+                        mStats(mWorking.Possession, intCounter).OffFloor += iScore
                     End If
                     blnSkip = False
                     For intCounter2 = 1 To 5
-                        If mPlayers(mWorking.Defenders, Continuing).PlayerID = mInGame(mWorking.Defenders, intCounter2).PlayerID Then
+                        If mPlayers(mWorking.Defenders, intCounter).PlayerID = mInGame(mWorking.Defenders, intCounter2).PlayerID Then
                             blnSkip = True
                         End If
                     Next intCounter2
                     If blnSkip = False Then
-                        mStats(mWorking.Defenders, Continuing).OffFloor -= iScore
+                        mStats(mWorking.Defenders, intCounter).OffFloor -= iScore
                     End If
                 Next
             End If

@@ -12,7 +12,7 @@ Partial Public Class gamescreen
     Public Function loadHalfPost(ByVal webui As WebUI, ByVal jsonObj As Object) As Object
         Dim htmlOut As String
         Dim jsMsg As New Dictionary(Of String, Object)
-        Dim xhp As String
+        Dim sType As String
         Dim i As Integer
         Dim tb As Integer
         Dim x As Integer
@@ -29,9 +29,9 @@ Partial Public Class gamescreen
         Dim secsph(15) As Integer
         Dim pgb As String
         Dim topPlayer As Integer
-        Dim tempcolor As String
+        Dim jerseySrc As String
 
-        xhp = HelperLib.getValueFromJSDataObject(jsonObj, "sType", Nothing)
+        sType = HelperLib.getValueFromJSDataObject(jsonObj, "sType", Nothing)
 
         'reset
         intVFGM = 0
@@ -67,7 +67,7 @@ Partial Public Class gamescreen
         intHPoints = 0
 
         'screen controls
-        If xhp = "H" Then
+        If sType = "H" Then
             ' sType "H" builds the halftime view. It adds a button back to the game, shows dashes
             ' for the second half and overtime, and titles the panel "Player of the Half".
             htmlOut = "<button type='button' class='ui labeled icon fluid green button' id='btnReturnGame'>"
@@ -91,7 +91,7 @@ Partial Public Class gamescreen
         ' belongs to team 1, shown on the left, and backColor2 to team 0, shown on the right.
         backColor2 = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(mTeam(0).PrimeColor))
 
-        If xhp = "H" Then
+        If sType = "H" Then
             vOT = "-"
             hOT = "-"
         Else
@@ -137,7 +137,7 @@ Partial Public Class gamescreen
         htmlOut = htmlOut & "<div class='ui column' align='center'>"
         htmlOut = htmlOut & "<font size='2' face='League Spartan'>" & "1<br>" & mWorking.VisitorScore(5) & "<br>" & mWorking.HomeScore(5) & "</font>"
         htmlOut = htmlOut & "</div>"
-        If xhp = "H" Then
+        If sType = "H" Then
             htmlOut = htmlOut & "<div class='ui column' align='center'>"
             htmlOut = htmlOut & "<font size='2' face='League Spartan'>" & "2<br>" & "-" & "<br>" & "-" & "</font>"
             htmlOut = htmlOut & "</div>"
@@ -213,24 +213,24 @@ Partial Public Class gamescreen
                 ' In these play types the jersey is found by the team's logo file name, with
                 ' FA.png used when no such jersey file exists.
                 If fileExists(My.Application.Info.DirectoryPath & "/graphics/players/jerseys/" & mTeam(i).LogoPath) = True Then
-                    tempcolor = "disk://graphics/players/jerseys/" & mTeam(i).LogoPath
+                    jerseySrc = "disk://graphics/players/jerseys/" & mTeam(i).LogoPath
                 Else
-                    tempcolor = "disk://graphics/players/jerseys/FA.png"
+                    jerseySrc = "disk://graphics/players/jerseys/FA.png"
                 End If
             Else
-                tempcolor = Nothing
+                jerseySrc = Nothing
             End If
         Else
             ' Other play types take the jersey path from TeamList by TeamID, without checking that
             ' the file exists.
             If mPlayers(i, hsi(i)).Photo.Substring(0, 4) = "fac/" Or mPlayers(i, hsi(i)).Photo = "default.png" Then
-                tempcolor = "disk://graphics/players/jerseys/" & TeamList(mTeam(i).TeamID).GetLogoPath
+                jerseySrc = "disk://graphics/players/jerseys/" & TeamList(mTeam(i).TeamID).GetLogoPath
             Else
-                tempcolor = Nothing
+                jerseySrc = Nothing
             End If
         End If
 
-        If xhp = "H" Then
+        If sType = "H" Then
             htmlOut = "<h2 style='color:#D5D6D7'>Player of the Half</h2>"
         Else
             htmlOut = "<h2 style='color:#D5D6D7'>Player of the Game</h2>"
@@ -244,7 +244,7 @@ Partial Public Class gamescreen
         htmlOut = htmlOut & "<image src='disk://graphics/players/" & mPlayers(i, hsi(i)).Photo & "' style='max-width:185px; max-height:135px';>"
         htmlOut = htmlOut & "</div>"
         htmlOut = htmlOut & "<div class='imgClothes'>"
-        htmlOut = htmlOut & "<image src='" & tempcolor & "' style='max-width:185px; max-height:135px'>"
+        htmlOut = htmlOut & "<image src='" & jerseySrc & "' style='max-width:185px; max-height:135px'>"
         htmlOut = htmlOut & "</div>"
         htmlOut = htmlOut & "</div>"
         htmlOut = htmlOut & "</div>"

@@ -575,7 +575,7 @@ Partial Public Class gamescreen
             End If
         End If
 
-        Dim ForceShotToht As Boolean = False
+        Dim ForceHold As Boolean = False
 
         ' A last-shot team holds the ball in the final 30 seconds once the shot clock cannot
         ' expire first. It stops holding at 5 seconds.
@@ -584,7 +584,7 @@ Partial Public Class gamescreen
                 If mWorking.Seconds > 5 Then
                     'no point in forcing a shot if there is still 5 seconds on the clock.
                     DesireRating = 0
-                    ForceShotToht = True
+                    ForceHold = True
                 End If
             End If
         ElseIf mTeam(mWorking.Possession).LastShot = 1 Then
@@ -600,7 +600,7 @@ Partial Public Class gamescreen
 
         ' The same roll is used in every stage check below, so each stage only moves the threshold
         ' against a fixed roll.
-        If TempInt > DesireRating Or ForceShotToht = True Then
+        If TempInt > DesireRating Or ForceHold = True Then
             ReturnBool = False
         End If
 
@@ -684,7 +684,7 @@ Partial Public Class gamescreen
         Else
 
             ' A forced hold skips this, so the player always passes.
-            If ForceShotToht = False Then
+            If ForceHold = False Then
 
                 ' These stages can raise the threshold enough to reach the roll and turn a pass
                 ' into a shot.

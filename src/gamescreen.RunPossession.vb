@@ -25,36 +25,36 @@ Partial Public Class gamescreen
         ' Row 0 is the home team and row 1 the visitor. Columns 1 to 5 hold the depth-chart
         ' starters at PG, SG, SF, PF and C, and columns 6 to 15 hold the bench. Column 0 is never
         ' used.
-        Dim HunRep(1, 15) As Integer
+        Dim DepthChart(1, 15) As Integer
         Dim x As Integer
         Dim i As Integer
         Dim j As Integer
         Dim K As Integer
         Dim z As Integer
         Dim q As Integer
-        Dim HalfTime As Integer
+        Dim SubColumn As Integer
         Dim FoundPlayer As Boolean
         Dim bSubHeader As Boolean
         Dim PlayerFouls As Integer
         Dim TempID As Integer
         Dim bNeedSub As Boolean
-        Dim FoulLimit As Integer
+        Dim BlowoutTeam As Integer
         Dim minDepth As Integer
 
         'start the function
         bNeedSub = False
         UpdateLineupStats()
-        ' FoulLimit holds the team index (0 or 1) of the team leading a blowout. 100 matches
+        ' BlowoutTeam holds the team index (0 or 1) of the team leading a blowout. 100 matches
         ' neither team, so no team gets the blowout column unless a margin check below sets it.
-        FoulLimit = 100
+        BlowoutTeam = 100
         For x = 0 To 1
-            HunRep(x, 1) = mTeam(x).Depth_PG1
-            HunRep(x, 2) = mTeam(x).Depth_SG1
-            HunRep(x, 3) = mTeam(x).Depth_SF1
-            HunRep(x, 4) = mTeam(x).Depth_PF1
-            HunRep(x, 5) = mTeam(x).Depth_C1
+            DepthChart(x, 1) = mTeam(x).Depth_PG1
+            DepthChart(x, 2) = mTeam(x).Depth_SG1
+            DepthChart(x, 3) = mTeam(x).Depth_SF1
+            DepthChart(x, 4) = mTeam(x).Depth_PF1
+            DepthChart(x, 5) = mTeam(x).Depth_C1
             For i = 1 To 10
-                HunRep(x, i + 5) = mTeam(x).Depth_Bench(i)
+                DepthChart(x, i + 5) = mTeam(x).Depth_Bench(i)
             Next i
         Next x
 
@@ -105,10 +105,10 @@ Partial Public Class gamescreen
 
         'default to the overall sub matrix
         '---------------------------------
-        HalfTime = 0
+        SubColumn = 0
         ' Regulation uses columns 1 to 20, ten per half. For example, second half with 7 minutes
         ' left gives (2 - 1) * 10 + 7 = 17.
-        HalfTime = (((mWorking.Half - 1) * 10) + minDepth)
+        SubColumn = (((mWorking.Half - 1) * 10) + minDepth)
 
         'now make sure that if is in the final minutes of the second half
         'then the sub matrix is set to the last two minutes to make sure
@@ -116,38 +116,38 @@ Partial Public Class gamescreen
         '----------------------------------------------------------------------
         If mWorking.Half > 2 Then
             ' Half above 2 is overtime, and every overtime uses column 21.
-            HalfTime = 21
+            SubColumn = 21
         ElseIf mWorking.Half = 2 And mWorking.Minutes <= 4 Then
-            Dim lastMin As Integer
+            Dim BlowoutMargin As Integer
             ' The margin that counts as a blowout shrinks late: 30 points with 2 to 4 minutes
             ' left, 20 points in the last minute.
             If mWorking.Minutes <= 1 Then
-                lastMin = 20
+                BlowoutMargin = 20
             Else
-                lastMin = 30
+                BlowoutMargin = 30
             End If
 
             ' This method only ever sets bBlowoutOn, never clears it. Once it is set, column 22
             ' stays in use for both teams even if the margin narrows.
             If bBlowoutOn Then
-                HalfTime = 22
+                SubColumn = 22
                 bNeedSub = False
             Else
-                If (mWorking.ScoreHome - mWorking.ScoreAway >= lastMin) Or (mWorking.ScoreAway - mWorking.ScoreHome >= lastMin) Then
-                    HalfTime = 22
+                If (mWorking.ScoreHome - mWorking.ScoreAway >= BlowoutMargin) Or (mWorking.ScoreAway - mWorking.ScoreHome >= BlowoutMargin) Then
+                    SubColumn = 22
                     bNeedSub = False
                     bBlowoutOn = True
                 End If
             End If
         ElseIf mWorking.Half = 2 And mWorking.Minutes > 4 Then
             ' Before the last four minutes, a 40-point lead sends only the leading team to column
-            ' 22. A lead of 40 rules out a tie, so FoulLimit is always 0 or 1 here.
+            ' 22. A lead of 40 rules out a tie, so BlowoutTeam is always 0 or 1 here.
             If ((mWorking.ScoreHome - mWorking.ScoreAway >= 40) Or (mWorking.ScoreAway - mWorking.ScoreHome >= 40)) Then
                 bNeedSub = True
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    FoulLimit = 0
+                    BlowoutTeam = 0
                 Else
-                    FoulLimit = 1
+                    BlowoutTeam = 1
                 End If
             End If
         ElseIf mWorking.Half = 1 Then
@@ -156,9 +156,9 @@ Partial Public Class gamescreen
             If ((mWorking.ScoreHome - mWorking.ScoreAway >= 55) Or (mWorking.ScoreAway - mWorking.ScoreHome >= 55)) Then
                 bNeedSub = True
                 If mWorking.ScoreHome > mWorking.ScoreAway Then
-                    FoulLimit = 0
+                    BlowoutTeam = 0
                 Else
-                    FoulLimit = 1
+                    BlowoutTeam = 1
                 End If
             End If
         End If
@@ -175,18 +175,18 @@ Partial Public Class gamescreen
                 Dim intNeededSub As Boolean
                 intNeededSub = False
                 ' Only the leading team uses column 22. The trailing team is put back on its
-                ' time-based column. When bNeedSub is False, HalfTime keeps the value chosen
+                ' time-based column. When bNeedSub is False, SubColumn keeps the value chosen
                 ' above.
-                If bNeedSub And FoulLimit = ShootingTeam Then
-                    HalfTime = 22
-                ElseIf bNeedSub And Not (FoulLimit = ShootingTeam) Then
-                    HalfTime = ((mWorking.Half - 1) * 10) + minDepth
+                If bNeedSub And BlowoutTeam = ShootingTeam Then
+                    SubColumn = 22
+                ElseIf bNeedSub And Not (BlowoutTeam = ShootingTeam) Then
+                    SubColumn = ((mWorking.Half - 1) * 10) + minDepth
                 End If
                 For j = 1 To 5
                     ' If the shooter is listed in this column, keep him at that column's slot j.
                     ' ShootingPlayer and PlayerWithBall are repointed so the ball stays with the
                     ' same player after the reorder.
-                    If mTeam(ShootingTeam).SubMatrix(j, HalfTime) = mInGame(ShootingTeam, ShootingPlayer).PlayerID Then
+                    If mTeam(ShootingTeam).SubMatrix(j, SubColumn) = mInGame(ShootingTeam, ShootingPlayer).PlayerID Then
                         intNeededSub = True
                         intLineup(ShootingTeam, j) = mInGame(ShootingTeam, ShootingPlayer).PlayerID
                         ShootingPlayer = j
@@ -207,10 +207,10 @@ Partial Public Class gamescreen
         '----------------------------------------------------------
         For x = 0 To 1
             If (x = 0 And HomeControl = 0) Or (x = 1 And VisitorControl = 0) Or ModGlobals.AutoSub Then
-                If bNeedSub And FoulLimit = x Then
-                    HalfTime = 22
-                ElseIf bNeedSub And Not (FoulLimit = x) Then
-                    HalfTime = ((mWorking.Half - 1) * 10) + minDepth
+                If bNeedSub And BlowoutTeam = x Then
+                    SubColumn = 22
+                ElseIf bNeedSub And Not (BlowoutTeam = x) Then
+                    SubColumn = ((mWorking.Half - 1) * 10) + minDepth
                 End If
                 For i = 1 To 5
                     ' A 0 in intLineup marks an empty slot. Slots already filled by the shooter
@@ -218,9 +218,9 @@ Partial Public Class gamescreen
                     If intLineup(x, i) = 0 Then
                         'now make sure that the team is not resting
                         '------------------------------------------
-                        If Not IsInFoulTrouble(x, mTeam(x).SubMatrix(i, HalfTime)) Then
-                            If Not IsPlayerTired(x, mTeam(x).SubMatrix(i, HalfTime)) Then
-                                intLineup(x, i) = mTeam(x).SubMatrix(i, HalfTime)
+                        If Not IsInFoulTrouble(x, mTeam(x).SubMatrix(i, SubColumn)) Then
+                            If Not IsPlayerTired(x, mTeam(x).SubMatrix(i, SubColumn)) Then
+                                intLineup(x, i) = mTeam(x).SubMatrix(i, SubColumn)
                             End If
                         End If
                     End If
@@ -232,21 +232,21 @@ Partial Public Class gamescreen
         '---------------------------------------------------------------------------
         For x = 0 To 1
             If (x = 0 And HomeControl = 0) Or (x = 1 And VisitorControl = 0) Or ModGlobals.AutoSub Then
-                If bNeedSub And FoulLimit = x Then
-                    HalfTime = 22
-                ElseIf bNeedSub And Not (FoulLimit = x) Then
-                    HalfTime = ((mWorking.Half - 1) * 10) + minDepth
+                If bNeedSub And BlowoutTeam = x Then
+                    SubColumn = 22
+                ElseIf bNeedSub And Not (BlowoutTeam = x) Then
+                    SubColumn = ((mWorking.Half - 1) * 10) + minDepth
                 End If
                 For i = 1 To 5
                     If intLineup(x, i) = 0 Then
                         ' First fallback: bench players only, passing False to CanPlayPosition,
                         ' with fatigue still checked.
                         For j = 6 To mTeam(x).NumPlayers
-                            If CanPlayPosition(x, HunRep(x, j), i, False) Then
-                                If Not IsInGameAlready(x, HunRep(x, j)) Then
-                                    If Not IsInFoulTrouble(x, HunRep(x, j)) Then
-                                        If Not IsPlayerTired(x, HunRep(x, j)) Then
-                                            intLineup(x, i) = HunRep(x, j)
+                            If CanPlayPosition(x, DepthChart(x, j), i, False) Then
+                                If Not IsInGameAlready(x, DepthChart(x, j)) Then
+                                    If Not IsInFoulTrouble(x, DepthChart(x, j)) Then
+                                        If Not IsPlayerTired(x, DepthChart(x, j)) Then
+                                            intLineup(x, i) = DepthChart(x, j)
                                             ' Setting the loop variable to its end value stops the
                                             ' search at the first match. The later loops do the
                                             ' same.
@@ -267,20 +267,20 @@ Partial Public Class gamescreen
         '--------------------------------------------------------------------
         For x = 0 To 1
             If (x = 0 And HomeControl = 0) Or (x = 1 And VisitorControl = 0) Or ModGlobals.AutoSub Then
-                If bNeedSub And FoulLimit = x Then
-                    HalfTime = 22
-                ElseIf bNeedSub And Not (FoulLimit = x) Then
-                    HalfTime = ((mWorking.Half - 1) * 10) + minDepth
+                If bNeedSub And BlowoutTeam = x Then
+                    SubColumn = 22
+                ElseIf bNeedSub And Not (BlowoutTeam = x) Then
+                    SubColumn = ((mWorking.Half - 1) * 10) + minDepth
                 End If
                 For i = 1 To 5
                     If intLineup(x, i) = 0 Then
                         'try the starters first
                         '--------------------------------------------
                         For j = 1 To 5
-                            If CanPlayPosition(x, HunRep(x, j), i, False) Then
-                                If Not IsInGameAlready(x, HunRep(x, j)) Then
-                                    If Not IsInFoulTrouble(x, HunRep(x, j)) Then
-                                        intLineup(x, i) = HunRep(x, j)
+                            If CanPlayPosition(x, DepthChart(x, j), i, False) Then
+                                If Not IsInGameAlready(x, DepthChart(x, j)) Then
+                                    If Not IsInFoulTrouble(x, DepthChart(x, j)) Then
+                                        intLineup(x, i) = DepthChart(x, j)
                                         j = 5
                                     End If
                                 End If
@@ -295,20 +295,20 @@ Partial Public Class gamescreen
         '-----------------------------------------------------------
         For x = 0 To 1
             If (x = 0 And HomeControl = 0) Or (x = 1 And VisitorControl = 0) Or ModGlobals.AutoSub Then
-                If bNeedSub And FoulLimit = x Then
-                    HalfTime = 22
-                ElseIf bNeedSub And Not (FoulLimit = x) Then
-                    HalfTime = ((mWorking.Half - 1) * 10) + minDepth
+                If bNeedSub And BlowoutTeam = x Then
+                    SubColumn = 22
+                ElseIf bNeedSub And Not (BlowoutTeam = x) Then
+                    SubColumn = ((mWorking.Half - 1) * 10) + minDepth
                 End If
                 For i = 1 To 5
                     If intLineup(x, i) = 0 Then
                         ' Third fallback: the bench again, this time passing True to
                         ' CanPlayPosition, and still without the fatigue check.
                         For j = 6 To mTeam(x).NumPlayers
-                            If CanPlayPosition(x, HunRep(x, j), i, True) Then
-                                If Not IsInGameAlready(x, HunRep(x, j)) Then
-                                    If Not IsInFoulTrouble(x, HunRep(x, j)) Then
-                                        intLineup(x, i) = HunRep(x, j)
+                            If CanPlayPosition(x, DepthChart(x, j), i, True) Then
+                                If Not IsInGameAlready(x, DepthChart(x, j)) Then
+                                    If Not IsInFoulTrouble(x, DepthChart(x, j)) Then
+                                        intLineup(x, i) = DepthChart(x, j)
                                         j = mTeam(x).NumPlayers
                                     End If
                                 End If
@@ -330,9 +330,9 @@ Partial Public Class gamescreen
                         ' Last resort: any player not already in the game with fewer than 5 fouls.
                         ' A player flagged IsOutOfGame counts as having 5 fouls.
                         For j = 1 To mTeam(x).NumPlayers
-                            If Not IsInGameAlready(x, HunRep(x, j)) Then
+                            If Not IsInGameAlready(x, DepthChart(x, j)) Then
                                 For K = 1 To mTeam(x).NumPlayers
-                                    If mPlayers(x, K).PlayerID = HunRep(x, j) Then
+                                    If mPlayers(x, K).PlayerID = DepthChart(x, j) Then
                                         PlayerFouls = mStats(x, K).Fouls
                                         If mPlayers(x, K).IsOutOfGame Then
                                             PlayerFouls = 5
@@ -340,7 +340,7 @@ Partial Public Class gamescreen
                                     End If
                                 Next K
                                 If PlayerFouls < 5 Then
-                                    intLineup(x, i) = HunRep(x, j)
+                                    intLineup(x, i) = DepthChart(x, j)
                                     j = mTeam(x).NumPlayers
                                     FoundPlayer = True
                                 End If

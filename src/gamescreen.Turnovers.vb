@@ -359,7 +359,7 @@ Partial Public Class gamescreen
 
         Dim sHomeFullFlag As String
         Dim s30FlagTeamHome, sFullFlagTeamVis As String
-        Dim s30FlagTeamVis2 As String
+        Dim s30FlagTeamVis As String
         ' Timeout buttons are offered only to a controlled team that now has the ball and has
         ' timeouts of that kind left. Team 0 pairs with the home counts, team 1 with the away
         ' counts.
@@ -386,15 +386,15 @@ Partial Public Class gamescreen
                 sFullFlagTeamVis = "N"
             End If
             If mWorking.Away30sTimeOuts > 0 Then
-                s30FlagTeamVis2 = "Y"
+                s30FlagTeamVis = "Y"
             Else
-                s30FlagTeamVis2 = "N"
+                s30FlagTeamVis = "N"
             End If
         Else
             sFullFlagTeamVis = "N"
-            s30FlagTeamVis2 = "N"
+            s30FlagTeamVis = "N"
         End If
-        g_webUI.executeJavaScript("vbUpdateTimeout('" & sHomeFullFlag & "', '" & s30FlagTeamHome & "', '" & sFullFlagTeamVis & "', '" & s30FlagTeamVis2 & "')")
+        g_webUI.executeJavaScript("vbUpdateTimeout('" & sHomeFullFlag & "', '" & s30FlagTeamHome & "', '" & sFullFlagTeamVis & "', '" & s30FlagTeamVis & "')")
 
 
         'reset status
