@@ -22,8 +22,8 @@ Partial Public Class gamescreen2d
         ' approach, and team and single-player uses share it.
         mTeam(curteam).MotivatesUsed(pMotType) += 1
         Dim i, z As Integer
-        Dim tige As Integer
-        Dim tibe As Integer
+        Dim GoodRollMax As Integer
+        Dim BadRollMin As Integer
         Dim msg As String
         Dim jsonstr As String
         ' An approach other than 1, 2 or 3 sets neither msg nor jsonstr. The same happens with
@@ -187,27 +187,27 @@ Partial Public Class gamescreen2d
                 End If
             End If
         Else
-            ' tige is the roll at or below which the player responds well, and tibe is the roll at
+            ' GoodRollMax is the roll at or below which the player responds well, and BadRollMin is the roll at
             ' or above which it backfires. A higher Personality widens the good band. If tarPlay
             ' is not on this roster, both stay 0, no player matches below, and no rating changes,
             ' but the use was still counted.
             For z = 1 To mTeam(curteam).NumPlayers 'get the player rating
                 If mPlayers(curteam, z).PlayerID = tarPlay Then
                     If PlayerList(mPlayers(curteam, z).PlayerID).Personality >= 80 Then
-                        tige = 30
-                        tibe = 80
+                        GoodRollMax = 30
+                        BadRollMin = 80
                     ElseIf PlayerList(mPlayers(curteam, z).PlayerID).Personality >= 60 Then
-                        tige = 25
-                        tibe = 70
+                        GoodRollMax = 25
+                        BadRollMin = 70
                     ElseIf PlayerList(mPlayers(curteam, z).PlayerID).Personality >= 40 Then
-                        tige = 20
-                        tibe = 70
+                        GoodRollMax = 20
+                        BadRollMin = 70
                     ElseIf PlayerList(mPlayers(curteam, z).PlayerID).Personality >= 20 Then
-                        tige = 20
-                        tibe = 65
+                        GoodRollMax = 20
+                        BadRollMin = 65
                     Else
-                        tige = 15
-                        tibe = 60
+                        GoodRollMax = 15
+                        BadRollMin = 60
                     End If
                 End If
             Next
@@ -216,7 +216,7 @@ Partial Public Class gamescreen2d
                     i = RandomRange(1, 100)
                     ' For example, Personality 85 gives 30 and 80: rolls of 30 or below fire the
                     ' player up, and rolls of 80 or above make him tune out.
-                    If i <= tige Then
+                    If i <= GoodRollMax Then
                         For z = 1 To mTeam(curteam).NumPlayers
                             With mPlayers(curteam, z)
                                 If .PlayerID = tarPlay Then
@@ -236,7 +236,7 @@ Partial Public Class gamescreen2d
                                 End If
                             End With
                         Next
-                    ElseIf i >= tibe Then
+                    ElseIf i >= BadRollMin Then
                         For z = 1 To mTeam(curteam).NumPlayers
                             With mPlayers(curteam, z)
                                 If .PlayerID = tarPlay Then
@@ -287,7 +287,7 @@ Partial Public Class gamescreen2d
             ElseIf pMotType = 2 Then 'pep talk
                 If mTeam(curteam).MotivatesUsed(pMotType) <= 5 Then
                     i = RandomRange(1, 100)
-                    If i <= tige Then
+                    If i <= GoodRollMax Then
                         For z = 1 To mTeam(curteam).NumPlayers
                             With mPlayers(curteam, z)
                                 If .PlayerID = tarPlay Then
@@ -307,7 +307,7 @@ Partial Public Class gamescreen2d
                                 End If
                             End With
                         Next
-                    ElseIf i >= (tibe + 20) Then
+                    ElseIf i >= (BadRollMin + 20) Then
                         For z = 1 To mTeam(curteam).NumPlayers
                             With mPlayers(curteam, z)
                                 If .PlayerID = tarPlay Then
@@ -346,9 +346,9 @@ Partial Public Class gamescreen2d
             ElseIf pMotType = 3 Then 'praise
                 If mTeam(curteam).MotivatesUsed(pMotType) <= 10 Then
                     i = RandomRange(1, 100)
-                    ' Praise succeeds on a roll at or below tige minus 5: 25 for the highest
+                    ' Praise succeeds on a roll at or below GoodRollMax minus 5: 25 for the highest
                     ' Personality tier and 10 for the lowest. Praise never lowers ratings.
-                    If i <= tige - 5 Then
+                    If i <= GoodRollMax - 5 Then
                         For z = 1 To mTeam(curteam).NumPlayers
                             With mPlayers(curteam, z)
                                 If .PlayerID = tarPlay Then

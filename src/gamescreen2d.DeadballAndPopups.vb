@@ -9,13 +9,13 @@ Partial Public Class gamescreen2d
     Private Sub DeadballItems()
         Dim FullHome As String
         Dim FullAway As String
-        Dim SixtyHome As String
-        Dim SixtyAway As String
+        Dim ThirtyHome As String
+        Dim ThirtyAway As String
 
         FullHome = "N"
         FullAway = "N"
-        SixtyHome = "N"
-        SixtyAway = "N"
+        ThirtyHome = "N"
+        ThirtyAway = "N"
 
         ' A side is offered timeouts only when it is user controlled and holds the ball. Home
         ' needs Possession 0 and the visitor needs Possession 1. In every other case its flags
@@ -23,10 +23,10 @@ Partial Public Class gamescreen2d
         If HomeControl = 1 Then
             If mWorking.Possession = 0 Then
                 If mWorking.HomeFullTimeOuts > 0 Then FullHome = "Y" Else FullHome = "N"
-                If mWorking.Home30sTimeOuts > 0 Then SixtyHome = "Y" Else SixtyHome = "N"
+                If mWorking.Home30sTimeOuts > 0 Then ThirtyHome = "Y" Else ThirtyHome = "N"
             Else
                 FullHome = "N"
-                SixtyHome = "N"
+                ThirtyHome = "N"
             End If
 
         End If
@@ -34,18 +34,18 @@ Partial Public Class gamescreen2d
         If VisitorControl = 1 Then
             If mWorking.Possession = 1 Then
                 If mWorking.AwayFullTimeOuts > 0 Then FullAway = "Y" Else FullAway = "N"
-                If mWorking.Away30sTimeOuts > 0 Then SixtyAway = "Y" Else SixtyAway = "N"
+                If mWorking.Away30sTimeOuts > 0 Then ThirtyAway = "Y" Else ThirtyAway = "N"
             Else
                 FullAway = "N"
-                SixtyAway = "N"
+                ThirtyAway = "N"
             End If
 
         End If
 
 
-        ' The four flags are passed in a fixed order: FullHome, SixtyHome, FullAway, SixtyAway.
+        ' The four flags are passed in a fixed order: FullHome, ThirtyHome, FullAway, ThirtyAway.
         ' Changing the order here moves flags between buttons on the page.
-        g_webUI.executeJavaScript("vbUpdateTimeout('" & FullHome & "', '" & SixtyHome & "', '" & FullAway & "', '" & SixtyAway & "')")
+        g_webUI.executeJavaScript("vbUpdateTimeout('" & FullHome & "', '" & ThirtyHome & "', '" & FullAway & "', '" & ThirtyAway & "')")
 
         ' The substitution display is refreshed only when not fast forwarding.
         If FastForward = False Then g_webUI.executeJavaScript("vbUpdateSubPct()")

@@ -23,15 +23,15 @@ Partial Public Class gamescreen2d
         Dim MaxStat As Integer
         Dim tVal As Integer
         Dim Team As Integer
-        Dim Thing As Integer
+        Dim DublDubs As Integer
         Dim POTG As Integer
         Dim rowTid As Integer
-        Dim Hitting As Object
-        Dim GlassCleaner As Object
-        Dim ThirtyPointClubMember As Object
-        Dim TeamP18 As Object
-        Dim VisitorP18 As Integer
-        Dim VisitorR18 As Object
+        Dim tTopPlayer As Object
+        Dim tTopPlayer2 As Object
+        Dim tTopPlayer6 As Object
+        Dim tTopPlayer3 As Object
+        Dim tTopPlayer4 As Integer
+        Dim tTopPlayer5 As Object
         Dim GameStat As New clsGameStat
         Dim hID As Integer
         Dim vID As Integer
@@ -219,12 +219,12 @@ Partial Public Class gamescreen2d
             Next Team
             'get top players
             MaxStat = 0
-            Hitting = 0
-            TeamP18 = 0
-            VisitorP18 = 0
-            GlassCleaner = 0
-            VisitorR18 = 0
-            ThirtyPointClubMember = 0
+            tTopPlayer = 0
+            tTopPlayer3 = 0
+            tTopPlayer4 = 0
+            tTopPlayer2 = 0
+            tTopPlayer5 = 0
+            tTopPlayer6 = 0
             ' The loop variable Team is used here as a player index into the home roster. The
             ' composite is points + assists + rebounds + 3x blocks + 3x steals. For 20 pts, 5 ast,
             ' 8 reb, 1 blk, 2 stl that is 20+5+8+3+6 = 42. Strict ">" keeps the lower index on
@@ -232,56 +232,55 @@ Partial Public Class gamescreen2d
             For Team = 1 To mTeam(0).NumPlayers
                 If mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3) > MaxStat Then ' Get tops in all stats
                     MaxStat = mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3)
-                    Hitting = Team
+                    tTopPlayer = Team
                 End If
             Next Team
             MaxStat = 0
-            ' Second-best home player: the same composite, skipping whoever is in Hitting. If only
+            ' Second-best home player: the same composite, skipping whoever is in tTopPlayer. If only
             ' one player scores above 0, this stays 0.
             For Team = 1 To mTeam(0).NumPlayers
                 If mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3) > MaxStat Then ' Get tops in all stats
-                    If Team <> Hitting Then
+                    If Team <> tTopPlayer Then
                         MaxStat = mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3)
-                        TeamP18 = Team
+                        tTopPlayer3 = Team
                     End If
                 End If
             Next Team
             MaxStat = 0
-            ' Third-best home player, excluding the first two picks. It goes into VisitorP18 even
-            ' though these are home players.
+            ' Third-best home player, excluding the first two picks. It goes into tTopPlayer4.
             For Team = 1 To mTeam(0).NumPlayers
                 If mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3) > MaxStat Then
-                    If Team <> Hitting And Team <> TeamP18 Then
+                    If Team <> tTopPlayer And Team <> tTopPlayer3 Then
                         MaxStat = mStats(0, Team).Points + mStats(0, Team).Assists + mStats(0, Team).DRebs + mStats(0, Team).ORebs + (mStats(0, Team).Blocks * 3) + (mStats(0, Team).Steals * 3)
-                        VisitorP18 = Team
+                        tTopPlayer4 = Team
                     End If
                 End If
             Next Team
 
             MaxStat = 0
             ' The visitor's top three use the same composite and exclusions, stored in
-            ' GlassCleaner, VisitorR18 and ThirtyPointClubMember.
+            ' tTopPlayer2, tTopPlayer5 and tTopPlayer6.
             For Team = 1 To mTeam(1).NumPlayers
                 If mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3) > MaxStat Then ' Get tops in all stats
                     MaxStat = mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3)
-                    GlassCleaner = Team
+                    tTopPlayer2 = Team
                 End If
             Next Team
             MaxStat = 0
             For Team = 1 To mTeam(1).NumPlayers
                 If mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3) > MaxStat Then ' Get tops in all stats
-                    If Team <> GlassCleaner Then
+                    If Team <> tTopPlayer2 Then
                         MaxStat = mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3)
-                        VisitorR18 = Team
+                        tTopPlayer5 = Team
                     End If
                 End If
             Next Team
             MaxStat = 0
             For Team = 1 To mTeam(1).NumPlayers
                 If mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3) > MaxStat Then ' Get tops in all stats
-                    If Team <> GlassCleaner And Team <> VisitorR18 Then
+                    If Team <> tTopPlayer2 And Team <> tTopPlayer5 Then
                         MaxStat = mStats(1, Team).Points + mStats(1, Team).Assists + mStats(1, Team).DRebs + mStats(1, Team).ORebs + (mStats(1, Team).Blocks * 3) + (mStats(1, Team).Steals * 3)
-                        ThirtyPointClubMember = Team
+                        tTopPlayer6 = Team
                     End If
                 End If
             Next Team
@@ -289,89 +288,89 @@ Partial Public Class gamescreen2d
             ' 6 the home top three. A line always has points. Assists or rebounds are added only
             ' above 4, and blocks or steals only above 1, giving for example "22 Pts, 7 Reb, 2
             ' Stl".
-            g_TopPlayers(1) = mPlayers(1, GlassCleaner).PlayerID
-            g_TopLines(1) = CStr(mStats(1, GlassCleaner).Points) & " Pts"
-            If mStats(1, GlassCleaner).Assists > 4 Then
-                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, GlassCleaner).Assists) & " Ast"
+            g_TopPlayers(1) = mPlayers(1, tTopPlayer2).PlayerID
+            g_TopLines(1) = CStr(mStats(1, tTopPlayer2).Points) & " Pts"
+            If mStats(1, tTopPlayer2).Assists > 4 Then
+                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, tTopPlayer2).Assists) & " Ast"
             End If
-            If (mStats(1, GlassCleaner).ORebs + mStats(1, GlassCleaner).DRebs) > 4 Then
-                g_TopLines(1) = g_TopLines(1) & ", " & CStr((mStats(1, GlassCleaner).ORebs + mStats(1, GlassCleaner).DRebs)) & " Reb"
+            If (mStats(1, tTopPlayer2).ORebs + mStats(1, tTopPlayer2).DRebs) > 4 Then
+                g_TopLines(1) = g_TopLines(1) & ", " & CStr((mStats(1, tTopPlayer2).ORebs + mStats(1, tTopPlayer2).DRebs)) & " Reb"
             End If
-            If mStats(1, GlassCleaner).Blocks > 1 Then
-                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, GlassCleaner).Blocks) & " Blk"
+            If mStats(1, tTopPlayer2).Blocks > 1 Then
+                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, tTopPlayer2).Blocks) & " Blk"
             End If
-            If mStats(1, GlassCleaner).Steals > 1 Then
-                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, GlassCleaner).Steals) & " Stl"
+            If mStats(1, tTopPlayer2).Steals > 1 Then
+                g_TopLines(1) = g_TopLines(1) & ", " & CStr(mStats(1, tTopPlayer2).Steals) & " Stl"
             End If
-            g_TopPlayers(2) = mPlayers(1, VisitorR18).PlayerID
-            g_TopLines(2) = CStr(mStats(1, VisitorR18).Points) & " Pts"
-            If mStats(1, VisitorR18).Assists > 4 Then
-                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, VisitorR18).Assists) & " Ast"
+            g_TopPlayers(2) = mPlayers(1, tTopPlayer5).PlayerID
+            g_TopLines(2) = CStr(mStats(1, tTopPlayer5).Points) & " Pts"
+            If mStats(1, tTopPlayer5).Assists > 4 Then
+                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, tTopPlayer5).Assists) & " Ast"
             End If
-            If (mStats(1, VisitorR18).ORebs + mStats(1, VisitorR18).DRebs) > 4 Then
-                g_TopLines(2) = g_TopLines(2) & ", " & CStr((mStats(1, VisitorR18).ORebs + mStats(1, VisitorR18).DRebs)) & " Reb"
+            If (mStats(1, tTopPlayer5).ORebs + mStats(1, tTopPlayer5).DRebs) > 4 Then
+                g_TopLines(2) = g_TopLines(2) & ", " & CStr((mStats(1, tTopPlayer5).ORebs + mStats(1, tTopPlayer5).DRebs)) & " Reb"
             End If
-            If mStats(1, VisitorR18).Blocks > 1 Then
-                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, VisitorR18).Blocks) & " Blk"
+            If mStats(1, tTopPlayer5).Blocks > 1 Then
+                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, tTopPlayer5).Blocks) & " Blk"
             End If
-            If mStats(1, VisitorR18).Steals > 1 Then
-                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, VisitorR18).Steals) & " Stl"
+            If mStats(1, tTopPlayer5).Steals > 1 Then
+                g_TopLines(2) = g_TopLines(2) & ", " & CStr(mStats(1, tTopPlayer5).Steals) & " Stl"
             End If
-            g_TopPlayers(3) = mPlayers(1, ThirtyPointClubMember).PlayerID
-            g_TopLines(3) = CStr(mStats(1, ThirtyPointClubMember).Points) & " Pts"
-            If mStats(1, ThirtyPointClubMember).Assists > 4 Then
-                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, ThirtyPointClubMember).Assists) & " Ast"
+            g_TopPlayers(3) = mPlayers(1, tTopPlayer6).PlayerID
+            g_TopLines(3) = CStr(mStats(1, tTopPlayer6).Points) & " Pts"
+            If mStats(1, tTopPlayer6).Assists > 4 Then
+                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, tTopPlayer6).Assists) & " Ast"
             End If
-            If (mStats(1, ThirtyPointClubMember).ORebs + mStats(1, ThirtyPointClubMember).DRebs) > 4 Then
-                g_TopLines(3) = g_TopLines(3) & ", " & CStr((mStats(1, ThirtyPointClubMember).ORebs + mStats(1, ThirtyPointClubMember).DRebs)) & " Reb"
+            If (mStats(1, tTopPlayer6).ORebs + mStats(1, tTopPlayer6).DRebs) > 4 Then
+                g_TopLines(3) = g_TopLines(3) & ", " & CStr((mStats(1, tTopPlayer6).ORebs + mStats(1, tTopPlayer6).DRebs)) & " Reb"
             End If
-            If mStats(1, ThirtyPointClubMember).Blocks > 1 Then
-                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, ThirtyPointClubMember).Blocks) & " Blk"
+            If mStats(1, tTopPlayer6).Blocks > 1 Then
+                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, tTopPlayer6).Blocks) & " Blk"
             End If
-            If mStats(1, ThirtyPointClubMember).Steals > 1 Then
-                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, ThirtyPointClubMember).Steals) & " Stl"
+            If mStats(1, tTopPlayer6).Steals > 1 Then
+                g_TopLines(3) = g_TopLines(3) & ", " & CStr(mStats(1, tTopPlayer6).Steals) & " Stl"
             End If
-            g_TopPlayers(4) = mPlayers(0, Hitting).PlayerID
-            g_TopLines(4) = CStr(mStats(0, Hitting).Points) & " Pts"
-            If mStats(0, Hitting).Assists > 4 Then
-                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, Hitting).Assists) & " Ast"
+            g_TopPlayers(4) = mPlayers(0, tTopPlayer).PlayerID
+            g_TopLines(4) = CStr(mStats(0, tTopPlayer).Points) & " Pts"
+            If mStats(0, tTopPlayer).Assists > 4 Then
+                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, tTopPlayer).Assists) & " Ast"
             End If
-            If (mStats(0, Hitting).ORebs + mStats(0, Hitting).DRebs) > 4 Then
-                g_TopLines(4) = g_TopLines(4) & ", " & CStr((mStats(0, Hitting).ORebs + mStats(0, Hitting).DRebs)) & " Reb"
+            If (mStats(0, tTopPlayer).ORebs + mStats(0, tTopPlayer).DRebs) > 4 Then
+                g_TopLines(4) = g_TopLines(4) & ", " & CStr((mStats(0, tTopPlayer).ORebs + mStats(0, tTopPlayer).DRebs)) & " Reb"
             End If
-            If mStats(0, Hitting).Blocks > 1 Then
-                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, Hitting).Blocks) & " Blk"
+            If mStats(0, tTopPlayer).Blocks > 1 Then
+                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, tTopPlayer).Blocks) & " Blk"
             End If
-            If mStats(0, Hitting).Steals > 1 Then
-                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, Hitting).Steals) & " Stl"
+            If mStats(0, tTopPlayer).Steals > 1 Then
+                g_TopLines(4) = g_TopLines(4) & ", " & CStr(mStats(0, tTopPlayer).Steals) & " Stl"
             End If
-            g_TopPlayers(5) = mPlayers(0, TeamP18).PlayerID
-            g_TopLines(5) = CStr(mStats(0, TeamP18).Points) & " Pts"
-            If mStats(0, TeamP18).Assists > 4 Then
-                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, TeamP18).Assists) & " Ast"
+            g_TopPlayers(5) = mPlayers(0, tTopPlayer3).PlayerID
+            g_TopLines(5) = CStr(mStats(0, tTopPlayer3).Points) & " Pts"
+            If mStats(0, tTopPlayer3).Assists > 4 Then
+                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, tTopPlayer3).Assists) & " Ast"
             End If
-            If (mStats(0, TeamP18).ORebs + mStats(0, TeamP18).DRebs) > 4 Then
-                g_TopLines(5) = g_TopLines(5) & ", " & CStr((mStats(0, TeamP18).ORebs + mStats(0, TeamP18).DRebs)) & " Reb"
+            If (mStats(0, tTopPlayer3).ORebs + mStats(0, tTopPlayer3).DRebs) > 4 Then
+                g_TopLines(5) = g_TopLines(5) & ", " & CStr((mStats(0, tTopPlayer3).ORebs + mStats(0, tTopPlayer3).DRebs)) & " Reb"
             End If
-            If mStats(0, TeamP18).Blocks > 1 Then
-                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, TeamP18).Blocks) & " Blk"
+            If mStats(0, tTopPlayer3).Blocks > 1 Then
+                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, tTopPlayer3).Blocks) & " Blk"
             End If
-            If mStats(0, TeamP18).Steals > 1 Then
-                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, TeamP18).Steals) & " Stl"
+            If mStats(0, tTopPlayer3).Steals > 1 Then
+                g_TopLines(5) = g_TopLines(5) & ", " & CStr(mStats(0, tTopPlayer3).Steals) & " Stl"
             End If
-            g_TopPlayers(6) = mPlayers(0, VisitorP18).PlayerID
-            g_TopLines(6) = CStr(mStats(0, VisitorP18).Points) & " Pts"
-            If mStats(0, VisitorP18).Assists > 4 Then
-                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, VisitorP18).Assists) & " Ast"
+            g_TopPlayers(6) = mPlayers(0, tTopPlayer4).PlayerID
+            g_TopLines(6) = CStr(mStats(0, tTopPlayer4).Points) & " Pts"
+            If mStats(0, tTopPlayer4).Assists > 4 Then
+                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, tTopPlayer4).Assists) & " Ast"
             End If
-            If (mStats(0, VisitorP18).ORebs + mStats(0, VisitorP18).DRebs) > 4 Then
-                g_TopLines(6) = g_TopLines(6) & ", " & CStr((mStats(0, VisitorP18).ORebs + mStats(0, VisitorP18).DRebs)) & " Reb"
+            If (mStats(0, tTopPlayer4).ORebs + mStats(0, tTopPlayer4).DRebs) > 4 Then
+                g_TopLines(6) = g_TopLines(6) & ", " & CStr((mStats(0, tTopPlayer4).ORebs + mStats(0, tTopPlayer4).DRebs)) & " Reb"
             End If
-            If mStats(0, VisitorP18).Blocks > 1 Then
-                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, VisitorP18).Blocks) & " Blk"
+            If mStats(0, tTopPlayer4).Blocks > 1 Then
+                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, tTopPlayer4).Blocks) & " Blk"
             End If
-            If mStats(0, VisitorP18).Steals > 1 Then
-                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, VisitorP18).Steals) & " Stl"
+            If mStats(0, tTopPlayer4).Steals > 1 Then
+                g_TopLines(6) = g_TopLines(6) & ", " & CStr(mStats(0, tTopPlayer4).Steals) & " Stl"
             End If
             'update ScheduleList
             For Team = 1 To ScheduleList(League.GameDate - 196).Count
@@ -381,56 +380,56 @@ Partial Public Class gamescreen2d
                     If Tournament = True Then
                         rowTid = ScheduleList(League.GameDate - 196).Item(Team).TournamentNumber
                     End If
-                    ' The top-performer variables are reused for category leaders. Home: Hitting
-                    ' holds points, TeamP18 assists, VisitorP18 rebounds. Visitor: GlassCleaner
-                    ' holds points, VisitorR18 assists, ThirtyPointClubMember rebounds. A team
+                    ' The top-performer variables are reused for category leaders. Home: tTopPlayer
+                    ' holds points, tTopPlayer3 assists, tTopPlayer4 rebounds. Visitor: tTopPlayer2
+                    ' holds points, tTopPlayer5 assists, tTopPlayer6 rebounds. A team
                     ' with no one above 0 in a category leaves index 0 in that slot.
                     MaxStat = 0
-                    Hitting = 0
-                    TeamP18 = 0
-                    VisitorP18 = 0
-                    GlassCleaner = 0
-                    VisitorR18 = 0
-                    ThirtyPointClubMember = 0
+                    tTopPlayer = 0
+                    tTopPlayer3 = 0
+                    tTopPlayer4 = 0
+                    tTopPlayer2 = 0
+                    tTopPlayer5 = 0
+                    tTopPlayer6 = 0
                     For i = 1 To mTeam(0).NumPlayers
                         If mStats(0, i).Points > MaxStat Then
                             MaxStat = mStats(0, i).Points
-                            Hitting = i
+                            tTopPlayer = i
                         End If
                     Next i
                     MaxStat = 0
                     For i = 1 To mTeam(0).NumPlayers
                         If mStats(0, i).Assists > MaxStat Then
                             MaxStat = mStats(0, i).Assists
-                            TeamP18 = i
+                            tTopPlayer3 = i
                         End If
                     Next i
                     MaxStat = 0
                     For i = 1 To mTeam(0).NumPlayers
                         If mStats(0, i).ORebs + mStats(0, i).DRebs > MaxStat Then
                             MaxStat = mStats(0, i).ORebs + mStats(0, i).DRebs
-                            VisitorP18 = i
+                            tTopPlayer4 = i
                         End If
                     Next i
                     MaxStat = 0
                     For i = 1 To mTeam(1).NumPlayers
                         If mStats(1, i).Points > MaxStat Then
                             MaxStat = mStats(1, i).Points
-                            GlassCleaner = i
+                            tTopPlayer2 = i
                         End If
                     Next i
                     MaxStat = 0
                     For i = 1 To mTeam(1).NumPlayers
                         If mStats(1, i).Assists > MaxStat Then
                             MaxStat = mStats(1, i).Assists
-                            VisitorR18 = i
+                            tTopPlayer5 = i
                         End If
                     Next i
                     MaxStat = 0
                     For i = 1 To mTeam(1).NumPlayers
                         If mStats(1, i).ORebs + mStats(1, i).DRebs > MaxStat Then
                             MaxStat = mStats(1, i).ORebs + mStats(1, i).DRebs
-                            ThirtyPointClubMember = i
+                            tTopPlayer6 = i
                         End If
                     Next i
                     'Do the schedule list line
@@ -439,18 +438,18 @@ Partial Public Class gamescreen2d
                     ScheduleList(League.GameDate - 196).Item(Team).HomeRank = mTeam(0).Rank
                     ScheduleList(League.GameDate - 196).Item(Team).VisitorRank = mTeam(1).Rank
                     ScheduleList(League.GameDate - 196).Item(Team).POTG = POTG
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighPointsPlayer = mPlayers(1, GlassCleaner).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighPoints = mStats(1, GlassCleaner).Points
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighReboundsPlayer = mPlayers(1, ThirtyPointClubMember).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighRebounds = mStats(1, ThirtyPointClubMember).ORebs + mStats(1, ThirtyPointClubMember).DRebs
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighAssistsPlayer = mPlayers(1, VisitorR18).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighAssists = mStats(1, VisitorR18).Assists
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighPointsPlayer = mPlayers(0, Hitting).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighPoints = mStats(0, Hitting).Points
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighReboundsPlayer = mPlayers(0, VisitorP18).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighRebounds = mStats(0, VisitorP18).ORebs + mStats(0, VisitorP18).DRebs
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighAssistsPlayer = mPlayers(0, TeamP18).PlayerID
-                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighAssists = mStats(0, TeamP18).Assists
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighPointsPlayer = mPlayers(1, tTopPlayer2).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighPoints = mStats(1, tTopPlayer2).Points
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighReboundsPlayer = mPlayers(1, tTopPlayer6).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighRebounds = mStats(1, tTopPlayer6).ORebs + mStats(1, tTopPlayer6).DRebs
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighAssistsPlayer = mPlayers(1, tTopPlayer5).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).VisitorHighAssists = mStats(1, tTopPlayer5).Assists
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighPointsPlayer = mPlayers(0, tTopPlayer).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighPoints = mStats(0, tTopPlayer).Points
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighReboundsPlayer = mPlayers(0, tTopPlayer4).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighRebounds = mStats(0, tTopPlayer4).ORebs + mStats(0, tTopPlayer4).DRebs
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighAssistsPlayer = mPlayers(0, tTopPlayer3).PlayerID
+                    ScheduleList(League.GameDate - 196).Item(Team).HomeHighAssists = mStats(0, tTopPlayer3).Assists
                     ' H1 and H2 are cumulative totals at the end of each half, taken from snapshot
                     ' slots 5 and 10.
                     ScheduleList(League.GameDate - 196).Item(Team).VisitorH1 = mWorking.VisitorScore(5)
@@ -600,7 +599,7 @@ Partial Public Class gamescreen2d
             For Team = 0 To 1
                 For i = 1 To mTeam(Team).NumPlayers
                     Dim gStat As clsStat = CurrentStatsList.Item(mPlayers(Team, i).PlayerID)
-                    Thing = 0
+                    DublDubs = 0
                     If mStats(Team, i).SecondsPlayed > 0 Then
                         ' GamesPlayedIn is set only when the player had court time, so G below
                         ' grows only for players who actually played.
@@ -652,18 +651,18 @@ Partial Public Class gamescreen2d
                     End If
                     ' A disqualification counts only when fouls equal exactly 5.
                     If mStats(Team, i).Fouls = 5 Then gStat.DQ += 1
-                    ' Thing counts categories at 10 or more. Exactly 2 is a double-double. Three
+                    ' DublDubs counts categories at 10 or more. Exactly 2 is a double-double. Three
                     ' or more counts as both a triple-double and a double-double, so 12 pts, 11
                     ' reb, 10 ast adds 1 to each.
-                    If mStats(Team, i).Points >= 10 Then Thing += 1
-                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then Thing += 1
-                    If mStats(Team, i).Assists >= 10 Then Thing += 1
-                    If mStats(Team, i).Steals >= 10 Then Thing += 1
-                    If mStats(Team, i).Blocks >= 10 Then Thing += 1
-                    If Thing = 2 Then
+                    If mStats(Team, i).Points >= 10 Then DublDubs += 1
+                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Assists >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Steals >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Blocks >= 10 Then DublDubs += 1
+                    If DublDubs = 2 Then
                         gStat.DoubleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
-                    ElseIf Thing >= 3 Then
+                    ElseIf DublDubs >= 3 Then
                         gStat.DoubleDoubles += 1
                         gStat.TripleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
@@ -859,7 +858,7 @@ Partial Public Class gamescreen2d
                     ' Tags this player's tournament stat record with tournament 1 each time it is
                     ' updated.
                     gStat.TournamentID = 1
-                    Thing = 0
+                    DublDubs = 0
                     If mStats(Team, i).SecondsPlayed > 0 Then
                         mStats(Team, i).GamesPlayedIn = 1
                         If mStats(Team, i).SecondsPlayed > 60 Then
@@ -899,15 +898,15 @@ Partial Public Class gamescreen2d
                         gStat.TOPG = gStat.Turnovers / gStat.G
                     End If
                     If mStats(Team, i).Fouls = 5 Then gStat.DQ += 1
-                    If mStats(Team, i).Points >= 10 Then Thing += 1
-                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then Thing += 1
-                    If mStats(Team, i).Assists >= 10 Then Thing += 1
-                    If mStats(Team, i).Steals >= 10 Then Thing += 1
-                    If mStats(Team, i).Blocks >= 10 Then Thing += 1
-                    If Thing = 2 Then
+                    If mStats(Team, i).Points >= 10 Then DublDubs += 1
+                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Assists >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Steals >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Blocks >= 10 Then DublDubs += 1
+                    If DublDubs = 2 Then
                         gStat.DoubleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
-                    ElseIf Thing >= 3 Then
+                    ElseIf DublDubs >= 3 Then
                         gStat.DoubleDoubles += 1
                         gStat.TripleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
@@ -964,7 +963,7 @@ Partial Public Class gamescreen2d
                 For i = 1 To mTeam(Team).NumPlayers
                     Dim gStat As clsStat = TourneyStatsList.Item(mPlayers(Team, i).PlayerID)
                     gStat.TournamentID = 2
-                    Thing = 0
+                    DublDubs = 0
                     If mStats(Team, i).SecondsPlayed > 0 Then
                         mStats(Team, i).GamesPlayedIn = 1
                         If mStats(Team, i).SecondsPlayed > 60 Then
@@ -1004,15 +1003,15 @@ Partial Public Class gamescreen2d
                         gStat.TOPG = gStat.Turnovers / gStat.G
                     End If
                     If mStats(Team, i).Fouls = 5 Then gStat.DQ += 1
-                    If mStats(Team, i).Points >= 10 Then Thing += 1
-                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then Thing += 1
-                    If mStats(Team, i).Assists >= 10 Then Thing += 1
-                    If mStats(Team, i).Steals >= 10 Then Thing += 1
-                    If mStats(Team, i).Blocks >= 10 Then Thing += 1
-                    If Thing = 2 Then
+                    If mStats(Team, i).Points >= 10 Then DublDubs += 1
+                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Assists >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Steals >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Blocks >= 10 Then DublDubs += 1
+                    If DublDubs = 2 Then
                         gStat.DoubleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
-                    ElseIf Thing >= 3 Then
+                    ElseIf DublDubs >= 3 Then
                         gStat.DoubleDoubles += 1
                         gStat.TripleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
@@ -1067,7 +1066,7 @@ Partial Public Class gamescreen2d
                 For i = 1 To mTeam(Team).NumPlayers
                     Dim gStat As clsStat = TourneyStatsList.Item(mPlayers(Team, i).PlayerID)
                     gStat.TournamentID = 3
-                    Thing = 0
+                    DublDubs = 0
                     If mStats(Team, i).SecondsPlayed > 0 Then
                         mStats(Team, i).GamesPlayedIn = 1
                         If mStats(Team, i).SecondsPlayed > 60 Then
@@ -1107,15 +1106,15 @@ Partial Public Class gamescreen2d
                         gStat.TOPG = gStat.Turnovers / gStat.G
                     End If
                     If mStats(Team, i).Fouls = 5 Then gStat.DQ += 1
-                    If mStats(Team, i).Points >= 10 Then Thing += 1
-                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then Thing += 1
-                    If mStats(Team, i).Assists >= 10 Then Thing += 1
-                    If mStats(Team, i).Steals >= 10 Then Thing += 1
-                    If mStats(Team, i).Blocks >= 10 Then Thing += 1
-                    If Thing = 2 Then
+                    If mStats(Team, i).Points >= 10 Then DublDubs += 1
+                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Assists >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Steals >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Blocks >= 10 Then DublDubs += 1
+                    If DublDubs = 2 Then
                         gStat.DoubleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
-                    ElseIf Thing >= 3 Then
+                    ElseIf DublDubs >= 3 Then
                         gStat.DoubleDoubles += 1
                         gStat.TripleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
@@ -1170,7 +1169,7 @@ Partial Public Class gamescreen2d
                 For i = 1 To mTeam(Team).NumPlayers
                     Dim gStat As clsStat = TourneyStatsList.Item(mPlayers(Team, i).PlayerID)
                     gStat.TournamentID = 4
-                    Thing = 0
+                    DublDubs = 0
                     If mStats(Team, i).SecondsPlayed > 0 Then
                         mStats(Team, i).GamesPlayedIn = 1
                         If mStats(Team, i).SecondsPlayed > 60 Then
@@ -1210,15 +1209,15 @@ Partial Public Class gamescreen2d
                         gStat.TOPG = gStat.Turnovers / gStat.G
                     End If
                     If mStats(Team, i).Fouls = 5 Then gStat.DQ += 1
-                    If mStats(Team, i).Points >= 10 Then Thing += 1
-                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then Thing += 1
-                    If mStats(Team, i).Assists >= 10 Then Thing += 1
-                    If mStats(Team, i).Steals >= 10 Then Thing += 1
-                    If mStats(Team, i).Blocks >= 10 Then Thing += 1
-                    If Thing = 2 Then
+                    If mStats(Team, i).Points >= 10 Then DublDubs += 1
+                    If mStats(Team, i).ORebs + mStats(Team, i).DRebs >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Assists >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Steals >= 10 Then DublDubs += 1
+                    If mStats(Team, i).Blocks >= 10 Then DublDubs += 1
+                    If DublDubs = 2 Then
                         gStat.DoubleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1
-                    ElseIf Thing >= 3 Then
+                    ElseIf DublDubs >= 3 Then
                         gStat.DoubleDoubles += 1
                         gStat.TripleDoubles += 1
                         PlayerList.Item(mPlayers(Team, i).PlayerID).DoubleDoubles += 1

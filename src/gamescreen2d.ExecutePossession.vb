@@ -20,7 +20,7 @@ Partial Public Class gamescreen2d
 
         Dim t As Integer
         Dim i As Integer
-        Dim RunFlag As Integer
+        Dim ArgueRoll As Integer
 
         If mWorking.HomeTech = True Then
 
@@ -124,16 +124,16 @@ Partial Public Class gamescreen2d
 
                     ' Each of the ten players on the floor has a 1 in 120 roll to start an
                     ' argument.
-                    RunFlag = RandomRange(1, 120)
+                    ArgueRoll = RandomRange(1, 120)
 
                     ' VB binds And tighter than Or, so this reads (home and HomeTech) or (visitor
                     ' and VisitorTech). Once WorkRefPlayer flags a technical, the rest of that
                     ' team skips the roll.
                     If i = 0 And mWorking.HomeTech = True Or i = 1 And mWorking.VisitorTech = True Then
-                        RunFlag = 0
+                        ArgueRoll = 0
                     End If
 
-                    If RunFlag = 1 Then
+                    If ArgueRoll = 1 Then
                         ' The threshold is Int(Attitude*0.55 + Personality*0.45). For example,
                         ' Attitude 60 and Personality 40 give Int(33 + 18) = 51, so a roll of 51
                         ' to 85 argues. A higher threshold means fewer arguments, and a threshold

@@ -440,8 +440,8 @@ Partial Public Class gamescreen2d
         With mWorking
             Dim intT As Integer
             Dim intP As Integer
-            Dim intoMin As Integer
-            intoMin = .Minutes
+            Dim intStartMin As Integer
+            intStartMin = .Minutes
             .HSeconds = .HSeconds - intSecs
             .ShotClock = .ShotClock - intSecs
             If .HSeconds < 0 Then
@@ -469,7 +469,7 @@ Partial Public Class gamescreen2d
             ' A media timeout is flagged only when this call moves the clock from 16, 12, 8 or 4
             ' minutes down to exactly one minute less. A single call that jumps past a whole
             ' minute mark does not flag it.
-            If (intoMin = 16 And .Minutes = 15) Or (intoMin = 12 And .Minutes = 11) Or (intoMin = 8 And .Minutes = 7) Or (intoMin = 4 And .Minutes = 3) Then
+            If (intStartMin = 16 And .Minutes = 15) Or (intStartMin = 12 And .Minutes = 11) Or (intStartMin = 8 And .Minutes = 7) Or (intStartMin = 4 And .Minutes = 3) Then
                 mWorking.MediaTimeOut = True
             End If
             intHTimeSinceTO += intSecs

@@ -20,7 +20,7 @@ Partial Public Class gamescreen2d
         Dim s As Integer
         Dim k As Integer
         Dim bestguy As Integer
-        Dim doguy As Integer
+        Dim guyRating As Integer
         Dim best As Integer
         Dim winguy(2) As Integer
         Dim strPhoto As String
@@ -211,16 +211,16 @@ Partial Public Class gamescreen2d
         For i = 0 To 1
             best = 0
             For j = 1 To mTeam(i).NumPlayers
-                doguy = 0
+                guyRating = 0
                 ' This is the rating that picks the standout player: points, steals and blocks
                 ' count double, and rebounds and assists count once. For example, 20 pts, 8 reb, 3
                 ' ast, 1 stl and 2 blk give 40 + 8 + 3 + 2 + 4 = 57.
-                doguy = (mStats(i, j).Points * 2) + mStats(i, j).ORebs + mStats(i, j).DRebs + mStats(i, j).Assists + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
+                guyRating = (mStats(i, j).Points * 2) + mStats(i, j).ORebs + mStats(i, j).DRebs + mStats(i, j).Assists + (mStats(i, j).Steals * 2) + (mStats(i, j).Blocks * 2)
                 ' A strict comparison means a tie keeps the player with the lower roster index.
                 ' Because best starts at 0, a player needs a positive rating to be picked.
-                If doguy > best Then
+                If guyRating > best Then
                     bestguy = j
-                    best = doguy
+                    best = guyRating
                 End If
 
             Next j

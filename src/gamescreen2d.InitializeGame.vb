@@ -464,8 +464,8 @@ Partial Public Class gamescreen2d
         '-------------------------------------RATINGS OVERRIDE-------------------------------------------------
         '======================================================================================================
         Dim ShootingOverride As Boolean
-        Dim DebleCutoff As Integer
-        Dim PlayerSub As Integer
+        Dim FormPercent As Integer
+        Dim FormRoll As Integer
 
         ' Non-tournament games always get the random shooting adjustment. Tournaments 91 and
         ' 93 get it only before GameDate 332, tournament 92 only before 331, and every other
@@ -497,42 +497,42 @@ Partial Public Class gamescreen2d
             For a = 1 To 1
                 For b = 1 To mTeam(a).NumPlayers
                     With mPlayers(a, b)
-                        PlayerSub = RandomRange(1, 100)
+                        FormRoll = RandomRange(1, 100)
 
-                        If PlayerSub <= 20 Then
-                            DebleCutoff = 100
-                        ElseIf PlayerSub <= 50 Then
+                        If FormRoll <= 20 Then
+                            FormPercent = 100
+                        ElseIf FormRoll <= 50 Then
                             ' A 1-100 roll picks how far shooting form may dip, scaled by
                             ' Consistency. With Consistency 50 the cutoffs are 99, 98 and 98
                             ' percent. With Consistency 100 each branch gives 100, so no
                             ' shooting rating changes.
-                            DebleCutoff = 98 + Int(.Consistency / 50)
-                        ElseIf PlayerSub <= 95 Then
-                            DebleCutoff = 97 + Int(.Consistency / 30)
+                            FormPercent = 98 + Int(.Consistency / 50)
+                        ElseIf FormRoll <= 95 Then
+                            FormPercent = 97 + Int(.Consistency / 30)
                         Else
-                            DebleCutoff = 96 + Int(.Consistency / 25)
+                            FormPercent = 96 + Int(.Consistency / 25)
                         End If
-                        ' DebleCutoff / 100 is floating division, and Int truncates the
+                        ' FormPercent / 100 is floating division, and Int truncates the
                         ' result. For example, 80 at 98 percent becomes Int(78.4) = 78.
-                        .Rating_FGD = Int(.Rating_FGD * (DebleCutoff / 100))
-                        .Rating_FGI = Int(.Rating_FGI * (DebleCutoff / 100))
-                        .Rating_FGJ = Int(.Rating_FGJ * (DebleCutoff / 100))
-                        .Rating_FT = Int(.Rating_FT * (DebleCutoff / 100))
-                        .Rating_3PT = Int(.Rating_3PT * (DebleCutoff / 100))
+                        .Rating_FGD = Int(.Rating_FGD * (FormPercent / 100))
+                        .Rating_FGI = Int(.Rating_FGI * (FormPercent / 100))
+                        .Rating_FGJ = Int(.Rating_FGJ * (FormPercent / 100))
+                        .Rating_FT = Int(.Rating_FT * (FormPercent / 100))
+                        .Rating_3PT = Int(.Rating_3PT * (FormPercent / 100))
 
                         ' Non-shooting ratings always use the widest cutoff, 96 +
                         ' Int(Consistency / 25), whatever the roll was. For example,
                         ' Consistency 75 gives 99 percent.
-                        DebleCutoff = 96 + Int(.Consistency / 25)
-                        .Rating_Scoring = Int(.Rating_Scoring * (DebleCutoff / 100))
-                        .Rating_Passing = Int(.Rating_Passing * (DebleCutoff / 100))
-                        .Rating_Handling = Int(.Rating_Handling * (DebleCutoff / 100))
-                        .Rating_OReb = Int(.Rating_OReb * (DebleCutoff / 100))
-                        .Rating_DReb = Int(.Rating_DReb * (DebleCutoff / 100))
-                        .Rating_Block = Int(.Rating_Block * (DebleCutoff / 100))
-                        .Rating_Steal = Int(.Rating_Steal * (DebleCutoff / 100))
-                        .Rating_Defender = Int(.Rating_Defender * (DebleCutoff / 100))
-                        .Rating_Athletic = Int(.Rating_Athletic * (DebleCutoff / 100))
+                        FormPercent = 96 + Int(.Consistency / 25)
+                        .Rating_Scoring = Int(.Rating_Scoring * (FormPercent / 100))
+                        .Rating_Passing = Int(.Rating_Passing * (FormPercent / 100))
+                        .Rating_Handling = Int(.Rating_Handling * (FormPercent / 100))
+                        .Rating_OReb = Int(.Rating_OReb * (FormPercent / 100))
+                        .Rating_DReb = Int(.Rating_DReb * (FormPercent / 100))
+                        .Rating_Block = Int(.Rating_Block * (FormPercent / 100))
+                        .Rating_Steal = Int(.Rating_Steal * (FormPercent / 100))
+                        .Rating_Defender = Int(.Rating_Defender * (FormPercent / 100))
+                        .Rating_Athletic = Int(.Rating_Athletic * (FormPercent / 100))
                     End With
                 Next
             Next
@@ -698,11 +698,11 @@ Partial Public Class gamescreen2d
             Next
         Next
 
-        Dim hometemp As Integer
-        Dim awaytemp As Integer
+        Dim DefenseSum As Integer
+        Dim OffenseSum As Integer
 
-        hometemp = 0
-        awaytemp = 0
+        DefenseSum = 0
+        OffenseSum = 0
         For a = 1 To 5
             For b = 1 To mTeam(0).NumPlayers
                 ' Starters are matched by PlayerID against depth slots 1-5, so mInGame slot a
@@ -712,11 +712,11 @@ Partial Public Class gamescreen2d
                     mInGame(0, a) = mPlayers(0, b)
                     mInGame(0, a).DefendedBy = a
                     mInGameStats(0, a) = mStats(0, b)
-                    ' Despite their names, hometemp and awaytemp add up this side's own
-                    ' starters' Defender and Scoring ratings. These sums become the team's
+                    ' DefenseSum and OffenseSum add up this side's own starters' Defender
+                    ' and Scoring ratings. These sums become the team's
                     ' defense and offense averages.
-                    hometemp = hometemp + mInGame(0, a).Rating_Defender
-                    awaytemp = awaytemp + mInGame(0, a).Rating_Scoring
+                    DefenseSum = DefenseSum + mInGame(0, a).Rating_Defender
+                    OffenseSum = OffenseSum + mInGame(0, a).Rating_Scoring
                     mInGame(0, a).DefendedByOrig = a
                     ' Setting b to the loop limit makes the next Next step past it. This ends
                     ' the search after the first match, so a player is never placed in a slot
@@ -727,26 +727,26 @@ Partial Public Class gamescreen2d
         Next
         ' The sums are averaged over five slots and truncated. Defenders 70, 72, 68, 75 and 80
         ' give Int(365 / 5) = 73.
-        mTeam(0).TeamDefense = Int(hometemp / 5)
-        mTeam(0).TeamOffense = Int(awaytemp / 5)
+        mTeam(0).TeamDefense = Int(DefenseSum / 5)
+        mTeam(0).TeamOffense = Int(OffenseSum / 5)
 
-        hometemp = 0
-        awaytemp = 0
+        DefenseSum = 0
+        OffenseSum = 0
         For a = 1 To 5
             For b = 1 To mTeam(1).NumPlayers
                 If mPlayers(1, b).PlayerID = TeamList.Item(VisitorID).GetDepthChart(a) Then
                     mInGame(1, a) = mPlayers(1, b)
                     mInGame(1, a).DefendedBy = a
                     mInGameStats(1, a) = mStats(1, b)
-                    hometemp = hometemp + mInGame(1, a).Rating_Defender
-                    awaytemp = awaytemp + mInGame(1, a).Rating_Scoring
+                    DefenseSum = DefenseSum + mInGame(1, a).Rating_Defender
+                    OffenseSum = OffenseSum + mInGame(1, a).Rating_Scoring
                     mInGame(1, a).DefendedByOrig = a
                     b = mTeam(1).NumPlayers
                 End If
             Next
         Next
-        mTeam(1).TeamDefense = Int(hometemp / 5)
-        mTeam(1).TeamOffense = Int(awaytemp / 5)
+        mTeam(1).TeamDefense = Int(DefenseSum / 5)
+        mTeam(1).TeamOffense = Int(OffenseSum / 5)
 
 
         ShowingStatPopup = False

@@ -20,7 +20,7 @@ Partial Public Class gamescreen2d
         Dim j As Integer
         Dim TotalOBReb As Integer
         Dim TotalDBReb As Integer
-        Dim BallWinner As Integer
+        Dim TotalReb As Integer
         ' Index 0 is unused. From here on the draw and the stat credit treat OReb as team 0
         ' ("Home") and DReb as team 1 ("Away"), whichever side shot.
         Dim OReb(5) As Integer
@@ -434,10 +434,10 @@ Partial Public Class gamescreen2d
         '/MIGHT NOT USE THIS
 
         'Changed so that Home team is HOME DB/AWAY OB always
-        BallWinner = TotalDBReb + TotalOBReb
-        ' With x drawn from 1 to BallWinner, values up to TotalOBReb go to team 0 and the rest to
+        TotalReb = TotalDBReb + TotalOBReb
+        ' With x drawn from 1 to TotalReb, values up to TotalOBReb go to team 0 and the rest to
         ' team 1. Totals of 120 and 180 give Home 120 of the 300 values.
-        x = RandomRange(1, BallWinner)
+        x = RandomRange(1, TotalReb)
         Dim DefOrOff As String
         If x <= TotalOBReb Then
             RebResult = "Home"

@@ -263,13 +263,13 @@ Partial Public Class gamescreen2d
         'Check for Block
         Dim bBlock As Boolean = False
 
-        Dim din As Integer
-        din = ModGlobals.RandomRange(1, 100)
+        Dim intBlockRoll As Integer
+        intBlockRoll = ModGlobals.RandomRange(1, 100)
 
         ' The first defender rolls first, and the second defender only gets a roll if the first
         ' fails, so at most one block happens per shot. The winning chance is set to 1000 as a
         ' marker that the Block and Block2 labels read below.
-        If din <= intDoubleTeam Then
+        If intBlockRoll <= intDoubleTeam Then
             intDoubleTeam = 1000
             intDoubleTeam2 = 0
             bBlock = True
