@@ -9,10 +9,10 @@ Partial Module ModGlobals
         'Is called from an recurring event list that allows for checks on programs that have had past or present scandal.
         Dim iTeam As Integer
         Dim x As Integer
-        Dim thrd As Integer
+        Dim iRoll As Integer
         Dim investigate As Boolean
         Dim bribes As String
-        Dim bribeCoach As Integer
+        Dim iBribeScore As Integer
         Dim bribeCoachID As Integer
         Dim insertParams As New List(Of insertParameterSQLite)
         Dim insertQry As String
@@ -24,7 +24,7 @@ Partial Module ModGlobals
         ' One team is checked per call. A team with no Bribes rows keeps a score of 0 and
         ' publishes nothing.
         iTeam = RandomRange(1, League.NumTeams)
-        bribeCoach = 0
+        iBribeScore = 0
         investigate = False
         bribes = ""
         AuditTeamData_gameDB = g_gameDB.loadDataListSQL("SELECT * FROM Bribes WHERE TeamID = " & iTeam)
@@ -52,39 +52,39 @@ Partial Module ModGlobals
                         ' Each bribe within eight seasons adds its tier weight scaled by how
                         ' recent it is, truncated by Int. A tier 3 bribe two seasons old adds
                         ' Int(15 * 6 / 8) = 11, and one exactly eight seasons old adds nothing.
-                        bribeCoach += Int(4 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(4 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     ElseIf bribeDataRow("BribeID") = 2 Then
-                        bribeCoach += Int(10 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(10 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     ElseIf bribeDataRow("BribeID") = 3 Then
-                        bribeCoach += Int(15 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(15 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     ElseIf bribeDataRow("BribeID") = 4 Then
-                        bribeCoach += Int(30 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(30 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     ElseIf bribeDataRow("BribeID") = 5 Then
-                        bribeCoach += Int(60 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(60 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     ElseIf bribeDataRow("BribeID") = 6 Then
-                        bribeCoach += Int(85 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
+                        iBribeScore += Int(85 * ((8 - (League.SeasonID - bribeDataRow("SeasonID"))) / 8))
                     End If
                 End If
             End With
         Next
-        thrd = RandomRange(1, 100)
+        iRoll = RandomRange(1, 100)
         ' The score works as a percent chance of a ruling on this call. A score of 0 never
         ' triggers one, and 100 or more always does.
-        If thrd <= bribeCoach Then
+        If iRoll <= iBribeScore Then
             'announce investigation
             insertQry = "INSERT INTO MediaNews (Day, StoryType, Title, Story, RefID, MainTeam, Conf, Conf2, StoryValue, PersonType) VALUES (@Day, @StoryType, @Title, @Story, @RefID, @MainTeam, @Conf, @Conf2, @StoryValue, @PersonType)"
             bribes = "The investigation of the " & TeamList.Item(iTeam).GetSchoolName() & " basketball program came to a shocking conclusion today as it was found that the following player(s) had received bribes in order to attend the school.<br><br>" & bribes
             ' A score of 10 or less costs one scholarship year and leaves NoTournYearsLeft as it
             ' was.
-            If bribeCoach <= 10 Then
+            If iBribeScore <= 10 Then
                 TeamList.Item(iTeam).NoScholYearsLeft = 1
                 bribes = bribes & "<br><br>Since the findings were on a relatively minor scale the school has only been punished with a year's loss of scholarships to be served next season."
             Else
                 ' Above 10, penalties grow one year per 20 points. A score of 45 gives Int(45 /
                 ' 20) + 2 = 4 scholarship years and 3 tournament years. Any score of 60 or more
                 ' reaches the cap of 4 on both.
-                TeamList.Item(iTeam).NoScholYearsLeft = CInt(Int(bribeCoach / 20) + 2)
-                TeamList.Item(iTeam).NoTournYearsLeft = CInt(Int(bribeCoach / 20) + 1)
+                TeamList.Item(iTeam).NoScholYearsLeft = CInt(Int(iBribeScore / 20) + 2)
+                TeamList.Item(iTeam).NoTournYearsLeft = CInt(Int(iBribeScore / 20) + 1)
                 If TeamList.Item(iTeam).NoScholYearsLeft > 4 Then TeamList.Item(iTeam).NoScholYearsLeft = 4
                 If TeamList.Item(iTeam).NoTournYearsLeft > 4 Then TeamList.Item(iTeam).NoTournYearsLeft = 4
                 bribes = bribes & "<br><br>With the findings showing heavy infractions the school has been penalized " & TeamList.Item(iTeam).NoScholYearsLeft & " years without the ability to offer scholarships and will be serve a " & TeamList.Item(iTeam).NoTournYearsLeft & " year postseason ban as well."
@@ -94,7 +94,7 @@ Partial Module ModGlobals
             If investigate = True Then
                 ' Integrity drops by a fifth of the score and stops at 0, so a score of 45 takes 9
                 ' points.
-                CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).Integrity -= Int(bribeCoach * 0.2)
+                CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).Integrity -= Int(iBribeScore * 0.2)
                 If CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).Integrity < 0 Then CoachList.Item(TeamList.Item(iTeam).GetCoachID(1)).Integrity = 0
                 ' Both recruiting values shrink by 10 percent, but only when the first one is
                 ' above zero.
@@ -112,7 +112,7 @@ Partial Module ModGlobals
                 ' The search is by UniqueCID because bribeCoachID is not a list index.
                 For x = 1 To CoachList.Count()
                     If CoachList.Item(x).UniqueCID = bribeCoachID Then
-                        CoachList.Item(x).Integrity -= Int(bribeCoach * 0.2)
+                        CoachList.Item(x).Integrity -= Int(iBribeScore * 0.2)
                         If CoachList.Item(x).Integrity < 0 Then CoachList.Item(x).Integrity = 0
                         If CoachList.Item(x).GetRecruiting(1) > 0 Then
                             CoachList.Item(x).SetRecruiting(Int(CoachList.Item(x).GetRecruiting(1) * 0.9), 1)
@@ -150,8 +150,8 @@ Partial Module ModGlobals
             ' A miss still leaves a 10-point window just above the score. With a score of 25,
             ' rolls of 26 to 35 publish an allegation story, and scores under 10 never do. No
             ' sanctions are applied on this path.
-            thrd = (thrd - bribeCoach)
-            If thrd <= 10 And bribeCoach >= 10 Then
+            iRoll = (iRoll - iBribeScore)
+            If iRoll <= 10 And iBribeScore >= 10 Then
                 'give only a small chance of exposing a scandal anyway before the news gets out.
                 bribes = "The " & League.GetLeagueName() & " announced today that they would be opening up an investigation into the recruiting activities of the " & TeamList.Item(iTeam).GetSchoolName() & " men's basketball program. Allegations of illegal recruitment have surfaced in recent weeks although both the school's administration and coaching staff deny the claims as baseless."
                 insertParams = New List(Of insertParameterSQLite)
@@ -182,7 +182,7 @@ Partial Module ModGlobals
     Private Sub UpdateSuggestion(iSuggest As Integer)
         ' Handles the development of a player's ratings and GPA from coach initiated suggestions
         Dim iPlay As Integer
-        Dim scrap As Integer
+        Dim iChange As Integer
         Dim tempplay As clsPlayer
         iPlay = SuggestionList.Item(iSuggest).Player
         tempplay = PlayerList.Item(iPlay)
@@ -191,52 +191,52 @@ Partial Module ModGlobals
         ' PrefDrive. The units digit names the skill given up, using the same numbering.
         If SuggestionList.Item(iSuggest).SuggestionID > 10 And SuggestionList.Item(iSuggest).SuggestionID < 50 Then
             If Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 4 Then 'has to only improve the dominant ability that is affected
-                scrap = tempplay.PrefDrive - SuggestionList.Item(iSuggest).OldRating
+                iChange = tempplay.PrefDrive - SuggestionList.Item(iSuggest).OldRating
                 ' Length / 28 is the share of the gap applied. With OldRating 40, PrefDrive 60 and
-                ' Length 14, scrap is Int(0.5 * 20) = 10 and PrefDrive becomes 50.
-                scrap = Int(SuggestionList.Item(iSuggest).Length / 28 * scrap)
-                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating + scrap
+                ' Length 14, iChange is Int(0.5 * 20) = 10 and PrefDrive becomes 50.
+                iChange = Int(SuggestionList.Item(iSuggest).Length / 28 * iChange)
+                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating + iChange
             ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 4 Then
-                scrap = SuggestionList.Item(iSuggest).OldRating2
-                scrap = Int(SuggestionList.Item(iSuggest).Length / 28 * scrap)
-                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating2 - scrap
+                iChange = SuggestionList.Item(iSuggest).OldRating2
+                iChange = Int(SuggestionList.Item(iSuggest).Length / 28 * iChange)
+                If RandomRange(1, 100) <= tempplay.WorkEthic Then tempplay.PrefDrive = SuggestionList.Item(iSuggest).OldRating2 - iChange
             Else
                 If Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 1 Then
-                    scrap = tempplay.PrefPerim - SuggestionList.Item(iSuggest).OldRating
+                    iChange = tempplay.PrefPerim - SuggestionList.Item(iSuggest).OldRating
                 ElseIf Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 2 Then
-                    scrap = tempplay.PrefJumper - SuggestionList.Item(iSuggest).OldRating
+                    iChange = tempplay.PrefJumper - SuggestionList.Item(iSuggest).OldRating
                 ElseIf Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 3 Then
-                    scrap = tempplay.PrefPost - SuggestionList.Item(iSuggest).OldRating
+                    iChange = tempplay.PrefPost - SuggestionList.Item(iSuggest).OldRating
                 End If
-                scrap = Int(SuggestionList.Item(iSuggest).Length / 28 * scrap)
+                iChange = Int(SuggestionList.Item(iSuggest).Length / 28 * iChange)
                 ' A positive gain is capped at OldRating2, so the skill given up, later set to
-                ' OldRating2 - scrap, cannot drop below zero. A units digit of 0 sets no cap and
+                ' OldRating2 - iChange, cannot drop below zero. A units digit of 0 sets no cap and
                 ' gives up no skill.
-                If scrap > 0 Then
+                If iChange > 0 Then
                     If SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 1 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2 'because skills can not cross the loneStar line because Jumpers naturally have better perimeter skills than bigs by a self-limiting factor.
+                        If iChange > SuggestionList.Item(iSuggest).OldRating2 Then iChange = SuggestionList.Item(iSuggest).OldRating2 'because skills can not cross the loneStar line because Jumpers naturally have better perimeter skills than bigs by a self-limiting factor.
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 2 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2
+                        If iChange > SuggestionList.Item(iSuggest).OldRating2 Then iChange = SuggestionList.Item(iSuggest).OldRating2
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 3 Then
-                        If scrap > SuggestionList.Item(iSuggest).OldRating2 Then scrap = SuggestionList.Item(iSuggest).OldRating2
+                        If iChange > SuggestionList.Item(iSuggest).OldRating2 Then iChange = SuggestionList.Item(iSuggest).OldRating2
                     End If
                 End If
                 If RandomRange(1, 100) <= tempplay.WorkEthic Then
                     If Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 1 Then
-                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating + scrap
+                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating + iChange
                     ElseIf Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 2 Then
-                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating + scrap
+                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating + iChange
                     ElseIf Int(SuggestionList.Item(iSuggest).SuggestionID / 10) = 3 Then
-                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating + scrap
+                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating + iChange
                     End If
                     ' This write comes after the raise, so if both digits name the same skill,
                     ' this value is the one that stays.
                     If SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 1 Then
-                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating2 - scrap
+                        tempplay.PrefPerim = SuggestionList.Item(iSuggest).OldRating2 - iChange
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 2 Then
-                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating2 - scrap
+                        tempplay.PrefJumper = SuggestionList.Item(iSuggest).OldRating2 - iChange
                     ElseIf SuggestionList.Item(iSuggest).SuggestionID - Int(SuggestionList.Item(iSuggest).SuggestionID / 10) * 10 = 3 Then
-                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating2 - scrap
+                        tempplay.PrefPost = SuggestionList.Item(iSuggest).OldRating2 - iChange
                     End If
                 End If
             End If

@@ -130,24 +130,24 @@ Partial Module ModGlobals
     Public Sub ShowTeamBanner(iTeam As Integer, sHeading As String)
 
         ' iTeam must be a valid TeamList index.
-        Dim Razzle As clsTeam = TeamList.Item(iTeam)
+        Dim oTeam As clsTeam = TeamList.Item(iTeam)
         Dim html = ""
         ' PrimeColor is an OLE color value. It is converted to an HTML #RRGGBB string for the CSS.
-        Dim c1 = ColorTranslator.ToHtml(ColorTranslator.FromOle(Razzle.PrimeColor))
+        Dim c1 = ColorTranslator.ToHtml(ColorTranslator.FromOle(oTeam.PrimeColor))
 
         sHeading = UCase(sHeading)
         html = "<div class='column' style='height:114px; width:1715px; border-radius: 10px 10px 0 0; margin:0px; background-color:" & (c1) & "; background-image: linear-gradient(to right, " & (c1) & ", rgba(0,0,0,0.5));'>"
         html = html & "<div style='overflow:hidden; position:relative; left:920px; top:-15px; width:600px; height:114px'>"
-        html = html & "<img style='position:absolute; opacity:0.1; left:0px; top:-250px; width:600px' src=disk://graphics/logos/" & (Razzle.GetLogoPath) & ">"
+        html = html & "<img style='position:absolute; opacity:0.1; left:0px; top:-250px; width:600px' src=disk://graphics/logos/" & (oTeam.GetLogoPath) & ">"
         html = html & "</div>"
         html = html & "<div class='ui two column grid' style='margin-top:-118px'>"
-        html = html & "<div class='column' style='width:120px'><img class='ui image' style='margin-top:-20px; margin-left:15px; max-height:75px; max-width:75px' src='disk://graphics/logos/" & (Razzle.GetLogoPath) & "'></div>"
+        html = html & "<div class='column' style='width:120px'><img class='ui image' style='margin-top:-20px; margin-left:15px; max-height:75px; max-width:75px' src='disk://graphics/logos/" & (oTeam.GetLogoPath) & "'></div>"
         html = html & "<div class='column' style='width:1595px; margin-top:-25px'>"
-        html = html & "<font style='color:#ffffff; font-family:Sessions; font-size:80px; letter-spacing: 1px'><b>" & UCase(Razzle.GetSchoolName() & " " & Razzle.GetMascotName()) & "</b> " & sHeading & " </font>"
+        html = html & "<font style='color:#ffffff; font-family:Sessions; font-size:80px; letter-spacing: 1px'><b>" & UCase(oTeam.GetSchoolName() & " " & oTeam.GetMascotName()) & "</b> " & sHeading & " </font>"
         html = html & "</div>"
         html = html & "</div>"
         html = html & "</div>"
-        Razzle = Nothing
+        oTeam = Nothing
 
         g_webUI.html("#leaguebanner", html & "")
     End Sub

@@ -1,7 +1,7 @@
 Partial Module modCreatePlayers
     Public Sub CreatePlayer(iPos As Integer, iPrestige As Integer, iTeam As Integer, bScholarship As Boolean)
         'Profile
-        Dim iRunHFNum As Integer
+        Dim iSchoolIndex As Integer
         ' Cumulative thresholds checked against a 1-100 roll. Index 0 is never read. With prestige
         ' 90, a roll of 1-3 gives 4.5 or 5 stars, 4-13 gives 4 or 3.5, and 96-100 gives 0 star.
         Dim iStar(7) As Integer
@@ -447,9 +447,9 @@ Partial Module modCreatePlayers
 
             ' The school and town lookups share one index so they stay paired. The home state
             ' needs a split count of at least 1 for this range to be valid.
-            iRunHFNum = RandomRange(1, dbSplitCounts(GetStateNumber(.GetHomeState)))
-            .SetHighSchool(dbSplitSchools(GetStateNumber(.GetHomeState), iRunHFNum))
-            .SetHomeTown(dbSplitTowns(GetStateNumber(.GetHomeState), iRunHFNum))
+            iSchoolIndex = RandomRange(1, dbSplitCounts(GetStateNumber(.GetHomeState)))
+            .SetHighSchool(dbSplitSchools(GetStateNumber(.GetHomeState), iSchoolIndex))
+            .SetHomeTown(dbSplitTowns(GetStateNumber(.GetHomeState), iSchoolIndex))
 
             ' SAT steps by 10. Academics 12 gives 1300-1590 and 1 gives 800-990. Values outside
             ' 1-12 leave SAT as it was.

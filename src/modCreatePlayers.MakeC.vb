@@ -6,8 +6,8 @@ Partial Module modCreatePlayers
     Private Sub MakeC()
         Dim TempInt As Integer
         Dim BaseAssignedPts As Integer
-        Dim tempSng As Integer
-        Dim AllocRic(6) As Integer
+        Dim scale As Integer
+        Dim iAlloc(6) As Integer
         Dim i As Integer
 
         ' MakeC reads oPlayer, sType and dPointsAvail from module state. All three must be set
@@ -227,9 +227,9 @@ Partial Module modCreatePlayers
 
             'ORb, DRb, Pas Blk Stl
             For i = 1 To 6
-                ' This loop also clears AllocRic(6), which the totalling loop adds onto. Without
+                ' This loop also clears iAlloc(6), which the totalling loop adds onto. Without
                 ' the reset, the total would not start at zero.
-                AllocRic(i) = 0
+                iAlloc(i) = 0
             Next i
 
             ' The roll runs from 1 to 1000. The cutoffs 159 and 841 give about 15.9% low, 68.2%
@@ -237,108 +237,108 @@ Partial Module modCreatePlayers
             ' five stats.
             TempInt = Int(Rnd() * 1000) + 1 'Set sysStatic for allocation algorithm
             If TempInt <= 159 Then
-                AllocRic(1) = Int(Rnd() * 76) + 85 'Set allocation 
+                iAlloc(1) = Int(Rnd() * 76) + 85 'Set allocation 
 
             ElseIf TempInt <= 841 Then
-                AllocRic(1) = Int(Rnd() * 107) + 161 'Set allocation 
+                iAlloc(1) = Int(Rnd() * 107) + 161 'Set allocation 
 
             Else
-                AllocRic(1) = Int(Rnd() * 59) + 268 'Set allocation 
+                iAlloc(1) = Int(Rnd() * 59) + 268 'Set allocation 
 
             End If
 
             TempInt = Int(Rnd() * 1000) + 1 'Set sysStatic for allocation algorithm
 
             If TempInt <= 159 Then
-                AllocRic(2) = Int(Rnd() * 81) + 343 'Set allocation
+                iAlloc(2) = Int(Rnd() * 81) + 343 'Set allocation
 
             ElseIf TempInt <= 841 Then
-                AllocRic(2) = Int(Rnd() * 113) + 424 'Set allocation
+                iAlloc(2) = Int(Rnd() * 113) + 424 'Set allocation
 
             Else
-                AllocRic(2) = Int(Rnd() * 70) + 537 'Set allocation
+                iAlloc(2) = Int(Rnd() * 70) + 537 'Set allocation
 
             End If
 
             TempInt = Int(Rnd() * 1000) + 1 'Set sysStatic for allocation algorithm
             If TempInt <= 159 Then
-                AllocRic(3) = Int(Rnd() * 47) + 26 'Set allocation
+                iAlloc(3) = Int(Rnd() * 47) + 26 'Set allocation
             ElseIf TempInt <= 841 Then
-                AllocRic(3) = Int(Rnd() * 107) + 77 'Set allocation
+                iAlloc(3) = Int(Rnd() * 107) + 77 'Set allocation
             Else
-                AllocRic(3) = Int(Rnd() * 134) + 192 'Set allocation
+                iAlloc(3) = Int(Rnd() * 134) + 192 'Set allocation
             End If
 
             TempInt = Int(Rnd() * 1000) + 1 'Set sysStatic for allocation algorithm
             If TempInt <= 159 Then
-                AllocRic(4) = Int(Rnd() * 19) + 19 'Set allocation
+                iAlloc(4) = Int(Rnd() * 19) + 19 'Set allocation
 
             ElseIf TempInt <= 841 Then
-                AllocRic(4) = Int(Rnd() * 49) + 38
+                iAlloc(4) = Int(Rnd() * 49) + 38
             Else
-                AllocRic(4) = Int(Rnd() * 50) + 87
+                iAlloc(4) = Int(Rnd() * 50) + 87
 
             End If
 
             TempInt = Int(Rnd() * 1000) + 1 'Set sysStatic for allocation algorithm
             If TempInt <= 159 Then
-                AllocRic(5) = Int(Rnd() * 40) + 21
+                iAlloc(5) = Int(Rnd() * 40) + 21
 
             ElseIf TempInt <= 841 Then
-                AllocRic(5) = Int(Rnd() * 106) + 58 'Set allocation
+                iAlloc(5) = Int(Rnd() * 106) + 58 'Set allocation
 
             Else
-                AllocRic(5) = Int(Rnd() * 79) + 155 'Set allocation
+                iAlloc(5) = Int(Rnd() * 79) + 155 'Set allocation
 
             End If
 
             'Allocate total
             For i = 1 To 5
-                AllocRic(6) = AllocRic(6) + AllocRic(i)
+                iAlloc(6) = iAlloc(6) + iAlloc(i)
             Next i
 
             'Convert to percentage
             For i = 1 To 5
-                ' The shares are truncated, so they can sum to slightly less than 100. AllocRic(6)
+                ' The shares are truncated, so they can sum to slightly less than 100. iAlloc(6)
                 ' keeps the raw total, which is at least 85 + 343 + 26 + 19 + 21, so it is never
                 ' zero.
-                AllocRic(i) = Int(AllocRic(i) / AllocRic(6) * 100)
+                iAlloc(i) = Int(iAlloc(i) / iAlloc(6) * 100)
             Next i
 
             'Adjust up allocation for modified point total
-            .SetOReb(Int(AllocRic(1) / 100 * dPointsAvail / 4.5 * 70 + 30), 2)
-            .SetDReb(Int(AllocRic(2) / 100 * dPointsAvail / 11 * 70 + 30), 2)
-            .SetBlock(Int(AllocRic(3) / 100 * dPointsAvail / 3.5 * 70 + 30), 2)
-            .SetSteal(Int(AllocRic(4) / 100 * dPointsAvail / 2.5 * 70 + 30), 2)
-            .SetPassing(Int(AllocRic(5) / 100 * dPointsAvail / 11 * 70 + 30), 2)
+            .SetOReb(Int(iAlloc(1) / 100 * dPointsAvail / 4.5 * 70 + 30), 2)
+            .SetDReb(Int(iAlloc(2) / 100 * dPointsAvail / 11 * 70 + 30), 2)
+            .SetBlock(Int(iAlloc(3) / 100 * dPointsAvail / 3.5 * 70 + 30), 2)
+            .SetSteal(Int(iAlloc(4) / 100 * dPointsAvail / 2.5 * 70 + 30), 2)
+            .SetPassing(Int(iAlloc(5) / 100 * dPointsAvail / 11 * 70 + 30), 2)
 
             'Adjust for star level
             If sType = "sub0star" Then
                 ' For sub0star, all five stats are overwritten, so dPointsAvail has no effect on
-                ' them. With tempSng from 25 to 124, a 30% share and tempSng 60 give Int(18) + 1 =
+                ' them. With scale from 25 to 124, a 30% share and scale 60 give Int(18) + 1 =
                 ' 19.
-                tempSng = Int(100 * Rnd()) + 25
-                .SetOReb(Int(AllocRic(1) / 100 * tempSng) + 1, 2)
-                .SetDReb(Int(AllocRic(2) / 100 * tempSng) + 1, 2)
-                .SetBlock(Int(AllocRic(3) / 100 * tempSng) + 1, 2)
-                .SetSteal(Int(AllocRic(4) / 100 * tempSng) + 1, 2)
-                .SetPassing(Int(AllocRic(5) / 100 * tempSng) + 1, 2)
+                scale = Int(100 * Rnd()) + 25
+                .SetOReb(Int(iAlloc(1) / 100 * scale) + 1, 2)
+                .SetDReb(Int(iAlloc(2) / 100 * scale) + 1, 2)
+                .SetBlock(Int(iAlloc(3) / 100 * scale) + 1, 2)
+                .SetSteal(Int(iAlloc(4) / 100 * scale) + 1, 2)
+                .SetPassing(Int(iAlloc(5) / 100 * scale) + 1, 2)
             ElseIf sType = "0star" Then
-                tempSng = Int(100 * Rnd()) + 50
+                scale = Int(100 * Rnd()) + 50
                 ' For 0star and 1star, only stats that came out at exactly 30 above are replaced.
                 ' Any stat the point total pushed higher keeps its value.
-                If .GetOReb(2) = 30 Then .SetOReb(Int(AllocRic(1) / 100 * tempSng) + 1, 2)
-                If .GetDReb(2) = 30 Then .SetDReb(Int(AllocRic(2) / 100 * tempSng) + 1, 2)
-                If .GetBlock(2) = 30 Then .SetBlock(Int(AllocRic(3) / 100 * tempSng) + 1, 2)
-                If .GetSteal(2) = 30 Then .SetSteal(Int(AllocRic(4) / 100 * tempSng) + 1, 2)
-                If .GetPassing(2) = 30 Then .SetPassing(Int(AllocRic(5) / 100 * tempSng) + 1, 2)
+                If .GetOReb(2) = 30 Then .SetOReb(Int(iAlloc(1) / 100 * scale) + 1, 2)
+                If .GetDReb(2) = 30 Then .SetDReb(Int(iAlloc(2) / 100 * scale) + 1, 2)
+                If .GetBlock(2) = 30 Then .SetBlock(Int(iAlloc(3) / 100 * scale) + 1, 2)
+                If .GetSteal(2) = 30 Then .SetSteal(Int(iAlloc(4) / 100 * scale) + 1, 2)
+                If .GetPassing(2) = 30 Then .SetPassing(Int(iAlloc(5) / 100 * scale) + 1, 2)
             ElseIf sType = "1star" Then
-                tempSng = Int(100 * Rnd()) + 75
-                If .GetOReb(2) = 30 Then .SetOReb(Int(AllocRic(1) / 100 * tempSng) + 1, 2)
-                If .GetDReb(2) = 30 Then .SetDReb(Int(AllocRic(2) / 100 * tempSng) + 1, 2)
-                If .GetBlock(2) = 30 Then .SetBlock(Int(AllocRic(3) / 100 * tempSng) + 1, 2)
-                If .GetSteal(2) = 30 Then .SetSteal(Int(AllocRic(4) / 100 * tempSng) + 1, 2)
-                If .GetPassing(2) = 30 Then .SetPassing(Int(AllocRic(5) / 100 * tempSng) + 1, 2)
+                scale = Int(100 * Rnd()) + 75
+                If .GetOReb(2) = 30 Then .SetOReb(Int(iAlloc(1) / 100 * scale) + 1, 2)
+                If .GetDReb(2) = 30 Then .SetDReb(Int(iAlloc(2) / 100 * scale) + 1, 2)
+                If .GetBlock(2) = 30 Then .SetBlock(Int(iAlloc(3) / 100 * scale) + 1, 2)
+                If .GetSteal(2) = 30 Then .SetSteal(Int(iAlloc(4) / 100 * scale) + 1, 2)
+                If .GetPassing(2) = 30 Then .SetPassing(Int(iAlloc(5) / 100 * scale) + 1, 2)
             End If
 
             'Handling

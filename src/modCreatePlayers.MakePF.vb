@@ -208,52 +208,52 @@ Partial Module modCreatePlayers
 			.SetPassing(Int((j(5) / 100 * dPointsAvail / 11) * 70 + 30), 2)
 			' Now let's adjust the numbers for VersatilePlayers only
 			If sType = "sub0star" Then
-				Dim j2 As Integer
-				j2 = Int(100 * Rnd()) + 25
-				.SetOReb(Int((j(1) / 100 * j2) + 1), 2)
-				.SetDReb(Int((j(2) / 100 * j2) + 1), 2)
-				.SetBlock(Int((j(3) / 100 * j2) + 1), 2)
-				.SetSteal(Int((j(4) / 100 * j2) + 1), 2)
-				.SetPassing(Int((j(5) / 100 * j2) + 1), 2)
+				Dim scale As Integer
+				scale = Int(100 * Rnd()) + 25
+				.SetOReb(Int((j(1) / 100 * scale) + 1), 2)
+				.SetDReb(Int((j(2) / 100 * scale) + 1), 2)
+				.SetBlock(Int((j(3) / 100 * scale) + 1), 2)
+				.SetSteal(Int((j(4) / 100 * scale) + 1), 2)
+				.SetPassing(Int((j(5) / 100 * scale) + 1), 2)
 			ElseIf sType = "0star" Then
-				Dim j2 As Integer
-				j2 = Int(100 * Rnd()) + 50
+				Dim scale As Integer
+				scale = Int(100 * Rnd()) + 50
 				' Only change the ones that are 30 right now:
 				If .GetOReb(2) = 30 Then
-					.SetOReb(Int((j(1) / 100 * j2) + 1), 2)
+					.SetOReb(Int((j(1) / 100 * scale) + 1), 2)
 				End If
 				If .GetDReb(2) = 30 Then
-					.SetDReb(Int((j(2) / 100 * j2) + 1), 2)
+					.SetDReb(Int((j(2) / 100 * scale) + 1), 2)
 				End If
 				If .GetBlock(2) = 30 Then
-					.SetBlock(Int((j(3) / 100 * j2) + 1), 2)
+					.SetBlock(Int((j(3) / 100 * scale) + 1), 2)
 				End If
 				If .GetSteal(2) = 30 Then
-					.SetSteal(Int((j(4) / 100 * j2) + 1), 2)
+					.SetSteal(Int((j(4) / 100 * scale) + 1), 2)
 				End If
 				If .GetPassing(2) = 30 Then
-					.SetPassing(Int((j(5) / 100 * j2) + 1), 2)
+					.SetPassing(Int((j(5) / 100 * scale) + 1), 2)
 				End If
 			ElseIf sType = "1star" Then
-				' 1star works the same way as 0star, but with j2 from 75 to 174, so the replaced
+				' 1star works the same way as 0star, but with scale from 75 to 174, so the replaced
 				' floor ratings tend to be higher.
-				Dim j2 As Integer
-				j2 = Int(100 * Rnd()) + 75
+				Dim scale As Integer
+				scale = Int(100 * Rnd()) + 75
 				' Only change the ones that are 30 right now:
 				If .GetOReb(2) = 30 Then
-					.SetOReb(Int((j(1) / 100 * j2) + 1), 2)
+					.SetOReb(Int((j(1) / 100 * scale) + 1), 2)
 				End If
 				If .GetDReb(2) = 30 Then
-					.SetDReb(Int((j(2) / 100 * j2) + 1), 2)
+					.SetDReb(Int((j(2) / 100 * scale) + 1), 2)
 				End If
 				If .GetBlock(2) = 30 Then
-					.SetBlock(Int((j(3) / 100 * j2) + 1), 2)
+					.SetBlock(Int((j(3) / 100 * scale) + 1), 2)
 				End If
 				If .GetSteal(2) = 30 Then
-					.SetSteal(Int((j(4) / 100 * j2) + 1), 2)
+					.SetSteal(Int((j(4) / 100 * scale) + 1), 2)
 				End If
 				If .GetPassing(2) = 30 Then
-					.SetPassing(Int((j(5) / 100 * j2) + 1), 2)
+					.SetPassing(Int((j(5) / 100 * scale) + 1), 2)
 				End If
 			End If
 			' Passing only

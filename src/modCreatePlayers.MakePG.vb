@@ -7,13 +7,13 @@ Partial Module modCreatePlayers
 	''' Every setter is called with 2 as its second argument.
 	''' </summary>
 	Private Sub MakePG()
-		Dim lfoo As Integer
+		Dim iRoll As Integer
 		Dim ltotal As Integer
 		' Index 0 is unused. Indexes 1-5 hold OReb, DReb, Block, Steal and Passing, and index 6
 		' holds their total.
 		Dim lValArray(6) As Integer
 		Dim i As Integer
-		Dim lext As Integer
+		Dim scale As Integer
 
 		With oPlayer
 
@@ -26,8 +26,8 @@ Partial Module modCreatePlayers
 			If .Height <= 74 Then
 				.PrefDunk = 0
 			Else
-				lfoo = RandomRange(1, 100)
-				If lfoo <= 50 Then
+				iRoll = RandomRange(1, 100)
+				If iRoll <= 50 Then
 					.PrefDunk = 0
 				Else
 					.PrefDunk = Int(Rnd()*14) + 25
@@ -35,30 +35,30 @@ Partial Module modCreatePlayers
 			End If
 
 			'Drive
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 15 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 15 Then
 				.PrefDrive = Int(Rnd()*10) + 1
-			ElseIf lfoo <= 53 Then
+			ElseIf iRoll <= 53 Then
 				.PrefDrive = Int(Rnd()*10) + 11
-			ElseIf lfoo <= 83 Then
+			ElseIf iRoll <= 83 Then
 				.PrefDrive = Int(Rnd()*10) + 21
-			ElseIf lfoo <= 97 Then
+			ElseIf iRoll <= 97 Then
 				.PrefDrive = Int(Rnd()*10) + 31
 			Else
 				.PrefDrive = Int(Rnd()*5) + 41
 			End If
 
 			'Post
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 60 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 60 Then
 				.PrefPost = 0
-			ElseIf lfoo <= 85 Then
+			ElseIf iRoll <= 85 Then
 				.PrefPost = Int(Rnd()*5) + 1
-			ElseIf lfoo <= 90 Then
+			ElseIf iRoll <= 90 Then
 				.PrefPost = Int(Rnd()*5) + 6
-			ElseIf lfoo <= 95 Then
+			ElseIf iRoll <= 95 Then
 				.PrefPost = Int(Rnd()*10) + 11
-			ElseIf lfoo <= 98 Then
+			ElseIf iRoll <= 98 Then
 				.PrefPost = Int(Rnd()*10) + 21
 			Else
 				.PrefPost = Int(Rnd()*5) + 31
@@ -66,30 +66,30 @@ Partial Module modCreatePlayers
 			ltotal = ltotal + .PrefPost
 
 			'Jumper
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 2 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 2 Then
 				.PrefJumper = Int(Rnd()*16) + 15
-			ElseIf lfoo <= 15 Then
+			ElseIf iRoll <= 15 Then
 				.PrefJumper = Int(Rnd()*4) + 30
-			ElseIf lfoo <= 25 Then
+			ElseIf iRoll <= 25 Then
 				.PrefJumper = Int(Rnd()*6) + 34
-			ElseIf lfoo <= 35 Then
+			ElseIf iRoll <= 35 Then
 				.PrefJumper = Int(Rnd()*3) + 40
-			ElseIf lfoo <= 50 Then
+			ElseIf iRoll <= 50 Then
 				.PrefJumper = Int(Rnd()*3) + 43
-			ElseIf lfoo <= 55 Then
+			ElseIf iRoll <= 55 Then
 				.PrefJumper = Int(Rnd()*5) + 46
-			ElseIf lfoo <= 60 Then
+			ElseIf iRoll <= 60 Then
 				.PrefJumper = Int(Rnd()*4) + 51
-			ElseIf lfoo <= 65 Then
+			ElseIf iRoll <= 65 Then
 				.PrefJumper = Int(Rnd()*2) + 55
-			ElseIf lfoo <= 70 Then
+			ElseIf iRoll <= 70 Then
 				.PrefJumper = Int(Rnd()*3) + 57
-			ElseIf lfoo <= 80 Then
+			ElseIf iRoll <= 80 Then
 				.PrefJumper = Int(Rnd()*3) + 60
-			ElseIf lfoo <= 90 Then
+			ElseIf iRoll <= 90 Then
 				.PrefJumper = Int(Rnd()*6) + 63
-			ElseIf lfoo <= 95 Then
+			ElseIf iRoll <= 95 Then
 				.PrefJumper = Int(Rnd()*4) + 69
 			Else
 				.PrefJumper = Int(Rnd()*9) + 72
@@ -97,26 +97,26 @@ Partial Module modCreatePlayers
 			ltotal = ltotal + .PrefJumper
 
 			'Perim
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 10 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 10 Then
 				.PrefPerim = Int(Rnd()*5) + 1
-			ElseIf lfoo <= 20 Then
+			ElseIf iRoll <= 20 Then
 				.PrefPerim = Int(Rnd()*5) + 6
-			ElseIf lfoo <= 30 Then
+			ElseIf iRoll <= 30 Then
 				.PrefPerim = Int(Rnd()*5) + 11
-			ElseIf lfoo <= 40 Then
+			ElseIf iRoll <= 40 Then
 				.PrefPerim = Int(Rnd()*5) + 16
-			ElseIf lfoo <= 50 Then
+			ElseIf iRoll <= 50 Then
 				.PrefPerim = Int(Rnd()*3) + 21
-			ElseIf lfoo <= 60 Then
+			ElseIf iRoll <= 60 Then
 				.PrefPerim = Int(Rnd()*6) + 24
-			ElseIf lfoo <= 70 Then
+			ElseIf iRoll <= 70 Then
 				.PrefPerim = Int(Rnd()*2) + 30
-			ElseIf lfoo <= 85 Then
+			ElseIf iRoll <= 85 Then
 				.PrefPerim = Int(Rnd()*4) + 32
-			ElseIf lfoo <= 90 Then
+			ElseIf iRoll <= 90 Then
 				.PrefPerim = Int(Rnd()*6) + 36
-			ElseIf lfoo <= 95 Then
+			ElseIf iRoll <= 95 Then
 				.PrefPerim = Int(Rnd()*9) + 42
 			Else
 				.PrefPerim = Int(Rnd()*10) + 51
@@ -133,38 +133,38 @@ Partial Module modCreatePlayers
 
 			'Attributes
 			'FG
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 11 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 11 Then
 				.SetFGD(Int(Rnd()*11) + 35, 2)
-			ElseIf lfoo <= 42 Then
+			ElseIf iRoll <= 42 Then
 				.SetFGD(Int(Rnd()*10) + 46, 2)
-			ElseIf lfoo <= 77 Then
+			ElseIf iRoll <= 77 Then
 				.SetFGD(Int(Rnd()*5) + 56, 2)
-			ElseIf lfoo <= 98 Then
+			ElseIf iRoll <= 98 Then
 				.SetFGD(Int(Rnd()*10) + 61, 2)
 			Else
 				.SetFGD(Int(Rnd()*10) + 71, 2)
 			End If
 
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 75 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 75 Then
 				.SetFGI(RandomRange(41, 45), 2)
-			ElseIf lfoo <= 85 Then
+			ElseIf iRoll <= 85 Then
 				.SetFGI(RandomRange(46, 50), 2)
-			ElseIf lfoo <= 95 Then
+			ElseIf iRoll <= 95 Then
 				.SetFGI(RandomRange(51, 55), 2)
 			Else
 				.SetFGI(RandomRange(51, 60), 2)
 			End If
 
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 20 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 20 Then
 				.SetFGJ(RandomRange(31, 35), 2)
-			ElseIf lfoo <= 65 Then
+			ElseIf iRoll <= 65 Then
 				.SetFGJ(RandomRange(36, 40), 2)
-			ElseIf lfoo <= 90 Then
+			ElseIf iRoll <= 90 Then
 				.SetFGJ(RandomRange(41, 45), 2)
-			ElseIf lfoo <= 97 Then
+			ElseIf iRoll <= 97 Then
 				.SetFGJ(RandomRange(46, 50), 2)
 			Else
 				.SetFGJ(RandomRange(51, 55), 2)
@@ -172,14 +172,14 @@ Partial Module modCreatePlayers
 
 			'FG3
 			If .PrefPerim > 0 Then
-				lfoo = RandomRange(1, 100)
-				If lfoo <= 4 Then
+				iRoll = RandomRange(1, 100)
+				If iRoll <= 4 Then
 					.SetFG3(Int(Rnd()*3) + 28, 2)
-				ElseIf lfoo <= 24 Then
+				ElseIf iRoll <= 24 Then
 					.SetFG3(Int(Rnd()*5) + 30, 2)
-				ElseIf lfoo <= 49 Then
+				ElseIf iRoll <= 49 Then
 					.SetFG3(Int(Rnd()*3) + 35, 2)
-				ElseIf lfoo <= 70 Then
+				ElseIf iRoll <= 70 Then
 					.SetFG3(Int(Rnd()*4) + 37, 2)
 				Else
 					.SetFG3(Int(Rnd()*6) + 40, 2)
@@ -189,18 +189,18 @@ Partial Module modCreatePlayers
 			End If
 
 			'FT
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 4 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 4 Then
 				.SetFT(Int(Rnd()*5) + 60, 2)
-			ElseIf lfoo <= 8 Then
+			ElseIf iRoll <= 8 Then
 				.SetFT(Int(Rnd()*5) + 65, 2)
-			ElseIf lfoo <= 25 Then
+			ElseIf iRoll <= 25 Then
 				.SetFT(Int(Rnd()*5) + 70, 2)
-			ElseIf lfoo <= 51 Then
+			ElseIf iRoll <= 51 Then
 				.SetFT(Int(Rnd()*5) + 75, 2)
-			ElseIf lfoo <= 82 Then
+			ElseIf iRoll <= 82 Then
 				.SetFT(Int(Rnd()*5) + 80, 2)
-			ElseIf lfoo <= 98 Then
+			ElseIf iRoll <= 98 Then
 				.SetFT(Int(Rnd()*5) + 85, 2)
 			Else
 				.SetFT(Int(Rnd()*5) + 90, 2)
@@ -212,50 +212,50 @@ Partial Module modCreatePlayers
 			Next i
 
 			'OReb
-			lfoo = Int(Rnd()*1000) + 1
-			If lfoo <= 159 Then
+			iRoll = Int(Rnd()*1000) + 1
+			If iRoll <= 159 Then
 				lValArray(1) = Int(Rnd()*16) + 19
-			ElseIf lfoo <= 841 Then
+			ElseIf iRoll <= 841 Then
 				lValArray(1) = Int(Rnd()*47) + 35
 			Else
 				lValArray(1) = Int(Rnd()*54) + 82
 			End If
 
 			'DReb
-			lfoo = Int(Rnd()*1000) + 1
-			If lfoo <= 159 Then
+			iRoll = Int(Rnd()*1000) + 1
+			If iRoll <= 159 Then
 				lValArray(2) = Int(Rnd()*25) + 216
-			ElseIf lfoo <= 841 Then
+			ElseIf iRoll <= 841 Then
 				lValArray(2) = Int(Rnd()*105) + 241
 			Else
 				lValArray(2) = Int(Rnd()*83) + 346
 			End If
 
 			'Block
-			lfoo = Int(Rnd()*1000) + 1
-			If lfoo <= 159 Then
+			iRoll = Int(Rnd()*1000) + 1
+			If iRoll <= 159 Then
 				lValArray(3) = Int(Rnd()*7) + 0
-			ElseIf lfoo <= 841 Then
+			ElseIf iRoll <= 841 Then
 				lValArray(3) = Int(Rnd()*35) + 7
 			Else
 				lValArray(3) = Int(Rnd()*62) + 39
 			End If
 
 			'Steal
-			lfoo = Int(Rnd()*1000) + 1
-			If lfoo <= 159 Then
+			iRoll = Int(Rnd()*1000) + 1
+			If iRoll <= 159 Then
 				lValArray(4) = Int(Rnd()*23) + 61
-			ElseIf lfoo <= 841 Then
+			ElseIf iRoll <= 841 Then
 				lValArray(4) = Int(Rnd()*67) + 84
 			Else
 				lValArray(4) = Int(Rnd()*72) + 151
 			End If
 
 			'Passing
-			lfoo = Int(Rnd()*1000) + 1
-			If lfoo <= 159 Then
+			iRoll = Int(Rnd()*1000) + 1
+			If iRoll <= 159 Then
 				lValArray(5) = Int(Rnd()*137) + 297
-			ElseIf lfoo <= 841 Then
+			ElseIf iRoll <= 841 Then
 				lValArray(5) = Int(Rnd()*153) + 434
 			Else
 				lValArray(5) = Int(Rnd()*75) + 587
@@ -286,67 +286,67 @@ Partial Module modCreatePlayers
 			'Depending on which icon was clicked upon, add an arbitrary subfactor
 			' to make the PGs more to the liking
 			If modCreatePlayers.sType = "sub0star" Then
-				' Every rating is overwritten here, whatever dPointsAvail is. lext is 25-124 here,
+				' Every rating is overwritten here, whatever dPointsAvail is. scale is 25-124 here,
 				' 50-149 for 0star and 75-174 for 1star.
-				lext = Int(100 * Rnd()) + 25
-				.SetOReb(Int(lValArray(1) / 100 * lext) + 1, 2)
-				.SetDReb(Int(lValArray(2) / 100 * lext) + 1, 2)
-				.SetBlock(Int(lValArray(3) / 100 * lext) + 1, 2)
-				.SetSteal(Int(lValArray(4) / 100 * lext) + 1, 2)
-				.SetPassing(Int(lValArray(5) / 100 * lext) + 1, 2)
+				scale = Int(100 * Rnd()) + 25
+				.SetOReb(Int(lValArray(1) / 100 * scale) + 1, 2)
+				.SetDReb(Int(lValArray(2) / 100 * scale) + 1, 2)
+				.SetBlock(Int(lValArray(3) / 100 * scale) + 1, 2)
+				.SetSteal(Int(lValArray(4) / 100 * scale) + 1, 2)
+				.SetPassing(Int(lValArray(5) / 100 * scale) + 1, 2)
 
 			ElseIf modCreatePlayers.sType = "0star" Then
-				lext = Int(100 * Rnd()) + 50
-				' Only ratings left at the floor of 30 are replaced, with share * lext / 100 + 1,
-				' so a zero share gives 1. Example: share 3 and lext 60 give 2.
+				scale = Int(100 * Rnd()) + 50
+				' Only ratings left at the floor of 30 are replaced, with share * scale / 100 + 1,
+				' so a zero share gives 1. Example: share 3 and scale 60 give 2.
 				If .GetOReb(2) = 30 Then
-					.SetOReb(Int(lValArray(1) / 100 * lext) + 1, 2)
+					.SetOReb(Int(lValArray(1) / 100 * scale) + 1, 2)
 				End If
 				If .GetDReb(2) = 30 Then
-					.SetDReb(Int(lValArray(2) / 100 * lext) + 1, 2)
+					.SetDReb(Int(lValArray(2) / 100 * scale) + 1, 2)
 				End If
 				If .GetBlock(2) = 30 Then
-					.SetBlock(Int(lValArray(3) / 100 * lext) + 1, 2)
+					.SetBlock(Int(lValArray(3) / 100 * scale) + 1, 2)
 				End If
 				If .GetSteal(2) = 30 Then
-					.SetSteal(Int(lValArray(4) / 100 * lext) + 1, 2)
+					.SetSteal(Int(lValArray(4) / 100 * scale) + 1, 2)
 				End If
 				If .GetPassing(2) = 30 Then
-					.SetPassing(Int(lValArray(5) / 100 * lext) + 1, 2)
+					.SetPassing(Int(lValArray(5) / 100 * scale) + 1, 2)
 				End If
 
 			ElseIf modCreatePlayers.sType = "1star" Then
-				lext = Int(100 * Rnd()) + 75
+				scale = Int(100 * Rnd()) + 75
 				If .GetOReb(2) = 30 Then
-					.SetOReb(Int(lValArray(1) / 100 * lext) + 1, 2)
+					.SetOReb(Int(lValArray(1) / 100 * scale) + 1, 2)
 				End If
 				If .GetDReb(2) = 30 Then
-					.SetDReb(Int(lValArray(2) / 100 * lext) + 1, 2)
+					.SetDReb(Int(lValArray(2) / 100 * scale) + 1, 2)
 				End If
 				If .GetBlock(2) = 30 Then
-					.SetBlock(Int(lValArray(3) / 100 * lext) + 1, 2)
+					.SetBlock(Int(lValArray(3) / 100 * scale) + 1, 2)
 				End If
 				If .GetSteal(2) = 30 Then
-					.SetSteal(Int(lValArray(4) / 100 * lext) + 1, 2)
+					.SetSteal(Int(lValArray(4) / 100 * scale) + 1, 2)
 				End If
 				If .GetPassing(2) = 30 Then
-					.SetPassing(Int(lValArray(5) / 100 * lext) + 1, 2)
+					.SetPassing(Int(lValArray(5) / 100 * scale) + 1, 2)
 				End If
 			End If
 
 			'Handling
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 10 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 10 Then
 				.SetHandling(Int(Rnd()*6) + 50, 2)
-			ElseIf lfoo <= 15 Then
+			ElseIf iRoll <= 15 Then
 				.SetHandling(Int(Rnd()*10) + 56, 2)
-			ElseIf lfoo <= 25 Then
+			ElseIf iRoll <= 25 Then
 				.SetHandling(Int(Rnd()*2) + 66, 2)
-			ElseIf lfoo <= 55 Then
+			ElseIf iRoll <= 55 Then
 				.SetHandling(Int(Rnd()*2) + 68, 2)
-			ElseIf lfoo <= 70 Then
+			ElseIf iRoll <= 70 Then
 				.SetHandling(Int(Rnd()*2) + 70, 2)
-			ElseIf lfoo <= 85 Then
+			ElseIf iRoll <= 85 Then
 				.SetHandling(Int(Rnd()*3) + 72, 2)
 			Else
 				.SetHandling(Int(Rnd()*3) + 75, 2)
@@ -362,20 +362,20 @@ Partial Module modCreatePlayers
 			End If
 
 			'Discipline
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 3 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 3 Then
 				.SetDiscipline(Int(Rnd()*70) + 30, 2)
 			Else
 				.SetDiscipline(Int(Rnd()*15) + 70, 2)
 			End If
 
 			'Athletic
-			lfoo = RandomRange(1, 100)
-			If lfoo <= 5 Then
+			iRoll = RandomRange(1, 100)
+			If iRoll <= 5 Then
 				.SetAthletic(Int(Rnd()*10) + 90, 2)
-			ElseIf lfoo <= 65 Then
+			ElseIf iRoll <= 65 Then
 				.SetAthletic(Int(Rnd()*16) + 75, 2)
-			ElseIf lfoo <= 95 Then
+			ElseIf iRoll <= 95 Then
 				.SetAthletic(Int(Rnd()*16) + 65, 2)
 			Else
 				.SetAthletic(Int(Rnd()*26) + 40, 2)

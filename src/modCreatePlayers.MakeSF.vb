@@ -5,7 +5,7 @@ Partial Module modCreatePlayers
         Dim i, dTemp As Integer
         Dim iResults(6) As Integer
         Dim dTotal As Integer
-        Dim iMIN As Integer
+        Dim scale As Integer
 
         With oPlayer
             'Calculate preferences (make sure total adds to 100)
@@ -256,28 +256,28 @@ Partial Module modCreatePlayers
             .SetPassing(CInt(Int((CDbl(iResults(5)) / 100 * dPointsAvail / 11 * 70) + 30)), 2)
 
             ' For "sub0star", all five ratings from the block above are replaced by the share of a
-            ' random 25 to 124 pool plus 1. A share of 20 with iMIN 100 gives 21.
+            ' random 25 to 124 pool plus 1. A share of 20 with scale 100 gives 21.
             If sType = "sub0star" Then
-                iMIN = CInt(Int(100 * Rnd()) + 25)
-                .SetOReb(CInt(Int(iResults(1) / 100 * iMIN) + 1), 2)
-                .SetDReb(CInt(Int(iResults(2) / 100 * iMIN) + 1), 2)
-                .SetBlock(CInt(Int(iResults(3) / 100 * iMIN) + 1), 2)
-                .SetSteal(CInt(Int(iResults(4) / 100 * iMIN) + 1), 2)
-                .SetPassing(CInt(Int(iResults(5) / 100 * iMIN) + 1), 2)
+                scale = CInt(Int(100 * Rnd()) + 25)
+                .SetOReb(CInt(Int(iResults(1) / 100 * scale) + 1), 2)
+                .SetDReb(CInt(Int(iResults(2) / 100 * scale) + 1), 2)
+                .SetBlock(CInt(Int(iResults(3) / 100 * scale) + 1), 2)
+                .SetSteal(CInt(Int(iResults(4) / 100 * scale) + 1), 2)
+                .SetPassing(CInt(Int(iResults(5) / 100 * scale) + 1), 2)
             ElseIf sType = "0star" Then
-                iMIN = CInt(Int(100 * Rnd()) + 50)
-                If .GetOReb(2) = 30 Then .SetOReb(CInt(Int(iResults(1) / 100 * iMIN) + 1), 2)
-                If .GetDReb(2) = 30 Then .SetDReb(CInt(Int(iResults(2) / 100 * iMIN) + 1), 2)
-                If .GetBlock(2) = 30 Then .SetBlock(CInt(Int(iResults(3) / 100 * iMIN) + 1), 2)
-                If .GetSteal(2) = 30 Then .SetSteal(CInt(Int(iResults(4) / 100 * iMIN) + 1), 2)
-                If .GetPassing(2) = 30 Then .SetPassing(CInt(Int(iResults(5) / 100 * iMIN) + 1), 2)
+                scale = CInt(Int(100 * Rnd()) + 50)
+                If .GetOReb(2) = 30 Then .SetOReb(CInt(Int(iResults(1) / 100 * scale) + 1), 2)
+                If .GetDReb(2) = 30 Then .SetDReb(CInt(Int(iResults(2) / 100 * scale) + 1), 2)
+                If .GetBlock(2) = 30 Then .SetBlock(CInt(Int(iResults(3) / 100 * scale) + 1), 2)
+                If .GetSteal(2) = 30 Then .SetSteal(CInt(Int(iResults(4) / 100 * scale) + 1), 2)
+                If .GetPassing(2) = 30 Then .SetPassing(CInt(Int(iResults(5) / 100 * scale) + 1), 2)
             ElseIf sType = "1star" Then
-                iMIN = CInt(Int(100 * Rnd()) + 75)
-                If .GetOReb(2) = 30 Then .SetOReb(CInt(Int(iResults(1) / 100 * iMIN) + 1), 2)
-                If .GetDReb(2) = 30 Then .SetDReb(CInt(Int(iResults(2) / 100 * iMIN) + 1), 2)
-                If .GetBlock(2) = 30 Then .SetBlock(CInt(Int(iResults(3) / 100 * iMIN) + 1), 2)
-                If .GetSteal(2) = 30 Then .SetSteal(CInt(Int(iResults(4) / 100 * iMIN) + 1), 2)
-                If .GetPassing(2) = 30 Then .SetPassing(CInt(Int(iResults(5) / 100 * iMIN) + 1), 2)
+                scale = CInt(Int(100 * Rnd()) + 75)
+                If .GetOReb(2) = 30 Then .SetOReb(CInt(Int(iResults(1) / 100 * scale) + 1), 2)
+                If .GetDReb(2) = 30 Then .SetDReb(CInt(Int(iResults(2) / 100 * scale) + 1), 2)
+                If .GetBlock(2) = 30 Then .SetBlock(CInt(Int(iResults(3) / 100 * scale) + 1), 2)
+                If .GetSteal(2) = 30 Then .SetSteal(CInt(Int(iResults(4) / 100 * scale) + 1), 2)
+                If .GetPassing(2) = 30 Then .SetPassing(CInt(Int(iResults(5) / 100 * scale) + 1), 2)
             End If
 
             dTemp = RandomRange(1, 100)

@@ -6,13 +6,13 @@ Partial Module modCreateRecruits
         Dim yr As Integer
         Dim roll As Integer
         Dim temp As Integer
-        Dim AGenum As Integer
+        Dim iYear As Integer
         Dim countryRows As New List(Of Dictionary(Of String, Object))
         Dim tempRecruit As clsRecruit
         Dim UIID As Integer
         Dim o As Integer, h As Integer
-        Dim ff As Boolean
-        Dim temp9 As Integer
+        Dim bUnique As Boolean
+        Dim iCountry As Integer
         Dim homestate As String
         Dim imgNum As String
         Dim RecruitWSSNScore As Double
@@ -122,11 +122,11 @@ Partial Module modCreateRecruits
             .SetFirstName("")
             .SetLastName("")
             .SetHighSchool("")
-            ff = False
+            bUnique = False
             imgNum = "default.png"
-            Do Until ff = True
+            Do Until bUnique = True
                 If sPlayer = "HSSR" Or sPlayer = "JUCO" Then
-                    temp9 = 1
+                    iCountry = 1
                     .SetFirstName(GetFirstName(True, "US"))
                     .SetLastName(GetLastName(True, "US"))
                     ' Photo numbers use three ranges: 1 to BlackEnd, 1000 to 999 plus WhiteEnd,
@@ -144,7 +144,7 @@ Partial Module modCreateRecruits
                             imgNum = "default.png"
                         End If
                     End If
-                    .Country = temp9
+                    .Country = iCountry
                     .SetHomeState(GetAnyState(0, sType))
                     ' The same index i picks both school and town, so the two stay paired within
                     ' the state.
@@ -155,35 +155,35 @@ Partial Module modCreateRecruits
                     ' The 5 to 29 draw is remapped, so ids 6, 10, 13, 14, 27, 28 and 29 are never
                     ' stored. 31 is reached from both 10 and 29, so it comes up twice as often as
                     ' an unmapped id.
-                    temp9 = RandomRange(5, 29)
-                    If temp9 = 6 Then
-                        temp9 = 45
-                    ElseIf temp9 = 10 Then
-                        temp9 = 31
-                    ElseIf temp9 = 13 Then
-                        temp9 = 39
-                    ElseIf temp9 = 14 Then
-                        temp9 = 44
-                    ElseIf temp9 = 27 Then
-                        temp9 = 24
-                    ElseIf temp9 = 28 Then
-                        temp9 = 26
-                    ElseIf temp9 = 29 Then
-                        temp9 = 31
+                    iCountry = RandomRange(5, 29)
+                    If iCountry = 6 Then
+                        iCountry = 45
+                    ElseIf iCountry = 10 Then
+                        iCountry = 31
+                    ElseIf iCountry = 13 Then
+                        iCountry = 39
+                    ElseIf iCountry = 14 Then
+                        iCountry = 44
+                    ElseIf iCountry = 27 Then
+                        iCountry = 24
+                    ElseIf iCountry = 28 Then
+                        iCountry = 26
+                    ElseIf iCountry = 29 Then
+                        iCountry = 31
                     End If
-                    .Country = temp9
+                    .Country = iCountry
                     ' Takes the first row for the id, so every id the draw above can produce needs
                     ' a row in Countries.
                     homestate = CType(g_defaultDB.loadDataListSQL("SELECT * FROM Countries WHERE Id = " & .Country), List(Of Dictionary(Of String, Object)))(0)("Country")
                     .SetFirstName(GetFirstName(False, homestate))
                     .SetLastName(GetLastName(False, homestate))
-                    If GetCountry(temp9, False) = "Nigeria" Or GetCountry(temp9, False) = "Argentina" Or GetCountry(temp9, False) = "Brazil" Then
+                    If GetCountry(iCountry, False) = "Nigeria" Or GetCountry(iCountry, False) = "Argentina" Or GetCountry(iCountry, False) = "Brazil" Then
                         If BlackEnd > 0 Then
                             imgNum = RandomRange(1, BlackEnd) & ".png"
                         Else
                             imgNum = "default.png"
                         End If
-                    ElseIf GetCountry(temp9, False) = "China" Then
+                    ElseIf GetCountry(iCountry, False) = "China" Then
                         If AsianEnd > 0 Then
                             imgNum = RandomRange(2000, 1999 + AsianEnd) & ".png"
                         Else
@@ -198,7 +198,7 @@ Partial Module modCreateRecruits
                     End If
                     .SetHighSchool("")
                     .SetHomeTown("")
-                    .SetHomeState(GetCountry(temp9, False))
+                    .SetHomeState(GetCountry(iCountry, False))
                 End If
                 If sPlayer = "HSSR" Then
                     roll = RandomClass.Next(1, 101)
@@ -252,25 +252,25 @@ Partial Module modCreateRecruits
                     .SAT = Int(Rnd() * 35) * 10 + 850
                     .GPA = (Int(Rnd() * 7) + 1) / 10 + 2
                 End If
-                ff = True
+                bUnique = True
                 ' Only the 49 recruits just before iSpot are checked. A clash needs first name,
                 ' last name and school all equal. International recruits all carry an empty
                 ' school, so for them the name alone decides. A clash sends the loop back to
                 ' redraw name, photo, home and test scores.
                 If iSpot >= 50 Then
                     For h = 1 To 49
-                        If CStr(RecruitList.Item(iSpot - h).GetFirstName) = CStr(.GetFirstName) And CStr(RecruitList.Item(iSpot - h).GetLastName) = CStr(.GetLastName) And CStr(RecruitList.Item(iSpot - h).GetHighSchool) = CStr(.GetHighSchool) Then
-                            ff = False
+                        If RecruitList.Item(iSpot - h).GetFirstName = .GetFirstName And RecruitList.Item(iSpot - h).GetLastName = .GetLastName And RecruitList.Item(iSpot - h).GetHighSchool = .GetHighSchool Then
+                            bUnique = False
                         End If
                     Next h
                 Else
                     For h = 1 To (iSpot - 1)
-                        If CStr(RecruitList.Item(iSpot - h).GetFirstName) = CStr(.GetFirstName) And CStr(RecruitList.Item(iSpot - h).GetLastName) = CStr(.GetLastName) And CStr(RecruitList.Item(iSpot - h).GetHighSchool) = CStr(.GetHighSchool) Then
-                            ff = False
+                        If RecruitList.Item(iSpot - h).GetFirstName = .GetFirstName And RecruitList.Item(iSpot - h).GetLastName = .GetLastName And RecruitList.Item(iSpot - h).GetHighSchool = .GetHighSchool Then
+                            bUnique = False
                         End If
                     Next
                 End If
-                If ff = False Then
+                If bUnique = False Then
                     If iSpot Mod 3 = 1 Then
                         For o = 1 To 1
                             temp = Int(Rnd() * 10)
@@ -395,7 +395,7 @@ Partial Module modCreateRecruits
         ' Each starting Year runs one DevelopPlayer pass, so the Year 2 group is developed twice
         ' before its value is scored.
         If tempplayer.Year > 0 Then
-            For AGenum = 1 To tempplayer.Year
+            For iYear = 1 To tempplayer.Year
                 DevelopPlayer(tempplayer)
             Next
         End If

@@ -176,20 +176,20 @@ Partial Module modHTMLReports
         ' Visitor rows add into the H-suffixed totals and home rows into the V-suffixed ones. Each
         ' set is only ever shown under the team that filled it.
         For a = 1 To 5
-            Dim tempstring3 As String
-            Dim tempstring4 As String
+            Dim sName As String
+            Dim sPlusMinus As String
             ' Shows the first initial and last name, for example "J. Smith". Substring(0, 1)
             ' requires a first name of at least one character.
-            tempstring3 = PlayerList.Item(intVisitorStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intVisitorStarters(a)).GetLastName
+            sName = PlayerList.Item(intVisitorStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intVisitorStarters(a)).GetLastName
             With PlayerList.Item(intVisitorStarters(a)).clsGameStatsList.Item(GameID)
                 ' A zero shows as "+0", and negatives keep their own minus sign.
                 If .PlusMinus >= 0 Then
-                    tempstring4 = "+" & .PlusMinus
+                    sPlusMinus = "+" & .PlusMinus
                 Else
-                    tempstring4 = .PlusMinus
+                    sPlusMinus = .PlusMinus
                 End If
                 ' Each name links to that player's page, named UniquePID & ".html".
-                tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & tempstring4 & "</td></tr>"
+                tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & sPlusMinus & "</td></tr>"
                 intTmFGMH += .FGM
                 intTmFGAH += .FGA
                 intTmFG3PMH += .FG3PM
@@ -215,19 +215,19 @@ Partial Module modHTMLReports
         For a = 6 To 15
             ' A zero entry is an unused bench slot.
             If intVisitorStarters(a) > 0 Then
-                Dim tempstring3 As String
-                Dim tempstring4 As String
-                tempstring3 = PlayerList.Item(intVisitorStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intVisitorStarters(a)).GetLastName
+                Dim sName As String
+                Dim sPlusMinus As String
+                sName = PlayerList.Item(intVisitorStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intVisitorStarters(a)).GetLastName
                 With PlayerList.Item(intVisitorStarters(a)).clsGameStatsList.Item(GameID)
                     ' Bench players with 0 minutes get a DNP row that spans the 14 stat columns
                     ' and add nothing to the team totals.
                     If .Minutes > 0 Then
                         If .PlusMinus >= 0 Then
-                            tempstring4 = "+" & .PlusMinus
+                            sPlusMinus = "+" & .PlusMinus
                         Else
-                            tempstring4 = .PlusMinus
+                            sPlusMinus = .PlusMinus
                         End If
-                        tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & tempstring4 & "</td></tr>"
+                        tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & sPlusMinus & "</td></tr>"
                         intTmFGMH += .FGM
                         intTmFGAH += .FGA
                         intTmFG3PMH += .FG3PM
@@ -243,7 +243,7 @@ Partial Module modHTMLReports
                         intTmBlkH += .Blocks
                         intTmPtsH += .Points
                     Else
-                        tempstring = tempstring & "<tr align='center'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td colspan='14'>DNP - Coach's Decision</td></tr>"
+                        tempstring = tempstring & "<tr align='center'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td colspan='14'>DNP - Coach's Decision</td></tr>"
                     End If
                 End With
             End If
@@ -284,20 +284,20 @@ Partial Module modHTMLReports
         tempstring += "<thead><tr align='right'><th><div class='bsleft'>STARTERS</div></th><th>MIN</th><th>FG</th><th>3PT</th><th>FT</th><th>OREB</th><th>DREB</th><th>REB</th><th>AST</th><th>STL</th><th>BLK</th><th>TO</th><th>PF</th><th>PTS</th><th>+/-</th></tr></thead>"
         tempstring += "<tbody>"
         For a = 1 To 5
-            Dim tempstring3 As String
-            Dim tempstring4 As String
+            Dim sName As String
+            Dim sPlusMinus As String
             ' Same first-initial format as the visitor rows, and it likewise needs a non-empty
             ' first name.
-            tempstring3 = PlayerList.Item(intHomeStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intHomeStarters(a)).GetLastName
+            sName = PlayerList.Item(intHomeStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intHomeStarters(a)).GetLastName
 
             ' These home starter rows add into the V-suffixed totals.
             With PlayerList.Item(intHomeStarters(a)).clsGameStatsList.Item(GameID)
                 If .PlusMinus >= 0 Then
-                    tempstring4 = "+" & .PlusMinus
+                    sPlusMinus = "+" & .PlusMinus
                 Else
-                    tempstring4 = .PlusMinus
+                    sPlusMinus = .PlusMinus
                 End If
-                tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & tempstring4 & "</td></tr>"
+                tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & sPlusMinus & "</td></tr>"
                 intTmFGMV += .FGM
                 intTmFGAV += .FGA
                 intTmFG3PMV += .FG3PM
@@ -322,20 +322,20 @@ Partial Module modHTMLReports
         tempstring += "<tbody>"
         For a = 6 To 15
             If intHomeStarters(a) > 0 Then
-                Dim tempstring3 As String
-                Dim tempstring4 As String
-                tempstring3 = PlayerList.Item(intHomeStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intHomeStarters(a)).GetLastName
+                Dim sName As String
+                Dim sPlusMinus As String
+                sName = PlayerList.Item(intHomeStarters(a)).GetFirstName.Substring(0, 1) & ". " & PlayerList.Item(intHomeStarters(a)).GetLastName
 
                 With PlayerList.Item(intHomeStarters(a)).clsGameStatsList.Item(GameID)
                     ' Same DNP rule as the visitor bench: 0 minutes prints a DNP row and leaves
                     ' the totals unchanged.
                     If .Minutes > 0 Then
                         If .PlusMinus >= 0 Then
-                            tempstring4 = "+" & .PlusMinus
+                            sPlusMinus = "+" & .PlusMinus
                         Else
-                            tempstring4 = .PlusMinus
+                            sPlusMinus = .PlusMinus
                         End If
-                        tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & tempstring4 & "</td></tr>"
+                        tempstring += "<tr align='right'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td>" & .Minutes & "</td><td>" & .FGM & "-" & .FGA & "</td><td>" & .FG3PM & "-" & .FG3PA & "</td><td>" & .FTM & "-" & .FTA & "</td><td>" & .ORebs & "</td><td>" & .DRebs & "</td><td>" & (.ORebs + .DRebs) & "</td><td>" & .Assists & "</td><td>" & .Steals & "</td><td>" & .Blocks & "</td><td>" & .Turnovers & "</td><td>" & .Fouls & "</td><td>" & .Points & "</td><td>" & sPlusMinus & "</td></tr>"
                         intTmFGMV += .FGM
                         intTmFGAV += .FGA
                         intTmFG3PMV += .FG3PM
@@ -351,7 +351,7 @@ Partial Module modHTMLReports
                         intTmBlkV += .Blocks
                         intTmPtsV += .Points
                     Else
-                        tempstring = tempstring & "<tr align='center'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & tempstring3 & "</a></div></td><td colspan='14'>DNP - Coach's Decision</td></tr>"
+                        tempstring = tempstring & "<tr align='center'><td><div class='bsleft'><a href=" & PlayerList.Item(.PlayerID).UniquePID & ".html>" & sName & "</a></div></td><td colspan='14'>DNP - Coach's Decision</td></tr>"
                     End If
                 End With
             End If

@@ -12,14 +12,14 @@ Partial Module modHTMLReports
     ''' variables.
     ''' </summary>
     Public Sub CreateScheduleReport(Optional ByRef sPath As String = "", Optional ByRef sImage As String = "", Optional ByRef sLogo As String = "")
-        Dim sTemp As String
+        Dim sResult As String
         Dim lTeam2 As Integer
         Dim lTeam1 As Integer
-        Dim tms As String
-        Dim tms2 As String
-        Dim tms1 As String
-        Dim wDay As String
-        Dim sTemp1 As String
+        Dim sAssists As String
+        Dim sHome As String
+        Dim sPoints As String
+        Dim sVisitor As String
+        Dim sRebounds As String
         Dim i As Integer
         Dim s As Integer
         Dim schedText As New StringBuilder
@@ -78,11 +78,11 @@ Partial Module modHTMLReports
                 schedText.Append("<tbody>")
                 ' These are reset once per day, not per game. Every played game overwrites all
                 ' three, and unplayed rows never read them.
-                tms1 = ""
-                tms = ""
-                sTemp1 = ""
+                sPoints = ""
+                sAssists = ""
+                sRebounds = ""
                 For i = 1 To ScheduleList(s).Count
-                    sTemp = "-"
+                    sResult = "-"
                     With ScheduleList(s).Item(i)
                         ' A game counts as played only when the home score is above zero.
                         ' Otherwise the row shows dashes and no box score is made.
@@ -101,52 +101,52 @@ Partial Module modHTMLReports
                             If .HomeHighAssists > .VisitorHighAssists Then
                                 ' Each leader is shown as first initial, ". ", last name, linked
                                 ' to the player's UniquePID page, followed by the stat value.
-                                tms = "<a href=" & CStr(PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).UniquePID) & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighAssists
+                                sAssists = "<a href=" & CStr(PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).UniquePID) & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighAssistsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighAssists
                             Else
-                                tms = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighAssists
+                                sAssists = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighAssistsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighAssists
                             End If
                             If .HomeHighPoints > .VisitorHighPoints Then
-                                tms1 = "<a href=" & PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighPoints
+                                sPoints = "<a href=" & PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighPointsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighPoints
                             Else
-                                tms1 = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighPoints
+                                sPoints = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighPointsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighPoints
                             End If
                             If .HomeHighRebounds > .VisitorHighRebounds Then
-                                sTemp1 = "<a href=" & PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighRebounds
+                                sRebounds = "<a href=" & PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).HomeHighReboundsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).HomeHighRebounds
                             Else
-                                sTemp1 = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighRebounds
+                                sRebounds = "<a href=" & PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).UniquePID & ".html>" & Trim(Mid(PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).GetFirstName(), 1, 1)) & ". " & PlayerList(ScheduleList(s).Item(i).VisitorHighReboundsPlayer).GetLastName() & "</a> " & ScheduleList(s).Item(i).VisitorHighRebounds
                             End If
-                            sTemp = .VisitorScore & "-" & .HomeScore
+                            sResult = .VisitorScore & "-" & .HomeScore
                             ' Any overtime on either side adds a single " OT", whatever the number
                             ' of periods.
                             If .HomeOT > 0 Or .VisitorOT > 0 Then
-                                sTemp = sTemp & " OT"
+                                sResult = sResult & " OT"
                             End If
-                            sTemp = "<a href = Game" & CStr(.GameNo) & ".html>" & sTemp & "</a>"
+                            sResult = "<a href = Game" & CStr(.GameNo) & ".html>" & sResult & "</a>"
                         End If
                         ' A team index of 0 marks an opponent not yet set. The row then prints
                         ' "TBD" and lTeam1 stays 0, so the logo-free row below is used.
                         If ScheduleList(s).Item(i).Visitor > 0 Then
                             If TeamList(ScheduleList(s).Item(i).Visitor).Rank > 0 Then
-                                wDay = "#" & TeamList(ScheduleList(s).Item(i).Visitor).Rank & " " & TeamList(ScheduleList(s).Item(i).Visitor).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Visitor).getMascotName
+                                sVisitor = "#" & TeamList(ScheduleList(s).Item(i).Visitor).Rank & " " & TeamList(ScheduleList(s).Item(i).Visitor).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Visitor).getMascotName
                             Else
-                                wDay = TeamList(ScheduleList(s).Item(i).Visitor).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Visitor).getMascotName
+                                sVisitor = TeamList(ScheduleList(s).Item(i).Visitor).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Visitor).getMascotName
                             End If
                             lTeam1 = ScheduleList(s).Item(i).Visitor
-                            wDay = "<a href=" & TeamList(ScheduleList(s).Item(i).Visitor).GetTeamAbbrev & "_Roster.html>" & wDay & "</a>"
+                            sVisitor = "<a href=" & TeamList(ScheduleList(s).Item(i).Visitor).GetTeamAbbrev & "_Roster.html>" & sVisitor & "</a>"
                         Else
-                            wDay = "TBD"
+                            sVisitor = "TBD"
                             lTeam1 = 0
                         End If
                         If ScheduleList(s).Item(i).Home > 0 Then
                             If TeamList(ScheduleList(s).Item(i).Home).Rank > 0 Then
-                                tms2 = "#" & CStr(TeamList(ScheduleList(s).Item(i).Home).Rank) & " " & TeamList(ScheduleList(s).Item(i).Home).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Home).getMascotName
+                                sHome = "#" & CStr(TeamList(ScheduleList(s).Item(i).Home).Rank) & " " & TeamList(ScheduleList(s).Item(i).Home).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Home).getMascotName
                             Else
-                                tms2 = TeamList(ScheduleList(s).Item(i).Home).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Home).getMascotName
+                                sHome = TeamList(ScheduleList(s).Item(i).Home).GetSchoolName() & " " & TeamList(ScheduleList(s).Item(i).Home).getMascotName
                             End If
                             lTeam2 = ScheduleList(s).Item(i).Home
-                            tms2 = "<a href=" & TeamList(ScheduleList(s).Item(i).Home).GetTeamAbbrev & "_Roster.html>" & tms2 & "</a>"
+                            sHome = "<a href=" & TeamList(ScheduleList(s).Item(i).Home).GetTeamAbbrev & "_Roster.html>" & sHome & "</a>"
                         Else
-                            tms2 = "TBD"
+                            sHome = "TBD"
                             lTeam2 = 0
                         End If
                         If .HomeScore > 0 Then
@@ -154,18 +154,18 @@ Partial Module modHTMLReports
                             ' other case the visitor is bolded.
                             If .HomeScore > .VisitorScore Then
                                 'highlight the winning team
-                                tms2 = "<b>" & tms2 & "</b>"
+                                sHome = "<b>" & sHome & "</b>"
                             Else
-                                wDay = "<b>" & wDay & "</b>"
+                                sVisitor = "<b>" & sVisitor & "</b>"
                             End If
-                            ' Column order is points (tms1), assists (tms), rebounds (sTemp1),
+                            ' Column order is points (sPoints), assists (sAssists), rebounds (sRebounds),
                             ' which differs from the order the variables are filled in. The date
                             ' cell is GameDate + 196 passed through ConvertShortDate.
-                            schedText.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td><image src='" & sLogo & TeamList(lTeam1).GetLogoPath & "' height='20px' width='20px'> " & wDay & "</td><td><image src='" & sLogo & TeamList(lTeam2).GetLogoPath & "' height='20px' width='20px'> " & tms2 & "</td><td data-label='Result'>" & sTemp & "</td><td>" & tms1 & "</td><td>" & tms & "</td><td>" & sTemp1 & "</td></tr>")
+                            schedText.Append("<tr><td>" & ConvertShortDate(.GameDate + 196) & "</td><td><image src='" & sLogo & TeamList(lTeam1).GetLogoPath & "' height='20px' width='20px'> " & sVisitor & "</td><td><image src='" & sLogo & TeamList(lTeam2).GetLogoPath & "' height='20px' width='20px'> " & sHome & "</td><td data-label='Result'>" & sResult & "</td><td>" & sPoints & "</td><td>" & sAssists & "</td><td>" & sRebounds & "</td></tr>")
                         ElseIf lTeam1 > 0 And lTeam2 > 0 Then
-                            schedText.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td><image src='" & sLogo & TeamList(lTeam1).GetLogoPath & "' height='20px' width='20px'> " & wDay & "</td><td><image src='" & sLogo & TeamList(lTeam2).GetLogoPath & "' height='20px' width='20px'> " & tms2 & "</td><td data-label='Result'>-</td><td>-</td><td>-</td><td>-</td></tr>")
+                            schedText.Append("<tr><td>" & ConvertShortDate(.GameDate + 196) & "</td><td><image src='" & sLogo & TeamList(lTeam1).GetLogoPath & "' height='20px' width='20px'> " & sVisitor & "</td><td><image src='" & sLogo & TeamList(lTeam2).GetLogoPath & "' height='20px' width='20px'> " & sHome & "</td><td data-label='Result'>-</td><td>-</td><td>-</td><td>-</td></tr>")
                         Else
-                            schedText.Append("<tr><td>" & ConvertShortDate(CInt(.GameDate + 196)) & "</td><td>" & wDay & "</td><td>" & tms2 & "</td><td data-label='Result'>-</td><td>-</td><td>-</td><td>-</td></tr>")
+                            schedText.Append("<tr><td>" & ConvertShortDate(.GameDate + 196) & "</td><td>" & sVisitor & "</td><td>" & sHome & "</td><td data-label='Result'>-</td><td>-</td><td>-</td><td>-</td></tr>")
                         End If
                     End With
                 Next i

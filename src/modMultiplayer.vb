@@ -221,7 +221,7 @@ Module modMultiplayer
         Dim iTeam As Integer
         Dim x As Integer
         Dim y As Integer
-        Dim cy As Integer
+        Dim iOfferCount As Integer
         Dim oNPData As NPData_Type
         Dim oData As RosterTeam_Type
 
@@ -301,14 +301,14 @@ Module modMultiplayer
             oData.Visiting(x) = oTeam.GetVisiting(x)
             oData.VisitPitch(x) = oTeam.GetVisitPitch(x)
         Next x
-        cy = 0
+        iOfferCount = 0
         For x = 1 To 15
             oData.OfferedScholarship(x) = 0
         Next x
         For x = 1 To RecruitList.Count
             If RecruitList.Item(x).GetScholarshipOffer(oTeam.TeamID) Then
-                cy += 1
-                oData.OfferedScholarship(cy) = x
+                iOfferCount += 1
+                oData.OfferedScholarship(iOfferCount) = x
             End If
         Next x
         oData.CurrentBudget = oTeam.CurrentBudget

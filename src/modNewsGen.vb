@@ -257,7 +257,7 @@ Module modNewsGen
         Dim sTitle As String
         Dim sStory As String
         Dim sText As String
-        Dim Cl As Integer
+        Dim iDoubleDigits As Integer
         Dim sScore As String
         Dim bSort As Boolean
         ' A player with TeamID 0 gets no story. Otherwise his current team, not the team on the
@@ -318,16 +318,16 @@ Module modNewsGen
             ' Counts how many of the five stats reach 10, and three or more is written up as a
             ' triple double. Steals and blocks count at the same 10, so 12 points, 10 rebounds and
             ' 10 steals gives 3 even with no assists.
-            Cl = 0
-            If iPoints >= 10 Then Cl = Cl + 1
-            If iRebounds >= 10 Then Cl = Cl + 1
-            If iAssists >= 10 Then Cl = Cl + 1
-            If iSteals >= 10 Then Cl = Cl + 1
-            If iBlocks >= 10 Then Cl = Cl + 1
+            iDoubleDigits = 0
+            If iPoints >= 10 Then iDoubleDigits = iDoubleDigits + 1
+            If iRebounds >= 10 Then iDoubleDigits = iDoubleDigits + 1
+            If iAssists >= 10 Then iDoubleDigits = iDoubleDigits + 1
+            If iSteals >= 10 Then iDoubleDigits = iDoubleDigits + 1
+            If iBlocks >= 10 Then iDoubleDigits = iDoubleDigits + 1
             With PlayerList.Item(iPID)
-                ' Cl is only counted in this branch; an injury story leaves it at 0, so it always
+                ' iDoubleDigits is only counted in this branch; an injury story leaves it at 0, so it always
                 ' gets StoryValue 1 below.
-                If Cl >= 3 Then
+                If iDoubleDigits >= 3 Then
                     'top performance
                     If sResult = "win" Then
                         sResult = "win over"
@@ -561,7 +561,7 @@ Module modNewsGen
         ColName.Add(New insertParameterSQLite With {.name = "@Conf2", .value = TeamList.Item(iTeam).ConferenceID})
         ' Only a triple-double story gets StoryValue 10; injury and ordinary performance stories
         ' get 1.
-        If Cl >= 3 Then
+        If iDoubleDigits >= 3 Then
             ColName.Add(New insertParameterSQLite With {.name = "@StoryValue", .value = 10})
         Else
             ColName.Add(New insertParameterSQLite With {.name = "@StoryValue", .value = 1})
@@ -682,7 +682,7 @@ Module modNewsGen
                 Dim iLosses As Integer
                 Dim sgScored As Double
                 Dim sgConceded As Double
-                Dim yy As Integer
+                Dim iRank As Integer
 
                 ConfRank = ConfRank + 1
                 ColName = New List(Of insertParameterSQLite)
@@ -709,20 +709,20 @@ Module modNewsGen
                 ColName.Add(New insertParameterSQLite With {.name = "@Wins", .value = iWins})
                 ColName.Add(New insertParameterSQLite With {.name = "@Losses", .value = iLosses})
                 ColName.Add(New insertParameterSQLite With {.name = "@PtsScored", .value = sgScored})
-                yy = 0
+                iRank = 0
                 ' Finds this team's place in the scoring order. With every conference team in
-                ' Team, yy ends between 1 and NumTeams; the second-highest scorer gets 2.
+                ' Team, iRank ends between 1 and NumTeams; the second-highest scorer gets 2.
                 For j = 1 To ConferenceList.Item(iConf).NumTeams
-                    If Team(j) = .TeamID Then yy = j
+                    If Team(j) = .TeamID Then iRank = j
                 Next
-                ColName.Add(New insertParameterSQLite With {.name = "@PtsScoredRank", .value = yy})
+                ColName.Add(New insertParameterSQLite With {.name = "@PtsScoredRank", .value = iRank})
                 ColName.Add(New insertParameterSQLite With {.name = "@PtsAllowed", .value = sgConceded})
-                yy = 0
+                iRank = 0
                 ' Same lookup in the points-allowed order, where 1 is the fewest points allowed.
                 For j = 1 To ConferenceList.Item(iConf).NumTeams
-                    If PtsAllow(j) = .TeamID Then yy = j
+                    If PtsAllow(j) = .TeamID Then iRank = j
                 Next
-                ColName.Add(New insertParameterSQLite With {.name = "@PtsAllowedRank", .value = yy})
+                ColName.Add(New insertParameterSQLite With {.name = "@PtsAllowedRank", .value = iRank})
                 ColName.Add(New insertParameterSQLite With {.name = "@CoachID", .value = TeamList.Item(ID(i)).GetCoachID(1)})
 
                 Dim z As Integer

@@ -66,9 +66,9 @@ Partial Module modProcesses
 
                 ' Players with more than 2 years, counting a redshirt year, swing about half as
                 ' far either way.
-                Dim ApDeg As Integer = Tmp.Experience
+                Dim iExperience As Integer = Tmp.Experience
 
-                If Tmp.RedshirtUsed = True Then ApDeg += 1
+                If Tmp.RedshirtUsed = True Then iExperience += 1
 
                 Randomy = RandomRange(1, 100)
 
@@ -76,13 +76,13 @@ Partial Module modProcesses
                 ' passes. A player with 2 or fewer years then gets T2 = 3 + 1 = 4, and after the
                 ' draw the GPA rises by 0.0 to 0.4.
                 If Randomy <= Tmp.WorkEthic + ApV + TmpRoll Then
-                    If ApDeg > 2 Then
+                    If iExperience > 2 Then
                         T2 = CInt(Int(MaxGrade / 2) + 1 + TmpRoll / 10)
                     Else
                         T2 = CInt(MaxGrade + 1 + TmpRoll / 10)
                     End If
                 Else
-                    If ApDeg > 2 Then
+                    If iExperience > 2 Then
                         T2 = CInt(Int(MinGrade / 2) + 1)
                     Else
                         T2 = MinGrade + 1

@@ -10,7 +10,7 @@ Partial Module modProcesses
     ''' g_playercreationDB.
     ''' </summary>
     Public Sub DumpDDSPBRookies()
-        Dim i, tempSal As Integer
+        Dim i, iShift As Integer
         Dim sql As String
         Dim insertParam As New List(Of insertParameterSQLite)
         Dim sql2 As String
@@ -43,15 +43,15 @@ Partial Module modProcesses
 
         Dim iScoringOVR As Integer
         Dim bDeclaring As Boolean
-        Dim iHumanSchool As Boolean
-        Dim highestOVR, highestTalent, highestStarter, weakindex, annualStats As Integer
-        Dim tokenNormStarters, minfound As Integer
+        Dim bHumanSchool As Boolean
+        Dim iPerim, iPost, iJumper, iTemplateID, iScore As Integer
+        Dim iTendencyTotal, iBestScore As Integer
         For i = 1 To PlayerList.Count
             bDeclaring = False
-            iHumanSchool = False
+            bHumanSchool = False
             ' A TeamID of 0 or less means no team, and TeamList is only indexed for a positive
             ' TeamID. Players at a human-owned school skip the skill threshold below.
-            If PlayerList(i).TeamID > 0 Then iHumanSchool = TeamList(PlayerList(i).TeamID).HumanOwned
+            If PlayerList(i).TeamID > 0 Then bHumanSchool = TeamList(PlayerList(i).TeamID).HumanOwned
             ' Sum of six potential ratings. Index 2 is potential and index 1 is current, as the
             ' _POT parameters below show. A sum of 230 is an average a little above 38 per rating.
             iScoringOVR = PlayerList(i).GetScoring(2) + PlayerList(i).GetPassing(2) + PlayerList(i).GetOReb(2) + PlayerList(i).GetDReb(2) + PlayerList(i).GetBlock(2) + PlayerList(i).GetSteal(2)
@@ -60,9 +60,9 @@ Partial Module modProcesses
             ' years of experience qualifies in both cases. The player must also have scoring
             ' potential of 40 or more, a six-rating sum of 230 or more, or a human-owned school.
             If League.GameDate <= 307 Then ' must be some process where players can delcare at the start of free agency
-                If ((PlayerList(i).CreditsPot >= 600) Or (PlayerList(i).Experience >= 4)) And ((PlayerList(i).GetScoring(2) >= 40) Or (iScoringOVR >= 230) Or (iHumanSchool = True)) Then bDeclaring = True
+                If ((PlayerList(i).CreditsPot >= 600) Or (PlayerList(i).Experience >= 4)) And ((PlayerList(i).GetScoring(2) >= 40) Or (iScoringOVR >= 230) Or (bHumanSchool = True)) Then bDeclaring = True
             Else
-                If ((PlayerList(i).Declaring = True) Or (PlayerList(i).Experience >= 4)) And ((PlayerList(i).GetScoring(2) >= 40) Or (iScoringOVR >= 230) Or (iHumanSchool = True)) Then bDeclaring = True
+                If ((PlayerList(i).Declaring = True) Or (PlayerList(i).Experience >= 4)) And ((PlayerList(i).GetScoring(2) >= 40) Or (iScoringOVR >= 230) Or (bHumanSchool = True)) Then bDeclaring = True
             End If
 
             If bDeclaring = True Then
@@ -349,25 +349,25 @@ Partial Module modProcesses
 
 
                     ' The three preferences are capped before matching: perimeter and post at 75,
-                    ' jumper at 70. weakindex holds the chosen template PlayerID, and 0 means none
+                    ' jumper at 70. iTemplateID holds the chosen template PlayerID, and 0 means none
                     ' has been found.
-                    weakindex = 0
-                    minfound = -10000
-                    highestOVR = (PlayerList(i).PrefPerim)
-                    If highestOVR > 75 Then highestOVR = 75
-                    highestTalent = (PlayerList(i).PrefPost)
-                    If highestTalent > 75 Then highestTalent = 75
-                    highestStarter = (PlayerList(i).PrefJumper)
-                    If highestStarter > 70 Then highestStarter = 70
+                    iTemplateID = 0
+                    iBestScore = -10000
+                    iPerim = (PlayerList(i).PrefPerim)
+                    If iPerim > 75 Then iPerim = 75
+                    iPost = (PlayerList(i).PrefPost)
+                    If iPost > 75 Then iPost = 75
+                    iJumper = (PlayerList(i).PrefJumper)
+                    If iJumper > 70 Then iJumper = 70
 
                     ' The whole template table is read again for every declaring player. rstemp is
                     ' overwritten by the single-row lookup below, so the scan has to finish first.
                     rstemp = g_playercreationDB.loadDataListSQL("SELECT * FROM Players")
                     For Each dc As Dictionary(Of String, Object) In rstemp
-                        Dim shootingrange, shootingrange2, shootingrange3 As Boolean
-                        shootingrange = False
-                        shootingrange2 = False
-                        shootingrange3 = False
+                        Dim bPaintOK, bMidrangeOK, bThreeOK As Boolean
+                        bPaintOK = False
+                        bMidrangeOK = False
+                        bThreeOK = False
 
 
                         ' Paint filter. A post preference of 1 or less rejects templates with
@@ -375,64 +375,64 @@ Partial Module modProcesses
                         ' above 15. Otherwise LocPaint must lie within 20 of the post preference,
                         ' or within 40 when the perimeter preference is 5 or less. Example: post
                         ' 50 and perimeter 30 accept LocPaint 30 to 70.
-                        If (highestTalent <= 1) And (dc("LocPaint") > 5) Then
-                            shootingrange = False
-                        ElseIf (highestTalent <= 5) And (dc("LocPaint") > 15) Then
-                            shootingrange = False
+                        If (iPost <= 1) And (dc("LocPaint") > 5) Then
+                            bPaintOK = False
+                        ElseIf (iPost <= 5) And (dc("LocPaint") > 15) Then
+                            bPaintOK = False
                         Else
-                            If highestOVR <= 5 Then
-                                mindist = highestTalent - 40
-                                maxdist = highestTalent + 40
+                            If iPerim <= 5 Then
+                                mindist = iPost - 40
+                                maxdist = iPost + 40
                             Else
-                                mindist = highestTalent - 20
-                                maxdist = highestTalent + 20
+                                mindist = iPost - 20
+                                maxdist = iPost + 20
                             End If
                             If (dc("LocPaint") >= mindist) And (dc("LocPaint") <= maxdist) Then
-                                shootingrange = True
+                                bPaintOK = True
                             Else
-                                shootingrange = False
+                                bPaintOK = False
                             End If
                         End If
                         ' The three-point filter mirrors the paint filter with the roles swapped.
                         ' LocCorner plus LocATB is tested against the perimeter preference, and
                         ' the window widens to 40 when the post preference is 5 or less.
-                        If (highestOVR <= 1) And (dc("LocCorner") + dc("LocATB") > 5) Then
-                            shootingrange3 = False
-                        ElseIf (highestOVR <= 5) And (dc("LocCorner") + dc("LocATB") > 15) Then
-                            shootingrange3 = False
+                        If (iPerim <= 1) And (dc("LocCorner") + dc("LocATB") > 5) Then
+                            bThreeOK = False
+                        ElseIf (iPerim <= 5) And (dc("LocCorner") + dc("LocATB") > 15) Then
+                            bThreeOK = False
                         Else
-                            If highestTalent <= 5 Then
-                                mindist = highestOVR - 40
-                                maxdist = highestOVR + 40
+                            If iPost <= 5 Then
+                                mindist = iPerim - 40
+                                maxdist = iPerim + 40
                             Else
-                                mindist = highestOVR - 20
-                                maxdist = highestOVR + 20
+                                mindist = iPerim - 20
+                                maxdist = iPerim + 20
                             End If
                             If (dc("LocCorner") + dc("LocATB") >= mindist) And (dc("LocCorner") + dc("LocATB") <= maxdist) Then
-                                shootingrange3 = True
+                                bThreeOK = True
                             Else
-                                shootingrange3 = False
+                                bThreeOK = False
                             End If
                         End If
 
                         ' The midrange window is always 30 either side of the jumper preference.
                         ' With the jumper preference capped at 70, a preference of 70 accepts
                         ' LocMidrange 40 to 100.
-                        mindist = highestStarter - 30
-                        maxdist = highestStarter + 30
+                        mindist = iJumper - 30
+                        maxdist = iJumper + 30
                         If (dc("LocMidrange") >= mindist) And (dc("LocMidrange") <= maxdist) Then
-                            shootingrange2 = True
+                            bMidrangeOK = True
                         Else
-                            shootingrange2 = False
+                            bMidrangeOK = False
                         End If
                         ' A player with a perimeter and post preference both of 5 or less accepts
                         ' any template with LocMidrange of 60 or more. This overrides the paint
                         ' and three-point rejections made above.
-                        If (highestOVR <= 5) And (highestTalent <= 5) Then
+                        If (iPerim <= 5) And (iPost <= 5) Then
                             If dc("LocMidrange") >= 60 Then
-                                shootingrange = True
-                                shootingrange3 = True
-                                shootingrange2 = True
+                                bPaintOK = True
+                                bThreeOK = True
+                                bMidrangeOK = True
                             End If
                         End If
 
@@ -442,53 +442,53 @@ Partial Module modProcesses
                         ' the player potential floored at 30. Handling is not part of the score.
                         ' The template closest to zero wins. Example: an offset of 12 and
                         ' differences summing to -8 give a score of 4.
-                        If shootingrange = True And shootingrange3 = True And shootingrange2 = True Then
-                            annualStats = RandomRange(1, 30)
+                        If bPaintOK = True And bThreeOK = True And bMidrangeOK = True Then
+                            iScore = RandomRange(1, 30)
                             iScoringOVR = PlayerList(i).GetScoring(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("Scoring_POT") - iScoringOVR
+                            iScore = iScore + dc("Scoring_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetPassing(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("Passing_POT") - iScoringOVR
+                            iScore = iScore + dc("Passing_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetOReb(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("OReb_POT") - iScoringOVR
+                            iScore = iScore + dc("OReb_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetDReb(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("DReb_POT") - iScoringOVR
+                            iScore = iScore + dc("DReb_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetBlock(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("Block_POT") - iScoringOVR
+                            iScore = iScore + dc("Block_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetSteal(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("Steal_POT") - iScoringOVR
+                            iScore = iScore + dc("Steal_POT") - iScoringOVR
                             iScoringOVR = PlayerList(i).GetDefender(2)
                             If iScoringOVR < 30 Then iScoringOVR = 30
-                            annualStats = annualStats + dc("Defender_POT") - iScoringOVR
+                            iScore = iScore + dc("Defender_POT") - iScoringOVR
 
                             ' A position mismatch multiplies the score by 20, so a template of
                             ' another position only wins when no same-position candidate scores
                             ' near zero. Example: a score of 4 becomes 80.
                             If dc("Position") <> PlayerList(i).Position Then
-                                annualStats = annualStats * 20
+                                iScore = iScore * 20
                             End If
                             ' The strict comparison keeps the earlier template on ties. Because
-                            ' minfound starts at -10000, a candidate needs an absolute score under
+                            ' iBestScore starts at -10000, a candidate needs an absolute score under
                             ' 10000 to be taken at all.
-                            If Math.Abs(annualStats) < Math.Abs(minfound) Then
-                                minfound = annualStats
-                                weakindex = dc("PlayerID")
+                            If Math.Abs(iScore) < Math.Abs(iBestScore) Then
+                                iBestScore = iScore
+                                iTemplateID = dc("PlayerID")
                             End If
                         End If
                     Next
                     ' When no template passes the filters, a random template ID is used instead.
                     ' rstemp(0) is read below without a row count check, so the ID must exist in
                     ' Players.
-                    If weakindex = 0 Then
-                        weakindex = RandomRange(1, 700)
+                    If iTemplateID = 0 Then
+                        iTemplateID = RandomRange(1, 700)
                     End If
 
-                    sql = "SELECT * FROM Players WHERE PlayerID =" & weakindex
+                    sql = "SELECT * FROM Players WHERE PlayerID =" & iTemplateID
                     rstemp = g_playercreationDB.loadDataListSQL(sql)
 
                     ' DunkRate is taken from the template only for players with a dunk preference
@@ -509,68 +509,68 @@ Partial Module modProcesses
 
                     ' Each tendency from the template is shifted by RandomRange(0, 4) - 2 only
                     ' when it is above 5, so values of 5 or less pass through unchanged.
-                    ' tokenNormStarters sums the shifted values for the Pass remainder.
-                    tokenNormStarters = 0
+                    ' iTendencyTotal sums the shifted values for the Pass remainder.
+                    iTendencyTotal = 0
                     If rstemp(0)("DriveKick") > 5 Then
-                        tempSal = RandomRange(0, 4) - 2
+                        iShift = RandomRange(0, 4) - 2
                     Else
-                        tempSal = 0
+                        iShift = 0
                     End If
-                    tokenNormStarters = rstemp(0)("DriveKick") + tempSal
+                    iTendencyTotal = rstemp(0)("DriveKick") + iShift
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@DriveKick",
-                        .value = rstemp(0)("DriveKick") + tempSal})
+                        .value = rstemp(0)("DriveKick") + iShift})
 
                     If rstemp(0)("DriveShot") > 5 Then
-                        tempSal = RandomRange(0, 4) - 2
+                        iShift = RandomRange(0, 4) - 2
                     Else
-                        tempSal = 0
+                        iShift = 0
                     End If
-                    tokenNormStarters = tokenNormStarters + rstemp(0)("DriveShot") + tempSal
+                    iTendencyTotal = iTendencyTotal + rstemp(0)("DriveShot") + iShift
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@DriveShot",
-                        .value = rstemp(0)("DriveShot") + tempSal})
+                        .value = rstemp(0)("DriveShot") + iShift})
 
                     If rstemp(0)("PostUp") > 5 Then
-                        tempSal = RandomRange(0, 4) - 2
+                        iShift = RandomRange(0, 4) - 2
                         ' The PostUp shift is dropped when it would bring the value to 100 or
                         ' more.
-                        If rstemp(0)("PostUp") + tempSal >= 100 Then
-                            tempSal = 0
+                        If rstemp(0)("PostUp") + iShift >= 100 Then
+                            iShift = 0
                         End If
                     Else
-                        tempSal = 0
+                        iShift = 0
                     End If
-                    tokenNormStarters = tokenNormStarters + rstemp(0)("PostUp") + tempSal
+                    iTendencyTotal = iTendencyTotal + rstemp(0)("PostUp") + iShift
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@PostUp",
-                        .value = rstemp(0)("PostUp") + tempSal})
+                        .value = rstemp(0)("PostUp") + iShift})
 
                     If rstemp(0)("PullUp") > 5 Then
-                        tempSal = RandomRange(0, 4) - 2
+                        iShift = RandomRange(0, 4) - 2
                     Else
-                        tempSal = 0
+                        iShift = 0
                     End If
-                    tokenNormStarters = tokenNormStarters + rstemp(0)("PullUp") + tempSal
+                    iTendencyTotal = iTendencyTotal + rstemp(0)("PullUp") + iShift
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@PullUp",
-                        .value = rstemp(0)("PullUp") + tempSal})
+                        .value = rstemp(0)("PullUp") + iShift})
 
                     If rstemp(0)("CS") > 5 Then
-                        tempSal = RandomRange(0, 4) - 2
+                        iShift = RandomRange(0, 4) - 2
                     Else
-                        tempSal = 0
+                        iShift = 0
                     End If
-                    tokenNormStarters = tokenNormStarters + rstemp(0)("CS") + tempSal
+                    iTendencyTotal = iTendencyTotal + rstemp(0)("CS") + iShift
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@CS",
-                        .value = rstemp(0)("CS") + tempSal})
+                        .value = rstemp(0)("CS") + iShift})
 
                     ' Pass takes whatever the five other tendencies leave out of 100, so the six
                     ' always add up to 100. Example: 20, 15, 10, 25 and 20 leave Pass at 10.
                     insertParam.Add(New insertParameterSQLite() With {
                         .name = "@Pass",
-                        .value = 100 - tokenNormStarters})
+                        .value = 100 - iTendencyTotal})
 
 
                     ' Location shares are copied from the template unshifted, so they keep the

@@ -18,10 +18,10 @@ Partial Module modProcesses
 
         Dim intLoopB As Integer
         Dim intSimilarCounter As Integer
-        Dim intDiff As Integer
-        Dim intTickComp1 As Integer
-        Dim intTickComp2 As Integer
-        Dim intDiff2 As Integer
+        Dim intLocMin As Integer
+        Dim intPerim As Integer
+        Dim intPost As Integer
+        Dim intLocMax As Integer
         Dim intSimilarID As Integer
         Dim intAdjust As Integer
         Dim intChance As Integer
@@ -244,19 +244,19 @@ Partial Module modProcesses
                     intSimilarCounter = -10000
                     ' The preferences are capped at 75, and the jumper preference at 70, before
                     ' the windows are built. Every window below is centred on the capped values.
-                    intTickComp1 = .PrefPerim
-                    If intTickComp1 > 75 Then intTickComp1 = 75
-                    intTickComp2 = .PrefPost
-                    If intTickComp2 > 75 Then intTickComp2 = 75
-                    Dim tickLimit As Integer = .PrefJumper
-                    If tickLimit > 70 Then tickLimit = 70
+                    intPerim = .PrefPerim
+                    If intPerim > 75 Then intPerim = 75
+                    intPost = .PrefPost
+                    If intPost > 75 Then intPost = 75
+                    Dim intJumper As Integer = .PrefJumper
+                    If intJumper > 70 Then intJumper = 70
 
                     ' The whole template table is reloaded for each prospect, and rowCollection is
                     ' overwritten by the lookup that follows.
                     rowCollection = g_playercreationDB.loadDataListSQL("SELECT * FROM Players")
                     For Each row As Dictionary(Of String, Object) In rowCollection
                         '// check for a close match of the most disliked varaible
-                        Dim blnPosLocBool As Boolean = False
+                        Dim blnPosLoc3PT As Boolean = False
                         Dim blnPosLocPaint As Boolean = False
                         Dim blnPosLocMid As Boolean = False
                         ' This is the paint check against the capped post preference. At 1 or
@@ -264,19 +264,19 @@ Partial Module modProcesses
                         ' LocPaint above 15 is rejected. Otherwise LocPaint must fall within ±20,
                         ' or within ±40 when the perimeter preference is 5 or less. For example,
                         ' post 50 with perimeter 30 accepts LocPaint from 30 to 70.
-                        If intTickComp2 <= 1 And row("LocPaint") > 5 Then
+                        If intPost <= 1 And row("LocPaint") > 5 Then
                             blnPosLocPaint = False
-                        ElseIf intTickComp2 <= 5 And row("LocPaint") > 15 Then
+                        ElseIf intPost <= 5 And row("LocPaint") > 15 Then
                             blnPosLocPaint = False
                         Else
-                            If intTickComp1 <= 5 Then
-                                intDiff = intTickComp2 - 40
-                                intDiff2 = intTickComp2 + 40
+                            If intPerim <= 5 Then
+                                intLocMin = intPost - 40
+                                intLocMax = intPost + 40
                             Else
-                                intDiff = intTickComp2 - 20
-                                intDiff2 = intTickComp2 + 20
+                                intLocMin = intPost - 20
+                                intLocMax = intPost + 20
                             End If
-                            If row("LocPaint") >= intDiff And row("LocPaint") <= intDiff2 Then
+                            If row("LocPaint") >= intLocMin And row("LocPaint") <= intLocMax Then
                                 blnPosLocPaint = True
                             Else
                                 blnPosLocPaint = False
@@ -286,45 +286,45 @@ Partial Module modProcesses
                         ' The perimeter check mirrors the paint check, using LocCorner + LocATB
                         ' against the capped perimeter preference. The window widens to ±40 when
                         ' the post preference is 5 or less.
-                        If intTickComp1 <= 1 And (row("LocCorner") + row("LocATB")) > 5 Then
-                            blnPosLocBool = False
-                        ElseIf intTickComp1 <= 5 And (row("LocCorner") + row("LocATB")) > 15 Then
-                            blnPosLocBool = False
+                        If intPerim <= 1 And (row("LocCorner") + row("LocATB")) > 5 Then
+                            blnPosLoc3PT = False
+                        ElseIf intPerim <= 5 And (row("LocCorner") + row("LocATB")) > 15 Then
+                            blnPosLoc3PT = False
                         Else
-                            If intTickComp2 <= 5 Then
-                                intDiff = intTickComp1 - 40
-                                intDiff2 = intTickComp1 + 40
+                            If intPost <= 5 Then
+                                intLocMin = intPerim - 40
+                                intLocMax = intPerim + 40
                             Else
-                                intDiff = intTickComp1 - 20
-                                intDiff2 = intTickComp1 + 20
+                                intLocMin = intPerim - 20
+                                intLocMax = intPerim + 20
                             End If
-                            If (row("LocCorner") + row("LocATB")) >= intDiff And (row("LocCorner") + row("LocATB")) <= intDiff2 Then
-                                blnPosLocBool = True
+                            If (row("LocCorner") + row("LocATB")) >= intLocMin And (row("LocCorner") + row("LocATB")) <= intLocMax Then
+                                blnPosLoc3PT = True
                             Else
-                                blnPosLocBool = False
+                                blnPosLoc3PT = False
                             End If
                         End If
                         ' Midrange uses a fixed ±30 window around the capped jumper preference.
                         ' For example, 70 accepts LocMidrange from 40 to 100.
-                        intDiff = tickLimit - 30
-                        intDiff2 = tickLimit + 30
-                        If row("LocMidrange") >= intDiff And row("LocMidrange") <= intDiff2 Then
+                        intLocMin = intJumper - 30
+                        intLocMax = intJumper + 30
+                        If row("LocMidrange") >= intLocMin And row("LocMidrange") <= intLocMax Then
                             blnPosLocMid = True
                         Else
                             blnPosLocMid = False
                         End If
                         '// do a final check to see if all locations are statistically elite, then ignore the check and try to establish them as a similarity at least.
 
-                        If intTickComp1 <= 5 And intTickComp2 <= 5 Then
+                        If intPerim <= 5 And intPost <= 5 Then
                             If row("LocMidrange") >= 60 Then
-                                blnPosLocBool = True
+                                blnPosLoc3PT = True
                                 blnPosLocPaint = True
                                 blnPosLocMid = True
                             End If
                         End If
 
 
-                        If blnPosLocBool And blnPosLocPaint And blnPosLocMid Then
+                        If blnPosLoc3PT And blnPosLocPaint And blnPosLocMid Then
 
                             ' The score is a roll of RandomRange(1, 30) plus, over seven potential
                             ' ratings, the template value minus the player's value. Handling is

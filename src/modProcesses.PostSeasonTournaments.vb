@@ -24,10 +24,10 @@ Partial Module modProcesses
         '92 - Conference Tournaments
         '93 - Round 2 Post-Season Tournament
 
-        Dim dateOneSeed(8) As Integer
-        ' Together with dateOneSeed, only slots 1 to 8 are used, never slot 0. dateOneSeed holds a
-        ' team id and seedOneSeed that team's seed, and the two are always written as a pair.
-        Dim seedOneSeed(8) As Integer
+        Dim iWinnerID(8) As Integer
+        ' Together with iWinnerID, only slots 1 to 8 are used, never slot 0. iWinnerID holds a
+        ' team id and iWinnerSeed that team's seed, and the two are always written as a pair.
+        Dim iWinnerSeed(8) As Integer
         ' Reused for two things: a running count of matching games in the final-round branches,
         ' and the opponent's id in the rating loop.
         Dim winner As Integer
@@ -42,8 +42,8 @@ Partial Module modProcesses
                 For j = 1 To 4
                     ' Reset per conference, so a slot with no game stays 0 instead of holding the
                     ' other conference's team.
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 ' GameDate minus 196 is the index into ScheduleList, and the extra minus 1 reads
                 ' yesterday's results. On 319 this is index 122. The count is taken once, before
@@ -57,11 +57,11 @@ Partial Module modProcesses
                             ' The slot is the home seed, so every matching game from yesterday
                             ' needs a HomeSeed from 1 to 8. Two games with the same home seed
                             ' leave only the later one's winner.
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -78,11 +78,11 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate + 6 - 196).Item(t).TournamentNumber = 92 And _
                                 ScheduleList(League.GameDate + 6 - 196).Item(t).Region = i And _
                                 ScheduleList(League.GameDate + 6 - 196).Item(t).HomeSeed = 0 Then
-                            ScheduleList(League.GameDate + 6 - 196).Item(t).Home = dateOneSeed(j)
-                            ScheduleList(League.GameDate + 6 - 196).Item(t).HomeSeed = seedOneSeed(j)
+                            ScheduleList(League.GameDate + 6 - 196).Item(t).Home = iWinnerID(j)
+                            ScheduleList(League.GameDate + 6 - 196).Item(t).HomeSeed = iWinnerSeed(j)
                             ' 5 - j pairs slot 1 with slot 4 and slot 2 with slot 3.
-                            ScheduleList(League.GameDate + 6 - 196).Item(t).Visitor = dateOneSeed(5 - j)
-                            ScheduleList(League.GameDate + 6 - 196).Item(t).VisitorSeed = seedOneSeed(5 - j)
+                            ScheduleList(League.GameDate + 6 - 196).Item(t).Visitor = iWinnerID(5 - j)
+                            ScheduleList(League.GameDate + 6 - 196).Item(t).VisitorSeed = iWinnerSeed(5 - j)
                             ' Setting t to the count ends the scan after the first open game, so
                             ' each pairing fills exactly one game.
                             t = ScheduleList(League.GameDate + 6 - 196).Count
@@ -95,8 +95,8 @@ Partial Module modProcesses
             ' of each conference bracket.
             For i = 1 To 2                     '2 conferences
                 For j = 1 To 2
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -107,20 +107,20 @@ Partial Module modProcesses
                             ' visitor won, because it identifies the game, not the winner.
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             End If
                         Else
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             End If
                         End If
                     End If
@@ -131,10 +131,10 @@ Partial Module modProcesses
                 ' so conference 1 fills one game and conference 2 the next.
                 For j = 1 To lastGame
                     If ScheduleList(135).Item(j).TournamentNumber = 92 And ScheduleList(135).Item(j).Region = 5 And ScheduleList(135).Item(j).HomeSeed = 0 Then            'the all-star game
-                        ScheduleList(135).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(135).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(135).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(135).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(135).Item(j).Home = iWinnerID(1)
+                        ScheduleList(135).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(135).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(135).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(135).Count
                     End If
                 Next j
@@ -144,8 +144,8 @@ Partial Module modProcesses
             For i = 1 To 2
                 ' Final-round branch. There is no region filter on yesterday's games, so every
                 ' tournament-92 game on 331 counts toward the two finalists.
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             winner = 0
             lastGame = ScheduleList(League.GameDate - 1 - 196).Count
@@ -156,11 +156,11 @@ Partial Module modProcesses
                     ' would run past the array.
                     winner = winner + 1
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                     Else
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                     End If
                 End If
             Next j
@@ -170,10 +170,10 @@ Partial Module modProcesses
             ' tournament 92.
             For j = 1 To lastGame
                 If ScheduleList(137).Item(j).TournamentNumber = 92 And ScheduleList(137).Item(j).Region = 5 And ScheduleList(137).Item(j).HomeSeed = 0 Then            'the all-star final game
-                    ScheduleList(137).Item(j).Home = dateOneSeed(1)
-                    ScheduleList(137).Item(j).HomeSeed = seedOneSeed(1)
-                    ScheduleList(137).Item(j).Visitor = dateOneSeed(2)
-                    ScheduleList(137).Item(j).VisitorSeed = seedOneSeed(2)
+                    ScheduleList(137).Item(j).Home = iWinnerID(1)
+                    ScheduleList(137).Item(j).HomeSeed = iWinnerSeed(1)
+                    ScheduleList(137).Item(j).Visitor = iWinnerID(2)
+                    ScheduleList(137).Item(j).VisitorSeed = iWinnerSeed(2)
                     j = ScheduleList(137).Count
                 End If
             Next j
@@ -186,19 +186,19 @@ Partial Module modProcesses
                 ' Tournament 91 runs first, then 93 below with the same bracket logic. Each region
                 ' from 1 to 4 is handled separately.
                 For j = 1 To 4
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 ' On 318 this reads index 121, GameDate 317.
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 91 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = i Then     'get the winners
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -211,10 +211,10 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate + 1 - 196).Item(t).TournamentNumber = 91 And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).Region = i And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = 0 Then
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = dateOneSeed(j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = seedOneSeed(j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = dateOneSeed(5 - j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = seedOneSeed(5 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = iWinnerID(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = iWinnerSeed(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = iWinnerID(5 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = iWinnerSeed(5 - j)
                             t = ScheduleList(League.GameDate + 1 - 196).Count
                         End If
                     Next t
@@ -223,18 +223,18 @@ Partial Module modProcesses
             ' Same steps for tournament 93. The slots are reset so no team from 91 carries over.
             For i = 1 To 4     'the series
                 For j = 1 To 4
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 93 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = i Then     'get the winners
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -245,10 +245,10 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate + 1 - 196).Item(t).TournamentNumber = 93 And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).Region = i And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = 0 Then
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = dateOneSeed(j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = seedOneSeed(j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = dateOneSeed(5 - j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = seedOneSeed(5 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = iWinnerID(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = iWinnerSeed(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = iWinnerID(5 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = iWinnerSeed(5 - j)
                             t = ScheduleList(League.GameDate + 1 - 196).Count
                         End If
                     Next t
@@ -259,8 +259,8 @@ Partial Module modProcesses
             ' placed in one region final.
             For i = 1 To 4
                 For j = 1 To 2
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -270,20 +270,20 @@ Partial Module modProcesses
                             ' go to slot 1.
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             End If
                         Else
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             End If
                         End If
                     End If
@@ -296,10 +296,10 @@ Partial Module modProcesses
                     If ScheduleList(League.GameDate + 4 - 196).Item(j).TournamentNumber = 91 And _
                             ScheduleList(League.GameDate + 4 - 196).Item(j).Region = i And _
                             ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = 0 Then
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).Home = iWinnerID(1)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).VisitorSeed = iWinnerSeed(2)
                         ' Stops after the first open game, so each region fills exactly one final.
                         j = ScheduleList(League.GameDate + 4 - 196).Count
                     End If
@@ -307,8 +307,8 @@ Partial Module modProcesses
             Next i
             For i = 1 To 4
                 For j = 1 To 2
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -316,20 +316,20 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             End If
                         Else
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or _
                                         ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             End If
                         End If
                     End If
@@ -340,10 +340,10 @@ Partial Module modProcesses
                     If ScheduleList(League.GameDate + 4 - 196).Item(j).TournamentNumber = 93 And _
                             ScheduleList(League.GameDate + 4 - 196).Item(j).Region = i And _
                             ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = 0 Then
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(League.GameDate + 4 - 196).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).Home = iWinnerID(1)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(League.GameDate + 4 - 196).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(League.GameDate + 4 - 196).Count
                     End If
                 Next j
@@ -351,19 +351,19 @@ Partial Module modProcesses
         ElseIf League.GameDate = 325 Or League.GameDate = 326 Then            'day of the championship round
             ' Reset once only, since each region writes just its own slot i below.
             For i = 1 To 4
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             For i = 1 To 4                     'the series
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 91 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = i Then     'the game
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -378,10 +378,10 @@ Partial Module modProcesses
                     ' game here. Reusing i, or leaving that loop early, would change which game
                     ' gets filled.
                     If ScheduleList(136).Item(j).TournamentNumber = 91 And ScheduleList(136).Item(j).Region = i And ScheduleList(136).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(136).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(136).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(136).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(136).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(136).Item(j).Home = iWinnerID(1)
+                        ScheduleList(136).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(136).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(136).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(136).Count
                     End If
                 Next j
@@ -391,29 +391,29 @@ Partial Module modProcesses
                     ' This again relies on i being 5 after the loop. On 326, slots 3 and 4 carry
                     ' the winners of regions 3 and 4.
                     If ScheduleList(136).Item(j).TournamentNumber = 91 And ScheduleList(136).Item(j).Region = i And ScheduleList(136).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(136).Item(j).Home = dateOneSeed(3)
-                        ScheduleList(136).Item(j).HomeSeed = seedOneSeed(3)
-                        ScheduleList(136).Item(j).Visitor = dateOneSeed(4)
-                        ScheduleList(136).Item(j).VisitorSeed = seedOneSeed(4)
+                        ScheduleList(136).Item(j).Home = iWinnerID(3)
+                        ScheduleList(136).Item(j).HomeSeed = iWinnerSeed(3)
+                        ScheduleList(136).Item(j).Visitor = iWinnerID(4)
+                        ScheduleList(136).Item(j).VisitorSeed = iWinnerSeed(4)
                         j = ScheduleList(136).Count
                     End If
                 Next j
             End If
             ' Reset before the tournament-93 pass so 91 winners are not written into 93 games.
             For i = 1 To 4
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             For i = 1 To 4                     'the series
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 93 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = i Then     'the game
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -425,10 +425,10 @@ Partial Module modProcesses
                     ' i is 5 again after the tournament-93 loop, so this matches the region-5 game
                     ' of tournament 93.
                     If ScheduleList(136).Item(j).TournamentNumber = 93 And ScheduleList(136).Item(j).Region = i And ScheduleList(136).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(136).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(136).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(136).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(136).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(136).Item(j).Home = iWinnerID(1)
+                        ScheduleList(136).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(136).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(136).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(136).Count
                     End If
                 Next j
@@ -437,10 +437,10 @@ Partial Module modProcesses
                 For j = 1 To lastGame
                     ' Same reliance on i being 5. On 326 the winners of regions 3 and 4 go in.
                     If ScheduleList(136).Item(j).TournamentNumber = 93 And ScheduleList(136).Item(j).Region = i And ScheduleList(136).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(136).Item(j).Home = dateOneSeed(3)
-                        ScheduleList(136).Item(j).HomeSeed = seedOneSeed(3)
-                        ScheduleList(136).Item(j).Visitor = dateOneSeed(4)
-                        ScheduleList(136).Item(j).VisitorSeed = seedOneSeed(4)
+                        ScheduleList(136).Item(j).Home = iWinnerID(3)
+                        ScheduleList(136).Item(j).HomeSeed = iWinnerSeed(3)
+                        ScheduleList(136).Item(j).Visitor = iWinnerID(4)
+                        ScheduleList(136).Item(j).VisitorSeed = iWinnerSeed(4)
                         j = ScheduleList(136).Count
                     End If
                 Next j
@@ -450,8 +450,8 @@ Partial Module modProcesses
             For i = 1 To 2
                 ' Tournament 91 final. The two region-5 winners from 332, counted in list order,
                 ' go into index 138, GameDate 334.
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             winner = 0
             lastGame = ScheduleList(League.GameDate - 1 - 196).Count
@@ -459,11 +459,11 @@ Partial Module modProcesses
                 If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 91 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 5 Then     'game
                     winner = winner + 1
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                     Else
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                     End If
                 End If
             Next j
@@ -471,18 +471,18 @@ Partial Module modProcesses
             lastGame = ScheduleList(138).Count
             For j = 1 To lastGame
                 If ScheduleList(138).Item(j).TournamentNumber = 91 And ScheduleList(138).Item(j).Region = 5 And ScheduleList(138).Item(j).HomeSeed = 0 Then            'the final game
-                    ScheduleList(138).Item(j).Home = dateOneSeed(1)
-                    ScheduleList(138).Item(j).HomeSeed = seedOneSeed(1)
-                    ScheduleList(138).Item(j).Visitor = dateOneSeed(2)
-                    ScheduleList(138).Item(j).VisitorSeed = seedOneSeed(2)
+                    ScheduleList(138).Item(j).Home = iWinnerID(1)
+                    ScheduleList(138).Item(j).HomeSeed = iWinnerSeed(1)
+                    ScheduleList(138).Item(j).Visitor = iWinnerID(2)
+                    ScheduleList(138).Item(j).VisitorSeed = iWinnerSeed(2)
                     j = ScheduleList(138).Count
                 End If
             Next j
             'now fill in championship game with finalists
             For i = 1 To 2
                 ' Reset and recount for tournament 93 so its finalists are found apart from 91.
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             winner = 0
             lastGame = ScheduleList(League.GameDate - 1 - 196).Count
@@ -490,11 +490,11 @@ Partial Module modProcesses
                 If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 93 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 5 Then     'game
                     winner = winner + 1
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                     Else
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                     End If
                 End If
             Next j
@@ -502,10 +502,10 @@ Partial Module modProcesses
             lastGame = ScheduleList(138).Count
             For j = 1 To lastGame
                 If ScheduleList(138).Item(j).TournamentNumber = 93 And ScheduleList(138).Item(j).Region = 5 And ScheduleList(138).Item(j).HomeSeed = 0 Then            'the final game
-                    ScheduleList(138).Item(j).Home = dateOneSeed(1)
-                    ScheduleList(138).Item(j).HomeSeed = seedOneSeed(1)
-                    ScheduleList(138).Item(j).Visitor = dateOneSeed(2)
-                    ScheduleList(138).Item(j).VisitorSeed = seedOneSeed(2)
+                    ScheduleList(138).Item(j).Home = iWinnerID(1)
+                    ScheduleList(138).Item(j).HomeSeed = iWinnerSeed(1)
+                    ScheduleList(138).Item(j).Visitor = iWinnerID(2)
+                    ScheduleList(138).Item(j).VisitorSeed = iWinnerSeed(2)
                     j = ScheduleList(138).Count
                 End If
             Next j
@@ -516,43 +516,43 @@ Partial Module modProcesses
             ' Each region's tournament-90 winner from day 318, index 122, is kept in the slot
             ' matching its Region. If a region has several games, the last one in the list wins.
             For i = 1 To 4     'eight teams from the regular season
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             lastGame = ScheduleList(League.GameDate - 1 - 196).Count
             For j = 1 To lastGame
                 If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 90 Then     'the game
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 1 Then
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 2 Then
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 3 Then
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 4 Then
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 End If
@@ -564,16 +564,16 @@ Partial Module modProcesses
                 ' game's own Region picks which regional winner joins it, and the scheduled home
                 ' team stays in place.
                 If ScheduleList(124).Item(j).TournamentNumber = 90 And ScheduleList(124).Item(j).Visitor = 0 Then     'first game
-                    ScheduleList(124).Item(j).Visitor = dateOneSeed(ScheduleList(124).Item(j).Region)
-                    ScheduleList(124).Item(j).VisitorSeed = seedOneSeed(ScheduleList(124).Item(j).Region)
+                    ScheduleList(124).Item(j).Visitor = iWinnerID(ScheduleList(124).Item(j).Region)
+                    ScheduleList(124).Item(j).VisitorSeed = iWinnerSeed(ScheduleList(124).Item(j).Region)
                 End If
             Next j
             ' Index 125 is GameDate 321, filled by the same rule.
             lastGame = ScheduleList(125).Count
             For j = 1 To lastGame
                 If ScheduleList(125).Item(j).TournamentNumber = 90 And ScheduleList(125).Item(j).Visitor = 0 Then     'first game
-                    ScheduleList(125).Item(j).Visitor = dateOneSeed(ScheduleList(125).Item(j).Region)
-                    ScheduleList(125).Item(j).VisitorSeed = seedOneSeed(ScheduleList(125).Item(j).Region)
+                    ScheduleList(125).Item(j).Visitor = iWinnerID(ScheduleList(125).Item(j).Region)
+                    ScheduleList(125).Item(j).VisitorSeed = iWinnerSeed(ScheduleList(125).Item(j).Region)
                 End If
             Next j
         ElseIf League.GameDate = 321 Or League.GameDate = 322 Then            'day of the winter auto-eliminators (1st round)
@@ -582,8 +582,8 @@ Partial Module modProcesses
             For i = 1 To 4                     '4 conferences
                 ' All 8 slots are reset because this round pairs eight winners per region.
                 For j = 1 To 8
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -591,11 +591,11 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
                             ' The slot is the home seed, so these games need a HomeSeed from 1 to
                             ' 8.
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -608,13 +608,13 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate + 1 - 196).Item(t).TournamentNumber = 90 And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).Region = i And _
                                 ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = 0 Then
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = dateOneSeed(j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = seedOneSeed(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Home = iWinnerID(j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).HomeSeed = iWinnerSeed(j)
                             ' 9 - j pairs slot 1 with 8, 2 with 7, 3 with 6 and 4 with 5. For
                             ' example, the winner of the game hosted by seed 1 meets the winner of
                             ' the game hosted by seed 8.
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = dateOneSeed(9 - j)
-                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = seedOneSeed(9 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).Visitor = iWinnerID(9 - j)
+                            ScheduleList(League.GameDate + 1 - 196).Item(t).VisitorSeed = iWinnerSeed(9 - j)
                             t = ScheduleList(League.GameDate + 1 - 196).Count
                         End If
                     Next t
@@ -625,8 +625,8 @@ Partial Module modProcesses
             ' 321/322 branch, so they can run up to 16.
             For i = 1 To 4                     '4 conferences
                 For j = 1 To 4
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -636,31 +636,31 @@ Partial Module modProcesses
                             ' 7 and 10 to slot 2; 3, 14, 6 and 11 to slot 3; any other home seed
                             ' to slot 4.
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 16 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 9 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 2 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 15 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 7 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 10 Then
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 3 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 14 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 6 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 11 Then
-                                dateOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             Else
-                                dateOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             End If
                         Else
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 16 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 9 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 2 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 15 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 7 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 10 Then
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             ElseIf ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 3 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 14 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 6 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 11 Then
-                                dateOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(3) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             Else
-                                dateOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(4) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             End If
                         End If
                     End If
@@ -674,11 +674,11 @@ Partial Module modProcesses
                         If ScheduleList(League.GameDate + 4 - 196).Item(t).TournamentNumber = 90 And _
                                 ScheduleList(League.GameDate + 4 - 196).Item(t).Region = i And _
                                 ScheduleList(League.GameDate + 4 - 196).Item(t).HomeSeed = 0 Then
-                            ScheduleList(League.GameDate + 4 - 196).Item(t).Home = dateOneSeed(j)
-                            ScheduleList(League.GameDate + 4 - 196).Item(t).HomeSeed = seedOneSeed(j)
+                            ScheduleList(League.GameDate + 4 - 196).Item(t).Home = iWinnerID(j)
+                            ScheduleList(League.GameDate + 4 - 196).Item(t).HomeSeed = iWinnerSeed(j)
                             ' Slot 1 meets slot 4, and slot 2 meets slot 3.
-                            ScheduleList(League.GameDate + 4 - 196).Item(t).Visitor = dateOneSeed(5 - j)
-                            ScheduleList(League.GameDate + 4 - 196).Item(t).VisitorSeed = seedOneSeed(5 - j)
+                            ScheduleList(League.GameDate + 4 - 196).Item(t).Visitor = iWinnerID(5 - j)
+                            ScheduleList(League.GameDate + 4 - 196).Item(t).VisitorSeed = iWinnerSeed(5 - j)
                             t = ScheduleList(League.GameDate + 4 - 196).Count
                         End If
                     Next t
@@ -688,8 +688,8 @@ Partial Module modProcesses
             ' Reads 327 or 328, the games filled four days earlier by the 323/324 branch.
             For i = 1 To 4                     '4 conferences
                 For j = 1 To 2
-                    dateOneSeed(j) = 0
-                    seedOneSeed(j) = 0
+                    iWinnerID(j) = 0
+                    iWinnerSeed(j) = 0
                 Next j
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
@@ -699,20 +699,20 @@ Partial Module modProcesses
                             ' 1. All others go to slot 2.
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 16 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 9 Or _
                                      ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 13 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 12 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                             End If
                         Else
                             If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 1 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 16 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 8 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 9 Or _
                                      ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 4 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 13 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 5 Or ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed = 12 Then
-                                dateOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(1) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             Else
-                                dateOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                                seedOneSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                                iWinnerID(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                                iWinnerSeed(2) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                             End If
                         End If
                     End If
@@ -725,10 +725,10 @@ Partial Module modProcesses
                     If ScheduleList(League.GameDate + 1 - 196).Item(j).TournamentNumber = 90 And _
                             ScheduleList(League.GameDate + 1 - 196).Item(j).Region = i And _
                             ScheduleList(League.GameDate + 1 - 196).Item(j).HomeSeed = 0 Then
-                        ScheduleList(League.GameDate + 1 - 196).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(League.GameDate + 1 - 196).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(League.GameDate + 1 - 196).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(League.GameDate + 1 - 196).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(League.GameDate + 1 - 196).Item(j).Home = iWinnerID(1)
+                        ScheduleList(League.GameDate + 1 - 196).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(League.GameDate + 1 - 196).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(League.GameDate + 1 - 196).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(League.GameDate + 1 - 196).Count
                     End If
                 Next j
@@ -737,19 +737,19 @@ Partial Module modProcesses
             'now fill in the winners of the conferences
             For i = 1 To 4
                 ' Reset once only, since each region writes its own slot i below.
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             For i = 1 To 4                     '4 conferences
                 lastGame = ScheduleList(League.GameDate - 1 - 196).Count
                 For j = 1 To lastGame
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 90 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = i Then     'the game
                         If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                         Else
-                            dateOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                            seedOneSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                            iWinnerID(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                            iWinnerSeed(i) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                         End If
                     End If
                 Next j
@@ -762,10 +762,10 @@ Partial Module modProcesses
                     ' i is 5 after the conference loop, so only region-5 games of tournament 90
                     ' are filled. On 330 the winners of regions 1 and 2 meet.
                     If ScheduleList(140).Item(j).TournamentNumber = 90 And ScheduleList(140).Item(j).Region = i And ScheduleList(140).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(140).Item(j).Home = dateOneSeed(1)
-                        ScheduleList(140).Item(j).HomeSeed = seedOneSeed(1)
-                        ScheduleList(140).Item(j).Visitor = dateOneSeed(2)
-                        ScheduleList(140).Item(j).VisitorSeed = seedOneSeed(2)
+                        ScheduleList(140).Item(j).Home = iWinnerID(1)
+                        ScheduleList(140).Item(j).HomeSeed = iWinnerSeed(1)
+                        ScheduleList(140).Item(j).Visitor = iWinnerID(2)
+                        ScheduleList(140).Item(j).VisitorSeed = iWinnerSeed(2)
                         j = ScheduleList(140).Count
                     End If
                 Next j
@@ -775,10 +775,10 @@ Partial Module modProcesses
                     ' On 331 the winners of regions 3 and 4 take the next open region-5 game. The
                     ' game filled on 330 no longer has HomeSeed 0, so it is skipped.
                     If ScheduleList(140).Item(j).TournamentNumber = 90 And ScheduleList(140).Item(j).Region = i And ScheduleList(140).Item(j).HomeSeed = 0 Then            'the game
-                        ScheduleList(140).Item(j).Home = dateOneSeed(3)
-                        ScheduleList(140).Item(j).HomeSeed = seedOneSeed(3)
-                        ScheduleList(140).Item(j).Visitor = dateOneSeed(4)
-                        ScheduleList(140).Item(j).VisitorSeed = seedOneSeed(4)
+                        ScheduleList(140).Item(j).Home = iWinnerID(3)
+                        ScheduleList(140).Item(j).HomeSeed = iWinnerSeed(3)
+                        ScheduleList(140).Item(j).Visitor = iWinnerID(4)
+                        ScheduleList(140).Item(j).VisitorSeed = iWinnerSeed(4)
                         j = ScheduleList(140).Count
                     End If
                 Next j
@@ -788,8 +788,8 @@ Partial Module modProcesses
             For i = 1 To 2
                 ' Reads 336, index 140. The two region-5 winners are counted in list order, as in
                 ' the other finals.
-                dateOneSeed(i) = 0
-                seedOneSeed(i) = 0
+                iWinnerID(i) = 0
+                iWinnerSeed(i) = 0
             Next i
             winner = 0
             lastGame = ScheduleList(League.GameDate - 1 - 196).Count
@@ -797,11 +797,11 @@ Partial Module modProcesses
                 If ScheduleList(League.GameDate - 1 - 196).Item(j).TournamentNumber = 90 And ScheduleList(League.GameDate - 1 - 196).Item(j).Region = 5 Then     'game
                     winner = winner + 1
                     If ScheduleList(League.GameDate - 1 - 196).Item(j).HomeScore > ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorScore Then
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Home
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).HomeSeed
                     Else
-                        dateOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
-                        seedOneSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
+                        iWinnerID(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).Visitor
+                        iWinnerSeed(winner) = ScheduleList(League.GameDate - 1 - 196).Item(j).VisitorSeed
                     End If
                 End If
             Next j
@@ -810,10 +810,10 @@ Partial Module modProcesses
             For j = 1 To lastGame
                 ' Index 142 is GameDate 338, the last game filled here.
                 If ScheduleList(142).Item(j).TournamentNumber = 90 And ScheduleList(142).Item(j).Region = 5 And ScheduleList(142).Item(j).HomeSeed = 0 Then 'the final game
-                    ScheduleList(142).Item(j).Home = dateOneSeed(1)
-                    ScheduleList(142).Item(j).HomeSeed = seedOneSeed(1)
-                    ScheduleList(142).Item(j).Visitor = dateOneSeed(2)
-                    ScheduleList(142).Item(j).VisitorSeed = seedOneSeed(2)
+                    ScheduleList(142).Item(j).Home = iWinnerID(1)
+                    ScheduleList(142).Item(j).HomeSeed = iWinnerSeed(1)
+                    ScheduleList(142).Item(j).Visitor = iWinnerID(2)
+                    ScheduleList(142).Item(j).VisitorSeed = iWinnerSeed(2)
                     j = ScheduleList(142).Count
                 End If
             Next j

@@ -18,7 +18,7 @@ Partial Module modRatePlayers
         Dim p2 As Integer
         Dim p3 As Integer
         Dim p4 As Integer
-        Dim p23 As Double
+        Dim dCredits As Double
         Dim opinion As Integer
         Dim deviance As Integer
         Dim humanFile As String
@@ -38,10 +38,9 @@ Partial Module modRatePlayers
 
         Dim tempDBValues As New List(Of insertParameterSQLite)
         Dim inserts As String
-        Dim junctionList As New List(Of Dictionary(Of String, Object))
-        Dim junctionvalue As Integer
+        Dim iBenchDiff As Integer
         Dim human As Boolean
-        Dim sport As Integer
+        Dim iReportID As Integer
 
 
         If iRatingTeam = iTeamToRate Then 'Team is looking at itself
@@ -318,7 +317,7 @@ Partial Module modRatePlayers
                                 End If
                             Next p3
                         End If
-                        p23 = 0
+                        dCredits = 0
                         If Not .Scholarship Then
                             ' This replaces the staff's skew rather than adding to it. A
                             ' non-scholarship player whose coaches drew a total of +3 is still
@@ -331,43 +330,43 @@ Partial Module modRatePlayers
                         ' 1.007 and 30 gives 1.0. Example: Scoring 40 with p4 = 0 adds 11 * 0.4143
                         ' + 0.5857 = 5.143.
                         If .GetScoring(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetScoring(1) + p4 - 29) * 0.4143 + 0.5857
+                            dCredits = dCredits + (.GetScoring(1) + p4 - 29) * 0.4143 + 0.5857
                         ElseIf .GetScoring(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetScoring(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetScoring(1) + p4 - 10) * 0.053
                         End If
                         If .GetPassing(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetPassing(1) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetPassing(1) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetPassing(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetPassing(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetPassing(1) + p4 - 10) * 0.053
                         End If
                         If .GetOReb(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetOReb(1) + p4 - 29) * 0.05 + 0.95
+                            dCredits = dCredits + (.GetOReb(1) + p4 - 29) * 0.05 + 0.95
                         ElseIf .GetOReb(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetOReb(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetOReb(1) + p4 - 10) * 0.053
                         End If
                         If .GetDReb(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetDReb(1) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetDReb(1) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetDReb(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetDReb(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetDReb(1) + p4 - 10) * 0.053
                         End If
                         If .GetBlock(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetBlock(1) + p4 - 29) * 0.0357 + 0.9643
+                            dCredits = dCredits + (.GetBlock(1) + p4 - 29) * 0.0357 + 0.9643
                         ElseIf .GetBlock(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetBlock(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetBlock(1) + p4 - 10) * 0.053
                         End If
                         If .GetSteal(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetSteal(1) + p4 - 29) * 0.0214 + 0.9786
+                            dCredits = dCredits + (.GetSteal(1) + p4 - 29) * 0.0214 + 0.9786
                         ElseIf .GetSteal(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetSteal(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetSteal(1) + p4 - 10) * 0.053
                         End If
-                        ' Scaling step: six stats all at 30 sum to 6.0, so p23 becomes 492, or 692
+                        ' Scaling step: six stats all at 30 sum to 6.0, so dCredits becomes 492, or 692
                         ' if the +200 defender bonus below applies.
-                        p23 = p23 * 82
+                        dCredits = dCredits * 82
                         If .GetDefender(1) + p4 >= 85 Then
-                            p23 = p23 + 200
+                            dCredits = dCredits + 200
                         End If
                         ' Int floors, so the fraction is dropped before the split below.
-                        .SetScoutedCredits(Int(p23 - 0), 1)
+                        .SetScoutedCredits(Int(dCredits), 1)
                         ' Values of 400 and up lose 190, lower values are halved. The two sides
                         ' almost meet at the edge: 400 becomes 210 and 399 becomes 199. The all-30
                         ' example gives 492 - 190 = 302, and a raw 350 gives 175.
@@ -376,45 +375,45 @@ Partial Module modRatePlayers
                         Else
                             .SetScoutedCredits(Int(.GetScoutedCredits(1) * 0.5), 1)
                         End If
-                        p23 = 0
+                        dCredits = 0
                         If .GetScoring(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetScoring(2) + p4 - 29) * 0.4143 + 0.5857
+                            dCredits = dCredits + (.GetScoring(2) + p4 - 29) * 0.4143 + 0.5857
                         ElseIf .GetScoring(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetScoring(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetScoring(2) + p4 - 10) * 0.053
                         End If
                         If .GetPassing(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetPassing(2) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetPassing(2) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetPassing(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetPassing(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetPassing(2) + p4 - 10) * 0.053
                         End If
                         If .GetOReb(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetOReb(2) + p4 - 29) * 0.05 + 0.95
+                            dCredits = dCredits + (.GetOReb(2) + p4 - 29) * 0.05 + 0.95
                         ElseIf .GetOReb(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetOReb(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetOReb(2) + p4 - 10) * 0.053
                         End If
                         If .GetDReb(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetDReb(2) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetDReb(2) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetDReb(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetDReb(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetDReb(2) + p4 - 10) * 0.053
                         End If
                         If .GetBlock(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetBlock(2) + p4 - 29) * 0.0357 + 0.9643
+                            dCredits = dCredits + (.GetBlock(2) + p4 - 29) * 0.0357 + 0.9643
                         ElseIf .GetBlock(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetBlock(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetBlock(2) + p4 - 10) * 0.053
                         End If
                         If .GetSteal(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetSteal(2) + p4 - 29) * 0.0214 + 0.9786
+                            dCredits = dCredits + (.GetSteal(2) + p4 - 29) * 0.0214 + 0.9786
                         ElseIf .GetSteal(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetSteal(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetSteal(2) + p4 - 10) * 0.053
                         End If
-                        p23 = p23 * 82
+                        dCredits = dCredits * 82
                         If .GetDefender(2) + p4 >= 85 Then
-                            p23 = p23 + 200
+                            dCredits = dCredits + 200
                         End If
                         ' Potential uses the same sum on slot 2 but only subtracts 390, with no
                         ' halving. The all-30 example gives 492 - 390 = 102. Raw sums below 390
                         ' give a negative value.
-                        .SetScoutedPotential(Int(p23 - 390), 1)
+                        .SetScoutedPotential(Int(dCredits - 390), 1)
                         ' DisplayMode 0 shows ratings on a 1 to 10 scale and 2 on a 10 to 100
                         ' scale. p3 is reused here as that scale multiplier, 1 or 10, once the
                         ' coach loop above has finished with it. Any other mode takes the raw
@@ -855,86 +854,86 @@ Partial Module modRatePlayers
                         ' Credits and potential here use the same formula and constants as the
                         ' self-rating path. A change to one path needs the same change in the
                         ' other, or own and rival views drift apart.
-                        p23 = 0
+                        dCredits = 0
                         If Not .Scholarship Then
                             p4 = -10
                         End If
                         If .GetScoring(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetScoring(1) + p4 - 29) * 0.4143 + 0.5857
+                            dCredits = dCredits + (.GetScoring(1) + p4 - 29) * 0.4143 + 0.5857
                         ElseIf .GetScoring(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetScoring(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetScoring(1) + p4 - 10) * 0.053
                         End If
                         If .GetPassing(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetPassing(1) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetPassing(1) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetPassing(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetPassing(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetPassing(1) + p4 - 10) * 0.053
                         End If
                         If .GetOReb(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetOReb(1) + p4 - 29) * 0.05 + 0.95
+                            dCredits = dCredits + (.GetOReb(1) + p4 - 29) * 0.05 + 0.95
                         ElseIf .GetOReb(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetOReb(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetOReb(1) + p4 - 10) * 0.053
                         End If
                         If .GetDReb(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetDReb(1) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetDReb(1) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetDReb(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetDReb(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetDReb(1) + p4 - 10) * 0.053
                         End If
                         If .GetBlock(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetBlock(1) + p4 - 29) * 0.0357 + 0.9643
+                            dCredits = dCredits + (.GetBlock(1) + p4 - 29) * 0.0357 + 0.9643
                         ElseIf .GetBlock(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetBlock(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetBlock(1) + p4 - 10) * 0.053
                         End If
                         If .GetSteal(1) + p4 >= 30 Then
-                            p23 = p23 + (.GetSteal(1) + p4 - 29) * 0.0214 + 0.9786
+                            dCredits = dCredits + (.GetSteal(1) + p4 - 29) * 0.0214 + 0.9786
                         ElseIf .GetSteal(1) + p4 >= 10 Then
-                            p23 = p23 + (.GetSteal(1) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetSteal(1) + p4 - 10) * 0.053
                         End If
-                        p23 = p23 * 82
+                        dCredits = dCredits * 82
                         If .GetDefender(1) + p4 >= 85 Then
-                            p23 = p23 + 200
+                            dCredits = dCredits + 200
                         End If
-                        .SetScoutedCredits(Int(p23 - 0), 1)
+                        .SetScoutedCredits(Int(dCredits), 1)
                         If .GetScoutedCredits(1) >= 400 Then
                             .SetScoutedCredits(.GetScoutedCredits(1) - 190, 1)
                         Else
                             .SetScoutedCredits(Int(.GetScoutedCredits(1) * 0.5), 1)
                         End If
-                        p23 = 0
+                        dCredits = 0
                         If .GetScoring(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetScoring(2) + p4 - 29) * 0.4143 + 0.5857
+                            dCredits = dCredits + (.GetScoring(2) + p4 - 29) * 0.4143 + 0.5857
                         ElseIf .GetScoring(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetScoring(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetScoring(2) + p4 - 10) * 0.053
                         End If
                         If .GetPassing(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetPassing(2) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetPassing(2) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetPassing(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetPassing(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetPassing(2) + p4 - 10) * 0.053
                         End If
                         If .GetOReb(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetOReb(2) + p4 - 29) * 0.05 + 0.95
+                            dCredits = dCredits + (.GetOReb(2) + p4 - 29) * 0.05 + 0.95
                         ElseIf .GetOReb(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetOReb(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetOReb(2) + p4 - 10) * 0.053
                         End If
                         If .GetDReb(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetDReb(2) + p4 - 29) * 0.1429 + 0.8571
+                            dCredits = dCredits + (.GetDReb(2) + p4 - 29) * 0.1429 + 0.8571
                         ElseIf .GetDReb(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetDReb(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetDReb(2) + p4 - 10) * 0.053
                         End If
                         If .GetBlock(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetBlock(2) + p4 - 29) * 0.0357 + 0.9643
+                            dCredits = dCredits + (.GetBlock(2) + p4 - 29) * 0.0357 + 0.9643
                         ElseIf .GetBlock(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetBlock(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetBlock(2) + p4 - 10) * 0.053
                         End If
                         If .GetSteal(2) + p4 >= 30 Then
-                            p23 = p23 + (.GetSteal(2) + p4 - 29) * 0.0214 + 0.9786
+                            dCredits = dCredits + (.GetSteal(2) + p4 - 29) * 0.0214 + 0.9786
                         ElseIf .GetSteal(2) + p4 >= 10 Then
-                            p23 = p23 + (.GetSteal(2) + p4 - 10) * 0.053
+                            dCredits = dCredits + (.GetSteal(2) + p4 - 10) * 0.053
                         End If
-                        p23 = p23 * 82
+                        dCredits = dCredits * 82
                         If .GetDefender(2) + p4 >= 85 Then
-                            p23 = p23 + 200
+                            dCredits = dCredits + 200
                         End If
-                        .SetScoutedPotential(Int(p23 - 390), 1)
+                        .SetScoutedPotential(Int(dCredits - 390), 1)
                         ' Same display conversion and clamps as the self-rating path, with p as
                         ' the slot loop variable. p is overwritten again when the schedule search
                         ' starts.
@@ -1567,19 +1566,19 @@ Partial Module modRatePlayers
             End If
             ' Bench value is the sum of our depth slots 6 to 9 minus the opponent's, compared against the same
             ' ±100 limits. Empty slots (0) are skipped, so they add nothing.
-            junctionvalue = 0
+            iBenchDiff = 0
             For p2 = 6 To 9
                 If TeamList.Item(iRatingTeam).GetDepthChart(p2) > 0 Then
-                    junctionvalue += PlayerList.Item(TeamList.Item(iRatingTeam).GetDepthChart(p2)).GetScoutedCredits(1)
+                    iBenchDiff += PlayerList.Item(TeamList.Item(iRatingTeam).GetDepthChart(p2)).GetScoutedCredits(1)
                 End If
                 If TeamList.Item(iTeamToRate).GetDepthChart(p2) > 0 Then
-                    junctionvalue -= PlayerList.Item(TeamList.Item(iTeamToRate).GetDepthChart(p2)).GetScoutedCredits(1)
+                    iBenchDiff -= PlayerList.Item(TeamList.Item(iTeamToRate).GetDepthChart(p2)).GetScoutedCredits(1)
                 End If
             Next p2
-            If junctionvalue >= 100 Then
+            If iBenchDiff >= 100 Then
                 tempDBValues.Add(New insertParameterSQLite With {.name = "@AdvBench", .value = 0})
             Else
-                If junctionvalue <= -100 Then
+                If iBenchDiff <= -100 Then
                     tempDBValues.Add(New insertParameterSQLite With {.name = "@AdvBench", .value = 1})
                 Else
                     tempDBValues.Add(New insertParameterSQLite With {.name = "@AdvBench", .value = 2})
@@ -1589,7 +1588,7 @@ Partial Module modRatePlayers
             g_ownerDB(CShort(CoachList.Item(coachNum).CoachID)).preparedInsert(inserts, tempDBValues, Nothing)
 
             'get the sreport number
-            sport = CType(g_ownerDB(CShort(CoachList.Item(coachNum).CoachID)).loadDataListSQL("SELECT ID FROM ScoutReport ORDER BY ID Desc"), List(Of Dictionary(Of String, Object)))(0)("ID")
+            iReportID = CType(g_ownerDB(CShort(CoachList.Item(coachNum).CoachID)).loadDataListSQL("SELECT ID FROM ScoutReport ORDER BY ID Desc"), List(Of Dictionary(Of String, Object)))(0)("ID")
             'After adding a scoutreport send the coach a email about it.
             'Adds the email reminding that something happened that day.
             inserts = "Scouting Report - " & TeamList.Item(iTeamToRate).GetSchoolName & " (" & TeamList.Item(iTeamToRate).Wins & "-" & TeamList.Item(iTeamToRate).Losses & ", " & TeamList.Item(iTeamToRate).ConfWins & "-" & TeamList.Item(iTeamToRate).ConfLosses & ") - NET #" & TeamList.Item(iTeamToRate).RPIRank & " - " & ConferenceList.Item(TeamList.Item(iTeamToRate).ConferenceID).GetConfName & "<br><br>Click the button that says 'View Report' to see my notes and breakdown for this game.<br><br><br>Assistant Coach<br>" & CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(PG)).GetFirstName & " " & CoachList.Item(TeamList.Item(iRatingTeam).GetCoachID(PG)).GetLastName
@@ -1605,7 +1604,7 @@ Partial Module modRatePlayers
             tempDBValues.Add(New insertParameterSQLite With {.name = "@ActionNeeded", .value = 0})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@ActionTaken", .value = 0})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Read", .value = 0})
-            tempDBValues.Add(New insertParameterSQLite With {.name = "@Player", .value = sport})
+            tempDBValues.Add(New insertParameterSQLite With {.name = "@Player", .value = iReportID})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@TeamID", .value = CoachList.Item(coachNum).TeamID})
             tempDBValues.Add(New insertParameterSQLite With {.name = "@Type", .value = "scoutreport"})
             inserts = "INSERT INTO Emails ([From], Subject, Message, Day, CoachID, ActionNeeded, ActionTaken, Read, Player, TeamID, Type) VALUES (@From, @Subject, @Message, @Day, @CoachID, @ActionNeeded, @ActionTaken, @Read, @Player, @TeamID, @Type)"
