@@ -58,7 +58,7 @@ Public Class boxscore
         Dim TempTime As Integer
 
 
-        Dim sXVisitorPOG As String
+        Dim sPOGJersey As String
 
         Dim iVisitorFGM_Team As Integer
         Dim iVisitorFGA_Team As Integer
@@ -257,9 +257,9 @@ Public Class boxscore
             ' the "default.png" test. Photos under "fac/" and default.png get a jersey overlay
             ' built from the team logo path. Any other photo leaves the overlay src empty.
             If PlayerList(X).GetPhoto.Substring(0, 4) = "fac/" Or PlayerList(X).GetPhoto = "default.png" Then
-                sXVisitorPOG = "disk://graphics/players/" & "jerseys/" & TeamList(PlayerList(X).clsGameStatsList.Item(g_SelectedBox).TeamID).GetLogoPath
+                sPOGJersey = "disk://graphics/players/" & "jerseys/" & TeamList(PlayerList(X).clsGameStatsList.Item(g_SelectedBox).TeamID).GetLogoPath
             Else
-                sXVisitorPOG = Nothing
+                sPOGJersey = Nothing
             End If
 
             sColorPOG = ColorTranslator.ToHtml(ColorTranslator.FromOle(TeamList(PlayerList(X).clsGameStatsList.Item(g_SelectedBox).TeamID).PrimeColor))
@@ -274,7 +274,7 @@ Public Class boxscore
             sBottomer = sBottomer & "<image src='disk://graphics/players/" & PlayerList(X).GetPhoto & "' style='max-width:185px; max-height:135px';>"
             sBottomer = sBottomer & "</div>"
             sBottomer = sBottomer & "<div class='imgClothes'>"
-            sBottomer = sBottomer & "<image src='" & sXVisitorPOG & "' style='max-width:185px; max-height:135px'>"
+            sBottomer = sBottomer & "<image src='" & sPOGJersey & "' style='max-width:185px; max-height:135px'>"
             sBottomer = sBottomer & "</div>"
             sBottomer = sBottomer & "</div>"
             sBottomer = sBottomer & "</div>"

@@ -363,7 +363,7 @@ Public Class budgeting
         Dim iPercPayA As Integer
         Dim iPercPayD As Integer
         Dim iPercDev As Integer
-        Dim iWell As Integer
+        Dim iFacilitySpend As Integer
 
         If League.TeamLoaded > 0 Then
             ' The suggested total keeps 100,000 back when that still covers the expected spend.
@@ -426,18 +426,18 @@ Public Class budgeting
                     webui.html("#inputwellness", "<div class='ui left icon input' style='background-color:#1B1C1D; color:#F3F4F4'><input type='text' style='background-color:#333333; color:white' value='" & .FacWellnessSpend & "' id='txtfacwellness'><i class='dollar sign icon'></i></div>")
 
                     ' Equals iPay, since wellness took the remainder.
-                    iWell = .FacTrainSpend + .FacAmenitySpend + .FacWellnessSpend
-                    If iWell < 100000 Then
+                    iFacilitySpend = .FacTrainSpend + .FacAmenitySpend + .FacWellnessSpend
+                    If iFacilitySpend < 100000 Then
                         sHTML = "<div class='ui large inverted statistic' style='margin-top:35px; margin-left:30px'>"
-                    ElseIf iWell < 1000000 Then
+                    ElseIf iFacilitySpend < 1000000 Then
                         sHTML = "<div class='ui large inverted statistic' style='margin-top:35px; margin-left:20px'>"
                     Else
                         sHTML = "<div class='ui inverted statistic' style='margin-top:48px; margin-left:25px'>"
                     End If
-                    If iWell >= GetFacilitySpend(.Facilities) Then
-                        sHTML = sHTML & "<div class='value' id='labSpend' style='color:green'>$" & Format(iWell, "0,000") & "</div>"
+                    If iFacilitySpend >= GetFacilitySpend(.Facilities) Then
+                        sHTML = sHTML & "<div class='value' id='labSpend' style='color:green'>$" & Format(iFacilitySpend, "0,000") & "</div>"
                     Else
-                        sHTML = sHTML & "<div class='value' id='labSpend' style='color:red'>$" & Format(iWell, "0,000") & "</div>"
+                        sHTML = sHTML & "<div class='value' id='labSpend' style='color:red'>$" & Format(iFacilitySpend, "0,000") & "</div>"
                     End If
                     sHTML = sHTML & "<div class='label'>ALLOCATED TO SPEND</div>"
                     g_webUI.html("#actspendarea", sHTML & vbNullString)

@@ -316,7 +316,7 @@ Public Class coachcard
         Dim sInfo As String
         Dim s(5) As String
         Dim a(8) As String
-        Dim gxy As Integer
+        Dim iSkill As Integer
         Dim xp(50) As Integer
         Dim xsk(6, 50) As Integer
         Dim xperf As Integer
@@ -648,8 +648,8 @@ Public Class coachcard
             ' Slots 1 to 50 are cleared, and index 0 is never used. Stored seasons plus the
             ' appended current season must not exceed 50, or xperf indexes past xp and xsk.
             xp(i) = 0
-            For gxy = 1 To 6
-                xsk(gxy, i) = 0
+            For iSkill = 1 To 6
+                xsk(iSkill, i) = 0
             Next
         Next
 
@@ -734,35 +734,35 @@ Public Class coachcard
         Dim sInfo As String
         Dim sInfo2 As String
         Dim totG As Integer
-        Dim dss As List(Of Dictionary(Of String, Object))
-        Dim eacch As Dictionary(Of String, Object)
+        Dim seasonRows As List(Of Dictionary(Of String, Object))
+        Dim seasonRow As Dictionary(Of String, Object)
 
-        dss = New List(Of Dictionary(Of String, Object))
+        seasonRows = New List(Of Dictionary(Of String, Object))
         ' Header cells match the four cells written per season row.
         sBuilder.Append("<thead><tr><th>Season</th><th>Team</th><th>Record</th><th>Postseason</th></tr></thead>")
         sBuilder.Append("<tbody>")
 
         ' Seasons are listed newest first.
-        dss = g_gameDB.loadDataListSQL("SELECT  * FROM CoachHistory WHERE CoachID ='" & Replace(CStr(ModGlobals.CoachList.Item(ModGlobals.g_SelectedCID).UniqueCID), "'", "''") & "' ORDER BY Season DESC")
-        For Each eacch In dss
-            sInfo = eacch("Wins") & "-" & eacch("Losses")
+        seasonRows = g_gameDB.loadDataListSQL("SELECT  * FROM CoachHistory WHERE CoachID ='" & Replace(CStr(ModGlobals.CoachList.Item(ModGlobals.g_SelectedCID).UniqueCID), "'", "''") & "' ORDER BY Season DESC")
+        For Each seasonRow In seasonRows
+            sInfo = seasonRow("Wins") & "-" & seasonRow("Losses")
             ' The row values are Objects, so the sum and the division are late-bound. A season
             ' with no games skips the division and shows .000.
-            If eacch("Wins") + eacch("Losses") > 0 Then
-                totG = eacch("Wins") + eacch("Losses")
-                sInfo = sInfo & " (" & Format(eacch("Wins") / totG, ".000") & ")"
+            If seasonRow("Wins") + seasonRow("Losses") > 0 Then
+                totG = seasonRow("Wins") + seasonRow("Losses")
+                sInfo = sInfo & " (" & Format(seasonRow("Wins") / totG, ".000") & ")"
             Else
                 sInfo = sInfo & "(.000)"
             End If
             ' A rank is appended only when it is above zero.
-            If eacch("Rank") > 0 Then sInfo = sInfo & "[Rank #" & eacch("Rank") & "]"
-            If eacch("Postseason") <> "" Then
-                sInfo2 = eacch("Postseason")
+            If seasonRow("Rank") > 0 Then sInfo = sInfo & "[Rank #" & seasonRow("Rank") & "]"
+            If seasonRow("Postseason") <> "" Then
+                sInfo2 = seasonRow("Postseason")
             Else
                 ' An empty postseason becomes a single space so the cell still has content.
                 sInfo2 = " "
             End If
-            sBuilder.Append("<tr><td>" & eacch("Season") & "</td><td>" & eacch("Team") & "</td><td>" & sInfo & "</td><td>" & sInfo2 & "</td></tr>")
+            sBuilder.Append("<tr><td>" & seasonRow("Season") & "</td><td>" & seasonRow("Team") & "</td><td>" & sInfo & "</td><td>" & sInfo2 & "</td></tr>")
         Next
 
         sBuilder.Append("</tbody>")

@@ -198,8 +198,8 @@ Public Class commishoffice
         Dim MyIndex As Integer
         Dim FragIndex As Integer
         MyIndex = CoachList.Count + 1
-        Dim pff As String = getValueFromJSDataObject(jsonObj, "s1", Nothing)
-        Dim pltst As String = getValueFromJSDataObject(jsonObj, "s2", Nothing)
+        Dim sFirstName As String = getValueFromJSDataObject(jsonObj, "s1", Nothing)
+        Dim sLastName As String = getValueFromJSDataObject(jsonObj, "s2", Nothing)
         Dim d As Integer
         Dim Penalties As Integer
         Dim oStyle As Integer
@@ -354,8 +354,8 @@ Public Class commishoffice
             .ThirdTournChamps = 0
             .FourthTournAppear = 0
             .FourthTournChamps = 0
-            .SetFirstName(pff)
-            .SetLastName(pltst)
+            .SetFirstName(sFirstName)
+            .SetLastName(sLastName)
             .SetCoachPassword("password")
             iChamp = RandomRange(1, CoachEnd)
             .SetCoachPhoto(iChamp & ".png")
@@ -573,11 +573,11 @@ Public Class commishoffice
             .TwentyWinSeasons = 0
             .UniqueCID = League.TotalCIDs + 1
         End With
-        If fileExists(My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & pff & " " & pltst & ".coa") = True Then Return Nothing
+        If fileExists(My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & sFirstName & " " & sLastName & ".coa") = True Then Return Nothing
         CoachList.Add(tempCoach)
         League.TotalCIDs = League.TotalCIDs + 1
-        FileSystem.FileCopy(My.Application.Info.DirectoryPath & "/app/data/user.db", My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & pff & " " & pltst & ".coa")
-        coachstr = My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & pff & " " & pltst & ".coa"
+        FileSystem.FileCopy(My.Application.Info.DirectoryPath & "/app/data/user.db", My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & sFirstName & " " & sLastName & ".coa")
+        coachstr = My.Application.Info.DirectoryPath & "/app/disk/saves/" & League.GetSaveName & "/" & sFirstName & " " & sLastName & ".coa"
         g_ownerDB.Add(MyIndex, New SQLite(coachstr, True, False))
         webui.html("#ddcoachselect", getCoaches(), False)
         Return Nothing
@@ -735,53 +735,53 @@ Public Class commishoffice
         'i1 - facilities publiclly owned
         'i2 - facilities publicly unowned
         'i3 - wellness budget for all teams
-        Dim fopo As Integer
-        Dim fpou As Integer
-        Dim wbat As Integer
+        Dim iOwnedFacilities As Integer
+        Dim iUnownedFacilities As Integer
+        Dim iFacilityBudget As Integer
         Dim ctr As Integer
         Dim totmoney As Integer
-        Dim fpc() As Double = New Double(3) {}
-        Dim nb() As Integer = New Integer(3) {}
+        Dim dSpendShare() As Double = New Double(3) {}
+        Dim iFacRank() As Integer = New Integer(3) {}
         Dim bctr As Integer
-        fopo = getValueFromJSDataObject(jsonObj, "i1", Nothing)
-        fpou = getValueFromJSDataObject(jsonObj, "i2", Nothing)
-        wbat = getValueFromJSDataObject(jsonObj, "i3", Nothing)
+        iOwnedFacilities = getValueFromJSDataObject(jsonObj, "i1", Nothing)
+        iUnownedFacilities = getValueFromJSDataObject(jsonObj, "i2", Nothing)
+        iFacilityBudget = getValueFromJSDataObject(jsonObj, "i3", Nothing)
         For ctr = 1 To TeamList.Count
             With TeamList.Item(ctr)
                 If .HumanOwned = True Then
-                    If fopo > -1 Then .Facilities = fopo
+                    If iOwnedFacilities > -1 Then .Facilities = iOwnedFacilities
                 Else
-                    If fpou > -1 Then .Facilities = fpou
+                    If iUnownedFacilities > -1 Then .Facilities = iUnownedFacilities
                 End If
-                If wbat > 0 Then
+                If iFacilityBudget > 0 Then
                     'deduct wellness budget and set
                     totmoney = .FacTrainSpend + .FacAmenitySpend + .FacWellnessSpend
-                    If totmoney > wbat Then
-                        fpc(1) = .FacTrainSpend / totmoney
-                        fpc(2) = .FacAmenitySpend / totmoney
-                        fpc(3) = .FacWellnessSpend / totmoney
-                        .FacTrainSpend = System.Math.Truncate(fpc(1) * wbat)
-                        .FacWellnessSpend = System.Math.Truncate(fpc(3) * wbat)
-                        .FacAmenitySpend = wbat - .FacTrainSpend - .FacWellnessSpend
-                        .CurrentBudget = .CurrentBudget + (totmoney - wbat)
+                    If totmoney > iFacilityBudget Then
+                        dSpendShare(1) = .FacTrainSpend / totmoney
+                        dSpendShare(2) = .FacAmenitySpend / totmoney
+                        dSpendShare(3) = .FacWellnessSpend / totmoney
+                        .FacTrainSpend = System.Math.Truncate(dSpendShare(1) * iFacilityBudget)
+                        .FacWellnessSpend = System.Math.Truncate(dSpendShare(3) * iFacilityBudget)
+                        .FacAmenitySpend = iFacilityBudget - .FacTrainSpend - .FacWellnessSpend
+                        .CurrentBudget = .CurrentBudget + (totmoney - iFacilityBudget)
                     End If
                 End If
             End With
         Next ctr
-        If wbat > 0 Then
+        If iFacilityBudget > 0 Then
             For bctr = 1 To TeamList.Count
-                nb(1) = 1
-                nb(2) = 1
-                nb(3) = 1
+                iFacRank(1) = 1
+                iFacRank(2) = 1
+                iFacRank(3) = 1
                 For ctr = 1 To TeamList.Count
                     If bctr <> ctr Then
-                        If TeamList.Item(ctr).FacTrainSpend > TeamList.Item(bctr).FacTrainSpend Then nb(1) = nb(1) + 1
-                        If TeamList.Item(ctr).FacAmenitySpend > TeamList.Item(bctr).FacAmenitySpend Then nb(2) = nb(2) + 1
-                        If TeamList.Item(ctr).FacWellnessSpend > TeamList.Item(bctr).FacWellnessSpend Then nb(3) = nb(3) + 1
+                        If TeamList.Item(ctr).FacTrainSpend > TeamList.Item(bctr).FacTrainSpend Then iFacRank(1) = iFacRank(1) + 1
+                        If TeamList.Item(ctr).FacAmenitySpend > TeamList.Item(bctr).FacAmenitySpend Then iFacRank(2) = iFacRank(2) + 1
+                        If TeamList.Item(ctr).FacWellnessSpend > TeamList.Item(bctr).FacWellnessSpend Then iFacRank(3) = iFacRank(3) + 1
                     End If
-                    TeamList.Item(bctr).FacTrainRank = nb(1)
-                    TeamList.Item(bctr).FacAmenityRank = nb(2)
-                    TeamList.Item(bctr).FacWellnessRank = nb(3)
+                    TeamList.Item(bctr).FacTrainRank = iFacRank(1)
+                    TeamList.Item(bctr).FacAmenityRank = iFacRank(2)
+                    TeamList.Item(bctr).FacWellnessRank = iFacRank(3)
                 Next ctr
             Next bctr
         End If
@@ -1184,14 +1184,14 @@ Public Class commishoffice
         'Any information to be passed to JavaScript.
         Dim row As New List(Of Dictionary(Of String, Object))
         Dim retval As New Dictionary(Of String, Object)
-        Dim pis As Boolean
+        Dim bEditFileFound As Boolean
         Dim pSQLite As ElectricUI.Au.DataAccess.SQLite
         If fileExists(My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & "\DB\" & League.GetSaveName & "edit.db") = True Then
-            pis = True
+            bEditFileFound = True
         Else
-            pis = False
+            bEditFileFound = False
         End If
-        If pis = False Then
+        If bEditFileFound = False Then
             retval.Add("msg", "Cannot find the file " & My.Application.Info.DirectoryPath & "\app\disk\saves\" & League.GetSaveName & "\DB\" & League.GetSaveName & "edit.db")
             retval.Add("ok", False)
             Return retval

@@ -105,7 +105,7 @@ Public Class create
         TeamList = Nothing
         TeamList = New clsTeamList
 
-        Dim tTemp1 As New clsTeam
+        Dim newTeam As New clsTeam
 
         ' ORDER BY TeamID fixes the TeamList order, which the conference slot filling below
         ' depends on.
@@ -113,12 +113,12 @@ Public Class create
 
         For Each dr As Dictionary(Of String, Object) In dt
             ' A new object for every row, so each list entry is a separate team.
-            tTemp1 = New clsTeam
+            newTeam = New clsTeam
 
             ' Only identity, colours, paths and historical totals come from the database. Every
             ' per-season counter and recruiting, schedule and lineup array is reset to 0 or False
             ' for a new league.
-            With tTemp1
+            With newTeam
                 .Academics = dr("Academics")
                 .AwayLosses = 0
                 .AwayWins = 0
@@ -253,7 +253,7 @@ Public Class create
 
             End With
 
-            TeamList.Add(tTemp1)
+            TeamList.Add(newTeam)
 
         Next
 
@@ -261,15 +261,15 @@ Public Class create
         ConferenceList = Nothing
         ConferenceList = New clsConferenceList
 
-        Dim tci1 As New clsConference
+        Dim newConference As New clsConference
 
         ' Ordered by ConfID, so ConferenceList follows ConfID order.
         dt = db.loadDataListSQL("SELECT * FROM Conferences ORDER BY ConfID")
 
         For Each dr As Dictionary(Of String, Object) In dt
-            tci1 = New clsConference
+            newConference = New clsConference
 
-            With tci1
+            With newConference
                 .ConferenceID = dr("ConfID")
                 .ConfTourn = dr("ConfTourney")
                 .NumDiv = dr("NumDivisions")
@@ -317,7 +317,7 @@ Public Class create
 
             End With
 
-            ConferenceList.Add(tci1)
+            ConferenceList.Add(newConference)
         Next
 
 
@@ -325,28 +325,28 @@ Public Class create
         InjuryList = Nothing
         InjuryList = New clsinjuryList
 
-        Dim tci3 As New clsInjury
+        Dim newInjury As New clsInjury
 
         ' Ordered by InjuryID, so InjuryList follows InjuryID order.
         dt = db.loadDataListSQL("SELECT * FROM Injuries ORDER BY InjuryID")
 
         For Each dr As Dictionary(Of String, Object) In dt
-            tci3 = New clsInjury
-            tci3.InjuryID = dr("InjuryID")
-            tci3.SetInjuryName(dr("InjuryName"))
-            tci3.InjuryCode = dr("InjuryCode")
-            tci3.MaxTime = dr("MaxTime")
-            tci3.EffBlocking = dr("EffBlocking")
-            tci3.EffDefense = dr("EffDefense")
-            tci3.EffEndurance = dr("EffEndurance")
-            tci3.EffHandling = dr("EffHandling")
-            tci3.EffPassing = dr("EffPassing")
-            tci3.EffRebounding = dr("EffRebounding")
-            tci3.EffScoring = dr("EffScoring")
-            tci3.EffShooting = dr("EffShooting")
-            tci3.EffStealing = dr("EffStealing")
+            newInjury = New clsInjury
+            newInjury.InjuryID = dr("InjuryID")
+            newInjury.SetInjuryName(dr("InjuryName"))
+            newInjury.InjuryCode = dr("InjuryCode")
+            newInjury.MaxTime = dr("MaxTime")
+            newInjury.EffBlocking = dr("EffBlocking")
+            newInjury.EffDefense = dr("EffDefense")
+            newInjury.EffEndurance = dr("EffEndurance")
+            newInjury.EffHandling = dr("EffHandling")
+            newInjury.EffPassing = dr("EffPassing")
+            newInjury.EffRebounding = dr("EffRebounding")
+            newInjury.EffScoring = dr("EffScoring")
+            newInjury.EffShooting = dr("EffShooting")
+            newInjury.EffStealing = dr("EffStealing")
 
-            InjuryList.Add(tci3)
+            InjuryList.Add(newInjury)
         Next
 
         'Coach List - blank

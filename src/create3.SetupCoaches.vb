@@ -23,7 +23,7 @@ Partial Public Class create3
         Dim Idx As Integer
 
         Dim Team As Integer
-        Dim TStr As clsCoach
+        Dim storedCoach As clsCoach
         Dim UseStored As Boolean = False
 
         If CV_CustomFile = True Then
@@ -42,11 +42,11 @@ Partial Public Class create3
             ' TeamList position. When two stored coaches claim the same team and rank, the later
             ' one in the list wins.
             For Tx As Integer = 1 To mx
-                TStr = CoachList(Tx)
-                If TStr.TeamID > 0 Then
-                    TeamList(TStr.TeamID).SetCoachID(TStr.CoachID, TStr.Level)
+                storedCoach = CoachList(Tx)
+                If storedCoach.TeamID > 0 Then
+                    TeamList(storedCoach.TeamID).SetCoachID(storedCoach.CoachID, storedCoach.Level)
                 End If
-                TStr = Nothing
+                storedCoach = Nothing
             Next Tx
             ' Generation is skipped entirely, including the 100 unattached coaches, so on this
             ' path those come only from the file.

@@ -32,11 +32,11 @@ Partial Public Class create3
 
 
             sDB = CV_RosterSource
-            Dim cpp As New SQLite(sDB, True, False)
+            Dim rosterDB As New SQLite(sDB, True, False)
             q = New List(Of Dictionary(Of String, Object))
 
 
-            q = cpp.loadDataListSQL("SELECT * FROM Players ORDER BY PlayerID")
+            q = rosterDB.loadDataListSQL("SELECT * FROM Players ORDER BY PlayerID")
 
             For Each row As Dictionary(Of String, Object) In q
                 pTemp = New clsPlayer

@@ -71,14 +71,14 @@ Partial Public Class create3
         Dim i, x As Integer
         Dim str(363) As String
         Dim lID(363) As Integer
-        Dim ctout As Integer = TeamList.Count
+        Dim intTeamCount As Integer = TeamList.Count
         Dim tempstr As String
         Dim tempint As Integer
-        Dim str3 As String
+        Dim strTeamLabel As String
         Dim Counter As Integer = 0
 
         ' Counter always ends equal to TeamList.Count, and str and lID hold at most 363 entries.
-        For i = 1 To ctout
+        For i = 1 To intTeamCount
             Counter = Counter + 1
             str(Counter) = TeamList(i).GetSchoolName() & " " & TeamList(i).GetMascotName()
             lID(Counter) = TeamList(i).TeamID
@@ -108,11 +108,11 @@ Partial Public Class create3
         sbDropDown.Append("<div Class='item' data-value='" & 0 & "'>" & "-NONE-" & "</div>")
 
         For i = 1 To Counter
-            str3 = str(i) & " "
+            strTeamLabel = str(i) & " "
             ' The logo lookup uses the team ID as a TeamList index, which relies on the team at
             ' position n having TeamID n. loadTeamDisplay and the offer arrays depend on the same
             ' match.
-            sbDropDown.Append("<div Class='item' data-value='" & lID(i) & "'>" & "<image src='disk://graphics/logos/" & TeamList(lID(i)).GetLogoPath & "'> " & str3 & "</div>")
+            sbDropDown.Append("<div Class='item' data-value='" & lID(i) & "'>" & "<image src='disk://graphics/logos/" & TeamList(lID(i)).GetLogoPath & "'> " & strTeamLabel & "</div>")
         Next
 
         Return sbDropDown.ToString
@@ -169,7 +169,7 @@ Partial Public Class create3
         Dim sbDropDown As New StringBuilder
         Dim i As Integer
         Dim l As Boolean
-        Dim str4 As String
+        Dim strJobTitle As String
         Dim Temp, Temp2 As Integer
         Dim hconly As Boolean = getValueFromJSDataObject(jsonObj, "hconly")
 
@@ -449,25 +449,25 @@ Partial Public Class create3
         ' The no-school row has ID 0 and level 0, so it can be told apart from real offers. Its
         ' sort keys aaa and -1 keep it low in ascending sorts.
         sbDropDown.Append("<tr><td>0</td><td>0</td><td data-sort=aaa>NO SCHOOL</td><td data-sort=aaa>N/A</td><td data-sort=-1>N/A</td><td data-sort=-1>N/A</td><td data-sort=-1>N/A</td></tr>")
-        str4 = ""
+        strJobTitle = ""
         For i = 1 To TeamList.Count
             ' Only a positive salary puts a school in the table, so a level set with a zero salary
-            ' is never shown. Every listed row has a level from 1 to 4, so str4 never carries over
+            ' is never shown. Every listed row has a level from 1 to 4, so strJobTitle never carries over
             ' from an earlier row.
             If lSchools(i) > 0 Then
                 With TeamList(i)
 
                     If intLevel(i) = 1 Then
-                        str4 = " - Head Coach"
+                        strJobTitle = " - Head Coach"
                     ElseIf intLevel(i) = 2 Then
-                        str4 = " - 1st Asst."
+                        strJobTitle = " - 1st Asst."
                     ElseIf intLevel(i) = 3 Then
-                        str4 = " - 2nd Asst."
+                        strJobTitle = " - 2nd Asst."
                     ElseIf intLevel(i) = 4 Then
-                        str4 = " - 3rd Asst."
+                        strJobTitle = " - 3rd Asst."
                     End If
 
-                    sbDropDown.Append("<tr><td>" & .TeamID & "</td><td>" & intLevel(i) & "</td><td data-sort=""" & .GetSchoolName() & """>" & .GetSchoolName() & str4 & "</td><td data-sort=""" & ConferenceList(.ConferenceID).GetConfName & """>" & ConferenceList(.ConferenceID).GetConfName() & "</td><td data-sort=" & .CurrentPrestige + .HistoricalPrestige & ">" & .CurrentPrestige + .HistoricalPrestige & "</td><td data-sort=" & .Facilities & ">" & ConvertToLetter(.Facilities) & "</td><td data-sort=" & .Academics & ">" & ConvertToLetter(.Academics) & "</td></tr>")
+                    sbDropDown.Append("<tr><td>" & .TeamID & "</td><td>" & intLevel(i) & "</td><td data-sort=""" & .GetSchoolName() & """>" & .GetSchoolName() & strJobTitle & "</td><td data-sort=""" & ConferenceList(.ConferenceID).GetConfName & """>" & ConferenceList(.ConferenceID).GetConfName() & "</td><td data-sort=" & .CurrentPrestige + .HistoricalPrestige & ">" & .CurrentPrestige + .HistoricalPrestige & "</td><td data-sort=" & .Facilities & ">" & ConvertToLetter(.Facilities) & "</td><td data-sort=" & .Academics & ">" & ConvertToLetter(.Academics) & "</td></tr>")
 
                 End With
             End If

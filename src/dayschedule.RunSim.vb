@@ -471,7 +471,7 @@ Partial Public Class dayschedule
                 If Not League.IsMPLeague Then
 
                     thissch = ScheduleList(intDay4Sim).Item(isOK)
-                    Dim sHaHP As String
+                    Dim sLeaderLine As String
 
                     If TeamList.Item(thissch.Home).HumanOwned Then
                         ' A tie is not greater, so it toasts as a LOSS for the home team here and
@@ -480,27 +480,27 @@ Partial Public Class dayschedule
                         If thissch.HomeScore > thissch.VisitorScore Then
                             'the game was won
                             strMsg = thissch.HomeScore & "-" & thissch.VisitorScore & " WIN vs. " & TeamList.Item(thissch.Visitor).GetSchoolName & " [Record : " & TeamList.Item(thissch.Home).Wins & " -" & TeamList.Item(thissch.Home).Losses & ", " & TeamList.Item(thissch.Home).ConfWins & " -" & TeamList.Item(thissch.Home).ConfLosses & "]"
-                            sHaHP = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
+                            sLeaderLine = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
+                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sLeaderLine.Replace("\", "\\").Replace("'", "\'") & "')")
                         Else
                             'we lost
                             strMsg = thissch.HomeScore & "-" & thissch.VisitorScore & " LOSS vs. " & TeamList.Item(thissch.Visitor).GetSchoolName & " [Record : " & TeamList.Item(thissch.Home).Wins & " -" & TeamList.Item(thissch.Home).Losses & ", " & TeamList.Item(thissch.Home).ConfWins & " -" & TeamList.Item(thissch.Home).ConfLosses & "]"
-                            sHaHP = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
+                            sLeaderLine = PlayerList.Item(thissch.HomeHighPointsPlayer).GetLastName() & " " & thissch.HomeHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighAssistsPlayer).GetLastName() & " " & thissch.HomeHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.HomeHighReboundsPlayer).GetLastName() & " " & thissch.HomeHighRebounds & " reb"
+                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sLeaderLine.Replace("\", "\\").Replace("'", "\'") & "')")
                         End If
 
                     ElseIf TeamList.Item(thissch.Visitor).HumanOwned Then
                         If thissch.HomeScore > thissch.VisitorScore Then
                             'the game was lost - homewon
                             strMsg = thissch.VisitorScore & "-" & thissch.HomeScore & " LOSS @ " & TeamList.Item(thissch.Home).GetSchoolName & " [Record : " & TeamList.Item(thissch.Visitor).Wins & " -" & TeamList.Item(thissch.Visitor).Losses & ", " & TeamList.Item(thissch.Visitor).ConfWins & " -" & TeamList.Item(thissch.Visitor).ConfLosses & "]"
-                            sHaHP = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
+                            sLeaderLine = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
+                            g_webUI.executeJavaScript("gamelostToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sLeaderLine.Replace("\", "\\").Replace("'", "\'") & "')")
 
                         Else
                             'we won
                             strMsg = thissch.VisitorScore & "-" & thissch.HomeScore & " WIN @ " & TeamList.Item(thissch.Home).GetSchoolName & " [Record : " & TeamList.Item(thissch.Visitor).Wins & " -" & TeamList.Item(thissch.Visitor).Losses & ", " & TeamList.Item(thissch.Visitor).ConfWins & " -" & TeamList.Item(thissch.Visitor).ConfLosses & "]"
-                            sHaHP = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
-                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sHaHP.Replace("\", "\\").Replace("'", "\'") & "')")
+                            sLeaderLine = PlayerList.Item(thissch.VisitorHighPointsPlayer).GetLastName() & " " & thissch.VisitorHighPoints & " pts &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighAssistsPlayer).GetLastName() & " " & thissch.VisitorHighAssists & " ast &nbsp;&nbsp;-&nbsp;&nbsp; " & PlayerList.Item(thissch.VisitorHighReboundsPlayer).GetLastName() & " " & thissch.VisitorHighRebounds & " reb"
+                            g_webUI.executeJavaScript("gamewonToast('" & strMsg.Replace("\", "\\").Replace("'", "\'") & "', '" & sLeaderLine.Replace("\", "\\").Replace("'", "\'") & "')")
                         End If
                     End If
 

@@ -322,14 +322,14 @@ Partial Public Class dayschedule
                     If item("MainTeam") > 0 Then
                         ' PrimeColor is read as an OLE colour and turned into HTML form. For
                         ' example, OLE 255 becomes "#FF0000".
-                        Dim color__1 As String = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(TeamList.Item(item("MainTeam")).PrimeColor))
+                        Dim sTeamColor As String = System.Drawing.ColorTranslator.ToHtml(System.Drawing.ColorTranslator.FromOle(TeamList.Item(item("MainTeam")).PrimeColor))
                         ' Only a player story (PersonType "P") links to the player card, with RefID
                         ' in the playerID attribute. Other stories hold a coach, team or recruit ID,
                         ' or 0, in RefID, so their label has no link.
                         If item("PersonType") = "P" Then
-                            result1 = result1 & "<a class='ui tiny label player-link' style='color:white;background-color:" & color__1 & "' playerID=" & item("RefID") & ">" & item("Title") & "</a>"
+                            result1 = result1 & "<a class='ui tiny label player-link' style='color:white;background-color:" & sTeamColor & "' playerID=" & item("RefID") & ">" & item("Title") & "</a>"
                         Else
-                            result1 = result1 & "<a class='ui tiny label' style='color:white;background-color:" & color__1 & "'>" & item("Title") & "</a>"
+                            result1 = result1 & "<a class='ui tiny label' style='color:white;background-color:" & sTeamColor & "'>" & item("Title") & "</a>"
                         End If
                     Else
                         ' A story with no MainTeam above 0 gets a plain black label with no link.

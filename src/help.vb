@@ -35,28 +35,28 @@ Public Class help
     Public Function loadHelp(webui As WebUI, jsonObj As Object) As Object
 
         ' Key "i" selects a link from 1 to 9; any other value opens nothing.
-        Dim iWhatVar As Integer = getValueFromJSDataObject(jsonObj, "i", Nothing)
+        Dim iLink As Integer = getValueFromJSDataObject(jsonObj, "i", Nothing)
 
-        If iWhatVar = 1 Then
+        If iLink = 1 Then
             ' A null operation runs the default verb for the target, and show command 1 opens the
             ' window normally.
             ShellExecute(0, Nothing, "http://www.eltaras.example/support/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 2 Then
+        ElseIf iLink = 2 Then
             ShellExecute(0, Nothing, "http://www.eltaras.example/board/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 3 Then
+        ElseIf iLink = 3 Then
             ' Opens the manual with whatever program is registered for PDF files.
             Process.Start(My.Application.Info.DirectoryPath & "\app\data\DDSCBhelp.pdf")
-        ElseIf iWhatVar = 4 Then
+        ElseIf iLink = 4 Then
             ShellExecute(0, Nothing, "http://www.twitter.com/eltara/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 5 Then
+        ElseIf iLink = 5 Then
             ShellExecute(0, Nothing, "http://www.youtube.com/c/eltaras/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 6 Then
+        ElseIf iLink = 6 Then
             ShellExecute(0, Nothing, "http://www.facebook.com/eltaras/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 7 Then
+        ElseIf iLink = 7 Then
             ShellExecute(0, Nothing, "http://www.instagram.com/eltarasgames/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 8 Then
+        ElseIf iLink = 8 Then
             ShellExecute(0, Nothing, "http://www.twitch.tv/eltaras/", Nothing, Nothing, 1)
-        ElseIf iWhatVar = 9 Then
+        ElseIf iLink = 9 Then
             ShellExecute(0, Nothing, "https://discord.com/invite/INVITE_CODE", Nothing, Nothing, 1)
 
         End If

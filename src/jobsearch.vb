@@ -270,7 +270,7 @@ Public Class jobsearch
         Dim sPrestige As String
         Dim iPrestige As Integer
         Dim iTeam As Integer
-        Dim Dummydates As List(Of Dictionary(Of String, Object)) = New List(Of Dictionary(Of String, Object))()
+        Dim coachHistoryRows As List(Of Dictionary(Of String, Object)) = New List(Of Dictionary(Of String, Object))()
         Dim bOnlyAvailable As Boolean = getValueFromJSDataObject(jsonObj, "bVal", Nothing)
 
         ' Header order must match the cell order of every row appended below: team id, level, then
@@ -308,13 +308,13 @@ Public Class jobsearch
             If League.GameType = 0 Then
                 ' CoachHistory.CoachID is compared with UniqueCID, not CoachID. If several rows
                 ' match, the last one read wins.
-                Dummydates = g_gameDB.loadDataListSQL("SELECT CoachID, TeamID FROM CoachHistory WHERE Season = " & League.SeasonID & " ORDER BY Season DESC")
+                coachHistoryRows = g_gameDB.loadDataListSQL("SELECT CoachID, TeamID FROM CoachHistory WHERE Season = " & League.SeasonID & " ORDER BY Season DESC")
 
-                For Each roweomce As Dictionary(Of String, Object) In Dummydates
-                    If roweomce.Item("CoachID") = CoachList.Item(League.CoachLoaded).UniqueCID Then
-                        iTeam = roweomce.Item("TeamID")
+                For Each historyRow As Dictionary(Of String, Object) In coachHistoryRows
+                    If historyRow.Item("CoachID") = CoachList.Item(League.CoachLoaded).UniqueCID Then
+                        iTeam = historyRow.Item("TeamID")
                     End If
-                Next roweomce
+                Next historyRow
 
                 For i = 1 To TeamList.Count
                     ' we need to consider if they have coach, if he's a pro, and prestige levels

@@ -6,14 +6,14 @@ Partial Public Class playercard
     Public Function ShowPCHistory()
     Dim sbPCTable As New System.Text.StringBuilder
     Dim o_HistoryDict As New List(Of Dictionary(Of String, Object))
-    Dim iPIDI As Integer = PlayerList(g_SelectedPID).UniquePID
+    Dim iUniquePID As Integer = PlayerList(g_SelectedPID).UniquePID
 
     sbPCTable.Append("<thead><tr><th></th></tr></thead>")
     sbPCTable.Append("<tbody>")
 
     ' Newest season first, latest day first within a season; a player with no transactions gets
     ' only the empty header and body.
-    o_HistoryDict = g_gameDB.loadDataListSQL("SELECT [Transaction] FROM Transactions Where PlayerID = '" & iPIDI & "' ORDER BY Season DESC, Day DESC")
+    o_HistoryDict = g_gameDB.loadDataListSQL("SELECT [Transaction] FROM Transactions Where PlayerID = '" & iUniquePID & "' ORDER BY Season DESC, Day DESC")
 
         For Each kvp In o_HistoryDict
 
@@ -28,14 +28,14 @@ Partial Public Class playercard
     Public Function ShowPCAwards()
     Dim sbPCTable As New System.Text.StringBuilder
     Dim o_HistoryDict As New List(Of Dictionary(Of String, Object))
-    Dim iPIDI As Integer = PlayerList.Item(g_SelectedPID).UniquePID
+    Dim iUniquePID As Integer = PlayerList.Item(g_SelectedPID).UniquePID
     Dim bAdd As Boolean
 
     sbPCTable.Append("<thead><tr><th></th></tr></thead>")
     sbPCTable.Append("<tbody>")
 
     ' Sorted by season only, so order within a season is left to the database.
-    o_HistoryDict = g_gameDB.loadDataListSQL("SELECT Season, PlayerName, AwardName FROM Awards Where PlayerID = '" & iPIDI & "' ORDER BY Season Desc")
+    o_HistoryDict = g_gameDB.loadDataListSQL("SELECT Season, PlayerName, AwardName FROM Awards Where PlayerID = '" & iUniquePID & "' ORDER BY Season Desc")
 
         For Each kvp In o_HistoryDict
 

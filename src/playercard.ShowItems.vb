@@ -18,9 +18,9 @@ Partial Public Class playercard
         Dim strOpp(9) As String
         Dim i As Integer
         Dim s As Integer
-        Dim reklistsize(30) As Integer
-        Dim reklist(8, 30) As Integer
-        Dim reksize As Integer
+        Dim iRatingSeason(30) As Integer
+        Dim iRatingHistory(8, 30) As Integer
+        Dim iRatingCount As Integer
         Dim y As Integer
 
         Dim pconf As Integer
@@ -883,14 +883,14 @@ Partial Public Class playercard
 
             'only gets by seasons when the player actually exists instead of preparing them.
             For i = 1 To 30
-                ' Clears slots 1 to 30 before filling. Index 0 of reklistsize is never set and
+                ' Clears slots 1 to 30 before filling. Index 0 of iRatingSeason is never set and
                 ' keeps its default of 0.
-                reklistsize(i) = 0
+                iRatingSeason(i) = 0
                 For s = 1 To 8
-                    reklist(s, i) = 0
+                    iRatingHistory(s, i) = 0
                 Next s
             Next i
-            reksize = 0
+            iRatingCount = 0
 
             ' Rows come in ascending SeasonID, so the last stored row is the latest season; the
             ' current-season check below relies on this. rsAwardList is reused for every query,
@@ -898,71 +898,71 @@ Partial Public Class playercard
             rsAwardList = g_gameDB.loadDataListSQL("SELECT * FROM Ratings WHERE PlayerID = '" & .UniquePID & "' ORDER BY SeasonID")
             If rsAwardList.Count > 0 Then
                 For Each rowAward In rsAwardList
-                    ' reklistsize and reklist stop at index 30. The history can hold at most 30
+                    ' iRatingSeason and iRatingHistory stop at index 30. The history can hold at most 30
                     ' points, counting the appended current season. A 31st point raises
                     ' IndexOutOfRangeException.
-                    reksize = reksize + 1
-                    reklistsize(reksize) = rowAward("SeasonID")
-                    ' reklist rows 1 to 8 are, in order: Scoring, Passing, Handling, OReb, DReb,
+                    iRatingCount = iRatingCount + 1
+                    iRatingSeason(iRatingCount) = rowAward("SeasonID")
+                    ' iRatingHistory rows 1 to 8 are, in order: Scoring, Passing, Handling, OReb, DReb,
                     ' Block, Steal, Defender. The x series sent to the page follow the same order.
-                    reklist(1, reksize) = rowAward("Scoring")
-                    reklist(2, reksize) = rowAward("Passing")
-                    reklist(3, reksize) = rowAward("Handling")
-                    reklist(4, reksize) = rowAward("OReb")
-                    reklist(5, reksize) = rowAward("DReb")
-                    reklist(6, reksize) = rowAward("Block")
-                    reklist(7, reksize) = rowAward("Steal")
-                    reklist(8, reksize) = rowAward("Defender")
+                    iRatingHistory(1, iRatingCount) = rowAward("Scoring")
+                    iRatingHistory(2, iRatingCount) = rowAward("Passing")
+                    iRatingHistory(3, iRatingCount) = rowAward("Handling")
+                    iRatingHistory(4, iRatingCount) = rowAward("OReb")
+                    iRatingHistory(5, iRatingCount) = rowAward("DReb")
+                    iRatingHistory(6, iRatingCount) = rowAward("Block")
+                    iRatingHistory(7, iRatingCount) = rowAward("Steal")
+                    iRatingHistory(8, iRatingCount) = rowAward("Defender")
                 Next
             End If
 
-            ' With no rating rows reksize is still 0, and reklistsize(0) is never written, so it
+            ' With no rating rows iRatingCount is still 0, and iRatingSeason(0) is never written, so it
             ' holds 0. The current season is then always appended unless League.SeasonID is itself
             ' 0. With rows, the last entry is the latest stored season, because the query sorts by
             ' SeasonID. If that season is not the current one, the live ratings are appended as
             ' one more point.
-            If reklistsize(reksize) <> League.SeasonID Then
-                reksize = reksize + 1
-                reklistsize(reksize) = League.SeasonID
+            If iRatingSeason(iRatingCount) <> League.SeasonID Then
+                iRatingCount = iRatingCount + 1
+                iRatingSeason(iRatingCount) = League.SeasonID
                 'use current ones?  auto update player should handle this
-                reklist(1, reksize) = .GetScoring(3)
+                iRatingHistory(1, iRatingCount) = .GetScoring(3)
                 ' The live current-season point uses the same eight ratings in the same row order
                 ' as the stored rows.
-                reklist(2, reksize) = .GetPassing(3)
-                reklist(3, reksize) = .GetHandling(3)
-                reklist(4, reksize) = .GetOReb(3)
-                reklist(5, reksize) = .GetDReb(3)
-                reklist(6, reksize) = .GetBlock(3)
-                reklist(7, reksize) = .GetSteal(3)
-                reklist(8, reksize) = .GetDefender(3)
+                iRatingHistory(2, iRatingCount) = .GetPassing(3)
+                iRatingHistory(3, iRatingCount) = .GetHandling(3)
+                iRatingHistory(4, iRatingCount) = .GetOReb(3)
+                iRatingHistory(5, iRatingCount) = .GetDReb(3)
+                iRatingHistory(6, iRatingCount) = .GetBlock(3)
+                iRatingHistory(7, iRatingCount) = .GetSteal(3)
+                iRatingHistory(8, iRatingCount) = .GetDefender(3)
             End If
 
-            ' ReDim to reksize gives indexes 0 to reksize, but the loop below fills only 1 to
-            ' reksize. So every chart array starts with a 0 entry. For example, with stored
+            ' ReDim to iRatingCount gives indexes 0 to iRatingCount, but the loop below fills only 1 to
+            ' iRatingCount. So every chart array starts with a 0 entry. For example, with stored
             ' seasons 3 and 4 in season 5, xlabels becomes {0, 3, 4, 5} and each series has four
             ' values, the first of them 0.
-            ReDim xlabels(reksize)
-            ReDim xseries1(reksize)
-            ReDim xseries2(reksize)
-            ReDim xseries3(reksize)
-            ReDim xseries4(reksize)
-            ReDim xseries5(reksize)
-            ReDim xseries6(reksize)
-            ReDim xseries7(reksize)
-            ReDim xseries8(reksize)
-            For y = 1 To reksize
-                xlabels(y) = reklistsize(y)
-                xseries1(y) = reklist(1, y)
-                xseries2(y) = reklist(2, y)
-                xseries3(y) = reklist(3, y)
-                xseries4(y) = reklist(4, y)
-                xseries5(y) = reklist(5, y)
-                xseries6(y) = reklist(6, y)
-                xseries7(y) = reklist(7, y)
-                xseries8(y) = reklist(8, y)
+            ReDim xlabels(iRatingCount)
+            ReDim xseries1(iRatingCount)
+            ReDim xseries2(iRatingCount)
+            ReDim xseries3(iRatingCount)
+            ReDim xseries4(iRatingCount)
+            ReDim xseries5(iRatingCount)
+            ReDim xseries6(iRatingCount)
+            ReDim xseries7(iRatingCount)
+            ReDim xseries8(iRatingCount)
+            For y = 1 To iRatingCount
+                xlabels(y) = iRatingSeason(y)
+                xseries1(y) = iRatingHistory(1, y)
+                xseries2(y) = iRatingHistory(2, y)
+                xseries3(y) = iRatingHistory(3, y)
+                xseries4(y) = iRatingHistory(4, y)
+                xseries5(y) = iRatingHistory(5, y)
+                xseries6(y) = iRatingHistory(6, y)
+                xseries7(y) = iRatingHistory(7, y)
+                xseries8(y) = iRatingHistory(8, y)
             Next y
 
-            ' xlabels holds season IDs. xscr through xdef carry reklist rows 1 to 8, each with the
+            ' xlabels holds season IDs. xscr through xdef carry iRatingHistory rows 1 to 8, each with the
             ' leading 0 at index 0.
             alist.Add("xlabels", xlabels)
             alist.Add("xscr", xseries1)

@@ -72,7 +72,7 @@ Partial Public Class playercard
         Dim sCode As String
         Dim sIcon As String
         Dim sExperience As String
-        Dim sGrav, sGrav2 As Integer
+        Dim iRating, iRatingPot As Integer
 
         Dim sLvl1RatingMed, sLvl2RatingMed As String
 
@@ -216,20 +216,20 @@ Partial Public Class playercard
         ' Star ratings are only computed when GetScoring(3) is positive; otherwise both show zero
         ' stars.
         If o_Player.GetScoring(3) > 0 Then
-            sGrav = GetRating(o_Player.PlayerID)
-            sGrav2 = GetRatingPot(o_Player.PlayerID)
+            iRating = GetRating(o_Player.PlayerID)
+            iRatingPot = GetRatingPot(o_Player.PlayerID)
             ' Potential is raised to at least the current rating, so the card never shows
             ' potential below current.
-            If sGrav > sGrav2 Then
-                sGrav2 = sGrav
+            If iRating > iRatingPot Then
+                iRatingPot = iRating
             End If
         Else
-            sGrav = 0
-            sGrav2 = 0
+            iRating = 0
+            iRatingPot = 0
         End If
 
-        sLvl1RatingMed = GetPCRatingStarCodeMed(sGrav, "#FFFFFF")
-        sLvl2RatingMed = GetPCRatingStarCodeMed(sGrav2, "#F8F8F8")
+        sLvl1RatingMed = GetPCRatingStarCodeMed(iRating, "#FFFFFF")
+        sLvl2RatingMed = GetPCRatingStarCodeMed(iRatingPot, "#F8F8F8")
 
         ' Gradient stops run from the fourth colour to the prime colour at -45 degrees. The 400%
         ' background size gives the animation room to shift the gradient.

@@ -1941,51 +1941,51 @@ Public Class recruitcard
         Dim i As Integer
         Dim rID As Integer
         Dim s As String
-        Dim sIs As String
+        Dim sPhase As String
         Dim bCB As Boolean
         Dim iIN, iLive, iHost, iOUT As Integer
 
-        sIs = ""
+        sPhase = ""
 
         ' Calendar phase from the game date: through 63 Q, 64 to 77 E, 78 to 84 D, 85 to 91 E, 92
         ' to 133 Q, 134 to 161 C, 162 to 203 Q, 204 to 322 E, 323 to 329 C, 330 to 336 Q, 337 to
         ' 343 D, 344 to 365 C. Past 365 it stays empty, which blocks nothing. Live scouting needs
         ' E, hosting accepts anything but D, and home visits need C.
         If League.GameDate <= 63 Then
-            sIs = "Q"
+            sPhase = "Q"
         Else
             If League.GameDate <= 77 Then
-                sIs = "E"
+                sPhase = "E"
             Else
                 If League.GameDate <= 84 Then
-                    sIs = "D"
+                    sPhase = "D"
                 Else
                     If League.GameDate <= 91 Then
-                        sIs = "E"
+                        sPhase = "E"
                     Else
                         If League.GameDate <= 133 Then
-                            sIs = "Q"
+                            sPhase = "Q"
                         Else
                             If League.GameDate <= 161 Then
-                                sIs = "C"
+                                sPhase = "C"
                             Else
                                 If League.GameDate <= 203 Then
-                                    sIs = "Q"
+                                    sPhase = "Q"
                                 Else
                                     If League.GameDate <= 322 Then
-                                        sIs = "E"
+                                        sPhase = "E"
                                     Else
                                         If League.GameDate <= 329 Then
-                                            sIs = "C"
+                                            sPhase = "C"
                                         Else
                                             If League.GameDate <= 336 Then
-                                                sIs = "Q"
+                                                sPhase = "Q"
                                             Else
                                                 If League.GameDate <= 343 Then
-                                                    sIs = "D"
+                                                    sPhase = "D"
                                                 Else
                                                     If League.GameDate <= 365 Then
-                                                        sIs = "C"
+                                                        sPhase = "C"
                                                     End If
                                                 End If
                                             End If
@@ -2216,7 +2216,7 @@ Public Class recruitcard
                 s &= "</button>"
             Else
                 ' Live scouting is only open in phase E.
-                If sIs = "C" Or sIs = "Q" Or sIs = "D" Then
+                If sPhase = "C" Or sPhase = "Q" Or sPhase = "D" Then
                     s &= "<button type='button' class='ui labeled icon fluid grey disabled button' id='btnrc_scoutlive'>"
                     s &= "<i class='plane icon'></i>"
                     s &= "Unavailable"
@@ -2269,7 +2269,7 @@ Public Class recruitcard
                 s &= "</button>"
             Else
                 ' Hosting is closed only in phase D.
-                If sIs = "D" Then
+                If sPhase = "D" Then
                     s &= "<button type='button' class='ui labeled icon fluid grey disabled button' id='btnrc_hostrecruit'>"
                     s &= "<i class='school icon'></i>"
                     s &= "Unavailable"
@@ -2323,7 +2323,7 @@ Public Class recruitcard
                 s &= "</button>"
             Else
                 ' Home visits are only open in phase C.
-                If sIs = "Q" Or sIs = "D" Or sIs = "E" Then
+                If sPhase = "Q" Or sPhase = "D" Or sPhase = "E" Then
                     s &= "<button type='button' class='ui labeled icon fluid grey disabled button' id='btnrc_visitrecruit'>"
                     s &= "<i class='home icon'></i>"
                     s &= "Unavailable"

@@ -3319,10 +3319,10 @@ SkipThisOne:
     ''' Only updates the quick-key label. The setting itself lives in the page.
     ''' </summary>
     Public Function loadQK(webui As WebUI, jsonObj As Object) As Object
-        Dim iOn As Boolean
-        iOn = getValueFromJSDataObject(jsonObj, "quickkeyson", Nothing)
+        Dim bOn As Boolean
+        bOn = getValueFromJSDataObject(jsonObj, "quickkeyson", Nothing)
 
-        If iOn = True Then
+        If bOn = True Then
             g_webUI.html("#QKlabel", "ON", False)
         Else
             g_webUI.html("#QKlabel", "OFF", False)

@@ -949,12 +949,12 @@ Public Class staff
                     sReport = sReport & "<div class='detail' style='width:260px'>We have " & TeamList(League.TeamLoaded).ScholarshipsAvail & " scholarships left to offer.<br /><br />"
                     sReport = sReport & "I think we should take a look at these players.<br /><br />"
 
-                    ' iSATs holds RecruitList indexes of candidates and iCredits their credit
+                    ' iCandidates holds RecruitList indexes of candidates and iCredits their credit
                     ' values at the same position. The two arrays are kept in step through the
                     ' sort.
                     Dim iNeed(5) As Boolean, iPos As Integer, iSATMin As Integer, iRID As Integer
-                    Dim iConsidered As Integer, iSATs(1800) As Integer, iCredits(1800) As Integer, iSpot As Integer, bAllow As Boolean
-                    Dim sState As String, iCrelim As Integer, clRecruit As clsRecruit, iSignedPos(5) As Integer
+                    Dim iConsidered As Integer, iCandidates(1800) As Integer, iCredits(1800) As Integer, iSpot As Integer, bAllow As Boolean
+                    Dim sState As String, iPrestigeTotal As Integer, clRecruit As clsRecruit, iSignedPos(5) As Integer
 
                     ' Recruits already committed to this team, counted per position 1 to 5.
                     For iCount = 1 To 5
@@ -976,7 +976,7 @@ Public Class staff
                                 ' pass has no cap on the count.
                                 If .Interest(TeamList(League.TeamLoaded).TeamID) > 0 And ((iTest >= iSATMin And .Year = 0) Or .Year > 0) Then
                                     iConsidered = iConsidered + 1
-                                    iSATs(iConsidered) = iCount
+                                    iCandidates(iConsidered) = iCount
                                     iCredits(iConsidered) = .ScoutedCredits(TeamList(League.TeamLoaded).TeamID)
                                 End If
                             End If
@@ -1005,7 +1005,7 @@ Public Class staff
                         sState = .GetState
                         ' Combined current and historical prestige, used as the school's pull
                         ' below.
-                        iCrelim = .CurrentPrestige + .HistoricalPrestige
+                        iPrestigeTotal = .CurrentPrestige + .HistoricalPrestige
                     End With
                     ' consider more recruits, but only those that my school would want me to consider
                     For iCount = 1 To RecruitList.Count
@@ -1018,7 +1018,7 @@ Public Class staff
                                 ' 50 entries are scanned, which covers the list while it is under
                                 ' 50.
                                 For iCount2 = 1 To 50
-                                    If iSATs(iCount2) = iCount Then
+                                    If iCandidates(iCount2) = iCount Then
                                         bAllow = False
                                     End If
                                 Next iCount2
@@ -1041,24 +1041,24 @@ Public Class staff
                                                     ' Example: prestige 35 gives (3 + 1) × 200 = 800,
                                                     ' and prestige 75 gives 1600, which admits every
                                                     ' recruit in this branch.
-                                                    If .CreditsPot <= ((Int(iCrelim / 10) + 1) * 200) Then
+                                                    If .CreditsPot <= ((Int(iPrestigeTotal / 10) + 1) * 200) Then
                                                         iConsidered = iConsidered + 1
-                                                        iSATs(iConsidered) = iCount
+                                                        iCandidates(iConsidered) = iCount
                                                         ' Local low-potential recruits are ranked at 90% of
                                                         ' their scouted credits, stored back as an integer.
                                                         iCredits(iConsidered) = .ScoutedCredits(iSpot) * 0.9
                                                     End If
                                                 End If
                                             Else
-                                                If iCrelim >= 50 Then
+                                                If iPrestigeTotal >= 50 Then
                                                     iConsidered = iConsidered + 1
-                                                    iSATs(iConsidered) = iCount
+                                                    iCandidates(iConsidered) = iCount
                                                     iCredits(iConsidered) = .ScoutedCredits(iSpot)
                                                 Else
                                                     If League.GameDate >= 159 Then
                                                         If RandomRange(1, 100) <= 40 Then
                                                             iConsidered = iConsidered + 1
-                                                            iSATs(iConsidered) = iCount
+                                                            iCandidates(iConsidered) = iCount
                                                             iCredits(iConsidered) = .ScoutedCredits(iSpot)
                                                         End If
                                                     End If
@@ -1071,15 +1071,15 @@ Public Class staff
                                             ' Below prestige 50 they come in only from day 159 on
                                             ' a 15% roll.
                                             If .CreditsPot >= 1500 Then
-                                                If iCrelim >= 50 Then
+                                                If iPrestigeTotal >= 50 Then
                                                     iConsidered = iConsidered + 1
-                                                    iSATs(iConsidered) = iCount
+                                                    iCandidates(iConsidered) = iCount
                                                     iCredits(iConsidered) = .ScoutedCredits(iSpot)
                                                 Else
                                                     If League.GameDate >= 159 Then
                                                         If RandomRange(1, 100) <= 15 Then
                                                             iConsidered = iConsidered + 1
-                                                            iSATs(iConsidered) = iCount
+                                                            iCandidates(iConsidered) = iCount
                                                             iCredits(iConsidered) = .ScoutedCredits(iSpot)
                                                         End If
                                                     End If
@@ -1099,9 +1099,9 @@ Public Class staff
                         ' swap holder for credits.
                         For iCount2 = 1 To iConsidered - 1
                             If iCredits(iCount2) < iCredits(iCount2 + 1) Then
-                                iRID = iSATs(iCount2)
-                                iSATs(iCount2) = iSATs(iCount2 + 1)
-                                iSATs(iCount2 + 1) = iRID
+                                iRID = iCandidates(iCount2)
+                                iCandidates(iCount2) = iCandidates(iCount2 + 1)
+                                iCandidates(iCount2 + 1) = iRID
                                 iGameDate = iCredits(iCount2)
                                 iCredits(iCount2) = iCredits(iCount2 + 1)
                                 iCredits(iCount2 + 1) = iGameDate
@@ -1114,10 +1114,10 @@ Public Class staff
                     For iCount = 1 To iConsidered
                         ' A candidate reaches the short list, in sorted order, when his position
                         ' is needed or his credits are 930 or more.
-                        If iNeed(RecruitList.Item(iSATs(iCount)).Position) = True Or iCredits(iCount) >= 930 Then
+                        If iNeed(RecruitList.Item(iCandidates(iCount)).Position) = True Or iCredits(iCount) >= 930 Then
                             iCount2 = iCount2 + 1
                             clRecruit = New clsRecruit
-                            clRecruit = RecruitList.Item(iSATs(iCount))
+                            clRecruit = RecruitList.Item(iCandidates(iCount))
                             ShortList.Add(clRecruit)
                         End If
                     Next iCount

@@ -923,14 +923,14 @@ Public Class teaminfo
         Dim i As Integer
         Dim teamDataList As New List(Of Dictionary(Of String, Object))
         Dim s As String
-        Dim sConf As Integer
+        Dim iConf As Integer
         Dim count As Integer
         Dim iTournID As Integer
 
         ' The option is the data-value from the award dropdown built by getAwards and is converted
         ' implicitly to Integer.
         i = HelperLib.getValueFromJSDataObject(jsonObj, "option", Nothing)
-        sConf = TeamList.Item(League.TeamLoaded).ConferenceID
+        iConf = TeamList.Item(League.TeamLoaded).ConferenceID
 
         'based on op selected get the data
         'main tourney
@@ -1028,22 +1028,22 @@ Public Class teaminfo
                 s = "All-American 2nd Team"
                 sAwardFile = "disk://graphics/trophies/award_allamer2.png"
             ElseIf i = 33 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " Player of the Year"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " Player of the Year"
                 sAwardFile = "disk://graphics/trophies/award_cpoy.png"
             ElseIf i = 34 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " Defensive Player of the Year"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " Defensive Player of the Year"
                 sAwardFile = "disk://graphics/trophies/award_cdpoy.png"
             ElseIf i = 35 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " Freshman of the Year"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " Freshman of the Year"
                 sAwardFile = "disk://graphics/trophies/award_cfoy.png"
             ElseIf i = 36 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " Coach of the Year"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " Coach of the Year"
                 sAwardFile = "disk://graphics/trophies/award_ccoy.png"
             ElseIf i = 37 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " All-Conference 1st Team"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " All-Conference 1st Team"
                 sAwardFile = "disk://graphics/trophies/award_allconf1.png"
             ElseIf i = 38 Then
-                s = ConferenceList.Item(sConf).GetConfAbbrev & " All-Conference 2nd Team"
+                s = ConferenceList.Item(iConf).GetConfAbbrev & " All-Conference 2nd Team"
                 sAwardFile = "disk://graphics/trophies/award_allconf2.png"
             End If
 

@@ -164,7 +164,7 @@ Public Class teamstats
     ''' markup without the table tag.
     ''' </summary>
     Function loadShowStats(webui As ElectricUI.WebUI, jsonObj As Object) As Object
-        Dim sBro As New System.Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
         Dim iStatCode As Integer
         Dim iDisplay As Integer
         Dim iSeason As Integer
@@ -279,8 +279,8 @@ Public Class teamstats
         '---------------------------------- PER GAME ----------------------------------
         If iDisplay = 1 Then
             If iStatCode = 1 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -329,9 +329,9 @@ Public Class teamstats
                             ' POS sorts by the numeric position and PLAYER by last name, through
                             ' the data-sort keys. The playerID on the link identifies which player
                             ' was clicked.
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(playerstats.G, "0") & "</td><td>" & Format(playerstats.GS, "0") & "</td><td>" & Format(playerstats.MPG, "0.0") & "</td><td>" & Format((playerstats.FGM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FGA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FGPct, ".000") & "</td><td>" & Format((playerstats.FG3PM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FG3PA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FG3PPct, ".000") & "</td><td>" & Format((playerstats.FTM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FTA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FTPct, ".000") & "</td><td>" & Format(playerstats.ORPG, "0.0") & "</td><td>" & Format(playerstats.dRPG, "0.0") & "</td><td>" & Format(playerstats.RPG, "0.0") & "</td><td>" & Format(playerstats.APG, "0.0") & "</td><td>" & Format(playerstats.SPG, "0.0") & "</td><td>" & Format(playerstats.BPG, "0.0") & "</td><td>" & Format(playerstats.TOPG, "0.0") & "</td><td>" & Format(playerstats.Fouls / playerstats.G, "0.0") & "</td><td>" & Format(playerstats.PPG, "0.0") & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(playerstats.G, "0") & "</td><td>" & Format(playerstats.GS, "0") & "</td><td>" & Format(playerstats.MPG, "0.0") & "</td><td>" & Format((playerstats.FGM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FGA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FGPct, ".000") & "</td><td>" & Format((playerstats.FG3PM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FG3PA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FG3PPct, ".000") & "</td><td>" & Format((playerstats.FTM / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.FTA / playerstats.G), "0.0") & "</td><td>" & Format(playerstats.FTPct, ".000") & "</td><td>" & Format(playerstats.ORPG, "0.0") & "</td><td>" & Format(playerstats.dRPG, "0.0") & "</td><td>" & Format(playerstats.RPG, "0.0") & "</td><td>" & Format(playerstats.APG, "0.0") & "</td><td>" & Format(playerstats.SPG, "0.0") & "</td><td>" & Format(playerstats.BPG, "0.0") & "</td><td>" & Format(playerstats.TOPG, "0.0") & "</td><td>" & Format(playerstats.Fouls / playerstats.G, "0.0") & "</td><td>" & Format(playerstats.PPG, "0.0") & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
@@ -339,8 +339,8 @@ Public Class teamstats
             ElseIf iStatCode = 2 Then
                 ' Shooting columns are all ratios, so this table shows the same numbers in the
                 ' per-game, per-40 and totals modes.
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -421,16 +421,16 @@ Public Class teamstats
                             For k = 1 To 6
                                 sTemp2(k) = Format(dTemp2(k), ".000")
                             Next
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             ElseIf iStatCode = 3 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
+                sb.Append("<tbody>")
                 Dim TmpTeam As clsTeamStat
                 Dim dFT As Double
                 TmpTeam = ModGlobals.TeamStatsList.Item(ModGlobals.League.TeamLoaded)
@@ -597,7 +597,7 @@ Public Class teamstats
                             ' game gives 4 / 10 * 40 = 16.0, for a net of 4.0.
                             dTPFPG = playerstats.OffFloor / playerstats.G / (40 - playerstats.Minutes / playerstats.G) * 40
                             dTOnOff = dTPPG - dTPFPG
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
                            & "</td><td>" & Format(dTPFPG, "0.0") _
                            & "</td><td>" & Format(dTOnOff, "0.0") _
                            & "</td><td data-sort=" & dTNET & ">" & dTPER _
@@ -614,14 +614,14 @@ Public Class teamstats
                            & "</td><td>" & dTUSG _
                            & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td data-sort=0>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td data-sort=0>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             Else
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -672,9 +672,9 @@ Public Class teamstats
                                 dTO = "0.0"
                                 dAS = "0.0"
                             End If
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format((playerstats.DrivesStopped / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.DrivesFaced / playerstats.G), "0.0") & "</td><td>" & dDriveDefense & "</td><td>" & Format((playerstats.TOForced / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.PointsAllowed / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.ShotsFaced / playerstats.G), "0.0") & "</td><td>" & dPD & "</td><td>" & Format((playerstats.Touches / playerstats.G), "0.0") & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & Format((playerstats.Charges / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.Techs / playerstats.G), "0.0") & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format((playerstats.DrivesStopped / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.DrivesFaced / playerstats.G), "0.0") & "</td><td>" & dDriveDefense & "</td><td>" & Format((playerstats.TOForced / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.PointsAllowed / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.ShotsFaced / playerstats.G), "0.0") & "</td><td>" & dPD & "</td><td>" & Format((playerstats.Touches / playerstats.G), "0.0") & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & Format((playerstats.Charges / playerstats.G), "0.0") & "</td><td>" & Format((playerstats.Techs / playerstats.G), "0.0") & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
@@ -685,8 +685,8 @@ Public Class teamstats
             ' Scale for every per-40 column in this branch.
             Dim perNumber As Integer = 40
             If iStatCode = 1 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -714,16 +714,16 @@ Public Class teamstats
                             ' MIN stays minutes per game, and GP and GS stay counts. Counting
                             ' stats are scaled by minutes (stat / Minutes * 40), and the per-game
                             ' ones by stat / MPG * 40. Example: 12.0 PPG at 30.0 MPG becomes 16.0.
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(playerstats.G, "0") & "</td><td>" & Format(playerstats.GS, "0") & "</td><td>" & Format(playerstats.MPG, "0.0") & "</td><td>" & Format(((playerstats.FGM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FGA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FGPct, ".000") & "</td><td>" & Format(((playerstats.FG3PM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FG3PA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FG3PPct, ".000") & "</td><td>" & Format(((playerstats.FTM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FTA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FTPct, ".000") & "</td><td>" & Format(((playerstats.ORPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.dRPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.RPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.APG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.SPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.BPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.TOPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.Fouls / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.PPG / playerstats.MPG) * perNumber), "0.0") & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(playerstats.G, "0") & "</td><td>" & Format(playerstats.GS, "0") & "</td><td>" & Format(playerstats.MPG, "0.0") & "</td><td>" & Format(((playerstats.FGM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FGA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FGPct, ".000") & "</td><td>" & Format(((playerstats.FG3PM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FG3PA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FG3PPct, ".000") & "</td><td>" & Format(((playerstats.FTM / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.FTA / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(playerstats.FTPct, ".000") & "</td><td>" & Format(((playerstats.ORPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.dRPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.RPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.APG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.SPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.BPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.TOPG / playerstats.MPG) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.Fouls / playerstats.Minutes) * perNumber), "0.0") & "</td><td>" & Format(((playerstats.PPG / playerstats.MPG) * perNumber), "0.0") & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0</td><td>0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             ElseIf iStatCode = 2 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -788,16 +788,16 @@ Public Class teamstats
                             For k = 1 To 6
                                 sTemp2(k) = Format(dTemp2(k), ".000")
                             Next
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             ElseIf iStatCode = 3 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
+                sb.Append("<tbody>")
                 Dim TmpTeam As clsTeamStat
                 Dim dFT As Double
                 TmpTeam = ModGlobals.TeamStatsList.Item(ModGlobals.League.TeamLoaded)
@@ -914,7 +914,7 @@ Public Class teamstats
                             dTPPG = playerstats.OnFloor / playerstats.G / (playerstats.Minutes / playerstats.G) * perNumber
                             dTPFPG = playerstats.OffFloor / playerstats.G / (40 - playerstats.Minutes / playerstats.G) * perNumber
                             dTOnOff = dTPPG - dTPFPG
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
                            & "</td><td>" & Format(dTPFPG, "0.0") _
                            & "</td><td>" & Format(dTOnOff, "0.0") _
                            & "</td><td>" & dTPER _
@@ -931,14 +931,14 @@ Public Class teamstats
                            & "</td><td>" & dTUSG _
                            & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             Else
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -984,9 +984,9 @@ Public Class teamstats
                             End If
                             ' Every counting stat is scaled to 40 minutes. The ratio columns are
                             ' the same as in the per-game table.
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format((playerstats.DrivesStopped / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.DrivesFaced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dDriveDefense & "</td><td>" & Format((playerstats.TOForced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.PointsAllowed / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.ShotsFaced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dPD & "</td><td>" & Format((playerstats.Touches / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & Format((playerstats.Charges / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.Techs / playerstats.Minutes * perNumber), "0.0") & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format((playerstats.DrivesStopped / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.DrivesFaced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dDriveDefense & "</td><td>" & Format((playerstats.TOForced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.PointsAllowed / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.ShotsFaced / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dPD & "</td><td>" & Format((playerstats.Touches / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & Format((playerstats.Charges / playerstats.Minutes * perNumber), "0.0") & "</td><td>" & Format((playerstats.Techs / playerstats.Minutes * perNumber), "0.0") & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
@@ -995,8 +995,8 @@ Public Class teamstats
             '---------------------------------- STAT TOTALS ----------------------------------
         ElseIf iDisplay = 3 Then
             If iStatCode = 1 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>GP</th><th>GS</th><th>MIN</th><th>FGM</th><th>FGA</th><th>FG%</th><th>3PM</th><th>3PA</th><th>3P%</th><th>FTM</th><th>FTA</th><th>FT%</th><th>ORB</th><th>DRB</th><th>TRB</th><th>AST</th><th>STL</th><th>BLK</th><th>TOV</th><th>PF</th><th>PTS</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -1038,7 +1038,7 @@ Public Class teamstats
                             dFTPct = playerstats.FTPct
                         End If
                         ' Raw season totals. TRB is the sum of offensive and defensive rebounds.
-                        sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & playerstats.G _
+                        sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & playerstats.G _
                        & "</td><td>" & playerstats.GS _
                        & "</td><td>" & playerstats.Minutes _
                        & "</td><td>" & playerstats.FGM _
@@ -1064,8 +1064,8 @@ Public Class teamstats
                     End If
                 Next
             ElseIf iStatCode = 2 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>2PA</th><th>0-3A</th><th>3-10A</th><th>10-16A</th><th>16-3PA</th><th>3PA</th><th>2P%</th><th>0-3%</th><th>3-10%</th><th>10-16%</th><th>16-3P%</th><th>3P%</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -1130,16 +1130,16 @@ Public Class teamstats
                             For k = 1 To 6
                                 sTemp2(k) = Format(dTemp2(k), ".000")
                             Next
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & sPERX(1) & "</td><td>" & sPERX(2) & "</td><td>" & sPERX(3) & "</td><td>" & sPERX(4) & "</td><td>" & sPERX(5) & "</td><td>" & sPERX(6) & "</td><td>" & sTemp2(1) & "</td><td>" & sTemp2(2) & "</td><td>" & sTemp2(3) & "</td><td>" & sTemp2(4) & "</td><td>" & sTemp2(5) & "</td><td>" & sTemp2(6) & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td><td>.000</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             ElseIf iStatCode = 3 Then
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>ON</th><th>OFF</th><th>NET</th><th>PER</th><th>TS%</th><th>EFG%</th><th>ORB%</th><th>DRB%</th><th>TRB%</th><th>AST%</th><th>STL%</th><th>BLK%</th><th>TO%</th><th>A/TO</th><th>USG%</th></tr></thead>")
+                sb.Append("<tbody>")
                 Dim TmpTeam As clsTeamStat
                 Dim dFT As Double
                 TmpTeam = ModGlobals.TeamStatsList.Item(ModGlobals.League.TeamLoaded)
@@ -1255,7 +1255,7 @@ Public Class teamstats
                             dTPPG = playerstats.OnFloor / playerstats.G / (playerstats.Minutes / playerstats.G) * 40
                             dTPFPG = playerstats.OffFloor / playerstats.G / (40 - playerstats.Minutes / playerstats.G) * 40
                             dTOnOff = dTPPG - dTPFPG
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & Format(dTPPG, "0.0") _
                            & "</td><td>" & Format(dTPFPG, "0.0") _
                            & "</td><td>" & Format(dTOnOff, "0.0") _
                            & "</td><td>" & dTPER _
@@ -1272,14 +1272,14 @@ Public Class teamstats
                            & "</td><td>" & dTUSG _
                            & "</td></tr>")
                         Else
-                            sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
+                            sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>.000</td><td>.000</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td><td>0.0</td></tr>")
                         End If
                         playerstats = Nothing
                     End If
                 Next
             Else
-                sBro.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
-                sBro.Append("<tbody>")
+                sb.Append("<thead><tr><th>POS</th><th>PLAYER</th><th>DRVS</th><th>DRVF</th><th>STP%</th><th>TOFC</th><th>PTAL</th><th>SHTF</th><th>PA/SF</th><th>TCHS</th><th>TO/TCH</th><th>A/TCH</th><th>CHRG</th><th>TECH</th></tr></thead>")
+                sb.Append("<tbody>")
                 For j = 1 To iTotalPlayers
                     If intPIDs(j) > 0 Then
                         playerstats = DummyStatsList.Item(intPIDs(j))
@@ -1324,7 +1324,7 @@ Public Class teamstats
                             dTO = "0.0"
                             dAS = "0.0"
                         End If
-                        sBro.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & playerstats.DrivesStopped & "</td><td>" & playerstats.DrivesFaced & "</td><td>" & dDriveDefense & "</td><td>" & playerstats.TOForced & "</td><td>" & playerstats.PointsAllowed & "</td><td>" & playerstats.ShotsFaced & "</td><td>" & dPD & "</td><td>" & playerstats.Touches & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & playerstats.Charges & "</td><td>" & playerstats.Techs & "</td></tr>")
+                        sb.Append("<tr><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).Position & ">" & ModGlobals.ConvertPosition(ModGlobals.PlayerList.Item(intPIDs(j)).Position) & "</td><td data-sort=" & ModGlobals.PlayerList.Item(intPIDs(j)).GetLastName & "><a playerID=" & ModGlobals.PlayerList.Item(intPIDs(j)).PlayerID & " class='player-link'>" & sName & "</a></td><td>" & playerstats.DrivesStopped & "</td><td>" & playerstats.DrivesFaced & "</td><td>" & dDriveDefense & "</td><td>" & playerstats.TOForced & "</td><td>" & playerstats.PointsAllowed & "</td><td>" & playerstats.ShotsFaced & "</td><td>" & dPD & "</td><td>" & playerstats.Touches & "</td><td>" & dTO & "</td><td>" & dAS & "</td><td>" & playerstats.Charges & "</td><td>" & playerstats.Techs & "</td></tr>")
                         playerstats = Nothing
                     End If
                 Next
@@ -1332,8 +1332,8 @@ Public Class teamstats
         End If
         ' Closes the tbody opened by each table branch. If iDisplay is outside 1 to 3, this is all
         ' that is returned.
-        sBro.Append("</tbody>")
-        Return sBro.ToString
+        sb.Append("</tbody>")
+        Return sb.ToString
     End Function
 
 End Class

@@ -61,7 +61,7 @@ Public Class tournaments
     Private Sub ShowTournaments()
         Dim dListITemp As New List(Of Dictionary(Of String, Object))
         Dim sText As String = ""
-        Dim iChid As Integer = 0
+        Dim iChampID As Integer = 0
         Dim sDates As String = ""
         Dim sImage As String = ""
         Dim sName As String = ""
@@ -106,12 +106,12 @@ Public Class tournaments
             End Select
             ' Reset on every pass so a tournament with no champion rows does not show the previous
             ' card's champion.
-            iChid = 0
+            iChampID = 0
             ' Rows are sorted newest season first, so row 0 holds the latest champion. With no
-            ' rows, iChid stays 0 and the champion line is left blank.
+            ' rows, iChampID stays 0 and the champion line is left blank.
             dListITemp = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where TournID = " & iTourn & " ORDER BY SeasonID Desc")
             If dListITemp.Count > 0 Then
-                iChid = CInt(dListITemp(0)("ChampID"))
+                iChampID = CInt(dListITemp(0)("ChampID"))
             End If
             ' Each id from 1 to 19 has a date branch, so sDates is set for every slot the mapping
             ' produces.
@@ -171,8 +171,8 @@ Public Class tournaments
             sName += "<div class='description'>"
             sName += "<b>Defending Champ</b><br />"
             ' ChampID is used as a TeamList index; 0 means no champion is recorded.
-            If iChid > 0 Then
-                sName += "<image src='disk://graphics/logos/" & TeamList(iChid).GetLogoPath() & "' height='15px' width='15px'>" & "&nbsp;" & TeamList(iChid).GetSchoolName()
+            If iChampID > 0 Then
+                sName += "<image src='disk://graphics/logos/" & TeamList(iChampID).GetLogoPath() & "' height='15px' width='15px'>" & "&nbsp;" & TeamList(iChampID).GetSchoolName()
             Else
                 sName += "" & ""
             End If
@@ -191,7 +191,7 @@ Public Class tournaments
         ' Postseason tournaments use Champions ids 90-93 and are placed after the 19 pre-season
         ' slots, as slots i + 19 (20-23).
         For i = 1 To 4
-            iChid = 0
+            iChampID = 0
             If i = 1 Then
                 sDates = "March 14 - April 3"
                 dListITemp = g_gameDB.loadDataListSQL("SELECT * FROM Champions Where TournID = 90 ORDER BY SeasonID Desc")
@@ -207,7 +207,7 @@ Public Class tournaments
             End If
 
             If dListITemp.Count > 0 Then
-                iChid = CInt(dListITemp(0)("ChampID"))
+                iChampID = CInt(dListITemp(0)("ChampID"))
             End If
             If i = 1 Then
                 ltitleField = "main.png"
@@ -234,8 +234,8 @@ Public Class tournaments
             sName += "</div>"
             sName += "<div class='description'>"
             sName += "<b>Defending Champ</b><br />"
-            If iChid > 0 Then
-                sName += "<image src='disk://graphics/logos/" & TeamList(iChid).GetLogoPath() & "' height='15px' width='15px'>" & "&nbsp;" & TeamList(iChid).GetSchoolName()
+            If iChampID > 0 Then
+                sName += "<image src='disk://graphics/logos/" & TeamList(iChampID).GetLogoPath() & "' height='15px' width='15px'>" & "&nbsp;" & TeamList(iChampID).GetSchoolName()
             Else
                 sName += "" & ""
             End If
