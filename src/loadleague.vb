@@ -7,6 +7,9 @@ Public Class loadleague
     Inherits BasePageHandler
     Implements ICustomPageBackground
 
+    ' Password of the user chosen in loadPassword, kept for loadContinue's check.
+    Private sPassword As String
+
     Public Sub New()
 
     End Sub
@@ -196,20 +199,27 @@ Public Class loadleague
 
         If League.IsMPLeague = True And League.GameType = SchoolType.iAssoc Then
             UserLoaded = getValueFromJSDataObject(jsonObj, "user", Nothing)
+            ' The stored password stays on this side; loadContinue checks what the user typed.
             If UserLoaded > 0 Then
-                webui.html("#userPW", "<input type='hidden' name='userPassword' value ='" & CoachList(UserLoaded).GetCoachPassword & "'>", False)
+                sPassword = CoachList(UserLoaded).GetCoachPassword
             Else
                 LeagueList = g_commishDB.loadDataListSQL("SELECT Password FROM Commish")
-                webui.html("#userPW", "<input type='hidden' name='userPassword' value ='" & LeagueList(0)("Password") & "'>", False)
+                sPassword = LeagueList(0)("Password")
             End If
         Else
-            webui.html("#userPW", "<input type='hidden' name='userPassword' value =''>", False)
+            sPassword = ""
         End If
+        webui.html("#userPW", "<input type='hidden' name='userPassword' value =''>", False)
 
         Return Nothing
     End Function
 
     Function loadContinue(webui As WebUI, jsonObj As Object) As Object
+        ' password - what the user typed for the chosen coach or the commissioner
+        If sPassword <> "" And getValueFromJSDataObject(jsonObj, "password", "") <> sPassword Then
+            webui.executeJavaScript("_e.include.msgboxToast('That password is not correct!')")
+            Return Nothing
+        End If
         EmptyBackStack = True
         sLastForm = ""
         sActiveForm = ""

@@ -120,12 +120,14 @@ Public Class LeagueTests
             """st2"":""Test League"",""st3"":""CBA"",""st4"":""AIT"",""st5"":""CHI"",""st6"":""WOL"",""st7"":""R16"",""st8"":""R8"",""st9"":""R4""}"
         Dim t = PageHost.Open("create.html", "call loadMP {""s1"":""pw9""}", "call create2.loadContinue " & settings, "call loadPageItems",
             "call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}", "call loadShowJobs {""hconly"":true}", "call loadSavePlayer " & Leagues.CoachJson,
-            "call loadBuildLeague", "call loadLeague", "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue")
+            "call loadBuildLeague", "call loadLeague", "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue {""password"":""pw""}", "call loadContinue {""password"":""pw9""}")
         Assert.Contains("page: create2", t)
         Assert.Contains("return: {""MP"":true}", t)
         Assert.Contains("Commissioner's Office", t)
-        Assert.Contains("html #userPW: <input type='hidden' name='userPassword' value ='pw9'>", t)
-        Assert.Contains("goto: html/commishoffice.html", t)
+        ' The password stays out of the page, and a wrong one is refused.
+        Assert.Contains("html #userPW: <input type='hidden' name='userPassword' value =''>", t)
+        Assert.Contains("That password is not correct!", t)
+        Assert.Equal(2, t.Split({"goto: html/commishoffice.html"}, StringSplitOptions.None).Length)
         Assert.Equal("pw9", Scalar(Path.Combine(Saves, "I4M", "commish.coa"), "SELECT Password FROM Commish"))
         Assert.Equal(2030, League.SeasonID)
         Assert.Equal("Test League", League.GetLeagueName())

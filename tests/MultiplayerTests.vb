@@ -53,7 +53,7 @@ Public Class MpLeague
             "call loadContinue {""st1"":""I11A"",""b0"":true,""b1"":false,""b2"":false,""b4"":false,""b7"":false,""b8"":true,""i1"":2023,""i2"":100,""i3"":1,""i4"":1,""i5"":4,""i6"":1,""st2"":""Lg"",""st3"":""CBA"",""st4"":""A"",""st5"":""B"",""st6"":""C"",""st7"":""16"",""st8"":""8"",""st9"":""4""}",
             "call loadPageItems", "call loadUpdateCoachItems {""iTotal"":300,""iAcad"":50}", "call loadShowJobs {""hconly"":true}",
             "call loadSavePlayer " & Leagues.CoachJson, "call loadBuildLeague", "call loadLeague",
-            "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue")
+            "call loadPageItems", "call loadPassword {""user"":0}", "call loadContinue {""password"":""cpw""}")
         ' The owner's copy of the program folder holds no league yet.
         CopyBin(Bin, OwnerDir)
         Owner = New OwnerSide(OwnerDir)
