@@ -213,15 +213,15 @@ Public Class editdatabase
         s = "<div class='ui three column grid'>"
 
         s = s & "<div class='ui column'>"
-        s = s & "<div class='ui left labeled input'><label for='city' class='ui inverted label'><i class='fas fa-city' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>School Name</div><input type='text' value='" & teams(0)("SchoolName") & "' id='txtcity' style='background-color:#444444; color:white'></div>"
+        s = s & "<div class='ui left labeled input'><label for='city' class='ui inverted label'><i class='fas fa-city' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>School Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(teams(0)("SchoolName")) & "' id='txtcity' style='background-color:#444444; color:white'></div>"
 
         s = s & "</div>"
         s = s & "<div class='ui column'>"
-        s = s & "<div class='ui left labeled input'><label for='team' class='ui inverted label'><i class='fas fa-basketball-hoop' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Mascot Name</div><input type='text' value='" & teams(0)("MascotName") & "' id='txtteam' style='background-color:#444444; color:white'></div>"
+        s = s & "<div class='ui left labeled input'><label for='team' class='ui inverted label'><i class='fas fa-basketball-hoop' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Mascot Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(teams(0)("MascotName")) & "' id='txtteam' style='background-color:#444444; color:white'></div>"
 
         s = s & "</div>"
         s = s & "<div class='ui column'>"
-        s = s & "<div class='ui left labeled input'><label for='abrv' class='ui inverted label'><i class='fad fa-code' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Abbreviation</div><input type='text' value='" & teams(0)("Abbrev") & "' id='txtabrv' style='background-color:#444444; color:white'></div>"
+        s = s & "<div class='ui left labeled input'><label for='abrv' class='ui inverted label'><i class='fad fa-code' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Abbreviation</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(teams(0)("Abbrev")) & "' id='txtabrv' style='background-color:#444444; color:white'></div>"
 
         s = s & "</div>"
         s = s & "</div>"
@@ -320,11 +320,11 @@ Public Class editdatabase
         s = "<div class='ui three column grid'>"
 
         s = s & "<div class='ui column'>"
-        s = s & "<div class='ui left labeled input'><label for='city' class='ui inverted label'><i class='fas fa-city' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Conference Name</div><input type='text' value='" & conf(0)("ConfName") & "' id='txtconfname' style='background-color:#444444; color:white'></div>"
+        s = s & "<div class='ui left labeled input'><label for='city' class='ui inverted label'><i class='fas fa-city' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Conference Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(conf(0)("ConfName")) & "' id='txtconfname' style='background-color:#444444; color:white'></div>"
 
         s = s & "</div>"
         s = s & "<div class='ui column'>"
-        s = s & "<div class='ui left labeled input'><label for='abrv' class='ui inverted label'><i class='fad fa-code' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Abbreviation</div><input type='text' value='" & conf(0)("ConfAbbrev") & "' id='txtconfabbrev' style='background-color:#444444; color:white'></div>"
+        s = s & "<div class='ui left labeled input'><label for='abrv' class='ui inverted label'><i class='fad fa-code' style='color:#1B1C1D'></i></label><div class='ui basic label' style='background-color:#1B1C1D; color:#F3F4F4'>Abbreviation</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(conf(0)("ConfAbbrev")) & "' id='txtconfabbrev' style='background-color:#444444; color:white'></div>"
 
         s = s & "</div>"
         s = s & "<div class='ui column'>"

@@ -54,7 +54,7 @@ Public Class teaminfo
             'record
             webui.html("#record", CStr(.TeamWins + .Wins) & "-" & CStr(.TeamLosses + .Losses), False)
 
-            If .TeamWins + .TeamLosses > 0 Then
+            If .TeamWins + .TeamLosses + .Wins + .Losses > 0 Then
                 ' Career record is prior totals plus this season. Example: 20 + 5 wins and 10 + 3
                 ' losses give 25 / 38 = 0.6579, shown as ".658" with no leading zero.
                 webui.html("#winpct", Format((.TeamWins + .Wins) / (.TeamWins + .TeamLosses + .Wins + .Losses), ".000") & "", False)
@@ -623,12 +623,12 @@ Public Class teaminfo
         With TeamList.Item(League.TeamLoaded)
             ' Only this first write passes False; the rest pass True, so the fields are added
             ' under #editactions in this order.
-            webui.html("#editactions", "<div class='ui left labeled input'><label for='school' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-school'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>School Name</div><input type='text' value='" & .GetSchoolName & "' id='txtschool' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", False)
-            webui.html("#editactions", "<div class='ui left labeled input'><label for='mascot' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-basketball-hoop'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Mascot Name</div><input type='text' value='" & .GetMascotName & "' id='txtmascot' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
-            webui.html("#editactions", "<div class='ui left labeled input'><label for='abrv' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fad fa-code'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Abbreviation</div><input type='text' value='" & .GetTeamAbbrev & "' id='txtabrv' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
-            webui.html("#editactions", "<div class='ui left labeled input'><label for='city' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-city'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>City Name</div><input type='text' value='" & .GetCityName & "' id='txtcity' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
+            webui.html("#editactions", "<div class='ui left labeled input'><label for='school' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-school'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>School Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(.GetSchoolName) & "' id='txtschool' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", False)
+            webui.html("#editactions", "<div class='ui left labeled input'><label for='mascot' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-basketball-hoop'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Mascot Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(.GetMascotName) & "' id='txtmascot' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
+            webui.html("#editactions", "<div class='ui left labeled input'><label for='abrv' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fad fa-code'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Abbreviation</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(.GetTeamAbbrev) & "' id='txtabrv' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
+            webui.html("#editactions", "<div class='ui left labeled input'><label for='city' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-city'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>City Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(.GetCityName) & "' id='txtcity' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
             webui.html("#editactions", "<div class='ui left labeled input'><label for='state' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-map-marker-alt'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>State</div>" & htmString & "</div><br /><br />", True)
-            webui.html("#editactions", "<div class='ui left labeled input'><label for='arena' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-ring'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Arena Name</div><input type='text' value='" & .GetArena & "' id='txtarena' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
+            webui.html("#editactions", "<div class='ui left labeled input'><label for='arena' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fas fa-ring'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Arena Name</div><input type='text' value='" & System.Net.WebUtility.HtmlEncode(.GetArena) & "' id='txtarena' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
             webui.html("#editactions", "<div class='ui left labeled input'><label for='capacity' class='ui label' style='background-color:#1B1C1D; color:#F3F4F4'><i class='fad fa-users'></i></label><div class='ui basic inverted label' style='border-width:0; margin-left:-3px; width:120px'>Arena Capacity</div><input type='text' value='" & CStr(.Capacity) & "' id='txtcapacity' style='background-color:#333333; color:white; margin-left:-3px'></div><br /><br />", True)
         End With
 
@@ -1131,9 +1131,9 @@ Public Class teaminfo
             .SetTeamAbbrev(sTemp3)
             .SetArena(sTemp5)
             .SetState(sTemp6)
-            ' Capacity is set last. CInt throws on text that isn't a number, and by then the name
-            ' fields above are already saved. A decimal value is rounded.
-            .Capacity = CInt(sTemp7)
+            ' Capacity is set last, and only from a number; an empty or other entry keeps the
+            ' old capacity. A decimal value is rounded.
+            If IsNumeric(sTemp7) Then .Capacity = CInt(sTemp7)
         End With
 
         webui.GoToPage("html/teaminfo.html", True)

@@ -285,10 +285,11 @@ Public Class CommissionerTests
             ' The main menu's Edit Database button, on an instance behind the licence check.
             Dim o = Run(Sub() Call New EVVITO.mainmenu().loadEditDB(g_webUI, Nothing))
             Dialogs.Answer(Nothing, Sub() o &= Run("call loadSetupPage", "call loadEditTeam {""iTeam"":5}", "call loadEditPrimeColor",
-                        "call loadSaveTeamEdit {""iTeam"":5,""sCity"":""Elm City"",""sTeam"":""Owls"",""sAbbrev"":""ELMC""}",
-                        "call loadEditConf {""iConf"":1}", "call loadSaveConfEdit {""iConf"":1,""sConf"":""Crest League"",""sConfAbbrev"":""Crest""}"))
+                        "call loadSaveTeamEdit {""iTeam"":5,""sCity"":""Elm's City"",""sTeam"":""Owls"",""sAbbrev"":""ELMC""}",
+                        "call loadEditTeam {""iTeam"":5}", "call loadEditConf {""iConf"":1}", "call loadSaveConfEdit {""iConf"":1,""sConf"":""Crest League"",""sConfAbbrev"":""Crest""}"))
             Assert.Contains("page: editdatabase", o)
-            Assert.Contains("Elm City Owls </div>", o)
+            Assert.Contains("Elm's City Owls </div>", o)
+            Assert.Contains("value='Elm&#39;s City'", o)
             Assert.Contains("Crest League </div>", o)
             Using con As New SQLiteConnection("Data Source=" & dbPath)
                 con.Open()
@@ -296,7 +297,7 @@ Public Class CommissionerTests
                     Using r = cmd.ExecuteReader()
                         r.Read()
                         ' No image files here: the stored names are written back, never NULL.
-                        Assert.Equal({"Elm City", "Owls", "ELMC", "elcr.png", "elcr.jpg", "elcr_home.png", "elcr_away.png", "elcr_alt.png", "10155091", "Crest League"},
+                        Assert.Equal({"Elm's City", "Owls", "ELMC", "elcr.png", "elcr.jpg", "elcr_home.png", "elcr_away.png", "elcr_alt.png", "10155091", "Crest League"},
                                      Enumerable.Range(0, 10).Select(Function(i) CStr(r(i))).ToArray())
                     End Using
                 End Using

@@ -120,6 +120,14 @@ Public Class TeamTests
         Dim o = Run("go teaminfo.html", "call returnItems", "call loadShowAward {""option"":1}")
         Assert.Contains("page: teaminfo", o)
         Assert.DoesNotContain("error:", o)
+        ' A team with no earlier seasons (as a database may hold) shows its pct from this season's games.
+        Dim team = TeamList.Item(5), before = {team.TeamWins, team.TeamLosses, team.Wins, team.Losses}
+        team.TeamWins = 0 : team.TeamLosses = 0 : team.Wins = 3 : team.Losses = 1
+        Try
+            Assert.Contains("html #winpct: .750", Run("go teaminfo.html"))
+        Finally
+            team.TeamWins = before(0) : team.TeamLosses = before(1) : team.Wins = before(2) : team.Losses = before(3)
+        End Try
     End Sub
 
     <Fact>
@@ -202,6 +210,11 @@ Public Class TeamTests
         Assert.Equal(5, TeamList.Item(9).NCRival)
         Assert.Equal("Elm", team.GetSchoolName)
         Assert.Equal(9000, team.Capacity)
+        Assert.DoesNotContain("error:", o)
+        ' An empty capacity keeps the old one, and a name with an apostrophe comes back whole.
+        o = Run("go teaminfo.html", "call loadAcceptEditTeam {""s1"":""Elm's"",""s2"":""Owls"",""s3"":""ELM"",""s4"":""Elmtown"",""s5"":""The Nest"",""s6"":""OH"",""i1"":""""}", "call loadEditTeam")
+        Assert.Equal(9000, team.Capacity)
+        Assert.Contains("value='Elm&#39;s' id='txtschool'", o)
         Assert.DoesNotContain("error:", o)
     End Sub
 
