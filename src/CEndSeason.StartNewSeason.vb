@@ -178,7 +178,7 @@ Partial Public Class CEndSeason
                         Adjust = Adjust * -1
                     End If
 
-                    Adjust = RandomRange(0, Adjust)
+                    If Adjust < 0 Then Adjust = RandomRange(Adjust, 0) Else Adjust = RandomRange(0, Adjust)
                     ' Adjust is measured in tenths of a grade point. An Adjust of -3 takes a 2.2
                     ' GPA to 1.9, which makes the player ineligible.
                     .GPA = .GPA + (Adjust / 10)

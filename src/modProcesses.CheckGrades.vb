@@ -91,7 +91,7 @@ Partial Module modProcesses
                     T2 *= -1
                 End If
 
-                T2 = RandomRange(0, T2)
+                If T2 < 0 Then T2 = RandomRange(T2, 0) Else T2 = RandomRange(0, T2)
 
                 Tmp.GPA += T2 / 10
 
@@ -147,6 +147,7 @@ Partial Module modProcesses
                     params.Add(New DataAccess.insertParameterSQLite With {.name = "@Transaction", .value = "Declared academically ineligible on " & ConvertDate(League.GameDate)})
                     params.Add(New DataAccess.insertParameterSQLite With {.name = "@TeamID", .value = 0})
                     sSQL = "INSERT INTO Transactions (PlayerID, PlayerName, Day, Season, [Transaction], TeamID) VALUES (@PlayerID, @PlayerName, @Day, @Season, @Transaction, @TeamID)"
+                    g_gameDB.preparedInsert(sSQL, params, Nothing)
 
                     If TeamList.Item(A).HumanOwned = True Then
                         If CoachList.Item(TeamList.Item(A).GetCoachID(1)).IsHuman = True Then

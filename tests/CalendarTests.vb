@@ -325,6 +325,9 @@ Public Class CalendarTests
             If RecruitList(r).Signed Then places -= 1 : If places < 0 Then RecruitList(r).Signed = False
         Next
         Dim season = League.SeasonID
+        Dim gpa = Enumerable.Range(1, PlayerList.Count).ToDictionary(Function(k) PlayerList(k).UniquePID, Function(k) PlayerList(k).GPA)
+        Const sql = "SELECT COUNT(*) AS n FROM Transactions WHERE [Transaction] LIKE 'Declared academically ineligible%'"
+        Dim rowsBefore = Rows(g_gameDB, sql)
         Dim o = At(365, "call sidemenu.loadMessage", "call sidemenu.loadAdvance")
         Assert.Contains("Processing season ending items", o)
         Assert.Contains("return: {""action"":true,""reload"":true,""nextpage"":""""}", o)
@@ -332,5 +335,10 @@ Public Class CalendarTests
         Assert.Equal(1, League.GameDate)
         Assert.Equal(season + 1, League.SeasonID)
         Assert.Contains("BUDGETING</b>", o)
+        ' Grades fall as well as rise. The season's last grade check records whom it declares
+        ' ineligible, as does the new season's (whose marks stand), so there are more rows than marks.
+        Assert.True(Enumerable.Range(1, PlayerList.Count).Any(Function(k) gpa.ContainsKey(PlayerList(k).UniquePID) AndAlso PlayerList(k).GPA < gpa(PlayerList(k).UniquePID)))
+        Dim marked = Enumerable.Range(1, PlayerList.Count).Count(Function(k) PlayerList(k).InjuryID = 55)
+        Assert.True(Rows(g_gameDB, sql) - rowsBefore > marked, marked & " marked")
     End Sub
 End Class
