@@ -172,10 +172,9 @@ Partial Module modHTMLReports
             If i = 1 Then sTypeLabel = "Head Coach" Else sTypeLabel = "Asst. Coach"
             If TeamList(iTeam).GetCoachID(i) > 0 Then
                 With CoachList(TeamList(iTeam).GetCoachID(i))
-                    ' The wins check keeps the percentage from dividing by zero for a coach with
-                    ' no games. A coach with losses but no wins also gets a blank record. For
-                    ' example, 15 wins and 5 losses give "15-5 (.750)".
-                    If .CoachWins > 0 Then
+                    ' The games check keeps the percentage from dividing by zero for a coach with
+                    ' no games. For example, 15 wins and 5 losses give "15-5 (.750)".
+                    If .CoachWins + .CoachLosses > 0 Then
                         CurrentPct = Format(.CoachWins / (.CoachWins + .CoachLosses), ".000")
                         sRosterLabel = CStr(.CoachWins) & "-" & CStr(.CoachLosses) & " (" & CurrentPct & ")"
                     Else
@@ -309,7 +308,7 @@ Partial Module modHTMLReports
                     ' Position and ID are copied out before the With block switches to the stats
                     ' record, which has no player fields.
                     CurrentPos = .Position
-                    CurrentID = CStr(.PlayerID)
+                    CurrentID = CStr(.UniquePID)
                 End With
 
                 With CurrentStatsList(TeamList(iTeam).GetDepthChart(i))
@@ -335,7 +334,7 @@ Partial Module modHTMLReports
                     sLabel = GetPlayerLabel(TeamList(iTeam).GetDepthChart(i))
 
                     CurrentPos = .Position
-                    CurrentID = CStr(.PlayerID)
+                    CurrentID = CStr(.UniquePID)
                 End With
 
                 With CurrentStatsList(TeamList(iTeam).GetDepthChart(i))
